@@ -1,0 +1,83 @@
+Option Explicit On
+Option Strict On
+
+Imports System.Windows.Forms
+Imports System.Math
+Imports System.Reflection
+
+Imports AbstractPlus.BLL
+Imports AbstractPlus.Common
+Imports AbstractPlus.DAL
+Imports AbstractPlus.Entities
+Imports AbstractPlus.EditHelper
+Imports AbstractPlus.Utility
+Imports AbstractPlus.XMLAbstract
+Imports AbstractPlus.XMLExchangePlus
+Imports AbstractPlus.EDITS50Wrapper
+Imports System.Drawing
+
+Imports AbstractPlus.Neoadjuvant
+Imports AbstractPlus.TNM7
+Imports AbstractPlus.TNM9
+Imports AbstractPlus.Logger
+Imports AbstractPlus.RPC_Forms
+
+Partial Module Abstract
+
+#Region "Panel Functions"
+    Public Sub LoadPanel()
+        Dim objDBConnection As New AbstractPlus.Common.DBConnection
+        Try
+            g_bClosing = False
+
+            With AbstractPlusMain
+                ' Each side panel is 15 pixels narrower than its split panel, so a 500-pixel
+                ' panel gives 485.
+                .pnlAbstract.Width = .SplitContainer1.Panel1.Width - 15
+                .pnlText.Width = .SplitContainer1.Panel2.Width - 15
+                g_pnlMain = .pnlAbstract
+                g_pnlAlternate = .pnlText
+            End With
+
+            ' Re-initializes first text cell to blank.
+            g_strFirstTxtField = String.Empty
+
+            With g_pnlMain
+                AddHandler .Scroll, Sub(sender, e) AbstractPlus.RefreshPanel()
+
+                ' Hidden while its controls are cleared and rebuilt.
+                .Visible = False
+                .Controls.Clear()
+                .Width = AbstractPlusMain.SplitContainer1.Panel1.Width - 15
+                .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
+                .AutoScrollPosition = New Point(1, 1)
+                .VerticalScroll.SmallChange = 20
+            End With
+
+            With g_pnlAlternate
+                .Visible = False
+                .Controls.Clear()
+                .Width = AbstractPlusMain.SplitContainer1.Panel2.Width - 15
+                .AutoScrollPosition = New Point(1, 1)
+            End With
+
+            ' CShort throws if g_lDisplayID is outside -32768 to 32767; that error is logged
+            ' and passed on like any other.
+            CreateSectionPanel(objLookupHandler.GetDistinctSections(CShort(g_lDisplayID)).Tables(0))
+
+            ' Auto-scroll is turned on and the position reset again only after the section
+            ' panels have been added.
+            With g_pnlMain
+                .AutoScroll = True
+                .AutoScrollPosition = New Point(1, 1)
+                .VerticalScroll.SmallChange = 20
+            End With
+        Catch ex As Exception
+            ' Logged here, then passed to the caller.
+            Log.Write("AbstractPlus\Abstract.CreateAbstractFields", ex.Message, True)
+            Throw ex
+        End Try
+    End Sub
+#End Region
+
+End Module

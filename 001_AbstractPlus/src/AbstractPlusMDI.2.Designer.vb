@@ -1,0 +1,52 @@
+Partial Class AbstractPlusMDI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents notepadProcess As System.Diagnostics.Process
+    Friend WithEvents ContentsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SearchToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AboutToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents HelpToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsbCopy As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbPrintCurrent As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbNewAbstract As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStrip As System.Windows.Forms.ToolStrip
+    Friend WithEvents TsbOpenFindAbstract As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbCloseAbstract As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuPrintAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuPrintCurrent As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents FileMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuCopyAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuSaveAbstracts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MenuStrip As System.Windows.Forms.MenuStrip
+    Friend WithEvents AdminMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuUsers As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsbSearchHelp As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbIndex As System.Windows.Forms.ToolStripButton
+    Friend WithEvents MnuOpenAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UtilitiesMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ReportMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuNewAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuCloseAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuExtractAbstracts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuImportAbstracts As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRestore As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuAdmin As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuBatchRecheck As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuDoctorQuerySys As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator11 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuNotePad As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAccessionRegister As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuPatientIndex As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuSelectedCases As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuStatusReport As System.Windows.Forms.ToolStripMenuItem
+End Class

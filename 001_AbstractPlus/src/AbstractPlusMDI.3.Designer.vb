@@ -1,0 +1,52 @@
+Partial Class AbstractPlusMDI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents MnuCompletionStatus As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents TsbSave As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbReCheckEDITS As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator12 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents TsbDoctor As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbImport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TsbExport As System.Windows.Forms.ToolStripButton
+    Friend WithEvents ToolStripSeparator13 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuDisplayTypes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuManageHospCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuManageDQSCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuPreferences As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tstEditSet As System.Windows.Forms.ToolStripTextBox
+    Friend WithEvents ToolStripSeparator9 As System.Windows.Forms.ToolStripSeparator
+    Public WithEvents HelpProvider As System.Windows.Forms.HelpProvider
+    Friend WithEvents MnuBackupDB As System.Windows.Forms.ToolStripMenuItem
+    Public WithEvents AbsHelpProvider As System.Windows.Forms.HelpProvider
+    Friend WithEvents MnuImportHospitalCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuEditHospitalCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuImportDoctorCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuEditDoctorCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuReportWizard As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuViewCustomReports As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenFileDialog As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents MnuDeleteAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator16 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents OptionsMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuShowEDITErrors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuShowMessages As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuChallenge As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuChangeLanguage As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AuditorMenu As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator14 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuCaseFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuCaseFindReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator15 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuReabstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuReabstractReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuExportReAbstract As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAuditDisplay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuManageDiscrepancyCodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuChangePassword As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuAuditor As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuManageAuditDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuCloseAuditDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator10 As ToolStripSeparator
+    Friend WithEvents mnuReabsPatientPre As ToolStripMenuItem
+    Friend WithEvents mnuReabsResultsPre As ToolStripMenuItem
+End Class

@@ -1,0 +1,51 @@
+Partial Class AbstractPlusMDI
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents mnuTumorsPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuReportGeneratorHelp As ToolStripMenuItem
+    Friend WithEvents ReportHelpProvider As HelpProvider
+    Friend WithEvents ReportDemoProcess As Process
+    Friend WithEvents mnuCasefindingPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuTumorPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuCasefindingPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuSourceGraph As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents MnuRecodingReport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReabsGraphPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReabsPatientPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReabsResultsPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReabsGraphPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReabsListing As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodePaitentPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodePre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodeGraphPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodePatientPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodePost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodeGraphPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRecodePatient As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator17 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents MnuExportCases As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDetailTumorsPre As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuDetailTumorsPost As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator18 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRecode As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExportRecodes As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuReportedTumors As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents lblAuditDBName As System.Windows.Forms.ToolStripLabel
+    Friend WithEvents MnuEditCustomReport As ToolStripMenuItem
+    Friend WithEvents ExportHospitalCodes As ToolStripMenuItem
+    Friend WithEvents ExportDoctorCodes As ToolStripMenuItem
+    Friend WithEvents tsbHemeDB As ToolStripButton
+    Friend WithEvents MnuSEERHeme As ToolStripMenuItem
+    Friend WithEvents StatusStrip As StatusStrip
+    Friend WithEvents tsStatus As ToolStripStatusLabel
+    Friend WithEvents tsEditErrCnt As ToolStripStatusLabel
+    Friend WithEvents tsCompletionStatus As ToolStripStatusLabel
+    Friend WithEvents tsDate As ToolStripStatusLabel
+    Friend WithEvents tsUser As ToolStripStatusLabel
+    Friend WithEvents ProgressBar As ToolStripProgressBar
+    Friend WithEvents ToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator19 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator20 As ToolStripSeparator
+    Friend WithEvents ViewUpdateHistoryToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripMenuItem
+End Class

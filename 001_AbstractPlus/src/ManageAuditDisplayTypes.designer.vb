@@ -1,0 +1,56 @@
+Partial Class ManageAuditDisplayTypes
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents tabManageDT As System.Windows.Forms.TabControl
+    Friend WithEvents TabDType As System.Windows.Forms.TabPage
+    Friend WithEvents TabDFields As System.Windows.Forms.TabPage
+    Friend WithEvents TabCFields As System.Windows.Forms.TabPage
+    Friend WithEvents TabEOptions As System.Windows.Forms.TabPage
+    Friend WithEvents TabIndvEdits As System.Windows.Forms.TabPage
+    Friend WithEvents lblCurrentDT As System.Windows.Forms.Label
+    Friend WithEvents btnHelpDT As System.Windows.Forms.Button
+    Friend WithEvents btnDeleteDT As System.Windows.Forms.Button
+    Friend WithEvents btnCopyDT As System.Windows.Forms.Button
+    Friend WithEvents btnAddDT As System.Windows.Forms.Button
+    Friend WithEvents lstCurrentTypes As System.Windows.Forms.ListBox
+    Friend WithEvents grpDisplayName As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDisplayTypeName As System.Windows.Forms.TextBox
+    Friend WithEvents lblName As System.Windows.Forms.Label
+    Friend WithEvents btnPrintDF As System.Windows.Forms.Button
+    Friend WithEvents lstAvailableDF As System.Windows.Forms.ListBox
+    Friend WithEvents lblAvalDF As System.Windows.Forms.Label
+    Friend WithEvents lblSeqDF As System.Windows.Forms.Label
+    Friend WithEvents btnClearDF As System.Windows.Forms.Button
+    Friend WithEvents btnProperties As System.Windows.Forms.Button
+    Friend WithEvents btnLeftDF As System.Windows.Forms.Button
+    Friend WithEvents btnRightDF As System.Windows.Forms.Button
+    Friend WithEvents btnDownDF As System.Windows.Forms.Button
+    Friend WithEvents btnUpDF As System.Windows.Forms.Button
+    Friend WithEvents btnHelpDF As System.Windows.Forms.Button
+    Friend WithEvents lblSelectDF As System.Windows.Forms.Label
+    Friend WithEvents lstAvailableCF As System.Windows.Forms.ListBox
+    Friend WithEvents lblAvalCF As System.Windows.Forms.Label
+    Friend WithEvents btnClearCF As System.Windows.Forms.Button
+    Friend WithEvents btnLeftCF As System.Windows.Forms.Button
+    Friend WithEvents btnRightCF As System.Windows.Forms.Button
+    Friend WithEvents btnHelpCF As System.Windows.Forms.Button
+    Friend WithEvents lstSelectedCF As System.Windows.Forms.ListBox
+    Friend WithEvents lblSelectCF As System.Windows.Forms.Label
+    Friend WithEvents cboEDITSet As System.Windows.Forms.ComboBox
+    Friend WithEvents lblActEditSet As System.Windows.Forms.Label
+    Friend WithEvents grpExePoints As System.Windows.Forms.GroupBox
+    Friend WithEvents chkRunEditsSave As System.Windows.Forms.CheckBox
+    Friend WithEvents chkRunEditsOpen As System.Windows.Forms.CheckBox
+    Friend WithEvents grpExeOpt As System.Windows.Forms.GroupBox
+    Friend WithEvents chkWarnings As System.Windows.Forms.CheckBox
+    Friend WithEvents chkFailed As System.Windows.Forms.CheckBox
+    Friend WithEvents chkEmpty As System.Windows.Forms.CheckBox
+    Friend WithEvents lstSelectedDF As System.Windows.Forms.ListBox
+    Friend WithEvents lblInsIE As System.Windows.Forms.Label
+    Friend WithEvents lblEditSetIE As System.Windows.Forms.Label
+    Friend WithEvents btnContinueDF As System.Windows.Forms.Button
+    Friend WithEvents btnContinueEO As System.Windows.Forms.Button
+    Friend WithEvents btnContinueDT As System.Windows.Forms.Button
+    Friend WithEvents btnContinueCF As System.Windows.Forms.Button
+    Friend WithEvents grpSectionDF As System.Windows.Forms.GroupBox
+End Class
