@@ -1,4 +1,4 @@
-namespace LorraNo.Neoadjuvant
+namespace AbstractPlus.Neoadjuvant
 {
     /// <summary>
     /// Maps a site code and histology code to the name of the table used for recording therapy

@@ -3,7 +3,7 @@ using System.Linq;
 using System.Text;
 using System.Text.RegularExpressions;
 
-namespace LorraNo.Neoadjuvant
+namespace AbstractPlus.Neoadjuvant
 {
 	public class StringFunctions
 	{

@@ -2,9 +2,9 @@ using System;
 using System.IO;
 using System.Windows.Forms;
 using System.Text;
-using LorraNo.Utility;
+using AbstractPlus.Utility;
 
-namespace LorraNo.Utility
+namespace AbstractPlus.Utility
 {
   public class Logger
   {

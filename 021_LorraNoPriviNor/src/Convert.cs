@@ -1,6 +1,6 @@
 using System;
 using System.Runtime.InteropServices;
-using LorraNo.Logger;
+using AbstractPlus.Logger;
 
 namespace LorraNo.PriviNor
 {

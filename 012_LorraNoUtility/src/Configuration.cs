@@ -4,7 +4,7 @@ using System.IO;
 using System.Configuration;
 using System.Xml;
 
-namespace AbstractPlus.Updater
+namespace AbstractPlus.Utility
 {
     public class Configuration
     {
