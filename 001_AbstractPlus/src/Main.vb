@@ -163,7 +163,7 @@ Module Main
         End Try
     End Function
 
-    Public Sub SetEditSet(ByVal DisplayID As Integer, ByVal cn As System.Data.OleDb.OleDbConnection, Optional ByVal bInitialized As Boolean = True)
+    Public Sub SetEditSet(ByVal DisplayID As Integer, ByVal cn As OleDbConnection, Optional ByVal bInitialized As Boolean = True)
         Dim DTLayout As New DataTable
         Dim DTEditSet As New DataTable
         Dim iIndx As Integer

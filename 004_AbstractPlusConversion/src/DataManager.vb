@@ -41,9 +41,9 @@ Public Class DataManager
     ''' </summary>
     Public Function GetDictionary(ByVal strDictionaryTable As String) As DataTable
 
-        Dim cmdDictionary As New System.Data.OleDb.OleDbCommand(String.Format("SELECT * FROM {0} WHERE ctl_array_ap <> 0", strDictionaryTable), _conCustom)
+        Dim cmdDictionary As New OleDbCommand(String.Format("SELECT * FROM {0} WHERE ctl_array_ap <> 0", strDictionaryTable), _conCustom)
         Dim dtDictionary As New DataTable(strDictionaryTable)
-        Dim daDictionary As New System.Data.OleDb.OleDbDataAdapter
+        Dim daDictionary As New OleDbDataAdapter
         Try
             daDictionary.SelectCommand = cmdDictionary
             daDictionary.Fill(dtDictionary)

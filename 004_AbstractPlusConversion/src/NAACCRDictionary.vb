@@ -26,7 +26,7 @@ Public Class NAACCRDictionary
     ''' Returns Nothing instead of throwing on any failure. In that case SetDictionary is skipped
     ''' and the previously set dictionary stays current.
     ''' </summary>
-    Public Function GetDictionary(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal cn As System.Data.OleDb.OleDbConnection, ByVal User As String, Optional ByVal bSetDictionary As Boolean = True) As DataTable
+    Public Function GetDictionary(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal cn As OleDbConnection, ByVal User As String, Optional ByVal bSetDictionary As Boolean = True) As DataTable
         Try
             log.Write("AbstractPlus.Conversion\NAACCRDictionary.", "Opening database connection from NAACCRDictionary", True)
             If cn.State = ConnectionState.Closed Then cn.Open()

@@ -32,21 +32,21 @@ Partial Public Class DBManager
         Dim otn As OleDb.OleDbTransaction = _conAbsPlus.BeginTransaction(IsolationLevel.ReadCommitted)
         ' WHERE 1=2 returns no rows but still gives each table's columns, so NewRow has the
         ' right shape and the command builder can generate the INSERT.
-        Dim Abs As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", _conAbsPlus)
-        Dim Abs_2 As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_2 WHERE 1=2", _conAbsPlus)
+        Dim Abs As New OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", _conAbsPlus)
+        Dim Abs_2 As New OleDbDataAdapter("SELECT * FROM Abstracts_2 WHERE 1=2", _conAbsPlus)
         Dim Abs_3 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_3 WHERE 1=2", _conAbsPlus)
         Dim Abs_4 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_4 WHERE 1=2", _conAbsPlus)
-        Dim Abs_5 As New System.Data.OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_5 WHERE 1=2", _conAbsPlus)
-        Dim cbABS As New System.Data.OleDb.OleDbCommandBuilder(Abs)
-        Dim cbABS_2 As New System.Data.OleDb.OleDbCommandBuilder(Abs_2)
+        Dim Abs_5 As New OleDbDataAdapter("SELECT * FROM Abstracts_5 WHERE 1=2", _conAbsPlus)
+        Dim cbABS As New OleDbCommandBuilder(Abs)
+        Dim cbABS_2 As New OleDbCommandBuilder(Abs_2)
         Dim cbABS_3 As New OleDb.OleDbCommandBuilder(Abs_3)
         Dim cbABS_4 As New OleDb.OleDbCommandBuilder(Abs_4)
-        Dim cbABS_5 As New System.Data.OleDb.OleDbCommandBuilder(Abs_5)
+        Dim cbABS_5 As New OleDbCommandBuilder(Abs_5)
 
         Dim dtAbs As New DataTable, dtAbs_2 As New DataTable, dtAbs_3 As New DataTable, dtAbs_4 As New DataTable, dtAbs_5 As New DataTable
         Dim drAbs As DataRow, drAbs_2 As DataRow, drAbs_3 As DataRow, drAbs_4 As DataRow, drAbs_5 As DataRow
 
-        Dim oleCmdGet As New System.Data.OleDb.OleDbCommand("SELECT BaseID FROM AbsBaseID", _conAbsPlus, otn)
+        Dim oleCmdGet As New OleDbCommand("SELECT BaseID FROM AbsBaseID", _conAbsPlus, otn)
 
         Try
             ' The counter is read and raised inside the transaction, so a rollback also undoes
@@ -284,7 +284,7 @@ Partial Public Class DBManager
         ' below reach the caller.
         Dim otn As OleDbTransaction = _conAbsPlus.BeginTransaction(IsolationLevel.ReadCommitted)
 
-        Dim oleCmdGet As New System.Data.OleDb.OleDbCommand("SELECT baseid FROM AbsBaseID", _conAbsPlus, otn)
+        Dim oleCmdGet As New OleDbCommand("SELECT baseid FROM AbsBaseID", _conAbsPlus, otn)
         ' The new id is computed now, but the counter is written only after every insert
         ' succeeds. For example, 500 gives 501.
         newAbsRefID = CLng(oleCmdGet.ExecuteScalar)

@@ -43,7 +43,7 @@ Partial Public Class DataManager
         Dim dcDefault As New DataColumn("FieldDefault")
 
         Dim drConfiguration As DataRow
-        Dim oDBcommand As System.Data.OleDb.OleDbCommand
+        Dim oDBcommand As OleDbCommand
         Dim dsCustom As New DataSet("NAACCRDataset")
         Dim dtDictionary As New DataTable("DictionaryTable")
         Dim drFixedRecordTable As DataRow

@@ -41,14 +41,14 @@ Partial Public Class DataManager
         Dim sOldFirstName As String = String.Empty
         Dim sOldLastName As String = String.Empty
 
-        Dim cmd As New System.Data.OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
         With cmd
             .CommandText = String.Format("SELECT AbsRefID FROM Audit WHERE AbsRefID = {0}", AbsRefID)
             .Connection = _conAbsPlus
         End With
         ' This check runs before the transaction starts. It sees only committed data and takes no
         ' part in the rollback.
-        Dim rePrimaryExists As System.Data.OleDb.OleDbDataReader = cmd.ExecuteReader
+        Dim rePrimaryExists As OleDbDataReader = cmd.ExecuteReader
 
         ' Only the main Audit table is checked. When it has no row, the save is handed to
         ' SaveNewAuditAbstract with App.RecordVersion, and its result becomes the return value. No
@@ -70,19 +70,19 @@ Partial Public Class DataManager
         Dim tran As OleDb.OleDbTransaction = _conAbsPlus.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
         ' cmd2 to cmd5 read tables _2 to _5. The same four objects are reused for all seven
         ' groups, and only their text changes.
-        Dim cmd2 As New System.Data.OleDb.OleDbCommand(String.Format("SELECT * FROM Audit_2 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
-        Dim cmd3 As New System.Data.OleDb.OleDbCommand(String.Format("SELECT * FROM Audit_3 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
-        Dim cmd4 As New System.Data.OleDb.OleDbCommand(String.Format("SELECT * FROM Audit_4 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
-        Dim cmd5 As New System.Data.OleDb.OleDbCommand(String.Format("SELECT * FROM Audit_5 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
-        Dim cmdUpdate As New System.Data.OleDb.OleDbCommand With {.Connection = _conAbsPlus}
+        Dim cmd2 As New OleDbCommand(String.Format("SELECT * FROM Audit_2 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
+        Dim cmd3 As New OleDbCommand(String.Format("SELECT * FROM Audit_3 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
+        Dim cmd4 As New OleDbCommand(String.Format("SELECT * FROM Audit_4 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
+        Dim cmd5 As New OleDbCommand(String.Format("SELECT * FROM Audit_5 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)
+        Dim cmdUpdate As New OleDbCommand With {.Connection = _conAbsPlus}
         'added a transaction
         cmd.Transaction = tran
         cmdUpdate.Transaction = tran
 
-        Dim reAudit2 As System.Data.OleDb.OleDbDataReader = cmd2.ExecuteReader
-        Dim reAudit3 As System.Data.OleDb.OleDbDataReader = cmd3.ExecuteReader
-        Dim reAudit4 As System.Data.OleDb.OleDbDataReader = cmd4.ExecuteReader
-        Dim reAudit5 As System.Data.OleDb.OleDbDataReader = cmd5.ExecuteReader
+        Dim reAudit2 As OleDbDataReader = cmd2.ExecuteReader
+        Dim reAudit3 As OleDbDataReader = cmd3.ExecuteReader
+        Dim reAudit4 As OleDbDataReader = cmd4.ExecuteReader
+        Dim reAudit5 As OleDbDataReader = cmd5.ExecuteReader
 
         Dim sUpdateTable1 As String = String.Empty
         Dim sUpdateTable2 As String = String.Empty

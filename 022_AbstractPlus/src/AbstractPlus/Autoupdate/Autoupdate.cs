@@ -106,10 +106,10 @@ namespace AbstractPlus.Autoupdate
         /// open. The caller owns closing it. There is no 64-bit Jet provider, so this only works in
         /// a 32-bit process. Failures are logged and rethrown.
         /// </summary>
-        public System.Data.OleDb.OleDbConnection OpenOleDbConnection(string fullDatabaseFileName)
+        public OleDbConnection OpenOleDbConnection(string fullDatabaseFileName)
         {
             //Open a connection to an Access database (OLE)
-            System.Data.OleDb.OleDbConnection myConn = new System.Data.OleDb.OleDbConnection();
+            OleDbConnection myConn = new OleDbConnection();
             StringBuilder sb = new StringBuilder();
             try
             {
