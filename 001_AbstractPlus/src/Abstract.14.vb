@@ -295,7 +295,7 @@ Partial Module Abstract
 
     Public Function GetPrompt(ByVal NAACCRItem As Integer, Optional ByVal bGetDefault As Boolean = False) As String
         ' The reader is fetched outside Try, so errors from GetFieldMessage are not logged here.
-        Dim objReader As OleDb.OleDbDataReader = objDBManager.GetFieldMessage(NAACCRItem)
+        Dim objReader As OleDbDataReader = objDBManager.GetFieldMessage(NAACCRItem)
         Dim sMessage As String = String.Empty
         Try
             ' bGetDefault selects the default-message column instead of the message column. Each

@@ -9,14 +9,14 @@ Public Class DeleteAbstracts
     Private bFreezeRows As Boolean
 
     Private Sub btnQuery_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnQuery.Click
-        Dim dbCon As New OleDb.OleDbConnection
+        Dim dbCon As New OleDbConnection
         Dim lRecCount As Long
         Dim sSelect As String
         Dim iLen As Integer
         Dim sWhere As String = String.Empty
         Dim oConnection As Object
-        Dim sqlCmd As OleDb.OleDbCommand
-        Dim da As OleDb.OleDbDataAdapter
+        Dim sqlCmd As OleDbCommand
+        Dim da As OleDbDataAdapter
         Dim ds As DataSet
         Dim bSomethingSpecified As Boolean
         Dim sTmpDateOffLoaded As String
@@ -232,7 +232,7 @@ Public Class DeleteAbstracts
             End If
 
 
-            sqlCmd = New OleDb.OleDbCommand()
+            sqlCmd = New OleDbCommand()
             ds = New DataSet
 
             Try
@@ -246,7 +246,7 @@ Public Class DeleteAbstracts
                         .Parameters.AddWithValue("?", oParam)
                     Next
 
-                    da = New OleDb.OleDbDataAdapter()
+                    da = New OleDbDataAdapter()
                     da.SelectCommand = sqlCmd
 
                     da.Fill(ds, "Abstracts")

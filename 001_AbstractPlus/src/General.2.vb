@@ -151,8 +151,8 @@ Partial Module General
             objStartProgress.tsStatus.Text = My.Resources.StatusLabelImportAbs
 
             Dim dtDataMove As New DataTable
-            Dim da As New OleDb.OleDbDataAdapter
-            Dim cmdSelect As New OleDb.OleDbCommand
+            Dim da As New OleDbDataAdapter
+            Dim cmdSelect As New OleDbCommand
             Dim strSQL As String = String.Empty
 
 

@@ -133,7 +133,7 @@ Partial Module General
     ''' <remarks></remarks>
     Public Sub PopulateDisplayTypes(ByRef cbo As ComboBox,
                                     ByVal lDisplayType As Long,
-                                    ByVal cn As OleDb.OleDbConnection,
+                                    ByVal cn As OleDbConnection,
                                     Optional ByVal bIncludeAll As Boolean = False,
                                     Optional ByVal iDisplayID As Integer = 0)
         Dim oItem As ListItem
@@ -178,7 +178,7 @@ Partial Module General
     End Sub
     Public Sub PopulateDisplayTypes(ByRef lst As ListBox,
                                     ByVal lDisplayType As Long,
-                                    ByVal cn As OleDb.OleDbConnection,
+                                    ByVal cn As OleDbConnection,
                                     Optional ByVal bIncludeAll As Boolean = False,
                                      Optional ByVal iDisplayID As Integer = 0)
         Dim oItem As ListItem

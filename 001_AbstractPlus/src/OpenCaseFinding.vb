@@ -37,7 +37,7 @@ Public Class OpenCaseFinding
             Dim strWhere As String = String.Empty
             ' OLE DB parameters are positional, so they must be added in the same order as the ?
             ' markers appended to strWhere. The names are only labels.
-            Dim lstParameters As New List(Of OleDb.OleDbParameter)
+            Dim lstParameters As New List(Of OleDbParameter)
 
             Try
                 AbstractPlusMDI.Cursor = Cursors.WaitCursor
@@ -73,7 +73,7 @@ Public Class OpenCaseFinding
                         End If
                         strWhere = String.Format("{0} AND LastName LIKE ?", strWhere)
                         ' The trailing % makes this a prefix match; the boxes force upper case.
-                        lstParameters.Add(New OleDb.OleDbParameter("@LastName", .Text.Trim & "%"))
+                        lstParameters.Add(New OleDbParameter("@LastName", .Text.Trim & "%"))
                     End If
                 End With
 
@@ -84,7 +84,7 @@ Public Class OpenCaseFinding
                             .Text = .Text.Substring(iStart)
                         End If
                         strWhere = String.Format("{0} AND FirstName LIKE ?", strWhere)
-                        lstParameters.Add(New OleDb.OleDbParameter("@FirstName", .Text.Trim & "%"))
+                        lstParameters.Add(New OleDbParameter("@FirstName", .Text.Trim & "%"))
                     End If
                 End With
 
@@ -93,7 +93,7 @@ Public Class OpenCaseFinding
                         ' The mask's TextMaskFormat drops literals, so only the typed digits are
                         ' compared with the unformatted SOCSEC column.
                         strWhere = String.Format("{0} AND SOCSEC = ?{1}", strWhere, IIf(.Text.Trim.Length = 0, " OR IsDBNull(SOCSEC) ", ""))
-                        lstParameters.Add(New OleDb.OleDbParameter("@SocSec", .Text.Trim))
+                        lstParameters.Add(New OleDbParameter("@SocSec", .Text.Trim))
                     End If
                 End With
 
@@ -102,7 +102,7 @@ Public Class OpenCaseFinding
                         strWhere = String.Format("{0} AND RepHosp = ?", strWhere)
                         ' RepHosp is compared right-aligned in ten characters. For example "123"
                         ' is sent as seven spaces followed by "123".
-                        lstParameters.Add(New OleDb.OleDbParameter("@RepHosp", .Text.PadLeft(10)))
+                        lstParameters.Add(New OleDbParameter("@RepHosp", .Text.PadLeft(10)))
                     End If
                 End With
 
@@ -129,14 +129,14 @@ Public Class OpenCaseFinding
                     If .Text.Length > 0 Then
                         strWhere = String.Format("{0} AND BirthDate = ?", strWhere)
                         ' The mask excludes literals, so only the digits typed are sent.
-                        lstParameters.Add(New OleDb.OleDbParameter("@BirthDate", .Text))
+                        lstParameters.Add(New OleDbParameter("@BirthDate", .Text))
                     End If
                 End With
 
                 With Me.txtMedRec
                     If .Text.Length > 0 Then
                         strWhere = String.Format("{0} AND IIf(ISNULL(MedRecNum), '', Trim$(MedRecNum) = ?)", strWhere)
-                        lstParameters.Add(New OleDb.OleDbParameter("@MedRecNum", .Text.Trim))
+                        lstParameters.Add(New OleDbParameter("@MedRecNum", .Text.Trim))
                     End If
                 End With
 
@@ -148,11 +148,11 @@ Public Class OpenCaseFinding
                     strSQL &= " ORDER BY NAMEX"
                 End If
 
-                Dim odaData As OleDb.OleDbDataAdapter
+                Dim odaData As OleDbDataAdapter
                 Dim dtsData As DataSet
 
                 'Open Query
-                odaData = New OleDb.OleDbDataAdapter(strSQL, dbConnection.Audit)
+                odaData = New OleDbDataAdapter(strSQL, dbConnection.Audit)
                 odaData.SelectCommand.Parameters.AddRange(lstParameters.ToArray())
 
                 'Create Dataset
@@ -196,12 +196,12 @@ Public Class OpenCaseFinding
     ''' Numeric text is sent as a Long so AbsRefID is compared as a number. Any other text is passed
     ''' through as a string.
     ''' </summary>
-    Private Shared Function CreateAbsIDParameter(strName As String, strValue As String) As OleDb.OleDbParameter
+    Private Shared Function CreateAbsIDParameter(strName As String, strValue As String) As OleDbParameter
         Dim lngValue As Long
         If Long.TryParse(strValue, lngValue) Then
-            Return New OleDb.OleDbParameter(strName, CObj(lngValue))
+            Return New OleDbParameter(strName, CObj(lngValue))
         End If
-        Return New OleDb.OleDbParameter(strName, CObj(strValue))
+        Return New OleDbParameter(strName, CObj(strValue))
     End Function
 
     Private Sub LoadNonMatchTable()
@@ -228,11 +228,11 @@ Public Class OpenCaseFinding
             strSQL &= strTemp & " "
             strSQL &= String.Format("FROM ABSTRACTS, ABSTRACTS_4 WHERE ABSTRACTS.AbsRefID = ABSTRACTS_4.AbsRefID AND CaseFound = 2")
 
-            Dim odaData As OleDb.OleDbDataAdapter
+            Dim odaData As OleDbDataAdapter
             Dim dtsData As DataSet
 
             'Open Query
-            odaData = New OleDb.OleDbDataAdapter(strSQL, dbConnection.Audit)
+            odaData = New OleDbDataAdapter(strSQL, dbConnection.Audit)
 
             'Create Dataset
             dtsData = New DataSet

@@ -88,7 +88,7 @@ Public Class SelectedCasesReport
                 SQLstr = SQLstr & SQLOrder
             End If
 
-            Dim OleDataAdaptor As New OleDb.OleDbDataAdapter(SQLstr, GlobalVariables.dbConnection.AbsPlus)
+            Dim OleDataAdaptor As New OleDbDataAdapter(SQLstr, GlobalVariables.dbConnection.AbsPlus)
             Dim ds As New System.Data.DataSet
             OleDataAdaptor.Fill(ds, "Abstracts")
             tblResults.DataSource = ds.Tables("Abstracts")

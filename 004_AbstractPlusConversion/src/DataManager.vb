@@ -233,8 +233,8 @@ Public Class DataManager
     ''' </summary>
     Public Function GetHelpFileInfo(ByVal objConn As OleDbConnection) As DataTable
         Dim dtHelpFile As New DataTable
-        Dim cmdHelpFile As New OleDb.OleDbCommand
-        Dim daHelpFile As New OleDb.OleDbDataAdapter
+        Dim cmdHelpFile As New OleDbCommand
+        Dim daHelpFile As New OleDbDataAdapter
         Try
             If objConn.State = ConnectionState.Closed Then objConn.Open()
             cmdHelpFile.Connection = objConn
@@ -259,8 +259,8 @@ Public Class DataManager
     ''' </summary>
     Public Function GetAppConfiguration(ByVal objConn As OleDbConnection) As DataTable
         Dim dtCfg As New DataTable
-        Dim cmdCfg As New OleDb.OleDbCommand
-        Dim daCfg As New OleDb.OleDbDataAdapter
+        Dim cmdCfg As New OleDbCommand
+        Dim daCfg As New OleDbDataAdapter
         Try
             If objConn.State = ConnectionState.Closed Then objConn.Open()
             cmdCfg.Connection = objConn
@@ -287,7 +287,7 @@ Public Class DataManager
     ''' </summary>
     Public Function SaveAppConfiguration(ByVal objConn As OleDbConnection, ByVal fieldName As String, ByVal fieldValue As String, ByVal fieldType As String) As Boolean
         Dim dtCfg As New DataTable
-        Dim cmdCfg As New OleDb.OleDbCommand
+        Dim cmdCfg As New OleDbCommand
         Dim sqlStr As String = String.Empty
 
         Try

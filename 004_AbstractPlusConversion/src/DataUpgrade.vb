@@ -100,7 +100,7 @@ Public Class DataUpgrade
             End If
 
             Dim dtDataMove As New DataTable
-            Dim dtskIp As New OleDb.OleDbDataAdapter
+            Dim dtskIp As New OleDbDataAdapter
             Dim cmdSkipInfo As New OleDbCommand
             Dim strDelimiter As String = String.Empty
             Dim strBufferPost As String
@@ -297,7 +297,7 @@ Public Class DataUpgrade
 
         Dim maxItemsToBeUpdate As Integer = 100
 
-        Dim dbTran As Data.OleDb.OleDbTransaction = Nothing
+        Dim dbTran As OleDbTransaction = Nothing
         Dim CRSWhereClause As String
         Dim dr As Object
         Dim rowCounter As Integer

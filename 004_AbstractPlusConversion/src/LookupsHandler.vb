@@ -16,7 +16,7 @@ Public Class LookupsHandler
     End Property
 
     'Returns the label of the site specific factor
-    Public Function GetSiteSp(ByVal strTable As String, ByVal strValue As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetSiteSp(ByVal strTable As String, ByVal strValue As String, ByVal cn As OleDbConnection) As String
 
         ' Blank input returns "" without querying, so a missing code adds no text to the display.
         If strTable.Trim = "" Or strValue.Trim = "" Then
@@ -25,11 +25,11 @@ Public Class LookupsHandler
 
         ' The table name is built into the SQL text because OLE DB binds only values. The code
         ' value goes through the positional ? parameter.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM " & strTable & " WHERE value = ?", cn)
         command.Parameters.AddWithValue("@value", strValue)
 
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -57,7 +57,7 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the previously preferred site
-    Public Function GetPSite(ByVal strPSite As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetPSite(ByVal strPSite As String, ByVal cn As OleDbConnection) As String
 
         If strPSite.Trim = "" Then
             Return ""
@@ -65,10 +65,10 @@ Public Class LookupsHandler
 
         ' Only rows with preferred <> 0 count, which matches ValidatePSiteRecord. A code that
         ' passes that check will also get a label here.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM RPSites WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", strPSite)
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -92,20 +92,20 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the current Histology ICDO-2
-    Public Function GetHistTypeICDO2Desc(ByVal strHistTypeICDO2 As String, ByVal strBehaviorICDO2 As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetHistTypeICDO2Desc(ByVal strHistTypeICDO2 As String, ByVal strBehaviorICDO2 As String, ByVal cn As OleDbConnection) As String
 
         ' In VB, Nothing also equals "", so a null behaviour is matched as a single space as well.
         If strBehaviorICDO2 = "" Then
             strBehaviorICDO2 = " "
         End If
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM Histology2 WHERE value = ?" & _
                     " AND strHistologyBehaviour = ? AND preferred <> 0", cn)
         ' A null histology code is sent as "" so the parameter always has a value.
         command.Parameters.AddWithValue("@value", If(strHistTypeICDO2, ""))
         command.Parameters.AddWithValue("@behaviour", strBehaviorICDO2)
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -130,18 +130,18 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the current Histology ICDO-3
-    Public Function GetHistTypeICDO3Desc(ByVal strHistTypeICDO3 As String, ByVal strBehaviorICDO3 As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetHistTypeICDO3Desc(ByVal strHistTypeICDO3 As String, ByVal strBehaviorICDO3 As String, ByVal cn As OleDbConnection) As String
 
         If strBehaviorICDO3 = "" Then
             strBehaviorICDO3 = " "
         End If
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM Histology3 WHERE value = ?" & _
                     " AND strHistologyBehaviour = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", If(strHistTypeICDO3, ""))
         command.Parameters.AddWithValue("@behaviour", strBehaviorICDO3)
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -163,18 +163,18 @@ Public Class LookupsHandler
 
     End Function
     'Returns the description of the county
-    Public Function GetCountyDesc(ByVal strCountyID As String, ByVal strStateID As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetCountyDesc(ByVal strCountyID As String, ByVal strStateID As String, ByVal cn As OleDbConnection) As String
 
         ' A blank state returns this message before any query, whatever the county code is.
         If strStateID.Trim() = "" Then
             Return " (State not specified)"
         End If
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT countyname FROM countytab WHERE countystate = ? AND countynum = ?", cn)
         command.Parameters.AddWithValue("@countystate", strStateID)
         command.Parameters.AddWithValue("@countynum", If(strCountyID, ""))
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -197,16 +197,16 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the  birth place of the patient
-    Public Function GetBPCountry(ByVal strCountry As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetBPCountry(ByVal strCountry As String, ByVal cn As OleDbConnection) As String
 
         If strCountry.Trim = "" Then
             Return ""
         End If
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM Place_BirthTab WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", strCountry)
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -228,16 +228,16 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the  death place of the patient
-    Public Function GetDPCountry(ByVal strCountry As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetDPCountry(ByVal strCountry As String, ByVal cn As OleDbConnection) As String
 
         If strCountry.Trim = "" Then
             Return ""
         End If
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM Place_DeathTab WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", strCountry)
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -259,14 +259,14 @@ Public Class LookupsHandler
     End Function
 
     'Returns the label of the sex value
-    Public Function GetSex(ByVal strSex As String, ByVal cn As OleDb.OleDbConnection) As String
+    Public Function GetSex(ByVal strSex As String, ByVal cn As OleDbConnection) As String
 
 
         ' There is no blank check here, so the query always runs. A null sex is sent as "".
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT " & My.Resources.LabelField & " FROM SexTab WHERE value = ?", cn)
         command.Parameters.AddWithValue("@value", If(strSex, ""))
-        Dim reader As OleDb.OleDbDataReader = command.ExecuteReader()
+        Dim reader As OleDbDataReader = command.ExecuteReader()
         Try
 
             If reader.Read Then
@@ -288,15 +288,15 @@ Public Class LookupsHandler
     End Function
     'Along with the GetLookup function below, is used to populate drop-down list in data entry.
     'Both the display types are similar so, we only need to bring in the un-duplicated sections
-    Public Function GetDistinctSections(ByVal iDisplayType As Short, ByVal cn As OleDb.OleDbConnection) As DataSet
+    Public Function GetDistinctSections(ByVal iDisplayType As Short, ByVal cn As OleDbConnection) As DataSet
 
         Dim ds As New DataSet
         Dim dt As New DataTable
         ' iDisplayType is a Short, so concatenating it gives only a numeric literal in the SQL.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT DISTINCT sectionname FROM displayfields WHERE displayid = " & iDisplayType, cn)
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Try
 
             da.Fill(dt)
@@ -318,14 +318,14 @@ Public Class LookupsHandler
     'otherwise assume it already has a null item.
     'The type of Sort is determined in tblcontrol.  CODE or DESC.  If the Sort is not found
     'then sort by the label for more than 13 items (except race tables), otherwise by the value.
-    Public Function GetLookup(ByVal NAACCRItemNumber As Integer, ByVal strTable As String, ByVal cn1 As OleDb.OleDbConnection, Optional ByVal cn2 As OleDb.OleDbConnection = Nothing) As DataTable
+    Public Function GetLookup(ByVal NAACCRItemNumber As Integer, ByVal strTable As String, ByVal cn1 As OleDbConnection, Optional ByVal cn2 As OleDbConnection = Nothing) As DataTable
 
 
-        Dim cn As New OleDb.OleDbConnection
+        Dim cn As New OleDbConnection
         Dim dt As New DataTable
         Dim ds As New DataSet
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand
-        Dim da As OleDb.OleDbDataAdapter = Nothing
+        Dim command As OleDbCommand = New OleDbCommand
+        Dim da As OleDbDataAdapter = Nothing
         Try
 
             ' Hospital and doctor tables, and items 9000 to 9979, are read from cn2. For example,
@@ -338,7 +338,7 @@ Public Class LookupsHandler
             End If
 
             command.CommandText = "SELECT * FROM " & strTable
-            da = New OleDb.OleDbDataAdapter(command)
+            da = New OleDbDataAdapter(command)
             ' This first fill is only used for its row count, which drives the fallback sort
             ' below.
             da.Fill(dt)
@@ -434,16 +434,16 @@ Public Class LookupsHandler
     End Function
     'Returns the dataset used to populate the Grid Lookup form by text boxes with Grid-Lookup enabled
     Public Function GetGridLookup(ByVal strTable As String, ByVal MatchString As String, _
-                                  ByVal IsCustomField As Boolean, ByVal cn1 As OleDb.OleDbConnection, _
-                                  ByVal cn2 As OleDb.OleDbConnection) As DataSet
-        Dim cn As New OleDb.OleDbConnection
-        Dim cn2_1 As New OleDb.OleDbConnection
+                                  ByVal IsCustomField As Boolean, ByVal cn1 As OleDbConnection, _
+                                  ByVal cn2 As OleDbConnection) As DataSet
+        Dim cn As New OleDbConnection
+        Dim cn2_1 As New OleDbConnection
         Dim dt As New DataTable
         Dim dt1 As New DataTable
-        Dim da As New OleDb.OleDbDataAdapter
-        Dim da2 As New OleDb.OleDbDataAdapter
+        Dim da As New OleDbDataAdapter
+        Dim da2 As New OleDbDataAdapter
         Dim ds As New DataSet
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand
+        Dim command As OleDbCommand = New OleDbCommand
 
         Try
 
@@ -484,7 +484,7 @@ Public Class LookupsHandler
             If IsCustomField Then cn = cn2 Else cn = cn1
             cn2_1 = cn2
 
-            Dim command2 As New OleDb.OleDbCommand
+            Dim command2 As New OleDbCommand
             ' The sort setting is always read from tblcontrol on cn2.
             command2.Connection = cn2_1
             command2.CommandText = "SELECT sort FROM tblcontrol WHERE table_name = ?"
@@ -548,13 +548,13 @@ Public Class LookupsHandler
     ''' Returns only the label column, sorted by label. When bAddBlank is True, a blank row is put
     ''' first.
     ''' </summary>
-    Public Function GetAuditLookups(ByVal strTable As String, ByVal cn As OleDb.OleDbConnection, _
+    Public Function GetAuditLookups(ByVal strTable As String, ByVal cn As OleDbConnection, _
                                     Optional bAddBlank As Boolean = True) As DataTable
 
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     String.Format("SELECT {0} FROM {1} ORDER BY {0}", My.Resources.LabelField, strTable), cn)
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -593,14 +593,14 @@ Public Class LookupsHandler
     End Function
     'Validates if the data typed into Grid-Lookup entry form is present in the lookup table 
     Public Function ValidateGridLookup(ByVal strTable As String, ByVal MatchString As String, _
-                                       ByVal IsCustomField As Boolean, ByVal cn1 As OleDb.OleDbConnection, _
-                                       ByVal cn2 As OleDb.OleDbConnection) As Boolean
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand
+                                       ByVal IsCustomField As Boolean, ByVal cn1 As OleDbConnection, _
+                                       ByVal cn2 As OleDbConnection) As Boolean
+        Dim command As OleDbCommand = New OleDbCommand
 
 
         ' The adapter holds a reference to the command, so the text and connection set below still
         ' apply to this fill.
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -641,15 +641,15 @@ Public Class LookupsHandler
 
         End Try
     End Function
-    Public Function ValidateCountyKeys(ByVal State As String, ByVal MatchString As String, ByVal cn As OleDb.OleDbConnection) As Boolean
+    Public Function ValidateCountyKeys(ByVal State As String, ByVal MatchString As String, ByVal cn As OleDbConnection) As Boolean
         ' The county number must match within the given state. The same number under a different
         ' state fails.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT CountyNum as CODE, CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? AND  CountyNum = ? ORDER BY CountyName", cn)
         command.Parameters.AddWithValue("@countystate", If(State, ""))
         command.Parameters.AddWithValue("@countynum", If(MatchString, ""))
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -673,15 +673,15 @@ Public Class LookupsHandler
 
     End Function
     'Validates if the doctor id entered is contained in the DoctorQuery table.
-    Public Function ValidateDoctorRecords(ByVal sid As String, ByVal cn As OleDb.OleDbConnection) As Boolean
+    Public Function ValidateDoctorRecords(ByVal sid As String, ByVal cn As OleDbConnection) As Boolean
 
         ' The caller must pass the connection that holds DoctorQuery. GetLookup and GetGridLookup
         ' read that table through cn2.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT DOCID FROM DoctorQuery WHERE DOCID = ?", cn)
         command.Parameters.AddWithValue("@docid", If(sid, ""))
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -706,14 +706,14 @@ Public Class LookupsHandler
 
     End Function
     'Validate if the numeric value entered, has a corresponding record in the RPSites lookup table.
-    Public Function ValidatePSiteRecord(ByVal sPSite As String, ByVal cn As OleDb.OleDbConnection) As Boolean
+    Public Function ValidatePSiteRecord(ByVal sPSite As String, ByVal cn As OleDbConnection) As Boolean
 
         ' Only preferred rows count, so a code that exists but is not preferred fails validation.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT value FROM RPSites WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", If(sPSite, ""))
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -738,16 +738,16 @@ Public Class LookupsHandler
 
     End Function
     'Validate if the numeric value entered, has a corresponding record in the Histology2 lookup table.
-    Public Function ValidateHistology2Record(ByVal strHistTypeICDO2 As String, ByVal cn As OleDb.OleDbConnection) As Boolean
+    Public Function ValidateHistology2Record(ByVal strHistTypeICDO2 As String, ByVal cn As OleDbConnection) As Boolean
 
 
         ' Only the code is checked. Behaviour is not, so GetHistTypeICDO2Desc can still return its
         ' no-label text for a code that passes.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT value FROM Histology2 WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", If(strHistTypeICDO2, ""))
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try
@@ -772,16 +772,16 @@ Public Class LookupsHandler
 
     End Function
     'Validate if the numeric value entered, has a corresponding record in the Histology3 lookup table.
-    Public Function ValidateHistology3Record(ByVal strHistTypeICDO3 As String, ByVal cn As OleDb.OleDbConnection) As Boolean
+    Public Function ValidateHistology3Record(ByVal strHistTypeICDO3 As String, ByVal cn As OleDbConnection) As Boolean
 
 
         ' Same rule as the ICD-O-2 check: behaviour is ignored here but used by
         ' GetHistTypeICDO3Desc.
-        Dim command As OleDb.OleDbCommand = New OleDb.OleDbCommand( _
+        Dim command As OleDbCommand = New OleDbCommand( _
                     "SELECT value FROM Histology3 WHERE value = ? AND preferred <> 0", cn)
         command.Parameters.AddWithValue("@value", If(strHistTypeICDO3, ""))
 
-        Dim da As OleDb.OleDbDataAdapter = New OleDb.OleDbDataAdapter(command)
+        Dim da As OleDbDataAdapter = New OleDbDataAdapter(command)
         Dim dt As DataTable = New DataTable
 
         Try

@@ -50,7 +50,7 @@ Public Class NAACCRDictionary
     ''' No DataType is given for any column, so every dictionary column is String. Values assigned
     ''' later as numbers, such as -1, 0 or 1, are stored as their text, for example "-1".
     ''' </summary>
-    Public Function GetDictionary(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal User As String, ByVal cn As OleDb.OleDbConnection) As DataTable
+    Public Function GetDictionary(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal User As String, ByVal cn As OleDbConnection) As DataTable
         Dim iC As Integer
         Dim dtDictionary As New DataTable(CStr(iDisplayID))
         Dim fieldname As New DataColumn("FieldName")

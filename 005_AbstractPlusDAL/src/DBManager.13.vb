@@ -29,18 +29,18 @@ Partial Public Class DBManager
 
         ' This is created before the Try, so an error here reaches the caller instead of the
         ' catch block.
-        Dim otn As OleDb.OleDbTransaction = _conAbsPlus.BeginTransaction(IsolationLevel.ReadCommitted)
+        Dim otn As OleDbTransaction = _conAbsPlus.BeginTransaction(IsolationLevel.ReadCommitted)
         ' WHERE 1=2 returns no rows but still gives each table's columns, so NewRow has the
         ' right shape and the command builder can generate the INSERT.
         Dim Abs As New OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", _conAbsPlus)
         Dim Abs_2 As New OleDbDataAdapter("SELECT * FROM Abstracts_2 WHERE 1=2", _conAbsPlus)
-        Dim Abs_3 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_3 WHERE 1=2", _conAbsPlus)
-        Dim Abs_4 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_4 WHERE 1=2", _conAbsPlus)
+        Dim Abs_3 As New OleDbDataAdapter("SELECT * FROM Abstracts_3 WHERE 1=2", _conAbsPlus)
+        Dim Abs_4 As New OleDbDataAdapter("SELECT * FROM Abstracts_4 WHERE 1=2", _conAbsPlus)
         Dim Abs_5 As New OleDbDataAdapter("SELECT * FROM Abstracts_5 WHERE 1=2", _conAbsPlus)
         Dim cbABS As New OleDbCommandBuilder(Abs)
         Dim cbABS_2 As New OleDbCommandBuilder(Abs_2)
-        Dim cbABS_3 As New OleDb.OleDbCommandBuilder(Abs_3)
-        Dim cbABS_4 As New OleDb.OleDbCommandBuilder(Abs_4)
+        Dim cbABS_3 As New OleDbCommandBuilder(Abs_3)
+        Dim cbABS_4 As New OleDbCommandBuilder(Abs_4)
         Dim cbABS_5 As New OleDbCommandBuilder(Abs_5)
 
         Dim dtAbs As New DataTable, dtAbs_2 As New DataTable, dtAbs_3 As New DataTable, dtAbs_4 As New DataTable, dtAbs_5 As New DataTable
@@ -292,7 +292,7 @@ Partial Public Class DBManager
 
         ' Only the listed columns are copied. Any other Abstracts column in the new row gets
         ' the database default.
-        Dim oda As New OleDb.OleDbDataAdapter(String.Format("SELECT AbsRefID, NameX, DxCounty, Marital, Race1, Race2, Race3, Race4, Race5, RaceCodSysCur, RaceCodSysOrg, " &
+        Dim oda As New OleDbDataAdapter(String.Format("SELECT AbsRefID, NameX, DxCounty, Marital, Race1, Race2, Race3, Race4, Race5, RaceCodSysCur, RaceCodSysOrg, " &
                                                             "Hispanic, Sex, BirthDate, BPCode, RuralUrbanCon1993, RuralUrbanCon2003, [Alias], FirstName, LastName, MaidName, " &
                                                             "MiddleName, SpouseName, NameSuffix, MedRecNum, SocSec, Phone, RepHosp, datecreated, completed, abstractor " &
                                                             "FROM Abstracts WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
@@ -326,7 +326,7 @@ Partial Public Class DBManager
 
 
             dtAbs.Rows.Clear()
-            oda = New OleDb.OleDbDataAdapter(String.Format("SELECT AbsRefID, CompEthn,  CompEthnSrc, OccCen, OccSrc, IndCen, IndSrc, " &
+            oda = New OleDbDataAdapter(String.Format("SELECT AbsRefID, CompEthn,  CompEthnSrc, OccCen, OccSrc, IndCen, IndSrc, " &
                                                            "TxUsualOcc, TxUsualInd, OccIndCodSys, NHIA, IHSLink, NamePrefix, MilRecNumSfx, CurrNumAndSt, CurrSupp, " &
                                                            "CurrCity, CurrCounty,CurrCountry, CurrPostalZip, CurrState, DCStateFileNum, FupContName, " &
                                                            "FupContNumAndSt, FupContSupp, FupContCity, FupContState, FupContPostalZip, Latitude, " &
@@ -349,7 +349,7 @@ Partial Public Class DBManager
             oda.Update(dtAbs)
 
             dtAbs.Rows.Clear()
-            oda = New OleDb.OleDbDataAdapter(String.Format("SELECT AbsRefID, DxCity, DxCountry, DxNumAndSt, DxPostalZip, DxState, DxSupp, CenBlockGrp708090, " &
+            oda = New OleDbDataAdapter(String.Format("SELECT AbsRefID, DxCity, DxCountry, DxNumAndSt, DxPostalZip, DxState, DxSupp, CenBlockGrp708090, " &
                                                            "CenTract708090, CenCodSys708090, CenTractCer708090, CenBlockGrp2000, CenTract2000, CenTractCer2000, " &
                                                            "GISQuality  FROM Abstracts_3 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
             oda.SelectCommand.Transaction = otn
@@ -372,7 +372,7 @@ Partial Public Class DBManager
             dtAbs.Rows.Clear()
             ' Abstracts_4 and Abstracts_5 copy only the key, so the new case still has a
             ' linked row in each of the five tables.
-            oda = New OleDb.OleDbDataAdapter(String.Format("SELECT AbsRefID FROM Abstracts_4 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
+            oda = New OleDbDataAdapter(String.Format("SELECT AbsRefID FROM Abstracts_4 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
             oda.SelectCommand.Transaction = otn
             ocb = New OleDbCommandBuilder(oda)
             ocb.GetUpdateCommand.Transaction = otn
@@ -391,7 +391,7 @@ Partial Public Class DBManager
             oda.Update(dtAbs)
 
             dtAbs.Rows.Clear()
-            oda = New OleDb.OleDbDataAdapter(String.Format("SELECT AbsRefID FROM Abstracts_5 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
+            oda = New OleDbDataAdapter(String.Format("SELECT AbsRefID FROM Abstracts_5 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus)
             oda.SelectCommand.Transaction = otn
             ocb = New OleDbCommandBuilder(oda)
             ocb.GetUpdateCommand.Transaction = otn

@@ -26,19 +26,19 @@ Partial Public Class DBManager
         ' Each record is split across five tables, the base name plus _2 to _5, that share
         ' AbsRefID as key. One row per table is expected. Every later group uses the same
         ' layout with these five commands.
-        Dim cmdMain As New OleDb.OleDbCommand("SELECT * FROM Abstracts WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim cmdMain2 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_2 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim cmdMain3 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_3 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim cmdMain4 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_4 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim cmdMain5 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim cmdMain As New OleDbCommand("SELECT * FROM Abstracts WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim cmdMain2 As New OleDbCommand("SELECT * FROM Abstracts_2 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim cmdMain3 As New OleDbCommand("SELECT * FROM Abstracts_3 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim cmdMain4 As New OleDbCommand("SELECT * FROM Abstracts_4 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim cmdMain5 As New OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
 
         ' All five readers stay open together on _conAbsPlus. The connection must already be
         ' open before this method is called, because it is neither opened nor closed here.
-        Dim drT As OleDb.OleDbDataReader = cmdMain.ExecuteReader
-        Dim drT2 As OleDb.OleDbDataReader = cmdMain2.ExecuteReader
-        Dim drT3 As OleDb.OleDbDataReader = cmdMain3.ExecuteReader
-        Dim drT4 As OleDb.OleDbDataReader = cmdMain4.ExecuteReader
-        Dim drT5 As OleDb.OleDbDataReader = cmdMain5.ExecuteReader
+        Dim drT As OleDbDataReader = cmdMain.ExecuteReader
+        Dim drT2 As OleDbDataReader = cmdMain2.ExecuteReader
+        Dim drT3 As OleDbDataReader = cmdMain3.ExecuteReader
+        Dim drT4 As OleDbDataReader = cmdMain4.ExecuteReader
+        Dim drT5 As OleDbDataReader = cmdMain5.ExecuteReader
 
         Try
 

@@ -28,9 +28,9 @@ Partial Public Class DataManager
             Dim strHistICDO2 As String = String.Empty
             Dim strSite As String = String.Empty
 
-            Dim tr As OleDb.OleDbTransaction
+            Dim tr As OleDbTransaction
             tr = _conAbsPlus.BeginTransaction(IsolationLevel.ReadCommitted)
-            Dim cmd As New OleDb.OleDbCommand("SELECT MAX(AbsRefID) FROM Abstracts", _conAbsPlus, tr)
+            Dim cmd As New OleDbCommand("SELECT MAX(AbsRefID) FROM Abstracts", _conAbsPlus, tr)
 
             Dim objMaxID As Object = cmd.ExecuteScalar()
             ' MAX returns DBNull on an empty table, so the first abstract gets ID 1. The caller's
@@ -39,19 +39,19 @@ Partial Public Class DataManager
             AbsRefID = AbsRefID + 1
             ' WHERE 1=2 returns no rows, only the column schema, which Fill, NewRow and the
             ' command builders need.
-            Dim da1 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", _conAbsPlus)
-            Dim da2 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_2 WHERE 1=2", _conAbsPlus)
-            Dim da3 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_3 WHERE 1=2", _conAbsPlus)
-            Dim da4 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_4 WHERE 1=2", _conAbsPlus)
-            Dim da5 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_5 WHERE 1=2", _conAbsPlus)
-            Dim da6 As New OleDb.OleDbDataAdapter("SELECT * FROM Abstracts_6 WHERE 1=2", _conAbsPlus)
+            Dim da1 As New OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", _conAbsPlus)
+            Dim da2 As New OleDbDataAdapter("SELECT * FROM Abstracts_2 WHERE 1=2", _conAbsPlus)
+            Dim da3 As New OleDbDataAdapter("SELECT * FROM Abstracts_3 WHERE 1=2", _conAbsPlus)
+            Dim da4 As New OleDbDataAdapter("SELECT * FROM Abstracts_4 WHERE 1=2", _conAbsPlus)
+            Dim da5 As New OleDbDataAdapter("SELECT * FROM Abstracts_5 WHERE 1=2", _conAbsPlus)
+            Dim da6 As New OleDbDataAdapter("SELECT * FROM Abstracts_6 WHERE 1=2", _conAbsPlus)
 
-            Dim cb1 As New OleDb.OleDbCommandBuilder(da1)
-            Dim cb2 As New OleDb.OleDbCommandBuilder(da2)
-            Dim cb3 As New OleDb.OleDbCommandBuilder(da3)
-            Dim cb4 As New OleDb.OleDbCommandBuilder(da4)
-            Dim cb5 As New OleDb.OleDbCommandBuilder(da5)
-            Dim cb6 As New OleDb.OleDbCommandBuilder(da6)
+            Dim cb1 As New OleDbCommandBuilder(da1)
+            Dim cb2 As New OleDbCommandBuilder(da2)
+            Dim cb3 As New OleDbCommandBuilder(da3)
+            Dim cb4 As New OleDbCommandBuilder(da4)
+            Dim cb5 As New OleDbCommandBuilder(da5)
+            Dim cb6 As New OleDbCommandBuilder(da6)
 
             da1.SelectCommand.Transaction = tr
             da2.SelectCommand.Transaction = tr
@@ -338,7 +338,7 @@ Partial Public Class DataManager
             ' Only the three text values are parameters, and OLE DB binds the ? markers by
             ' position, not by name. The AddWithValue calls must stay in the same order as the
             ' markers.
-            Dim cmd As New OleDb.OleDbCommand(String.Format("UPDATE Abstracts SET CaseFound = {0}, CaseSource = ?, AuditorComment = ?,ReconcileComment = ?, CountAsNotReported = {1} WHERE AbsRefID = {2}", iCaseFound, iCountCase, AbsRefID), _conAbsPlus)
+            Dim cmd As New OleDbCommand(String.Format("UPDATE Abstracts SET CaseFound = {0}, CaseSource = ?, AuditorComment = ?,ReconcileComment = ?, CountAsNotReported = {1} WHERE AbsRefID = {2}", iCaseFound, iCountCase, AbsRefID), _conAbsPlus)
             cmd.Parameters.AddWithValue("@CaseSource", If(strCaseSource, String.Empty))
             cmd.Parameters.AddWithValue("@AuditorComment", If(sAuditComment, String.Empty))
             cmd.Parameters.AddWithValue("@ReconcileComment", If(sRecComment, String.Empty))
@@ -357,8 +357,8 @@ Partial Public Class DataManager
 
 #Region "Get"
         Public Function GetCaseFindingRate() As DataTable
-            Dim cmd As New OleDb.OleDbCommand("SELECT Count(*) AS GrandTotal FROM Abstracts WHERE(CaseFound = 1 Or (CaseFound = 2 AND CountAsNotReported = 1))", _conAbsPlus)
-            Dim da As New OleDb.OleDbDataAdapter(cmd)
+            Dim cmd As New OleDbCommand("SELECT Count(*) AS GrandTotal FROM Abstracts WHERE(CaseFound = 1 Or (CaseFound = 2 AND CountAsNotReported = 1))", _conAbsPlus)
+            Dim da As New OleDbDataAdapter(cmd)
             Dim dt As New DataTable
 
             Try
@@ -395,7 +395,7 @@ Partial Public Class DataManager
             Next
             strAbsRefID = String.Join(",", lstAbsRefIDs)
 
-            Dim cmd As New OleDb.OleDbCommand(String.Format("DELETE FROM Abstracts WHERE AbsRefID IN ({0})", strAbsRefID), _conAbsPlus)
+            Dim cmd As New OleDbCommand(String.Format("DELETE FROM Abstracts WHERE AbsRefID IN ({0})", strAbsRefID), _conAbsPlus)
             Try
 
                 ' Each DELETE runs on its own with no transaction. If one fails, the tables
@@ -430,7 +430,7 @@ Partial Public Class DataManager
         ''' behaviour on failure.
         ''' </summary>
         Public Sub DeleteAbstracts()
-            Dim cmd As New OleDb.OleDbCommand()
+            Dim cmd As New OleDbCommand()
             Try
                 cmd.Connection = _conAbsPlus
 

@@ -7,12 +7,12 @@ Imports XMLExchangePlus
 
 Partial Public Class DataManager
     'Database Connections
-    Private _conLocal As OleDb.OleDbConnection
+    Private _conLocal As OleDbConnection
 
 #Region "Override Audit Errors"
 
     Public Sub DeleteAuditAbstract(ByVal AbsRefID As Long)
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
         Try
             cmd.Connection = _conAbsPlus
             cmd.CommandText = "DELETE FROM Audit WHERE AbsRefID = " & AbsRefID
@@ -111,10 +111,10 @@ Partial Public Class DataManager
 
 #Region "Look-up Tables"
     Public Function GetCountyKeys(ByVal State As String) As DataTable
-        Dim cmd As New OleDb.OleDbCommand("SELECT CountyNum as CODE,CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? ORDER BY CountyName", _conMaster)
+        Dim cmd As New OleDbCommand("SELECT CountyNum as CODE,CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? ORDER BY CountyName", _conMaster)
         cmd.Parameters.AddWithValue("?", If(State, String.Empty))
         Dim dt As New DataTable
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Try
             dbAdapter.Fill(dt)
             Return dt
@@ -128,18 +128,18 @@ Partial Public Class DataManager
     End Function
 
     Public Function GetCountyKeys(ByVal State As String, ByVal MatchString As String) As DataTable
-        Dim cmd As OleDb.OleDbCommand
+        Dim cmd As OleDbCommand
         Dim dt As New DataTable
         If MatchString <> String.Empty Then
-            cmd = New OleDb.OleDbCommand("SELECT CountyNum as CODE, CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? AND (CountyName like ? OR CountyNum like ?) ORDER BY CountyName", _conMaster)
+            cmd = New OleDbCommand("SELECT CountyNum as CODE, CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? AND (CountyName like ? OR CountyNum like ?) ORDER BY CountyName", _conMaster)
             cmd.Parameters.AddWithValue("?", If(State, String.Empty))
             cmd.Parameters.AddWithValue("?", "%" & MatchString & "%")
             cmd.Parameters.AddWithValue("?", MatchString & "%")
         Else
-            cmd = New OleDb.OleDbCommand("SELECT CountyNum as CODE, CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? ORDER BY CountyName", _conMaster)
+            cmd = New OleDbCommand("SELECT CountyNum as CODE, CountyName as DESCRIPTION FROM CountyTab WHERE CountyState = ? ORDER BY CountyName", _conMaster)
             cmd.Parameters.AddWithValue("?", If(State, String.Empty))
         End If
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Try
             dbAdapter.Fill(dt)
             If dt.Rows.Count = 0 Then
@@ -158,10 +158,10 @@ Partial Public Class DataManager
     Public Function GetPSiteKeys(ByVal MatchString As String) As DataTable
         Dim sSQL As String = String.Empty
         Dim dt As New DataTable
-        Dim cmd As OleDb.OleDbCommand
+        Dim cmd As OleDbCommand
         Dim terms As New List(Of String)
         If MatchString = String.Empty Then
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value as CODE, {0} as DESCRIPTION FROM RPSites ORDER BY {0}", My.Resources.LabelField), _conMaster)
+            cmd = New OleDbCommand(String.Format("SELECT value as CODE, {0} as DESCRIPTION FROM RPSites ORDER BY {0}", My.Resources.LabelField), _conMaster)
         Else
             Dim srcSplit = MatchString.Trim.Split(" "c)
             For i = 0 To UBound(srcSplit)
@@ -172,13 +172,13 @@ Partial Public Class DataManager
                 End If
                 terms.Add(CStr(srcSplit(i)))
             Next
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value as CODE, {0} as DESCRIPTION FROM RPSites WHERE {1} ORDER BY {0}", My.Resources.LabelField, sSQL), _conMaster)
+            cmd = New OleDbCommand(String.Format("SELECT value as CODE, {0} as DESCRIPTION FROM RPSites WHERE {1} ORDER BY {0}", My.Resources.LabelField, sSQL), _conMaster)
             For Each term As String In terms
                 cmd.Parameters.AddWithValue("?", term & "%")
                 cmd.Parameters.AddWithValue("?", "%" & term & "%")
             Next
         End If
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Try
             dbAdapter.Fill(dt)
             Return dt
@@ -193,10 +193,10 @@ Partial Public Class DataManager
     Public Function GetHistTypeICDO2Keys(ByVal MatchString As String) As DataTable
         Dim sSQL As String = String.Empty
         Dim dt As New DataTable()
-        Dim cmd As OleDb.OleDbCommand
+        Dim cmd As OleDbCommand
         Dim terms As New List(Of String)
         If MatchString = String.Empty Then
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology2 ORDER BY {0}", My.Resources.LabelField), _conMaster)
+            cmd = New OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology2 ORDER BY {0}", My.Resources.LabelField), _conMaster)
         Else
             Dim srcSplit = MatchString.Trim.Split(" "c)
             For i = 0 To UBound(srcSplit)
@@ -207,14 +207,14 @@ Partial Public Class DataManager
                 End If
                 terms.Add(CStr(srcSplit(i)))
             Next
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology2 {1} ORDER BY {0}", _
+            cmd = New OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology2 {1} ORDER BY {0}", _
                                                         My.Resources.LabelField, sSQL), _conMaster)
             For Each term As String In terms
                 cmd.Parameters.AddWithValue("?", term & "%")
                 cmd.Parameters.AddWithValue("?", "%" & term & "%")
             Next
         End If
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Try
             If _conMaster.State = ConnectionState.Closed Then _conMaster.Open()
             dbAdapter.Fill(dt)
@@ -231,10 +231,10 @@ Partial Public Class DataManager
     Public Function GetHistTypeICDO3Keys(ByVal MatchString As String, Optional StartWith As Boolean = False) As DataTable
         Dim sSQL As String = String.Empty
         Dim dt As New DataTable()
-        Dim cmd As OleDb.OleDbCommand
+        Dim cmd As OleDbCommand
         Dim terms As New List(Of String)
         If MatchString = String.Empty Then
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE , {0} as DESCRIPTION FROM Histology3 ORDER BY {0}", My.Resources.LabelField), _conMaster)
+            cmd = New OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE , {0} as DESCRIPTION FROM Histology3 ORDER BY {0}", My.Resources.LabelField), _conMaster)
         ElseIf StartWith = False Then
             Dim srcSplit = MatchString.Trim.Split(" "c)
             For i = 0 To UBound(srcSplit)
@@ -245,7 +245,7 @@ Partial Public Class DataManager
                 End If
                 terms.Add(CStr(srcSplit(i)))
             Next
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology3 {1} ORDER BY {0}", _
+            cmd = New OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology3 {1} ORDER BY {0}", _
                                                                  My.Resources.LabelField, sSQL), _conMaster)
             For Each term As String In terms
                 cmd.Parameters.AddWithValue("?", term & "%")
@@ -253,12 +253,12 @@ Partial Public Class DataManager
             Next
         Else
             sSQL = String.Format("WHERE value like ? or {0} like ?", My.Resources.LabelField)
-            cmd = New OleDb.OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology3 {1} ORDER BY {0}", _
+            cmd = New OleDbCommand(String.Format("SELECT value + '/' + strHistologyBehaviour as CODE, {0} as DESCRIPTION FROM Histology3 {1} ORDER BY {0}", _
                                                                  My.Resources.LabelField, sSQL), _conMaster)
             cmd.Parameters.AddWithValue("?", Trim(MatchString) & "%")
             cmd.Parameters.AddWithValue("?", Trim(MatchString) & "%")
         End If
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Try
             dbAdapter.Fill(dt)
             Return dt
@@ -275,9 +275,9 @@ Partial Public Class DataManager
 
     Public Function GetHistTypeICDO2LookupRange(ByVal Range As String) As DataTable
         Dim sSQL As String
-        Dim cmd = New OleDb.OleDbCommand
+        Dim cmd = New OleDbCommand
         cmd.Connection = _conMaster
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Dim dt As New DataTable
         If Range <> String.Empty Then
             sSQL = String.Format("SELECT value as CODE, {0} as DESCRIPTION FROM Histology2 WHERE id in ({1}) ORDER BY {0}", My.Resources.LabelField, Range)
@@ -303,9 +303,9 @@ Partial Public Class DataManager
 #Region "Doctors Records"
     Public Function GetDoctorsRecords(ByVal Table As String, ByVal Search As String, ByVal Type As String) As DataTable
         Dim sSQL As String
-        Dim cmd = New OleDb.OleDbCommand
+        Dim cmd = New OleDbCommand
         cmd.Connection = _conLocal
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Dim dt As New DataTable
         If App.DBType = My.Resources.DBTypeAccess Then
             sSQL = String.Format("SELECT DoctorQuery.DOCID, IIF(ISNULL(Trim([Lastname]) + ', ' + Trim([Firstname])), Trim(ADDRESSNAME), Trim([Lastname]) + ', ' + Trim([Firstname])) AS Name, IIF(ISNULL(Trim(ADDRESS1)), '', Trim(ADDRESS1)) + ', ' + IIF(ISNULL(Trim(ADDRESS2)), '', Trim(ADDRESS2)) + ' ' + IIF(ISNULL(Trim(CITY)), '', Trim(CITY)) + ', ' + IIF(ISNULL(Trim(STATE)), '', Trim(STATE)) +' ' + IIF(ISNULL(Trim(ZIPCODE)), '', Trim(ZIPCODE)) as Address, Specialty, NPICode FROM {0}", Table)
@@ -333,9 +333,9 @@ Partial Public Class DataManager
         End Try
     End Function
     Public Function ReadDoctorsRecords() As DataTable
-        Dim cmd = New OleDb.OleDbCommand("SELECT DOCID, LASTNAME, FIRSTNAME, ADDRESS1, ADDRESS2, ADDRESSNAME, CITY, STATE, ZIPCODE, PHONE, " & _
+        Dim cmd = New OleDbCommand("SELECT DOCID, LASTNAME, FIRSTNAME, ADDRESS1, ADDRESS2, ADDRESSNAME, CITY, STATE, ZIPCODE, PHONE, " & _
                                          "SPECIALTY, PRACTICE, PATHLOC, SUPRESSLET, NPICode FROM DoctorQuery ORDER BY LASTNAME, FIRSTNAME", _conLocal)
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Dim dt As New DataTable
         Try
             dbAdapter.Fill(dt)
@@ -350,8 +350,8 @@ Partial Public Class DataManager
         End Try
     End Function
     Public Function ReadHospitalRecords() As DataTable
-        Dim cmd As New OleDb.OleDbCommand(String.Format("SELECT [Value], [{0}], ContactName, Phone, NPICode FROM HospCodes ORDER BY [Value], [{0}]", My.Resources.LabelField), _conLocal)
-        Dim dbAdapter As New OleDb.OleDbDataAdapter(cmd)
+        Dim cmd As New OleDbCommand(String.Format("SELECT [Value], [{0}], ContactName, Phone, NPICode FROM HospCodes ORDER BY [Value], [{0}]", My.Resources.LabelField), _conLocal)
+        Dim dbAdapter As New OleDbDataAdapter(cmd)
         Dim dt As New DataTable
         Try
             dbAdapter.Fill(dt)
@@ -369,7 +369,7 @@ Partial Public Class DataManager
 
 #Region "Users"
     Public Function AddUser(User As UserInformation) As Boolean
-        Dim cmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM Users WHERE UserID = ? or Initials = ?", _conAbsPlus)
+        Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Users WHERE UserID = ? or Initials = ?", _conAbsPlus)
         cmd.Parameters.AddWithValue("?", If(User.UserID, String.Empty))
         cmd.Parameters.AddWithValue("?", If(User.Initials, String.Empty))
         Try
@@ -403,7 +403,7 @@ Partial Public Class DataManager
     End Function
 
     Public Sub UpdateUser(ByVal user As UserInformation)
-        Dim cmd As New OleDb.OleDbCommand("SELECT COUNT(*) FROM Users WHERE UserID = ? or Initials = ?", _conAbsPlus)
+        Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Users WHERE UserID = ? or Initials = ?", _conAbsPlus)
         cmd.Parameters.AddWithValue("?", If(user.UserID, String.Empty))
         cmd.Parameters.AddWithValue("?", If(user.Initials, String.Empty))
         Try
@@ -430,7 +430,7 @@ Partial Public Class DataManager
     End Sub
 
     Public Sub UpdateUserPasswordHistory(ByVal UserID As String, ByVal password As String, ByVal PswdCount As Integer)
-        Dim cmd = New OleDb.OleDbCommand("INSERT INTO PasswordHistory (Passwordx, UserID) values( ?, ?)", _conAbsPlus)
+        Dim cmd = New OleDbCommand("INSERT INTO PasswordHistory (Passwordx, UserID) values( ?, ?)", _conAbsPlus)
         cmd.Parameters.AddWithValue("?", If(password, String.Empty))
         cmd.Parameters.AddWithValue("?", If(UserID, String.Empty))
         Try
@@ -454,7 +454,7 @@ Partial Public Class DataManager
     End Sub
 
     Public Sub UpdateUserAccount(user As UserInformation)
-        Dim cmd = New OleDb.OleDbCommand("UPDATE Users SET userid = ? WHERE Initials = ?", _conAbsPlus)
+        Dim cmd = New OleDbCommand("UPDATE Users SET userid = ? WHERE Initials = ?", _conAbsPlus)
         cmd.Parameters.AddWithValue("?", If(user.UserID, String.Empty))
         cmd.Parameters.AddWithValue("?", If(user.Initials, String.Empty))
         Try

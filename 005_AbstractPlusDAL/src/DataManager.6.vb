@@ -32,20 +32,20 @@ Partial Public Class DataManager
         ' The identifier is a Long, so the concatenated text is always a plain number. Each
         ' query is expected to match at most one row; only the first row of each reader is
         ' ever read.
-        Dim ocmdAbs As New OleDb.OleDbCommand("SELECT * FROM Abstracts WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim ocmdAbs2 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_2 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim ocmdAbs3 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_3 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim ocmdAbs4 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_4 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim ocmdAbs5 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
-        Dim ocmdAbs6 As New OleDb.OleDbCommand("SELECT * FROM Abstracts_6 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs As New OleDbCommand("SELECT * FROM Abstracts WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs2 As New OleDbCommand("SELECT * FROM Abstracts_2 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs3 As New OleDbCommand("SELECT * FROM Abstracts_3 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs4 As New OleDbCommand("SELECT * FROM Abstracts_4 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs5 As New OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
+        Dim ocmdAbs6 As New OleDbCommand("SELECT * FROM Abstracts_6 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
         ' All six readers are opened before any is read. The first-table row is only used once
         ' the other five have rows as well.
-        Dim oreaAbs As OleDb.OleDbDataReader = ocmdAbs.ExecuteReader
-        Dim oreaAbs2 As OleDb.OleDbDataReader = ocmdAbs2.ExecuteReader
-        Dim oreaAbs3 As OleDb.OleDbDataReader = ocmdAbs3.ExecuteReader
-        Dim oreaAbs4 As OleDb.OleDbDataReader = ocmdAbs4.ExecuteReader
-        Dim oreaAbs5 As OleDb.OleDbDataReader = ocmdAbs5.ExecuteReader
-        Dim oreaAbs6 As OleDb.OleDbDataReader = ocmdAbs6.ExecuteReader
+        Dim oreaAbs As OleDbDataReader = ocmdAbs.ExecuteReader
+        Dim oreaAbs2 As OleDbDataReader = ocmdAbs2.ExecuteReader
+        Dim oreaAbs3 As OleDbDataReader = ocmdAbs3.ExecuteReader
+        Dim oreaAbs4 As OleDbDataReader = ocmdAbs4.ExecuteReader
+        Dim oreaAbs5 As OleDbDataReader = ocmdAbs5.ExecuteReader
+        Dim oreaAbs6 As OleDbDataReader = ocmdAbs6.ExecuteReader
         Try
             ' AndAlso stops at the first table with no row, so all six tables must hold a row
             ' for this abstract. If any is missing, the abstract buffer is left exactly as the

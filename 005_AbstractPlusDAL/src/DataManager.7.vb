@@ -8,7 +8,7 @@ Imports AbstractPlus.Logger
 Partial Public Class DataManager
 
     Public Function GetAbstractStatus(ByVal lAbsRefID As Long) As Integer
-        Dim oCmd As New OleDb.OleDbCommand("SELECT Completed FROM Abstracts WHERE AbsRefID = " & lAbsRefID,
+        Dim oCmd As New OleDbCommand("SELECT Completed FROM Abstracts WHERE AbsRefID = " & lAbsRefID,
                                                     _conAbsPlus)
         Try
             ' If no row matches, ExecuteScalar returns Nothing and CInt gives 0, so a missing
@@ -27,7 +27,7 @@ Partial Public Class DataManager
     ''' case-completed date.
     ''' </summary>
     Public Sub SaveAbstractStatus(ByVal lAbsRefID As Long, ByVal iStatus As Integer)
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
         Dim _sDtCaseComp As String = ""
         Dim _sdtCaseCompDB As String = ""
 
@@ -66,7 +66,7 @@ Partial Public Class DataManager
     ''' Changes only Completed; DtCaseComp keeps its stored value.
     ''' </summary>
     Public Sub SaveAbstractStatus(ByVal lAbsRefID As Long, ByVal iStatus As Integer, ByVal bHeld As Boolean)
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
 
         cmd.Connection = _conAbsPlus
         Try
@@ -85,7 +85,7 @@ Partial Public Class DataManager
     ''' Changes only Completed on the audit row; DtCaseComp keeps its stored value.
     ''' </summary>
     Public Sub SaveAuditAbstractStatus(ByVal lAbsRefID As Long, ByVal iStatus As Integer, ByVal bHeld As Boolean)
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
 
         cmd.Connection = _conAbsPlus
         Try
@@ -104,7 +104,7 @@ Partial Public Class DataManager
 
         ' A NULL date comes back as a single space so CStr does not fail on DBNull; callers
         ' Trim it, so NULL counts as no date stored.
-        Dim oCmd As New OleDb.OleDbCommand(String.Format("SELECT IIF(ISNULL(DtCaseComp), ' ', DtCaseComp) FROM Abstracts WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
+        Dim oCmd As New OleDbCommand(String.Format("SELECT IIF(ISNULL(DtCaseComp), ' ', DtCaseComp) FROM Abstracts WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
 
         Try
 
@@ -122,7 +122,7 @@ Partial Public Class DataManager
     ''' </summary>
     Public Function GetDtCaseCompAudit(ByVal lAbsRefID As Long) As String
 
-        Dim oCmd As New OleDb.OleDbCommand(String.Format("SELECT IIF(ISNULL(DtCaseComp), ' ', DtCaseComp) FROM Audit WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
+        Dim oCmd As New OleDbCommand(String.Format("SELECT IIF(ISNULL(DtCaseComp), ' ', DtCaseComp) FROM Audit WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
 
         Try
 
@@ -136,7 +136,7 @@ Partial Public Class DataManager
     End Function
 
     Public Function GetAuditAbstractStatus(ByVal lAbsRefID As Long) As Integer
-        Dim oCmd As New OleDb.OleDbCommand("SELECT Completed FROM Audit WHERE AbsRefID = " & lAbsRefID,
+        Dim oCmd As New OleDbCommand("SELECT Completed FROM Audit WHERE AbsRefID = " & lAbsRefID,
                                              _conAbsPlus)
         Try
             ' If no row matches, this reads as status 0; a NULL Completed throws.
@@ -153,7 +153,7 @@ Partial Public Class DataManager
     ''' Same rule as SaveAbstractStatus, applied to the Audit table.
     ''' </summary>
     Public Sub SaveAuditAbstractStatus(ByVal lAbsRefID As Long, ByVal iStatus As Integer)
-        Dim cmd As New OleDb.OleDbCommand
+        Dim cmd As New OleDbCommand
         Dim _sDtCaseComp As String = CStr(CDate(DateString))
 
         cmd.Connection = _conAbsPlus

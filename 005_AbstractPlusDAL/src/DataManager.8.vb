@@ -67,7 +67,7 @@ Partial Public Class DataManager
 
         ' ReadCommitted transaction that covers every read and update below. Each group's commands
         ' are created with it or bound to it.
-        Dim tran As OleDb.OleDbTransaction = _conAbsPlus.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
+        Dim tran As OleDbTransaction = _conAbsPlus.BeginTransaction(System.Data.IsolationLevel.ReadCommitted)
         ' cmd2 to cmd5 read tables _2 to _5. The same four objects are reused for all seven
         ' groups, and only their text changes.
         Dim cmd2 As New OleDbCommand(String.Format("SELECT * FROM Audit_2 WHERE AbsRefID = {0}", AbsRefID), _conAbsPlus, tran)

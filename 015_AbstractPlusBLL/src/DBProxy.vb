@@ -16,15 +16,15 @@ Public Class DBProxy
     Private objDBManager As DataManager
     Private objDisplayHandler As DisplayHandler
     Private objNAACCRDict As NAACCRDictionary
-    Private _conAbsPlus As OleDb.OleDbConnection
-    Private _conCustom As OleDb.OleDbConnection
-    Private _conMaster As OleDb.OleDbConnection
+    Private _conAbsPlus As OleDbConnection
+    Private _conCustom As OleDbConnection
+    Private _conMaster As OleDbConnection
 
     ''' <summary>
     ''' The three connections are only stored here. The data manager, display handler and dictionary
     ''' must be set through the properties before the methods that use them are called.
     ''' </summary>
-    Sub New(ByVal conLocal As OleDb.OleDbConnection, ByVal conCustom As OleDb.OleDbConnection, ByVal conMaster As OleDb.OleDbConnection)
+    Sub New(ByVal conLocal As OleDbConnection, ByVal conCustom As OleDbConnection, ByVal conMaster As OleDbConnection)
         _conAbsPlus = conLocal
         _conCustom = conCustom
         _conMaster = conMaster
