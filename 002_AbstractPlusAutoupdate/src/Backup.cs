@@ -1,5 +1,6 @@
 using Ionic.Zip;
 using ICSharpCode.SharpZipLib.Zip;
+using ZipOutputStream = ICSharpCode.SharpZipLib.Zip.ZipOutputStream;
 using System.Windows.Forms;
 using System.Globalization;
 using System;

@@ -33,6 +33,13 @@ namespace AbstractPlus.Autoupdate
             }
         }
 
+        public OleDbConnection OpenOleDbConnection(string fullDatabaseFileName)
+        {
+            OleDbConnection conn = GetConnectionOLEDB(fullDatabaseFileName);
+            conn.Open();
+            return conn;
+        }
+
         /// <summary>
         /// Open ADO Connection
         /// </summary>

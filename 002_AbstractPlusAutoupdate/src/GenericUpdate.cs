@@ -54,7 +54,7 @@ namespace AbstractPlus.Autoupdate
                 UpdatePackage objUpdatePackage = new UpdatePackage();
 
                 relaseMode = Common.objAppConfig.ReleaseMode;
-                currentAppVersion = Common.objCurrentApplicationGenericInfo.PackageVersion;
+                currentAppVersion = Common.objCurrentApplicationGenericInfo.PackageVersion.ToString();
                 string message = string.Empty;
 
                 foreach (DataRow row in dt.Rows)

@@ -1,5 +1,7 @@
 using Ionic.Zip;
 using JRO;
+using AbstractPlus.Common;
+using AbstractPlus.Logger;
 using System;
 using System.Data.OleDb;
 using System.Diagnostics;
@@ -393,8 +395,8 @@ namespace AbstractPlus.DatabaseUtility
                 // The destination gets the same password, so the compacted file stays protected.
                 var destinationSource = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + TempFile + "; Jet OLEDB:Database " + " Password='<database-password>'";
 
-                // Creates the JRO JetEngine COM object directly from its class ID.
-                JetEngine jro = (JetEngine)Activator.CreateInstance(Marshal.GetTypeFromCLSID(new Guid("DE88C160-FF2C-11D1-BB6F-00C04FAE22DA")));
+                // Creates the JRO JetEngine.
+                JetEngine jro = new JetEngine();
                 jro.CompactDatabase(originalSource, destinationSource);
                 FileInfo fi = new FileInfo(TempFile);
 
