@@ -14,51 +14,51 @@ Public Class CStage
     ''' Every output string is preallocated with Space(n), and n is passed as the length. The DLL
     ''' writes into that buffer, so the two numbers must agree.
     ''' </summary>
-    Public Declare Function CStage_VB_get_version Lib "CSdllVB.dll" Alias "CStage_VB_get_version" (ByRef version As String, ByVal l As Integer) As Integer
+    Public Declare Function CStage_VB_get_version Lib "CSdllVB.dll" Alias "CStage_VB_get_version" (ByVal version As String, ByVal l As Integer) As Integer
 
     Public Declare Function CStage_VB_get_number_of_schemas Lib "CSdllVB.dll" Alias "CStage_VB_get_number_of_schemas" () As Short
 
-    Public Declare Function CStage_VB_get_schema_number Lib "CSdllVB.dll" Alias "CStage_VB_get_schema_number" (ByRef site As String, ByRef hist As String, ByRef discriminator As String) As Integer
+    Public Declare Function CStage_VB_get_schema_number Lib "CSdllVB.dll" Alias "CStage_VB_get_schema_number" (ByVal site As String, ByVal hist As String, ByVal discriminator As String) As Integer
 
-    Public Declare Function CStage_VB_get_schema_name Lib "CSdllVB.dll" Alias "CStage_VB_get_schema_name" (ByVal schema_number As Integer, ByRef schemaname As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_schema_name Lib "CSdllVB.dll" Alias "CStage_VB_get_schema_name" (ByVal schema_number As Integer, ByVal schemaname As String, ByVal length As Integer) As Integer
 
     Public Declare Function CStage_VB_get_number_of_tables Lib "CSdllVB.dll" Alias "CStage_VB_get_number_of_tables" (ByVal schema_number As Integer) As Integer
 
     Public Declare Function CStage_VB_get_number_of_rows Lib "CSdllVB.dll" Alias "CStage_VB_get_number_of_rows" (ByVal schema_number As Integer, ByVal table_number As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_timestamp Lib "CSdllVB.dll" Alias "CStage_VB_get_timestamp" (ByRef timestamp As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_timestamp Lib "CSdllVB.dll" Alias "CStage_VB_get_timestamp" (ByVal timestamp As String, ByVal length As Integer) As Integer
 
     Public Declare Function CStage_VB_calculate Lib "CSdllVB.dll" Alias "CStage_VB_calculate" (ByRef dc As tDatacard) As Integer
 
-    Public Declare Function CStage_VB_code_is_valid Lib "CSdllVB.dll" Alias "CStage_VB_code_is_valid" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal code_cell_number As Integer, ByRef code As String) As Integer
+    Public Declare Function CStage_VB_code_is_valid Lib "CSdllVB.dll" Alias "CStage_VB_code_is_valid" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal code_cell_number As Integer, ByVal code As String) As Integer
 
-    Public Declare Function CStage_VB_get_table_pattern Lib "CSdllVB.dll" Alias "CStage_VB_get_table_pattern" (ByVal schema_number As Integer, table_number As Integer, ByRef pattern As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_table_pattern Lib "CSdllVB.dll" Alias "CStage_VB_get_table_pattern" (ByVal schema_number As Integer, table_number As Integer, ByVal pattern As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_description_string Lib "CSdllVB.dll" Alias "CStage_VB_get_description_string" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal row_number As Integer, ByRef descrip As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_description_string Lib "CSdllVB.dll" Alias "CStage_VB_get_description_string" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal row_number As Integer, ByVal descrip As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_code_string Lib "CSdllVB.dll" Alias "CStage_VB_get_code_string" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal row_number As Integer, ByVal code_cell_number As Integer, ByRef code As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_code_string Lib "CSdllVB.dll" Alias "CStage_VB_get_code_string" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal row_number As Integer, ByVal code_cell_number As Integer, ByVal code As String, ByVal length As Integer) As Integer
 
     Public Declare Function CStage_VB_get_number_of_notes Lib "CSdllVB.dll" Alias "CStage_VB_get_number_of_notes" (ByVal schema_number As Integer, ByVal table_number As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_table_note Lib "CSdllVB.dll" Alias "CStage_VB_get_table_note" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal note_number As Integer, ByRef note As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_table_note Lib "CSdllVB.dll" Alias "CStage_VB_get_table_note" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal note_number As Integer, ByVal note As String, ByVal length As Integer) As Integer
 
     Public Declare Function CStage_VB_get_number_of_footnotes Lib "CSdllVB.dll" Alias "CStage_VB_get_number_of_footnotes" (ByVal schema_number As Integer, ByVal table_number As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_table_footnote Lib "CSdllVB.dll" Alias "CStage_VB_get_table_footnote" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal footnote_number As Integer, ByRef footnote As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_table_footnote Lib "CSdllVB.dll" Alias "CStage_VB_get_table_footnote" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal footnote_number As Integer, ByVal footnote As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_display_code Lib "CSdllVB.dll" Alias "CStage_VB_get_display_code" (ByVal list_number As Integer, ByRef storage_code As String, ByRef code As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_display_code Lib "CSdllVB.dll" Alias "CStage_VB_get_display_code" (ByVal list_number As Integer, ByVal storage_code As String, ByVal code As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_table_title Lib "CSdllVB.dll" Alias "CStage_VB_get_table_title" (ByVal schema_number As Integer, ByVal table_number As Integer, ByRef tabletitle As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_table_title Lib "CSdllVB.dll" Alias "CStage_VB_get_table_title" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal tabletitle As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_table_subtitle Lib "CSdllVB.dll" Alias "CStage_VB_get_table_subtitle" (ByVal schema_number As Integer, ByVal table_number As Integer, ByRef tablesubtitle As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_table_subtitle Lib "CSdllVB.dll" Alias "CStage_VB_get_table_subtitle" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal tablesubtitle As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_move_naaccr_to_datacard Lib "CSdllVB.dll" Alias "CStage_VB_move_naaccr_to_datacard" (ByRef dc As tDatacard, ByRef naaccr_buffer As String) As Integer
+    Public Declare Function CStage_VB_move_naaccr_to_datacard Lib "CSdllVB.dll" Alias "CStage_VB_move_naaccr_to_datacard" (ByRef dc As tDatacard, ByVal naaccr_buffer As String) As Integer
 
-    Public Declare Function CStage_VB_move_datacard_to_naaccr Lib "CSdllVB.dll" Alias "CStage_VB_move_datacard_to_naaccr" (ByRef naaccr_buffer As String, ByRef dc As tDatacard) As Integer
+    Public Declare Function CStage_VB_move_datacard_to_naaccr Lib "CSdllVB.dll" Alias "CStage_VB_move_datacard_to_naaccr" (ByVal naaccr_buffer As String, ByRef dc As tDatacard) As Integer
 
-    Public Declare Function CStage_VB_get_code_col_header Lib "CSdllVB.dll" Alias "CStage_VB_get_code_col_header" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal column_number As Integer, ByRef colheader As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_code_col_header Lib "CSdllVB.dll" Alias "CStage_VB_get_code_col_header" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal column_number As Integer, ByVal colheader As String, ByVal length As Integer) As Integer
 
-    Public Declare Function CStage_VB_get_descrip_col_header Lib "CSdllVB.dll" Alias "CStage_VB_get_descrip_col_header" (ByVal schema_number As Integer, ByVal table_number As Integer, ByRef colheader As String, ByVal length As Integer) As Integer
+    Public Declare Function CStage_VB_get_descrip_col_header Lib "CSdllVB.dll" Alias "CStage_VB_get_descrip_col_header" (ByVal schema_number As Integer, ByVal table_number As Integer, ByVal colheader As String, ByVal length As Integer) As Integer
 
     Public Declare Function CStage_VB_validate_inputs Lib "CSdllVB.dll" Alias "CStage_VB_validate_inputs" (ByVal schema_number As Integer, ByRef dc As tDatacard, ByRef input_flags As Integer, ByRef ssf_flags As Integer) As Integer
 

@@ -74,7 +74,7 @@ Public Class Recodes
 End Class
 Module recodesapi
     ''' <summary>
-    ''' Declare marshals these strings as ANSI, and ByRef lets the library write back into them.
+    ''' Declare marshals these strings as ANSI, and ByVal (VB's in-place string buffer) lets the library write back into them.
     ''' </summary>
-    Declare Function SEERSiteRecode Lib "SEERSiteRecode.dll" (ByRef Recode As String, ByRef Sub_Aggregate_Recode As String, ByRef Aggregate_Recode As String, ByRef site As String, ByRef histICDO2 As String, ByRef histICDO3 As String) As Long
+    Declare Function SEERSiteRecode Lib "SEERSiteRecode.dll" (ByVal Recode As String, ByVal Sub_Aggregate_Recode As String, ByVal Aggregate_Recode As String, ByVal site As String, ByVal histICDO2 As String, ByVal histICDO3 As String) As Long
 End Module
