@@ -1,7 +1,7 @@
 using System;
 using System.Diagnostics;
 
-namespace AbstractPlus.Autoupdate
+namespace AbstractPlus.Utility
 {
     public class App
     {

@@ -2,9 +2,9 @@ using System;
 using System.Data;
 using System.Data.OleDb;
 
-namespace AbstractPlus.Autoupdate
+namespace AbstractPlus.Utility
 {
-    internal class HelpFileDAOcs 
+    public class HelpFileDAO
     {
         /// <summary>
         /// Returns every row of HelpFile. The connection is opened if needed and closed afterwards,

@@ -1,8 +1,8 @@
 using System;
 
-namespace AbstractPlus.Updater
+namespace AbstractPlus.Utility
 {
-   public  class AppConfiguration
+   public  class AppConfig
     {
        #region "private members"
 

@@ -3,7 +3,7 @@ using System.Security.Permissions;
 using System.Security.Principal;
 using System.Runtime.InteropServices;
 
-namespace AbstractPlus.Autoupdate
+namespace AbstractPlus.Utility
 {
     /// <summary>
     /// Runs code as another Windows account between Enter and Leave. Impersonation applies to the

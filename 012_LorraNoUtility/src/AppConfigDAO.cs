@@ -4,10 +4,12 @@ using System.Data;
 using System.Windows.Forms;
 
 
-namespace AbstractPlus.Updater
+namespace AbstractPlus.Utility
 {
-    public class AppConfigurationDAO
+    public class AppConfigDAO
     {
+        public string DatabasePath { get; set; }
+
         public DataTable GetNAACCRParametersInfo(OleDbConnection conn)
         {
             OleDbDataAdapter objAdapter = new OleDbDataAdapter();
