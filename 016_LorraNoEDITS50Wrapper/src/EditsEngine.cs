@@ -1,5 +1,5 @@
-using LorraNo.Logger;
-using LorraNo.NAACCRLayout;
+using AbstractPlus.Logger;
+using AbstractPlus.NAACCRLayout;
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -9,7 +9,7 @@ using System.Runtime.InteropServices;
 using System.Text;
 using System.Windows.Forms;
 
-namespace LorraNo.EDITS50Wrapper
+namespace AbstractPlus.EDITS50Wrapper
 {
     // This class is here to provide access to the EDITS DLL. 
     public class EditsEngine
