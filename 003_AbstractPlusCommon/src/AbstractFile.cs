@@ -31,7 +31,7 @@ namespace AbstractPlus.Common
         public static AbstractFile GetXMLAbstractInfo(string fileName)
         {
             AbstractFile iFile = new AbstractFile();
-            NAACCRDictionary aDictionary = new NAACCRDictionary();
+            XMLExchangePlus.NAACCRDictionary aDictionary = new XMLExchangePlus.NAACCRDictionary();
             RegistryPlusXmlNavigator aNav;
             List<ValidationError> lstVE = new List<ValidationError>();
             int tmpltcnt = 0, fltktotalcnt = 0, pcount = 0;
@@ -78,7 +78,7 @@ namespace AbstractPlus.Common
                         int j = 0;
                         foreach (ValidationError ve in lstVE)
                         {
-                            if (ve.ErrorType != ErrType.etWarning)
+                            if (ve.ErrorType != ErrType.Warning)
                             {
                                 j++;
                                 string tmpmsg = j.ToString() + "\\t NAACCR ID: " + ve.Item.NaaccrId + " | Error Type: " + ve.ErrorType.ToString() + " | Error Message: " + ve.Message;

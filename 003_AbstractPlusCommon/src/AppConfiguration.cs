@@ -29,6 +29,12 @@ namespace AbstractPlus.Common
         public static string OfflineUpdatePackageLocation { get; set; }
 
         /// <summary>
+        /// Folder of the Access databases (MyConfig's AccessDatabasePath), as the database
+        /// utility sets and reads it.
+        /// </summary>
+        public static string DatabasePath { get; set; }
+
+        /// <summary>
         /// Auto save interval
         /// </summary>
         public static int AutoSaveInterval { get; set; }

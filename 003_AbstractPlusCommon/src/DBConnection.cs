@@ -24,16 +24,16 @@ namespace AbstractPlus.Common
 
         /// <summary>
         /// Every read returns a new, closed connection that the caller must open and close. The
-        /// setter assigns to this same property and recurses without end, as do the other setters.
+        /// setter keeps the given connection's connection string for later reads.
         /// </summary>
-        public OleDbConnection AbsPlus { get { return new OleDbConnection() { ConnectionString = AbsPlusConnString.Trim() }; } set { AbsPlus = value; } }
+        public OleDbConnection AbsPlus { get { return new OleDbConnection() { ConnectionString = AbsPlusConnString.Trim() }; } set { AbsPlusConnString = value.ConnectionString; } }
 
-        public OleDbConnection Custom { get { return new OleDbConnection() { ConnectionString = CustomConnString.Trim() }; } set { AbsPlus = value; } }
+        public OleDbConnection Custom { get { return new OleDbConnection() { ConnectionString = CustomConnString.Trim() }; } set { CustomConnString = value.ConnectionString; } }
 
-        public OleDbConnection Master { get { return new OleDbConnection() { ConnectionString = MasterConnString.Trim() }; } set { AbsPlus = value; } }
+        public OleDbConnection Master { get { return new OleDbConnection() { ConnectionString = MasterConnString.Trim() }; } set { MasterConnString = value.ConnectionString; } }
 
-        public OleDbConnection Local { get { return new OleDbConnection() { ConnectionString = LocalConnString.Trim() }; } set { AbsPlus = value; } }
+        public OleDbConnection Local { get { return new OleDbConnection() { ConnectionString = LocalConnString.Trim() }; } set { LocalConnString = value.ConnectionString; } }
 
-        public OleDbConnection Audit { get { return new OleDbConnection() { ConnectionString = AuditConnString.Trim() }; } set { AbsPlus = value; } }
+        public OleDbConnection Audit { get { return new OleDbConnection() { ConnectionString = AuditConnString.Trim() }; } set { AuditConnString = value.ConnectionString; } }
     }
 }

@@ -80,7 +80,7 @@ namespace AbstractPlus.Common
                         // first non-warning error ends the scan for that patient.
                         foreach (var e in errorList)
                         {
-                            if (e.ErrorType != ErrType.WARNING)
+                            if (e.ErrorType != ErrType.Warning)
                             {
                                 validationOutcome = e.Item.NaaccrId + " | " + e.ErrorType.ToString() + " | " + e.Message;
                                 writer.WriteLine(validationOutcome);
