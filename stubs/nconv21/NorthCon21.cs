@@ -1,7 +1,8 @@
 // Stand-in for nconv21.NorthCon21 (the NAACCR v18 -> v21 record converter): reads each item of a
 // v18 flat record at its place in the v18 dictionaries and gives it at its place in the v21
 // dictionaries. An item the v21 layout lacks is dropped; one v18 lacks comes out blank; a value
-// longer than its v21 length is cut and noted for manual review.
+// longer than its v21 length is cut and noted for manual review. Until it is initialized it uses
+// the NAACCR base dictionaries in Data_Dictionary beside it.
 using System;
 using System.Collections.Generic;
 using System.IO;
@@ -45,7 +46,11 @@ namespace nconv21
         public void InitializeBuffers()
         {
             ClearBuffers();
-            if (current == null) return;
+            if (current == null)
+            {
+                string folder = Path.Combine(Path.GetDirectoryName(typeof(NorthCon21).Assembly.Location), "Data_Dictionary");
+                Initialize(Path.Combine(folder, "naaccr-dictionary-180.xml"), Path.Combine(folder, "naaccr-dictionary-210.xml"), "", "");
+            }
             foreach (NAACCRItem item in current._dictionaryItems.Values)
             {
                 NAACCRItem copy = item.Copy();
@@ -57,7 +62,6 @@ namespace nconv21
         /// <summary>The v21 items, keyed by item number, filled from the v18 record.</summary>
         public Dictionary<int, NAACCRItem> PopulateOutputBuffer(string v180Buffer)
         {
-            if (current == null) throw new InvalidOperationException("NorthCon21 is not initialized");
             InitializeBuffers();
             foreach (NAACCRItem target in outputBuffer.Values)
             {

@@ -1,0 +1,136 @@
+using System;
+using System.Data;
+using System.IO;
+using System.Linq;
+using AbstractPlus.Common;
+using AbstractPlus.XMLAbstract;
+using Xunit;
+
+namespace AbstractPlus.Tests
+{
+    /// <summary>NAACCR abstracts in part 003 (Common) and 013 (XMLAbstract): flat and XML files, validation, v18 to v21.</summary>
+    public class CommonTests : IDisposable
+    {
+        private readonly string folder = Path.Combine(Path.GetTempPath(), "CommonTests" + Guid.NewGuid().ToString("N"));
+
+        static CommonTests()
+        {
+            // The program reads MyConfig.cfg before anything else; the Common classes rely on it.
+            if (MyConfig.ConfigFileName == null)
+            {
+                string file = Path.Combine(Path.GetTempPath(), "CommonTests.cfg");
+                File.WriteAllText(file, "<ConfigOpt><ConfigValues><OptionName>TempFolderPath</OptionName><OptionValue>" + Path.GetTempPath() + "</OptionValue></ConfigValues></ConfigOpt>");
+                MyConfig.Initialize(file);
+            }
+        }
+
+        public CommonTests()
+        {
+            Directory.CreateDirectory(Path.Combine(folder, "System"));
+            string dictionaries = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data_Dictionary");
+            NAACCRDictionary.BaseDictPreviousFilename = Path.Combine(dictionaries, "naaccr-dictionary-180.xml");
+            NAACCRDictionary.BaseDictCurrentFilename = Path.Combine(dictionaries, "naaccr-dictionary-210.xml");
+            NAACCRDictionary.UserDictPreviousFilename = "";
+            NAACCRDictionary.UserDictCurrentFilename = "";
+            NAACCRDictionary.RegistryPlusDictionaryFilename = "";
+            FileFolderPath.LogFolderPath = folder;
+        }
+
+        public void Dispose()
+        {
+            Directory.Delete(folder, true);
+        }
+
+        /// <summary>A v18 type A record (24194 columns) with a few items at their NAACCR columns.</summary>
+        private static string V18Record()
+        {
+            char[] record = new string(' ', 24194).ToCharArray();
+            Action<int, string> put = (column, value) => value.CopyTo(0, record, column - 1, value.Length);
+            put(1, "A"); put(2, "1"); put(17, "180"); put(30, "0000001234"); put(42, "00000042");
+            put(544, "20210315"); put(554, "C509"); put(564, "8500"); put(568, "3");
+            put(4049, "SMITH"); put(4089, "JANE"); put(4328, "123456789");
+            return new string(record);
+        }
+
+        private string NaaccrXml(string dateOfDiagnosis)
+        {
+            string file = Path.Combine(folder, "abstracts.xml");
+            File.WriteAllText(file,
+                "<?xml version=\"1.0\"?>\n<NaaccrData baseDictionaryUri=\"http://naaccr.org/naaccrxml/naaccr-dictionary-210.xml\" recordType=\"A\" xmlns=\"http://naaccr.org/naaccrxml\">\n" +
+                " <Patient><Item naaccrId=\"patientIdNumber\">00000042</Item>\n" +
+                "  <Tumor><Item naaccrId=\"primarySite\">C619</Item></Tumor>\n" +
+                "  <Tumor><Item naaccrId=\"primarySite\">C509</Item><Item naaccrId=\"dateOfDiagnosis\">" + dateOfDiagnosis + "</Item></Tumor>\n" +
+                " </Patient>\n</NaaccrData>\n");
+            return file;
+        }
+
+        [Fact]
+        public void FlatRecordWrittenToNaaccrXmlReadsBack()
+        {
+            string flat = Path.Combine(folder, "v18.txt"), xml = Path.Combine(folder, "v21.xml");
+            File.WriteAllText(flat, V18Record() + "\r\n");
+
+            DataTable written = new Version180("210", "", "").ImportAbstract(flat, xml, "A", "1");
+            DataTable read = new Version210("210", "", "").ImportAbstract(xml);
+
+            Assert.NotNull(written);
+            Func<string, string> value = id => read.Select("XML_NAACCR_ID = '" + id + "'").Single()["FieldValue"].ToString();
+            Assert.Equal("C509", value("primarySite"));
+            Assert.Equal("20210315", value("dateOfDiagnosis"));
+            Assert.Equal("SMITH", value("nameLast"));
+            Assert.Equal("0000001234", value("registryId"));
+            Assert.Equal("", value("laterality"));
+            Assert.All(read.Rows.Cast<DataRow>(), r => Assert.Equal(1, r["RecordID"]));
+        }
+
+        [Fact]
+        public void ValidationReportsABadValueAndCountsAGoodFile()
+        {
+            string message = "";
+            Assert.False(XMLFile.IsValidXMLAbstract(NaaccrXml("20211340"), "", ref message));
+            Assert.StartsWith("dateOfDiagnosis | Error", message);
+            Assert.Throws<Exception>(() => AbstractFile.GetXMLAbstractInfo(NaaccrXml("20211340")));
+
+            message = "";
+            Assert.True(XMLFile.IsValidXMLAbstract(NaaccrXml("20210315"), "", ref message));
+            AbstractFile info = AbstractFile.GetXMLAbstractInfo(NaaccrXml("20210315"));
+            Assert.Equal("210", info.NAACCRVersion);
+            Assert.Equal("A", info.RecordType);
+            Assert.Equal(1, info.TotalPatient);
+            Assert.Equal(2, info.TotalTumorAbstract);
+        }
+
+        [Fact]
+        public void V18RecordConvertsToV21Items()
+        {
+            var converter = new nconv21.NorthCon21();
+            Assert.True(converter.InitializeForRecordConversion(NAACCRDictionary.BaseDictPreviousFilename, "", NAACCRDictionary.BaseDictCurrentFilename, ""));
+
+            var v21 = new Version180("180", "", "").ConvertFromV180ToV210(V18Record(), converter);
+
+            Assert.Equal("SMITH", v21[2230].DataValue);
+            Assert.Equal("123456789", v21[2320].DataValue);
+            Assert.Equal("C509", v21[400].DataValue);
+            Assert.Equal(554, v21[400].ColumnStart);
+            Assert.Equal("180", v21[50].DataValue);
+        }
+
+        [Fact]
+        public void MyConfigOptionIsStoredAndReadAgain()
+        {
+            string file = Path.Combine(folder, "MyConfig.cfg");
+            File.WriteAllText(file, "<ConfigOpt><ConfigValues><OptionName>IsDebugMode</OptionName><OptionValue>False</OptionValue></ConfigValues></ConfigOpt>");
+            MyConfig.Initialize(file);
+
+            MyConfig.SetOption("IsDebugMode", "True");
+            MyConfig.SetOption("TempFolderPath", folder);
+            MyConfig.Store();
+
+            var stored = new AbstractPlus.Utility.Configuration();
+            stored.Initialize(file);
+            Assert.Equal("True", stored.GetOption("IsDebugMode"));
+            Assert.Equal(folder, stored.GetOption("TempFolderPath"));
+            Assert.Equal("", MyConfig.GetOption("NoSuchOption"));
+        }
+    }
+}
