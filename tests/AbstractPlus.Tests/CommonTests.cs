@@ -41,14 +41,16 @@ namespace AbstractPlus.Tests
             Directory.Delete(folder, true);
         }
 
-        /// <summary>A v18 type A record (24194 columns) with a few items at their NAACCR columns.</summary>
+        /// <summary>A v18 type A record (24194 columns) with a few items at their places in the v18 dictionary.</summary>
         private static string V18Record()
         {
+            var v18 = new XMLExchangePlus.NAACCRDictionary();
+            v18.LoadDictionary(NAACCRDictionary.BaseDictPreviousFilename, true);
             char[] record = new string(' ', 24194).ToCharArray();
-            Action<int, string> put = (column, value) => value.CopyTo(0, record, column - 1, value.Length);
-            put(1, "A"); put(2, "1"); put(17, "180"); put(30, "0000001234"); put(42, "00000042");
-            put(544, "20210315"); put(554, "C509"); put(564, "8500"); put(568, "3");
-            put(4049, "SMITH"); put(4089, "JANE"); put(4328, "123456789");
+            Action<string, string> put = (id, value) => value.CopyTo(0, record, v18._dictionaryItems[id].ColumnStart - 1, value.Length);
+            put("recordType", "A"); put("registryType", "1"); put("naaccrRecordVersion", "180"); put("registryId", "0000001234");
+            put("patientIdNumber", "00000042"); put("dateOfDiagnosis", "20210315"); put("primarySite", "C509");
+            put("histologicTypeIcdO3", "8500"); put("nameLast", "SMITH"); put("nameFirst", "JANE"); put("socialSecurityNumber", "123456789");
             return new string(record);
         }
 
@@ -111,7 +113,8 @@ namespace AbstractPlus.Tests
             Assert.Equal("SMITH", v21[2230].DataValue);
             Assert.Equal("123456789", v21[2320].DataValue);
             Assert.Equal("C509", v21[400].DataValue);
-            Assert.Equal(554, v21[400].ColumnStart);
+            Assert.Equal(540, v21[400].ColumnStart);
+            Assert.Equal("", v21[2158].DataValue);
             Assert.Equal("180", v21[50].DataValue);
         }
 
