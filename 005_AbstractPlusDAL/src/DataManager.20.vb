@@ -20,7 +20,7 @@ Partial Public Class DataManager
     ''' the caller's transaction. Any failure returns False instead of throwing, so the caller must
     ''' check the result and roll back trans itself.
     ''' </summary>
-    Private Function SaveRecords(trans As OleDbTransaction, objBuffer As DataTable, UserID As String, sNAACCRVer As String, strTableName As String, AbsRefID As Long) As Boolean
+    Friend Function SaveRecords(trans As OleDbTransaction, objBuffer As DataTable, UserID As String, sNAACCRVer As String, strTableName As String, AbsRefID As Long) As Boolean
 
 
         'InsertRecord the abstract record based on the record type in the input file

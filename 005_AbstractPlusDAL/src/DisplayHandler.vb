@@ -5,7 +5,7 @@ Imports System.Data.OleDb
 ''' EditConfigExceptions), sections, projects, extract definitions and audit discrepancy tables.
 ''' It also builds the field tables used for entry and export.
 ''' </summary>
-Public Class DisplayHandler
+Partial Public Class DisplayHandler
 #Region "Properties"
        Public Property pApp() As ApplicationSetting
            Get
@@ -25,15 +25,14 @@ Public Class DisplayHandler
        Private _defaultDisplaySet As String
 
        ''' <summary>
-       ''' The connections are used as given. Only GetDisplayName, GetDefaultDisplayID and
-       ''' GetAuditDisplayID open _conCustom when it is closed. Every other member needs its
-       ''' connection open already, and the transactional methods need no transaction pending on
-       ''' _conCustom.
+       ''' The connections the program hands over are new and closed: they are opened here, as
+       ''' the members run their commands on them as given. The transactional methods need no
+       ''' transaction pending on _conCustom.
        ''' </summary>
        Public Sub New(ByVal DefaultDisplaySet As String, ByVal conLocal As OleDbConnection, ByVal conCustom As OleDbConnection, ByVal conMaster As OleDbConnection)
-           _conAbsPlus = conLocal
-           _conCustom = conCustom
-           _conMaster = conMaster
+           _conAbsPlus = OpenConnection(conLocal)
+           _conCustom = OpenConnection(conCustom)
+           _conMaster = OpenConnection(conMaster)
            _defaultDisplaySet = DefaultDisplaySet
        End Sub
 

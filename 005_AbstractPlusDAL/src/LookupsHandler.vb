@@ -2,7 +2,7 @@
 ''' Supplies labels, drop-down tables, grid-lookup lists and existence checks for coded fields. Each
 ''' method runs on the connection it is given and never opens or closes it.
 ''' </summary>
-Public Class LookupsHandler
+Partial Public Class LookupsHandler
 
     Private app As ApplicationSetting
 

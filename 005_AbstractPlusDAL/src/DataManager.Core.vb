@@ -11,13 +11,10 @@ Imports System.Runtime.InteropServices
 ''' password changes on Access files. The parameterless constructor leaves the three connections as
 ''' Nothing, so the GetDictionary overloads need the three-argument constructor.
 ''' </summary>
-Public Class DataManager
+Partial Public Class DataManager
 
-    Private App As New ApplicationSetting
+    Public Property App As New ApplicationSetting
 
-    Private _conAbsPlus As OleDbConnection
-    Private _conCustom As OleDbConnection
-    Private _conMaster As OleDbConnection
     Private Config As New AbstractPlus.Utility.Configuration
     Private Shared ConfigFileLocation As String = System.AppDomain.CurrentDomain.BaseDirectory & "MyConfig.cfg"
     Public Sub New()
@@ -63,7 +60,7 @@ Public Class DataManager
     ''' created with a name only, so each one is String-typed. Values such as -1, False, 0 or
     ''' Date.Now are stored as their text.
     ''' </summary>
-    Public Function GetDictionary(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal User As String) As DataTable
+    Public Function GetDictionary_Conversion_Old(ByVal strDictionaryTable As String, ByVal iDisplayID As Integer, ByVal User As String) As DataTable
 
         Dim i As Integer
         Dim dtDictionary As New DataTable(CStr(iDisplayID))
@@ -441,10 +438,10 @@ Public Class DataManager
         Dim cmdConfig As New OleDbCommand
         Dim dtConfig As New DataTable
         Try
-            If GlobalVariables.objAbsPlusConn.State <> ConnectionState.Open Then
-                GlobalVariables.objAbsPlusConn.Open()
+            If _conAbsPlus.State <> ConnectionState.Open Then
+                _conAbsPlus.Open()
             End If
-            cmdConfig.Connection = GlobalVariables.objAbsPlusConn
+            cmdConfig.Connection = _conAbsPlus
             cmdConfig.CommandText = "SELECT * FROM AppConfiguration"
             daConfig.SelectCommand = cmdConfig
             daConfig.Fill(dtConfig)
@@ -454,8 +451,8 @@ Public Class DataManager
         Catch ex As Exception
             Throw ex
         Finally
-            If GlobalVariables.objCustomConn.State <> ConnectionState.Closed Then
-                GlobalVariables.objCustomConn.Close()
+            If _conCustom.State <> ConnectionState.Closed Then
+                _conCustom.Close()
             End If
             cmdConfig.Dispose()
             daConfig.Dispose()
@@ -481,10 +478,10 @@ Public Class DataManager
         Dim oAppSetting As New ApplicationSetting
 
         Try
-            If GlobalVariables.objCustomConn.State = ConnectionState.Closed Then
-                GlobalVariables.objCustomConn.Open()
+            If _conCustom.State = ConnectionState.Closed Then
+                _conCustom.Open()
             End If
-            cmdVersions.Connection = GlobalVariables.objCustomConn
+            cmdVersions.Connection = _conCustom
             cmdVersions.CommandText = "SELECT * FROM NAACCRParameters WHERE [current] = 1"
             daVersions.SelectCommand = cmdVersions
             daVersions.Fill(dtNaaccrParameters)
@@ -493,10 +490,10 @@ Public Class DataManager
             ' If no row has current = 1, Rows(0) throws, and the error is logged and rethrown. If
             ' several rows match, the first one returned is used.
             drNaaccrParameters = dtNaaccrParameters.Rows(0)
-            If GlobalVariables.objMasterConn.State = ConnectionState.Closed Then
-                GlobalVariables.objMasterConn.Open()
+            If _conMaster.State = ConnectionState.Closed Then
+                _conMaster.Open()
             End If
-            cmdNaaccrParameters.Connection = GlobalVariables.objMasterConn
+            cmdNaaccrParameters.Connection = _conMaster
             cmdNaaccrParameters.CommandText = "SELECT * FROM [NAACCR Versions]  WHERE VersionID = ?"
             ' The version ID is passed as text.
             cmdNaaccrParameters.Parameters.AddWithValue("@VersionID", drNaaccrParameters("NAACCRVersion").ToString)
@@ -519,8 +516,8 @@ Public Class DataManager
             cmdNaaccrParameters.Dispose()
             ' Both global connections are disposed on every exit, whether the lookup succeeds or
             ' fails.
-            GlobalVariables.objMasterConn.Dispose()
-            GlobalVariables.objCustomConn.Dispose()
+            _conMaster.Dispose()
+            _conCustom.Dispose()
         End Try
 
     End Function
@@ -530,13 +527,13 @@ Public Class DataManager
         Dim dtPreferences As New DataTable("Preferences")
         Dim daPreferences As New OleDbDataAdapter
         Try
-            If GlobalVariables.objCustomConn.State = ConnectionState.Closed Then
-                GlobalVariables.objCustomConn.Open()
+            If _conCustom.State = ConnectionState.Closed Then
+                _conCustom.Open()
             End If
             ' Access stores a true Yes/No value as -1, so only preferences flagged as defaults are
             ' returned.
             cmdPreferences.CommandText = "SELECT * FROM PREFERENCES WHERE APDefault=-1"
-            cmdPreferences.Connection = GlobalVariables.objCustomConn
+            cmdPreferences.Connection = _conCustom
             daPreferences.SelectCommand = cmdPreferences
             daPreferences.Fill(dtPreferences)
             Return dtPreferences
