@@ -119,7 +119,7 @@ Partial Public Class DataManager
     End Function
 
     Public Sub UpdateDatabaseVersions(ByVal bsuppress As Boolean)
-        New DBManager(_conAbsPlus, _conCustom, _conMaster).UpdateDatabaseVersions(bsuppress)
+        Call New DBManager(_conAbsPlus, _conCustom, _conMaster).UpdateDatabaseVersions(bsuppress)
     End Sub
 
     ''' <summary>

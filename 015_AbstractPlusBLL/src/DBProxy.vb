@@ -328,7 +328,7 @@ Public Class DBProxy
     Public Sub CompressDatabases(ByVal strPassword As String, ByVal cn As OleDbConnection)
         Try
             If Not cn Is Nothing Then
-                CompressDatabases(strPassword, cn)
+                objDBManager.CompressDatabases(strPassword, cn)
             End If
         Catch ex As Exception
             Log.Write("AbstractPlus.BLL\DBProxy.CompressDatabases ", ex.Message, True)
