@@ -1,4 +1,4 @@
-Imports LorraNo.Utility
+Imports AbstractPlus.Utility
 
 Namespace LorraNo.Edits
 Module GlobalVariables
