@@ -1,0 +1,28 @@
+-- Local.mdb: the tables and columns the program names, and the seed rows it needs to start.
+-- SQLite dialect; an .mdb here is an SQLite file opened through the Jet stand-in (stubs/Jet).
+-- Column types carry Jet's names (TEXT(n), MEMO, LONG, SHORT, YESNO, DATETIME, DOUBLE,
+-- CURRENCY; INTEGER PRIMARY KEY AUTOINCREMENT for COUNTER) so the stand-in returns the .NET
+-- types the code reads. Yes/No columns hold -1 (True) or 0 (False), as in Jet.
+-- The build writes bin/Data/<name>.mdb from this script when the file is missing.
+
+CREATE TABLE [DoctorQuery] (
+  [DOCID] TEXT(8) COLLATE NOCASE,
+  [LASTNAME] TEXT(35) COLLATE NOCASE,
+  [FIRSTNAME] TEXT(25) COLLATE NOCASE,
+  [ADDRESS1] TEXT(60) COLLATE NOCASE,
+  [ADDRESS2] TEXT(60) COLLATE NOCASE,
+  [CITY] TEXT(50) COLLATE NOCASE,
+  [STATE] TEXT(2) COLLATE NOCASE,
+  [ZIPCODE] TEXT(9) COLLATE NOCASE,
+  [PHONE] TEXT(10) COLLATE NOCASE,
+  [SPECIALTY] TEXT(50) COLLATE NOCASE,
+  [NPICode] TEXT(10) COLLATE NOCASE
+);
+
+CREATE TABLE [HospCodes] (
+  [Value] TEXT(10) COLLATE NOCASE,
+  [Label] TEXT(100) COLLATE NOCASE,
+  [NPICode] TEXT(10) COLLATE NOCASE,
+  [ContactName] TEXT(50) COLLATE NOCASE,
+  [Phone] TEXT(10) COLLATE NOCASE
+);
