@@ -71,7 +71,7 @@ INSERT INTO EE_Fields (PKey, FieldNumber, FieldName, DisplayName, DataType, Leng
   (5, 523, 'Behavior Code ICD-O-3', 'Behavior (ICD-O-3)', 'digits', 1);
 
 INSERT INTO EE_Layouts (PKey, LayoutTag, LayoutName, Description, RecordLength) VALUES
-  (1, 'NAACCR21', 'NAACCR 21 Abstract', 'NAACCR v21 data exchange record', 24194);
+  (1, 'NAACCR21', 'NAACCR 21', 'NAACCR v21 data exchange record', 24194);
 
 INSERT INTO EE_LayoutFieldsPivot (LayoutPKey, FieldPKey, StartPos, Length) VALUES
   (1, 1, 544, 8),
@@ -95,7 +95,7 @@ INSERT INTO EE_EditFieldsPivot (EditPKey, FieldPKey, FieldOrder) VALUES
   (5, 3, 1);
 
 INSERT INTO EE_EditSets (PKey, EditSetTag, EditSetName, Description) VALUES
-  (1, 'ES0001', 'NAACCR Abstract Edits', 'Edits run on an abstract');
+  (1, 'ES0001', 'Hospital Reporting', 'Edits run on a hospital abstract');
 
 INSERT INTO EE_EditSetEditsPivot (EditSetPKey, EditPKey, EditOrder) VALUES
   (1, 1, 1),

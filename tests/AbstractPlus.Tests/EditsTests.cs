@@ -37,10 +37,10 @@ namespace AbstractPlus.Tests
         public void TheMetafileListsItsEditsetAndEdits()
         {
             var engine = OpenEngine();
-            Assert.Equal(new List<string> { "NAACCR Abstract Edits" }, engine.GetEditsets());
-            Assert.Equal(EditsetTag, engine.GetEditsetTagByName("NAACCR Abstract Edits"));
+            Assert.Equal(new List<string> { "Hospital Reporting" }, engine.GetEditsets());
+            Assert.Equal(EditsetTag, engine.GetEditsetTagByName("Hospital Reporting"));
             Assert.Equal(5, engine.GetEdits(EditsetTag).Count);
-            Assert.Equal(LayoutTag, engine.GetLayoutTagByName("NAACCR 21 Abstract"));
+            Assert.Equal(LayoutTag, engine.GetLayoutTagByName("NAACCR 21"));
             Assert.Equal(new List<int> { 400 }, engine.GetEditFields(engine.GetEditTagByName("Primary Site (NAACCR)")));
         }
 
