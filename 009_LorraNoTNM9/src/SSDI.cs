@@ -1,10 +1,10 @@
-using LorraNo.Logger;
+using AbstractPlus.Logger;
 using System;
 using System.Collections.Generic;
 using System.Runtime.InteropServices;
 using TNM9_Staging;
 
-namespace LorraNo.TNM9
+namespace AbstractPlus.TNM9
 {
     /// <summary>
     /// Holds one site-specific data item (a title plus its NAACCR item number) and also serves as

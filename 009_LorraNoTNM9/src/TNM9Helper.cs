@@ -1,9 +1,9 @@
-using LorraNo.Logger;
+using AbstractPlus.Logger;
 using System;
 using System.Collections.Generic;
 using TNM9_Staging;
 
-namespace LorraNo.TNM9
+namespace AbstractPlus.TNM9
 {
     /// <summary>
     /// Reads schemas and library versions through the managed staging object rather than the raw
