@@ -2,6 +2,7 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using AbstractPlus.Common;
 using Xunit;
 
 namespace AbstractPlus.Tests
@@ -78,6 +79,20 @@ namespace AbstractPlus.Tests
                     Assert.True(Query("AbsPlus", "SELECT COUNT(*) FROM pragma_table_info('" + table + "') WHERE name = '" + items[i][0] + "' COLLATE NOCASE")[0] == "1", items[i][0] + " not in " + table);
                 }
             }
+        }
+
+        [Fact]
+        public void TheStartReadsItsConfigurationThroughTheProgramsClasses()
+        {
+            MyConfig.Initialize(Path.Combine(Folder, "MyConfig.cfg"));
+            MyConfig.SetOption("AccessDatabasePath", Folder);
+            AppConfiguration.LoadAppConfig();
+            Assert.True(AppConfiguration.IsGenericVersion);
+            Assert.Equal("Production", AppConfiguration.ReleaseMode);
+            Assert.Equal(1, AppConfiguration.AutoupdateMethod);
+            Assert.Equal(2021, AppConfiguration.LastUpdateChecked.Year);
+            Assert.False(AppConfiguration.EnableAutoApplicationUpdate);
+            Assert.Equal(1, Preference.GetDefaultDisplayID());
         }
     }
 }

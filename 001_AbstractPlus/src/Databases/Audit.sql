@@ -82,3 +82,89 @@ CREATE TABLE [CaseSource] (
   [value] TEXT(10) COLLATE NOCASE,
   [Label] TEXT(100) COLLATE NOCASE
 );
+
+CREATE TABLE [Projects] (
+  [ProjectID] LONG,
+  [ProjectName] TEXT(50) COLLATE NOCASE
+);
+
+CREATE TABLE [AuditDatabases] (
+  [AuditDBName] TEXT(255) COLLATE NOCASE,
+  [DisplayID] LONG
+);
+
+CREATE TABLE [ExtractFields] (
+  [ExtractID] LONG,
+  [Field] LONG,
+  [ExtractName] TEXT(50) COLLATE NOCASE,
+  [seq] LONG
+);
+
+CREATE TABLE [AuditDiscrepancyTables] (
+  [TableName] TEXT(50) COLLATE NOCASE,
+  [TableDescription] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Classification] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy_CS] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy_Date] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy_Hist] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy_Psite] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Discrepancy_RX] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+CREATE TABLE [Users] (
+  [Name] TEXT(50) COLLATE NOCASE,
+  [Password] TEXT(255) COLLATE NOCASE,
+  [UserID] TEXT(50) COLLATE NOCASE,
+  [Initials] TEXT(3) COLLATE NOCASE,
+  [Salt] TEXT(255) COLLATE NOCASE,
+  [PasswordReset] DATETIME,
+  [ForceSetChallenge] YESNO NOT NULL DEFAULT 0
+);
+CREATE TRIGGER [Users_yesno_insert] AFTER INSERT ON [Users] BEGIN UPDATE [Users] SET [ForceSetChallenge] = CASE WHEN [ForceSetChallenge] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+CREATE TRIGGER [Users_yesno_update] AFTER UPDATE ON [Users] BEGIN UPDATE [Users] SET [ForceSetChallenge] = CASE WHEN [ForceSetChallenge] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+
+CREATE TABLE [PasswordHistory] (
+  [Order] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [UserID] TEXT(50) COLLATE NOCASE,
+  [Passwordx] TEXT(255) COLLATE NOCASE
+);
+
+CREATE TABLE [ChallengeQuestions] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Question] TEXT(255) COLLATE NOCASE
+);
+
+CREATE TABLE [ChallengeAnswers] (
+  [UserID] TEXT(50) COLLATE NOCASE,
+  [ChallengeID] LONG,
+  [Answer] TEXT(255) COLLATE NOCASE
+);

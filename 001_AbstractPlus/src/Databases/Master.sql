@@ -273,6 +273,67 @@ INSERT INTO [CaseSource] ([value], [Label]) VALUES ('PATH', 'Pathology reports')
 INSERT INTO [CaseSource] ([value], [Label]) VALUES ('DIS', 'Disease index');
 INSERT INTO [CaseSource] ([value], [Label]) VALUES ('RAD', 'Radiation oncology log');
 
+CREATE TABLE [Derived_Field] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Derived_Fields] TEXT(10) COLLATE NOCASE,
+  [Derived_Type] TEXT(20) COLLATE NOCASE
+);
+
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3650', 'NPCR');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3655', 'NPCR');
+
+CREATE TABLE [DataItemCopyMap] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [NAACCRItemNumber1] LONG,
+  [NAACCRItemNumber2] LONG
+);
+
+CREATE TABLE [datamove] (
+  [naaccr_item_no] LONG,
+  [FieldStart] LONG,
+  [FieldStop] LONG
+);
+
+CREATE TABLE [SurgeryText] (
+  [TableName] TEXT(50) COLLATE NOCASE,
+  [TextType] TEXT(20) COLLATE NOCASE,
+  [TextValue] MEMO COLLATE NOCASE,
+  [Seq] LONG
+);
+
+CREATE TABLE [NeoadjuvantText] (
+  [TableName] TEXT(50) COLLATE NOCASE,
+  [TextType] TEXT(20) COLLATE NOCASE,
+  [TextValue] MEMO COLLATE NOCASE,
+  [Seq] LONG
+);
+
+CREATE TABLE [SurgeryLookup] (
+  [TableName] TEXT(50) COLLATE NOCASE,
+  [Code] TEXT(10) COLLATE NOCASE,
+  [Description] TEXT(255) COLLATE NOCASE,
+  [Seq] LONG
+);
+
+CREATE TABLE [NeoadjuvantLookup] (
+  [TableName] TEXT(50) COLLATE NOCASE,
+  [Code] TEXT(10) COLLATE NOCASE,
+  [Description] TEXT(255) COLLATE NOCASE,
+  [Seq] LONG
+);
+
+CREATE TABLE [PARRISHTab] (
+  [value] TEXT(10) COLLATE NOCASE,
+  [Label] TEXT(255) COLLATE NOCASE,
+  [preferred] YESNO NOT NULL DEFAULT 0
+);
+CREATE TRIGGER [PARRISHTab_yesno_insert] AFTER INSERT ON [PARRISHTab] BEGIN UPDATE [PARRISHTab] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+CREATE TRIGGER [PARRISHTab_yesno_update] AFTER UPDATE ON [PARRISHTab] BEGIN UPDATE [PARRISHTab] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+
+INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('001', 'Acadia', -1);
+INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('003', 'Allen', -1);
+INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('005', 'Ascension', -1);
+
 CREATE TABLE [Naaccrrecvertab] (
   [Value] TEXT(3) COLLATE NOCASE,
   [Label] TEXT(50) COLLATE NOCASE
