@@ -5,6 +5,8 @@
 -- types the code reads. Yes/No columns hold -1 (True) or 0 (False), as in Jet.
 -- The build writes bin/Data/<name>.mdb from this script when the file is missing.
 
+BEGIN TRANSACTION;
+
 CREATE TABLE [AppConfiguration] (
   [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
   [LastUpdatedOn] DATETIME,
@@ -123,11 +125,19 @@ CREATE TABLE [Abstracts] (
   [DateCreated] DATETIME,
   [DateOffLoaded] DATETIME,
   [AuditAbsRefID] LONG,
+  [AuditErrorCount] LONG,
+  [CaseFound] LONG,
+  [CaseSource] TEXT(50) COLLATE NOCASE,
+  [AuditorComment] MEMO COLLATE NOCASE,
+  [ReconcileComment] MEMO COLLATE NOCASE,
+  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
+CREATE TRIGGER [Abstracts_yesno_insert] AFTER INSERT ON [Abstracts] BEGIN UPDATE [Abstracts] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+CREATE TRIGGER [Abstracts_yesno_update] AFTER UPDATE ON [Abstracts] BEGIN UPDATE [Abstracts] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Abstracts_2] (
   [AbsRefID] LONG,
@@ -316,15 +326,8 @@ CREATE TABLE [Abstracts_4] (
   [DerAJCC7StgGrp] TEXT(3) COLLATE NOCASE,
   [NPCRDerClinStg] TEXT(4) COLLATE NOCASE,
   [NPCRDerPathStg] TEXT(4) COLLATE NOCASE,
-  [CaseFound] LONG,
-  [CaseSource] TEXT(50) COLLATE NOCASE,
-  [AuditorComment] MEMO COLLATE NOCASE,
-  [ReconcileComment] MEMO COLLATE NOCASE,
-  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
   PRIMARY KEY ([AbsRefID])
 );
-CREATE TRIGGER [Abstracts_4_yesno_insert] AFTER INSERT ON [Abstracts_4] BEGIN UPDATE [Abstracts_4] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
-CREATE TRIGGER [Abstracts_4_yesno_update] AFTER UPDATE ON [Abstracts_4] BEGIN UPDATE [Abstracts_4] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Abstracts_5] (
   [AbsRefID] LONG,
@@ -337,7 +340,7 @@ CREATE TABLE [Abstracts_5] (
   [RxSumHormone] TEXT(2) COLLATE NOCASE,
   [RxSumBRM] TEXT(2) COLLATE NOCASE,
   [Ph1DosePerFrac] TEXT(5) COLLATE NOCASE,
-  [PARRISH] TEXT(3) COLLATE NOCASE,
+  [PARRISH] TEXT(7) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -436,11 +439,19 @@ CREATE TABLE [Audit] (
   [DateCreated] DATETIME,
   [DateOffLoaded] DATETIME,
   [AuditAbsRefID] LONG,
+  [AuditErrorCount] LONG,
+  [CaseFound] LONG,
+  [CaseSource] TEXT(50) COLLATE NOCASE,
+  [AuditorComment] MEMO COLLATE NOCASE,
+  [ReconcileComment] MEMO COLLATE NOCASE,
+  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
+CREATE TRIGGER [Audit_yesno_insert] AFTER INSERT ON [Audit] BEGIN UPDATE [Audit] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+CREATE TRIGGER [Audit_yesno_update] AFTER UPDATE ON [Audit] BEGIN UPDATE [Audit] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Audit_2] (
   [AbsRefID] LONG,
@@ -629,15 +640,8 @@ CREATE TABLE [Audit_4] (
   [DerAJCC7StgGrp] TEXT(3) COLLATE NOCASE,
   [NPCRDerClinStg] TEXT(4) COLLATE NOCASE,
   [NPCRDerPathStg] TEXT(4) COLLATE NOCASE,
-  [CaseFound] LONG,
-  [CaseSource] TEXT(50) COLLATE NOCASE,
-  [AuditorComment] MEMO COLLATE NOCASE,
-  [ReconcileComment] MEMO COLLATE NOCASE,
-  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
   PRIMARY KEY ([AbsRefID])
 );
-CREATE TRIGGER [Audit_4_yesno_insert] AFTER INSERT ON [Audit_4] BEGIN UPDATE [Audit_4] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
-CREATE TRIGGER [Audit_4_yesno_update] AFTER UPDATE ON [Audit_4] BEGIN UPDATE [Audit_4] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Audit_5] (
   [AbsRefID] LONG,
@@ -650,7 +654,7 @@ CREATE TABLE [Audit_5] (
   [RxSumHormone] TEXT(2) COLLATE NOCASE,
   [RxSumBRM] TEXT(2) COLLATE NOCASE,
   [Ph1DosePerFrac] TEXT(5) COLLATE NOCASE,
-  [PARRISH] TEXT(3) COLLATE NOCASE,
+  [PARRISH] TEXT(7) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -2417,3 +2421,5 @@ CREATE TABLE [Discrepancy_RX] (
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Chemotherapy');
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Radiation');
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Surgery');
+
+COMMIT;

@@ -5,6 +5,8 @@
 -- types the code reads. Yes/No columns hold -1 (True) or 0 (False), as in Jet.
 -- The build writes bin/Data/<name>.mdb from this script when the file is missing.
 
+BEGIN TRANSACTION;
+
 CREATE TABLE [Preferences] (
   [displayid] LONG,
   [DisplayType] LONG,
@@ -69,8 +71,10 @@ CREATE TRIGGER [EditConfigExceptions_yesno_update] AFTER UPDATE ON [EditConfigEx
 CREATE TABLE [Sections] (
   [Number] INTEGER PRIMARY KEY AUTOINCREMENT,
   [SectionName] TEXT(50) COLLATE NOCASE,
+  [SectionID] LONG,
   [SectionOrder] LONG
 );
+CREATE TRIGGER [Sections_id] AFTER INSERT ON [Sections] WHEN NEW.SectionID IS NULL BEGIN UPDATE [Sections] SET SectionID = NEW.Number WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [FieldMessages] (
   [MsgID] LONG,
@@ -168,3 +172,5 @@ CREATE TABLE [ChallengeAnswers] (
   [ChallengeID] LONG,
   [Answer] TEXT(255) COLLATE NOCASE
 );
+
+COMMIT;

@@ -5,6 +5,8 @@
 -- types the code reads. Yes/No columns hold -1 (True) or 0 (False), as in Jet.
 -- The build writes bin/Data/<name>.mdb from this script when the file is missing.
 
+BEGIN TRANSACTION;
+
 CREATE TABLE [DoctorQuery] (
   [DOCID] TEXT(8) COLLATE NOCASE,
   [LASTNAME] TEXT(35) COLLATE NOCASE,
@@ -22,7 +24,10 @@ CREATE TABLE [DoctorQuery] (
 CREATE TABLE [HospCodes] (
   [Value] TEXT(10) COLLATE NOCASE,
   [Label] TEXT(100) COLLATE NOCASE,
+  [Etiqueta] TEXT(100) COLLATE NOCASE,
   [NPICode] TEXT(10) COLLATE NOCASE,
   [ContactName] TEXT(50) COLLATE NOCASE,
   [Phone] TEXT(10) COLLATE NOCASE
 );
+
+COMMIT;

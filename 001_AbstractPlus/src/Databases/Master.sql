@@ -5,6 +5,8 @@
 -- types the code reads. Yes/No columns hold -1 (True) or 0 (False), as in Jet.
 -- The build writes bin/Data/<name>.mdb from this script when the file is missing.
 
+BEGIN TRANSACTION;
+
 CREATE TABLE [Database_Version] (
   [NorthConVersion] TEXT(20) COLLATE NOCASE,
   [CSVersion] TEXT(20) COLLATE NOCASE,
@@ -330,10 +332,6 @@ CREATE TABLE [PARRISHTab] (
 CREATE TRIGGER [PARRISHTab_yesno_insert] AFTER INSERT ON [PARRISHTab] BEGIN UPDATE [PARRISHTab] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [PARRISHTab_yesno_update] AFTER UPDATE ON [PARRISHTab] BEGIN UPDATE [PARRISHTab] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
-INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('001', 'Acadia', -1);
-INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('003', 'Allen', -1);
-INSERT INTO [PARRISHTab] ([value], [Label], [preferred]) VALUES ('005', 'Ascension', -1);
-
 CREATE TABLE [Naaccrrecvertab] (
   [Value] TEXT(3) COLLATE NOCASE,
   [Label] TEXT(50) COLLATE NOCASE
@@ -341,3 +339,5 @@ CREATE TABLE [Naaccrrecvertab] (
 
 INSERT INTO [Naaccrrecvertab] ([Value], [Label]) VALUES ('210', 'NAACCR version 21');
 INSERT INTO [Naaccrrecvertab] ([Value], [Label]) VALUES ('180', 'NAACCR version 18');
+
+COMMIT;
