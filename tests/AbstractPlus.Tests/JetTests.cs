@@ -183,5 +183,76 @@ namespace AbstractPlus.Tests
             Assert.Throws<OleDbException>(() => missing.Open());
             Assert.False(File.Exists(Path.Combine(dir, "Missing.mdb")));
         }
+
+        [Fact]
+        public void AdoxCopiesATableSchemaAndJroCompacts()
+        {
+            using (var src = Database("update.mdb",
+                "CREATE TABLE Custom_Sections (SectionID Long NOT NULL, SectionName Text(40), Hidden YesNo, Added DateTime, CONSTRAINT PrimaryKey PRIMARY KEY (SectionID))",
+                "INSERT INTO Custom_Sections VALUES (1, 'Patient', False, #1/2/2021#)"))
+            using (var dst = Database("Custom.mdb")) { }
+            string target = Path.Combine(dir, "Custom.mdb");
+
+            // The ADODB/ADOX calls of 002 AccessDatabase.CopyTableSchema.
+            ADODB.Connection cnSource = new ADODB.Connection();
+            ADODB.Connection cnTarget = new ADODB.Connection();
+            ADOX.Catalog catSource = new ADOX.Catalog();
+            ADOX.Catalog catTarget = new ADOX.Catalog();
+            cnSource.ConnectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source={0}; Jet OLEDB:Database Password={1}; OLE DB Services = -4;", Path.Combine(dir, "update.mdb"), "pw");
+            cnSource.Mode = ADODB.ConnectModeEnum.adModeRead;
+            cnSource.Open();
+            cnTarget.ConnectionString = string.Format("Provider=Microsoft.Jet.OLEDB.4.0; Data Source={0}; Jet OLEDB:Database Password={1}; OLE DB Services = -4;", target, "pw");
+            cnTarget.Mode = ADODB.ConnectModeEnum.adModeShareDenyNone;
+            cnTarget.Open();
+            catSource.ActiveConnection = cnSource;
+            catTarget.ActiveConnection = cnTarget;
+            ADOX.Table tblSource = catSource.Tables["Custom_Sections"];
+            ADOX.Table tblTarget = new ADOX.Table();
+            tblTarget.ParentCatalog = catTarget;
+            tblTarget.Name = catSource.Tables["Custom_Sections"].Name.Replace(Path.GetFileName(target).Replace(".mdb", "_"), string.Empty);
+            var keys = new System.Collections.Generic.List<string>();
+            foreach (ADOX.Index i in catSource.Tables["Custom_Sections"].Indexes)
+                if (i.PrimaryKey) keys.Add(i.Columns[0].Name);
+            foreach (ADOX.Column curCol in tblSource.Columns)
+            {
+                var col = new ADOX.Column();
+                col.Type = curCol.Type;
+                col.DefinedSize = curCol.DefinedSize;
+                col.ParentCatalog = catTarget;
+                col.Precision = curCol.Precision;
+                col.Attributes = curCol.Attributes;
+                col.Name = curCol.Name;
+                col.NumericScale = curCol.NumericScale;
+                tblTarget.Columns.Append(col, ADOX.DataTypeEnum.adVarWChar, 0);
+                if (keys.Contains(curCol.Name))
+                {
+                    var idx = new ADOX.Index();
+                    idx.Name = "idx_" + curCol.Name;
+                    idx.PrimaryKey = true;
+                    idx.Columns.Append(curCol.Name, ADOX.DataTypeEnum.adVarWChar, 0);
+                    tblTarget.Indexes.Append(idx, System.Type.Missing);
+                }
+            }
+            catTarget.Tables.Append(tblTarget);
+            cnSource.Close();
+            cnTarget.Close();
+            Assert.Equal(0, cnTarget.State);
+
+            var copy = new ADOX.Catalog { ActiveConnection = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + target }.Tables["Sections"];
+            Assert.Equal(new[] { "SectionID", "SectionName", "Hidden", "Added" }, copy.Columns.Cast<ADOX.Column>().Select(c => c.Name));
+            Assert.Equal("adInteger adVarWChar adBoolean adDate", string.Join(" ", copy.Columns.Cast<ADOX.Column>().Select(c => c.Type)));
+            Assert.Equal(40, copy.Columns["SectionName"].DefinedSize);
+            Assert.Equal("SectionID", copy.Indexes.Cast<ADOX.Index>().Single(i => i.PrimaryKey).Columns[0].Name);
+
+            // 006 RestoreDatabase.CompactAndRepair: compact into a new file, which then holds the rows.
+            string compacted = Path.Combine(dir, "ab12cd34.e5f.mdb");
+            new JRO.JetEngine().CompactDatabase("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(dir, "update.mdb") + " ;Jet OLEDB:Database Password='pw'",
+                "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + compacted + "; Jet OLEDB:Database  Password='pw'");
+            using (var cn = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + compacted))
+            {
+                cn.Open();
+                Assert.Equal("Patient", Scalar(cn, "SELECT SectionName FROM Custom_Sections WHERE SectionID = 1"));
+            }
+        }
     }
 }

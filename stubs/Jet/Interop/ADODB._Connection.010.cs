@@ -9,7 +9,7 @@ namespace ADODB
     /// For ComImport interfaces, member order fixes the vtable slots, and each DispId must match
     /// the ADO type library. Do not reorder or renumber.
     /// </summary>
-    [ComImport, Guid("00000550-0000-0010-8000-00AA006D2EA4"), DefaultMember("ConnectionString"), TypeIdentifier]
+    [ComImport, Guid("00000550-0000-0010-8000-00AA006D2EA4"), DefaultMember("ConnectionString")]
     public interface _Connection : Connection15
     {
         /// <summary>

@@ -5,7 +5,7 @@ using System.Runtime.InteropServices.CustomMarshalers;
 
 namespace ADOX
 {
-    [Guid("0000061D-0000-0010-8000-00AA006D2EA4"), ComImport, TypeIdentifier, DefaultMember("Item")]
+    [Guid("0000061D-0000-0010-8000-00AA006D2EA4"), ComImport, DefaultMember("Item")]
     public interface Columns : _Collection, System.Collections.IEnumerable
     {
         [DispId(-4)]
@@ -15,7 +15,7 @@ namespace ADOX
         void Append([MarshalAs(UnmanagedType.Struct), In] object Item, [In] DataTypeEnum Type = DataTypeEnum.adVarWChar, [In] int DefinedSize = 0);
     }
 
-    [TypeIdentifier, DefaultMember("Item"), Guid("00000620-0000-0010-8000-00AA006D2EA4"), ComImport]
+    [DefaultMember("Item"), Guid("00000620-0000-0010-8000-00AA006D2EA4"), ComImport]
     public interface Indexes : _Collection, System.Collections.IEnumerable
     {
         [DispId(-4)]
