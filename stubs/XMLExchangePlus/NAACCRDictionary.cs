@@ -34,7 +34,7 @@ namespace XMLExchangePlus
             NaaccrVersion = ReadFile(baseDictionary);
             foreach (string file in userDictionaries ?? new string[0])
             {
-                if (string.IsNullOrWhiteSpace(file) || Directory.Exists(file)) continue;
+                if (string.IsNullOrWhiteSpace(file) || Directory.Exists(FilePath.Resolve(file))) continue;
                 ReadFile(file);
             }
             foreach (NAACCRItem item in _dictionaryItems.Values) item.Selected = selectAll;
@@ -48,7 +48,7 @@ namespace XMLExchangePlus
 
         private string ReadFile(string fileName)
         {
-            XElement root = XDocument.Load(fileName).Root;
+            XElement root = XDocument.Load(FilePath.Resolve(fileName)).Root;
             foreach (XElement def in root.Descendants().Where(e => e.Name.LocalName == "ItemDef"))
             {
                 var item = new NAACCRItem

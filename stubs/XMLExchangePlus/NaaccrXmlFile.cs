@@ -21,7 +21,7 @@ namespace XMLExchangePlus
 
         public NaaccrXmlFile(string fileName)
         {
-            Root = XDocument.Load(fileName).Root;
+            Root = XDocument.Load(FilePath.Resolve(fileName)).Root;
             patients = Children(Root, "Patient").ToList();
         }
 

@@ -27,6 +27,7 @@ namespace XMLExchangePlus
         /// </summary>
         public bool ReadEditsLayout(string layoutName, string metaFileName)
         {
+            metaFileName = FilePath.Resolve(metaFileName);
             if (!File.Exists(metaFileName)) throw new FileNotFoundException("EDITS metafile not found", metaFileName);
             LayoutName = layoutName;
             MetaFileName = metaFileName;

@@ -13,15 +13,13 @@ namespace AbstractPlus.Tests
     {
         private readonly string folder = Path.Combine(Path.GetTempPath(), "CommonTests" + Guid.NewGuid().ToString("N"));
 
+        private static readonly string Databases = TestDatabases.Create();
+
         static CommonTests()
         {
             // The program reads MyConfig.cfg before anything else; the Common classes rely on it.
-            if (MyConfig.ConfigFileName == null)
-            {
-                string file = Path.Combine(Path.GetTempPath(), "CommonTests.cfg");
-                File.WriteAllText(file, "<ConfigOpt><ConfigValues><OptionName>TempFolderPath</OptionName><OptionValue>" + Path.GetTempPath() + "</OptionValue></ConfigValues></ConfigOpt>");
-                MyConfig.Initialize(file);
-            }
+            MyConfig.Initialize(Path.Combine(Databases, "MyConfig.cfg"));
+            MyConfig.SetOption("AccessDatabasePath", Databases);
         }
 
         public CommonTests()
@@ -34,6 +32,9 @@ namespace AbstractPlus.Tests
             NAACCRDictionary.UserDictCurrentFilename = "";
             NAACCRDictionary.RegistryPlusDictionaryFilename = "";
             FileFolderPath.LogFolderPath = folder;
+            NAACCRDictionary.ControlTableName = "NCCRV210";
+            NAACCRDictionary.LayoutName = "NAACCR 21";
+            NAACCRDictionary.MetaFileName = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "EDITS", "NAACCR21.smf");
         }
 
         public void Dispose()
@@ -113,9 +114,43 @@ namespace AbstractPlus.Tests
             Assert.Equal("SMITH", v21[2230].DataValue);
             Assert.Equal("123456789", v21[2320].DataValue);
             Assert.Equal("C509", v21[400].DataValue);
-            Assert.Equal(540, v21[400].ColumnStart);
+            Assert.Equal(554, v21[400].ColumnStart);
             Assert.Equal("", v21[2158].DataValue);
             Assert.Equal("180", v21[50].DataValue);
+        }
+
+        [Fact]
+        public void StartupControlTableTakesColumnsFromTheXmlDictionary()
+        {
+            NAACCRDictionary.UserDictCurrentFilename = Path.Combine(Path.GetDirectoryName(NAACCRDictionary.BaseDictCurrentFilename), "user-defined-naaccr-dictionary-210.xml");
+            var dictionary = new DataTable();
+            dictionary.Columns.Add("FieldNumber", typeof(int));
+            dictionary.Rows.Add(10);
+            dictionary.Rows.Add(400);
+
+            DataTable control = NAACCRDictionary.GetNAACCRDictionary(ref dictionary);
+
+            Func<int, DataRow> item = number => control.Select("FieldNumber = " + number).Single();
+            Assert.Equal("554", item(400)["FieldStart"]);
+            Assert.Equal(1, item(400)["FieldIndex"]);
+            Assert.Equal("4049", item(2230)["FieldStart"]);
+            Assert.Equal(-1, item(2230)["FieldIndex"]);
+            Assert.Equal("-1", item(10000)["FieldStart"]);
+        }
+
+        [Fact]
+        public void FlatFileDetailIsReadForV18Only()
+        {
+            string flat = Path.Combine(folder, "v18.txt");
+            File.WriteAllText(flat, V18Record() + "\r\n" + V18Record() + "\r\n");
+            AbstractFile detail = AbstractFile.GetFlatAbstractDetail(flat);
+            Assert.Equal("180", detail.NAACCRVersion);
+            Assert.Equal("A", detail.RecordType);
+            Assert.Equal(2, detail.TotalTumorAbstract);
+
+            string v21 = Path.Combine(folder, "v21.txt");
+            File.WriteAllText(v21, V18Record().Substring(0, 16) + "210" + V18Record().Substring(19) + "\r\n");
+            Assert.Null(AbstractFile.GetFlatAbstractDetail(v21));
         }
 
         [Fact]
