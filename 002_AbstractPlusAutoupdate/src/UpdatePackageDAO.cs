@@ -2,7 +2,6 @@ namespace AbstractPlus.Autoupdate
 {
     using ADODB;
     using System;
-    using System.Data.OleDb;
     using System.Data;
 
     public class UpdatePackageDAO : AccessDatabase
