@@ -35,7 +35,7 @@ namespace AbstractPlus.Tests
             Assert.Equal(new[] { "Generic|0" }, Query("Custom", "SELECT PackageGroup, IsCER FROM CUSTOMIZATIONINFO"));
             Assert.Equal(new[] { "NCCRV210|210", "NCCRV180|180" }, Query("Custom", "SELECT ControlTableName, iNAACCRVersion FROM NAACCRParameters ORDER BY [current]"));
             Assert.Single(Query("Custom", "SELECT * FROM DBOption"));
-            Assert.Equal(new[] { "1" }, Query("Custom", "SELECT displayid FROM Preferences WHERE APDefault=-1"));
+            Assert.Equal(new[] { "1" }, Query("Custom", "SELECT displayid FROM Preferences WHERE APDefault=-1 AND DisplayType = 1"));
             Assert.Single(Query("AbsPlus", "SELECT * FROM AppConfiguration"));
             Assert.Single(Query("AbsPlus", "SELECT UpdatedOn FROM AutoupdateLog"));
             Assert.Empty(Query("AbsPlus", "SELECT * FROM Users"));
@@ -51,7 +51,7 @@ namespace AbstractPlus.Tests
             { UseShellExecute = false };
             using (var p = Process.Start(info)) p.WaitForExit();
             string db = Path.Combine(folder, "Custom.mdb");
-            var q = new ProcessStartInfo("sqlite3", "\"" + db + "\" \"SELECT APdefault FROM Preferences; SELECT CopyDx FROM DBOption\"")
+            var q = new ProcessStartInfo("sqlite3", "\"" + db + "\" \"SELECT APdefault FROM Preferences WHERE DisplayID = 1; SELECT CopyDx FROM DBOption\"")
             { UseShellExecute = false, RedirectStandardOutput = true };
             using (var p = Process.Start(q))
             {

@@ -397,6 +397,10 @@ CREATE TABLE [Abstracts_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -723,6 +727,10 @@ CREATE TABLE [Audit_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -1004,6 +1012,10 @@ CREATE TABLE [AuditorComments_6] (
   [GleasonScorePath] MEMO COLLATE NOCASE,
   [BreslowThick] MEMO COLLATE NOCASE,
   [BoneInvasion] MEMO COLLATE NOCASE,
+  [RespNeoadjTx] MEMO COLLATE NOCASE,
+  [SepTumorNodules] MEMO COLLATE NOCASE,
+  [VisParPleuralInv] MEMO COLLATE NOCASE,
+  [EsophEGJEpicenter] MEMO COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -1285,6 +1297,10 @@ CREATE TABLE [Classifications_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -1566,6 +1582,10 @@ CREATE TABLE [Discrepancys_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -1847,6 +1867,10 @@ CREATE TABLE [Reconcile_Comments_6] (
   [GleasonScorePath] MEMO COLLATE NOCASE,
   [BreslowThick] MEMO COLLATE NOCASE,
   [BoneInvasion] MEMO COLLATE NOCASE,
+  [RespNeoadjTx] MEMO COLLATE NOCASE,
+  [SepTumorNodules] MEMO COLLATE NOCASE,
+  [VisParPleuralInv] MEMO COLLATE NOCASE,
+  [EsophEGJEpicenter] MEMO COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -2128,6 +2152,10 @@ CREATE TABLE [Types_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 
@@ -2409,6 +2437,10 @@ CREATE TABLE [AuditErrors_6] (
   [GleasonScorePath] TEXT(2) COLLATE NOCASE,
   [BreslowThick] TEXT(4) COLLATE NOCASE,
   [BoneInvasion] TEXT(1) COLLATE NOCASE,
+  [RespNeoadjTx] TEXT(1) COLLATE NOCASE,
+  [SepTumorNodules] TEXT(1) COLLATE NOCASE,
+  [VisParPleuralInv] TEXT(1) COLLATE NOCASE,
+  [EsophEGJEpicenter] TEXT(1) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 

@@ -33,6 +33,8 @@ CREATE TABLE [Preferences] (
 CREATE TRIGGER [Preferences_yesno_insert] AFTER INSERT ON [Preferences] BEGIN UPDATE [Preferences] SET [apdefault] = CASE WHEN [apdefault] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [ppdefault] = CASE WHEN [ppdefault] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runmulti] = CASE WHEN [runmulti] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonmove] = CASE WHEN [runonmove] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonopen] = CASE WHEN [runonopen] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonsave] = CASE WHEN [runonsave] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runsingle] = CASE WHEN [runsingle] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [skipempty] = CASE WHEN [skipempty] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [skipfail] = CASE WHEN [skipfail] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [suppresswarn] = CASE WHEN [suppresswarn] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [SuppressInit] = CASE WHEN [SuppressInit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [BlindAudit] = CASE WHEN [BlindAudit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [BlindAuditText] = CASE WHEN [BlindAuditText] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [Preferences_yesno_update] AFTER UPDATE ON [Preferences] BEGIN UPDATE [Preferences] SET [apdefault] = CASE WHEN [apdefault] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [ppdefault] = CASE WHEN [ppdefault] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runmulti] = CASE WHEN [runmulti] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonmove] = CASE WHEN [runonmove] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonopen] = CASE WHEN [runonopen] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runonsave] = CASE WHEN [runonsave] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [runsingle] = CASE WHEN [runsingle] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [skipempty] = CASE WHEN [skipempty] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [skipfail] = CASE WHEN [skipfail] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [suppresswarn] = CASE WHEN [suppresswarn] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [SuppressInit] = CASE WHEN [SuppressInit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [BlindAudit] = CASE WHEN [BlindAudit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [BlindAuditText] = CASE WHEN [BlindAuditText] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
+INSERT INTO [Preferences] ([displayid], [DisplayType], [apdefault], [ppdefault], [DisplayName], [desc], [cscalculation], [editsetname], [runmulti], [runonmove], [runonopen], [runonsave], [runsingle], [skipempty], [skipfail], [suppresswarn], [SuppressInit], [BlindAudit], [BlindAuditText], [StagingLibrary]) VALUES (2, 2, -1, 0, 'Standard Audit', 'Reabstracting and recoding audits', 2, 'Hospital Reporting', 0, 0, -1, -1, 0, 0, -1, 0, 0, 0, 0, 'TNM9');
+
 CREATE TABLE [DisplayFields] (
   [DisplayID] LONG,
   [NAACCR_Item_No] LONG,
@@ -50,11 +52,96 @@ CREATE TABLE [DisplayFields] (
 CREATE TRIGGER [DisplayFields_yesno_insert] AFTER INSERT ON [DisplayFields] BEGIN UPDATE [DisplayFields] SET [Protected] = CASE WHEN [Protected] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [Invisible] = CASE WHEN [Invisible] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditField] = CASE WHEN [AuditField] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditComments] = CASE WHEN [AuditComments] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditDiscrepancy] = CASE WHEN [AuditDiscrepancy] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [DisplayFields_yesno_update] AFTER UPDATE ON [DisplayFields] BEGIN UPDATE [DisplayFields] SET [Protected] = CASE WHEN [Protected] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [Invisible] = CASE WHEN [Invisible] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditField] = CASE WHEN [AuditField] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditComments] = CASE WHEN [AuditComments] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END, [AuditDiscrepancy] = CASE WHEN [AuditDiscrepancy] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2230, 1, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2240, 2, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2300, 3, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2320, 4, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 220, 5, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 240, 6, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 230, 7, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 160, 8, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 190, 9, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 150, 10, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 70, 11, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 80, 12, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 100, 13, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 90, 14, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 102, 15, 0, NULL, 0, 'Demographics', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 390, 16, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 400, 17, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 410, 18, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 522, 19, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 523, 20, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 440, 21, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 490, 22, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 380, 23, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 560, 24, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 550, 25, 0, NULL, 0, 'Cancer Identification', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3800, 26, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3926, 27, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3927, 28, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 995, 29, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1001, 30, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1002, 31, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1003, 32, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1004, 33, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1011, 34, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1012, 35, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1013, 36, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1014, 37, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3843, 38, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3844, 39, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 764, 40, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 772, 41, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 774, 42, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 776, 43, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 820, 44, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 830, 45, 0, NULL, 0, 'Stage', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3827, 46, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3915, 47, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3855, 48, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3882, 49, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3922, 50, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3937, 51, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3939, 52, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 3829, 53, 0, NULL, 0, 'SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1200, 54, 0, NULL, 0, 'Treatment', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1290, 55, 0, NULL, 0, 'Treatment', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1220, 56, 0, NULL, 0, 'Treatment', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1390, 57, 0, NULL, 0, 'Treatment', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1400, 58, 0, NULL, 0, 'Treatment', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1750, 59, 0, NULL, 0, 'Follow-up', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 1760, 60, 0, NULL, 0, 'Follow-up', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2580, 61, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2590, 62, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2520, 63, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2570, 64, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2600, 65, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2680, 66, 0, NULL, 0, 'Text Fields', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 10, 67, -1, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 50, 68, -1, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 540, 69, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 570, 70, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 580, 71, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 610, 72, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2085, 73, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2090, 74, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2100, 75, -1, NULL, 0, 'Administration', NULL, -1, -1, -1);
+INSERT INTO [DisplayFields] ([DisplayID], [NAACCR_Item_No], [FieldSequence], [Protected], [DefaultVal], [Invisible], [SectionName], [DisplayLabel], [AuditField], [AuditComments], [AuditDiscrepancy]) VALUES (2, 2170, 76, 0, NULL, 0, 'Administration', NULL, -1, -1, -1);
+
 CREATE TABLE [CriticalFields] (
   [DisplayID] LONG,
   [NAACCR_Item_No] LONG,
   PRIMARY KEY ([DisplayID], [NAACCR_Item_No])
 );
+
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 220);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 390);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 400);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 522);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 523);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 540);
+INSERT INTO [CriticalFields] ([DisplayID], [NAACCR_Item_No]) VALUES (2, 570);
 
 CREATE TABLE [EditConfigExceptions] (
   [DisplayID] LONG,
@@ -76,6 +163,15 @@ CREATE TABLE [Sections] (
 );
 CREATE TRIGGER [Sections_id] AFTER INSERT ON [Sections] WHEN NEW.SectionID IS NULL BEGIN UPDATE [Sections] SET SectionID = NEW.Number WHERE rowid = NEW.rowid; END;
 
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Demographics', 1);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Cancer Identification', 2);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Stage', 3);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD', 4);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Treatment', 4);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Follow-up', 5);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Administration', 6);
+INSERT INTO [Sections] ([SectionName], [SectionOrder]) VALUES ('Text Fields', 7);
+
 CREATE TABLE [FieldMessages] (
   [MsgID] LONG,
   [NAACCR_ITEM_NO] LONG,
@@ -85,6 +181,19 @@ CREATE TABLE [FieldMessages] (
 CREATE TABLE [CaseSource] (
   [value] TEXT(10) COLLATE NOCASE,
   [Label] TEXT(100) COLLATE NOCASE
+);
+
+INSERT INTO [CaseSource] ([value], [Label]) VALUES ('PATH', 'Pathology reports');
+INSERT INTO [CaseSource] ([value], [Label]) VALUES ('DIS', 'Disease index');
+INSERT INTO [CaseSource] ([value], [Label]) VALUES ('RAD', 'Radiation oncology log');
+
+CREATE TABLE [HospCodes] (
+  [Value] TEXT(10) COLLATE NOCASE,
+  [Label] TEXT(100) COLLATE NOCASE,
+  [Etiqueta] TEXT(100) COLLATE NOCASE,
+  [NPICode] TEXT(10) COLLATE NOCASE,
+  [ContactName] TEXT(50) COLLATE NOCASE,
+  [Phone] TEXT(10) COLLATE NOCASE
 );
 
 CREATE TABLE [Projects] (
