@@ -77,6 +77,7 @@ internal sealed class JetSql
         if (t[first].Is("DELETE") && Next(first) > 0 && t[Next(first)].Is("*")) t.RemoveAt(Next(first));
         External();
         InsertSelectStar(first);
+        if (t[first].Is("SELECT")) AliasReferences(first);
         Expressions();
         Top();
         Parameters(parameterNames);
@@ -414,6 +415,49 @@ internal sealed class JetSql
         string list = string.Join(", ", both);
         t[star] = new Tok(K.Word, list);
         t.Insert(table + 1, new Tok(K.Word, " (" + list + ")"));
+    }
+
+    /// <summary>Jet lets a select item use the alias of an earlier one: (Reported/GrandTotal) As Percentage.</summary>
+    void AliasReferences(int select)
+    {
+        // The items of the select list, up to FROM.
+        var items = new List<Tuple<int, int>>();
+        int depth = 0, start = Next(select), end = -1;
+        for (int j = start; j >= 0 && j < t.Count; j++)
+        {
+            if (t[j].Is("(")) depth++;
+            else if (t[j].Is(")")) depth--;
+            else if (depth == 0 && (t[j].Is(",") || t[j].Is("FROM")))
+            {
+                items.Add(Tuple.Create(start, Prev(j)));
+                start = Next(j);
+                if (t[j].Is("FROM")) { end = j; break; }
+            }
+        }
+        if (end < 0 || items.Count < 2) return;
+        int table = Next(end);
+        var tableColumns = table >= 0 && (t[table].Kind == K.Word || t[table].Kind == K.Bracket) && !NextIs(table, ".") ? columns(null, Name(t[table])) : new List<string>();
+        var aliases = new Dictionary<string, List<Tok>>(StringComparer.OrdinalIgnoreCase);
+        var replace = new List<Tuple<int, List<Tok>>>();
+        foreach (var item in items)
+        {
+            int last = item.Item2, @as = Prev(last);
+            for (int j = item.Item1; j >= 0 && j <= (@as >= 0 && t[@as].Is("AS") ? @as : last); j++)
+            {
+                if ((t[j].Kind != K.Word && t[j].Kind != K.Bracket) || !aliases.TryGetValue(Name(t[j]), out var expr)) continue;
+                int p = Prev(j);
+                if ((p >= 0 && t[p].Is(".")) || NextIs(j, "(") || NextIs(j, ".") || tableColumns.Contains(Name(t[j]), StringComparer.OrdinalIgnoreCase)) continue;
+                replace.Add(Tuple.Create(j, expr));
+            }
+            if (@as >= 0 && t[@as].Is("AS") && (t[last].Kind == K.Word || t[last].Kind == K.Bracket))
+                aliases[Name(t[last])] = t.GetRange(item.Item1, Prev(@as) - item.Item1 + 1);
+        }
+        for (int n = replace.Count - 1; n >= 0; n--)
+        {
+            int j = replace[n].Item1;
+            t.RemoveAt(j);
+            t.InsertRange(j, new[] { new Tok(K.Op, "(") }.Concat(replace[n].Item2).Concat(new[] { new Tok(K.Op, ")") }));
+        }
     }
 
     // ---- expressions ----

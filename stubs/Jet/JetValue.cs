@@ -20,7 +20,14 @@ internal static class JetValue
     public static DateTime ToDate(object v)
     {
         if (v is DateTime d) return d;
-        if (v is long || v is int || v is double || v is decimal) return DateTime.FromOADate(Convert.ToDouble(v, Inv));
+        if (v is long || v is int || v is double || v is decimal)
+        {
+            double n = Convert.ToDouble(v, Inv);
+            // A yyyymmdd number kept in a date column (SQLite's numeric affinity) is that day.
+            if (n >= 10000101 && n <= 99991231 && n == Math.Floor(n) &&
+                DateTime.TryParseExact(((long)n).ToString(Inv), "yyyyMMdd", Inv, DateTimeStyles.None, out d)) return d;
+            return DateTime.FromOADate(n);
+        }
         string s = Convert.ToString(v, Inv).Trim();
         if (DateTime.TryParseExact(s, Formats, Inv, DateTimeStyles.AllowWhiteSpaces, out d)) return d;
         if (DateTime.TryParse(s, Inv, DateTimeStyles.AllowWhiteSpaces, out d)) return d;
@@ -33,6 +40,9 @@ internal static class JetValue
         try { d = ToDate(v); return true; }
         catch (FormatException) { d = default(DateTime); return false; }
     }
+
+    static readonly System.Text.RegularExpressions.Regex DateLike = new System.Text.RegularExpressions.Regex(
+        @"^\s*\d{1,2}/\d{1,2}/\d{4}( \d{1,2}:\d{2}(:\d{2})?( ?[AaPp][Mm])?)?\s*$");
 
     /// <summary>Jet's True is -1.</summary>
     public static bool ToBool(object v)
@@ -64,6 +74,8 @@ internal static class JetValue
                 if (!(v is bool) && !(v is string s0 && s0.Length == 0)) v = ToBool(v);
                 break;
         }
+        // A date written out as text (DateTime.Now & "") is kept like a date, as Jet converts it.
+        if (v is string text && DateLike.IsMatch(text) && TryDate(text, out var td)) return DateText(td);
         switch (v)
         {
             case DateTime d: return DateText(d);
@@ -142,7 +154,7 @@ internal static class JetValue
             }
             return Convert.ChangeType(v, type, Inv);
         }
-        catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is OverflowException)
+        catch (Exception ex) when (ex is FormatException || ex is InvalidCastException || ex is OverflowException || ex is ArgumentException)
         {
             return DBNull.Value;
         }

@@ -106,7 +106,7 @@ public sealed class OleDbCommand : DbCommand, ICloneable
 
     public override object ExecuteScalar()
     {
-        using (var r = ExecuteReader())
+        using (var r = ExecuteReader(CommandBehavior.SingleRow))
             return r.Read() && r.FieldCount > 0 ? r.GetValue(0) : null;
     }
 
@@ -116,7 +116,7 @@ public sealed class OleDbCommand : DbCommand, ICloneable
     {
         var cmd = Build("ExecuteReader");
         if (cmd == null) cmd = connection.Sqlite.CreateCommand();   // a no-op statement: an empty result
-        try { return new OleDbDataReader(cmd, cmd.ExecuteReader(behavior & ~CommandBehavior.CloseConnection), (behavior & CommandBehavior.CloseConnection) != 0 ? connection : null); }
+        try { return new OleDbDataReader(cmd, cmd.ExecuteReader(), (behavior & CommandBehavior.CloseConnection) != 0 ? connection : null, behavior); }
         catch (SqliteException ex) { cmd.Dispose(); throw Fail(ex); }
         catch (FormatException ex) { cmd.Dispose(); throw new OleDbException(ex.Message, -2147217913, ex); }
     }

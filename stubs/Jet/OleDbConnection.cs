@@ -83,7 +83,7 @@ public sealed class OleDbConnection : DbConnection, ICloneable
         if (file.Length == 0) throw new OleDbException("Could not find installable ISAM.", -2147467259);
         string path = ResolvePath(file);
         if (!File.Exists(path)) throw new OleDbException(string.Format("Could not find file '{0}'.", file), -2147467259);
-        var c = new SqliteConnection("Data Source=" + path + ";Version=3;FailIfMissing=True");
+        var c = new SqliteConnection("Data Source=" + path + ";Version=3;FailIfMissing=True;Default Timeout=10");
         try { c.Open(); }
         catch (SqliteException ex) { c.Dispose(); throw new OleDbException(ex.Message, -2147467259, ex); }
         sqlite = c;
@@ -116,7 +116,7 @@ public sealed class OleDbConnection : DbConnection, ICloneable
     protected override DbTransaction BeginDbTransaction(IsolationLevel isolationLevel)
     {
         if (Transaction != null) throw new InvalidOperationException("OleDbConnection does not support parallel transactions.");
-        Transaction = new OleDbTransaction(this, Sqlite.BeginTransaction(), isolationLevel);
+        Transaction = new OleDbTransaction(this, Sqlite.BeginTransaction(IsolationLevel.ReadCommitted), isolationLevel);   // BEGIN DEFERRED: the file is locked at the first write
         return Transaction;
     }
 

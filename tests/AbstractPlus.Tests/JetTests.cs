@@ -82,8 +82,9 @@ namespace AbstractPlus.Tests
                 "CREATE TABLE DoctorQuery (DOCID Long, Lastname Text(30), Firstname Text(30), ADDRESSNAME Text(30), ADDRESS1 Text(30), ADDRESS2 Text(30), CITY Text(20), STATE Text(2), ZIPCODE Text(9), Specialty Text(10), NPICode Text(10))",
                 "INSERT INTO DoctorQuery (DOCID, Lastname, Firstname, ADDRESS1, CITY, STATE) VALUES (1, 'Smith ', 'Ann', '1 Main St', 'Baton Rouge', 'LA')",
                 "INSERT INTO DoctorQuery (DOCID, ADDRESSNAME) VALUES (2, 'Clinic')",
-                "CREATE TABLE Abstracts (AbsRefID Long, NameX Text(30), DxDate Text(8), DateCreated DateTime, DateOffLoaded DateTime, Completed Text(1), Sex Text(1))",
-                "INSERT INTO Abstracts (AbsRefID, NameX, DxDate, DateCreated, Completed, Sex) VALUES (1, 'Smith', '20200115', #01/16/2020 10:00:00#, '1', '2')",
+                "CREATE TABLE Abstracts (AbsRefID Long, NameX Text(30), DxDate Text(8), DateCreated DateTime, DateOffLoaded DateTime, Completed Text(1), Sex Text(1), CaseFound Long, CountAsNotReported Long)",
+                "INSERT INTO Abstracts (AbsRefID, NameX, DxDate, DateCreated, Completed, Sex, CaseFound) VALUES (1, 'Smith', '20200115', #01/16/2020 10:00:00#, '1', '2', 1)",
+                "INSERT INTO Abstracts (AbsRefID, CaseFound, CountAsNotReported) VALUES (2, 2, 1)",
                 "CREATE TABLE MType_ChangeLog (GROUPID Long, DATERECORDED DateTime)",
                 "CREATE TABLE Field_Value_Clear (NAACCRItemNumber Long, IsActive YesNo)",
                 "INSERT INTO Field_Value_Clear VALUES (10, True)",
@@ -106,6 +107,11 @@ namespace AbstractPlus.Tests
                     Assert.Equal("2020/01/15", r.GetString(0));
                     Assert.Equal("2020/01/16", r.GetString(1));
                 }
+                // An alias used by a later item, / dividing as a fraction (DataManager.14.vb:371).
+                var rate = new DataTable();
+                new OleDbDataAdapter("SELECT COUNT(*) AS GrandTotal, (SELECT COUNT(AbsRefID) FROM Abstracts WHERE CaseFound = 1 ) AS Reported, (Reported/GrandTotal) As Percentage FROM Abstracts WHERE(CaseFound = 1 Or (CaseFound = 2 AND CountAsNotReported = 1))", cn).Fill(rate);
+                Assert.Equal(0.5, rate.Rows[0]["Percentage"]);
+
                 // isnull(x) = false (CompletionReport.vb), Switch (OpenFind.vb).
                 Assert.Equal(0, Scalar(cn, "SELECT COUNT(*) FROM Abstracts WHERE completed = '1' AND isnull(dateoffloaded) = false"));
                 Assert.Equal("Female", Scalar(cn, "SELECT Switch(Sex = '1','Male',Sex='2','Female',Sex='9','Not Stated/Unknown') FROM Abstracts"));
