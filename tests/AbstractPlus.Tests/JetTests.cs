@@ -260,5 +260,25 @@ namespace AbstractPlus.Tests
                 Assert.Equal("Patient", Scalar(cn, "SELECT SectionName FROM Custom_Sections WHERE SectionID = 1"));
             }
         }
+
+        [Fact]
+        public void ShippedDatabasesReadWithJetTypes()
+        {
+            string folder = TestDatabases.Create();
+            using (var conCustom = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(folder, "custom.mdb").Replace('/', '\\') + ";Jet OLEDB:Database Password=pw"))
+            {
+                // DBManager.ReadDBOptions (005): the adapter opens and closes the connection itself.
+                var dt = new DataTable();
+                var cmd = new OleDbCommand("SELECT * FROM DBOption", conCustom);
+                new OleDbDataAdapter(cmd).Fill(dt);
+                Assert.Single(dt.Rows);
+                Assert.Equal(typeof(bool), dt.Columns["CopyDx"].DataType);
+                Assert.Equal(typeof(int), dt.Columns["PasswordExpires"].DataType);
+                Assert.Equal(ConnectionState.Closed, conCustom.State);
+                conCustom.Open();
+                Assert.Equal(1, new OleDbCommand("SELECT DisplayID FROM PREFERENCES WHERE APDEFAULT=-1", conCustom).ExecuteScalar());   // DataManager.21.vb:416
+            }
+            Directory.Delete(folder, true);
+        }
     }
 }
