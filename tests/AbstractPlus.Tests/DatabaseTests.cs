@@ -2,7 +2,9 @@ using System;
 using System.Diagnostics;
 using System.IO;
 using System.Linq;
+using System.Data;
 using AbstractPlus.Common;
+using AbstractPlus.NAACCRLayout;
 using Xunit;
 
 namespace AbstractPlus.Tests
@@ -93,6 +95,22 @@ namespace AbstractPlus.Tests
             Assert.Equal(2021, AppConfiguration.LastUpdateChecked.Year);
             Assert.False(AppConfiguration.EnableAutoApplicationUpdate);
             Assert.Equal(1, Preference.GetDefaultDisplayID());
+        }
+
+        [Fact]
+        public void TheLayoutManagerReadsTheShippedControlTableWithItsColumnTypes()
+        {
+            var control = new DataTable();
+            var messages = new DataTable();
+            new OleDbDataAdapter("SELECT * FROM NCCRV210", new OleDbConnection(TestDatabases.ConnectionString(Folder, "Custom"))).Fill(control);
+            new OleDbDataAdapter("SELECT MsgID, Message FROM FieldMessages", new OleDbConnection(TestDatabases.ConnectionString(Folder, "Master"))).Fill(messages);
+            var manager = new LayoutManager(control, messages);
+            Assert.Equal(554, manager.Layout[400].ItemStart);
+            Assert.Equal(4, manager.Layout[400].ItemLength);
+            Assert.Equal(605, manager.Layout[10000].ItemStart);
+            Assert.True(manager.Layout[50].ItemProtected);
+            Assert.Equal(4, manager.AbstractTables);
+            Assert.Equal(control.Select("ctl_array_crs <> 0 AND ColumnStart > 0").Length + 2, manager.Layout.Count); // and the absrefid and medrefid keys
         }
     }
 }

@@ -290,6 +290,8 @@ CREATE TABLE [DataItemCopyMap] (
   [NAACCRItemNumber2] LONG
 );
 
+INSERT INTO [DataItemCopyMap] ([NAACCRItemNumber1], [NAACCRItemNumber2]) VALUES (670, 1290);
+
 CREATE TABLE [datamove] (
   [naaccr_item_no] LONG,
   [FieldStart] LONG,
