@@ -61,7 +61,7 @@ internal static class JetValue
     /// <summary>A .NET value as SQLite stores it: dates as text, booleans as -1/0, decimals as doubles.</summary>
     public static object ToSqlite(object v, OleDbType type)
     {
-        if (v == null || v is DBNull) return DBNull.Value;
+        if (v == null || v is DBNull) return type == OleDbType.Boolean ? (object)0L : DBNull.Value;   // a Yes/No field holds No for Null
         switch (type)
         {
             case OleDbType.Date:

@@ -107,10 +107,18 @@ public sealed class OleDbCommandBuilder : DbCommandBuilder
         bool closed = cn.State == ConnectionState.Closed;
         if (closed) cn.Open();
         List<string> columns, keys;
+        var yesNo = new HashSet<string>(StringComparer.OrdinalIgnoreCase);
         try
         {
             // The columns the SELECT returns that are columns of the table.
             var all = cn.Columns(null, table);
+            using (var info = cn.Sqlite.CreateCommand())
+            {
+                info.CommandText = "PRAGMA table_info([" + table + "])";
+                using (var r = info.ExecuteReader())
+                    while (r.Read())
+                        if (JetValue.TypeOf(Convert.ToString(r["type"])) == typeof(bool)) yesNo.Add(Convert.ToString(r["name"]));
+            }
             var returned = new List<string>();
             using (var r = select.ExecuteReader(CommandBehavior.SchemaOnly))
                 for (int i = 0; i < r.FieldCount; i++) returned.Add(r.GetName(i));
@@ -122,7 +130,12 @@ public sealed class OleDbCommandBuilder : DbCommandBuilder
             throw new InvalidOperationException(string.Format("Dynamic SQL generation for the {0}Command is not supported against a SelectCommand that does not return any key column information.", kind));
         var cmd = new OleDbCommand { Connection = cn, Transaction = select.Transaction };
         string Q(string c) => "[" + c + "]";
-        OleDbParameter P(string c, DataRowVersion v) => new OleDbParameter { ParameterName = "?", SourceColumn = c, SourceVersion = v };
+        OleDbParameter P(string c, DataRowVersion v)
+        {
+            var p = new OleDbParameter { ParameterName = "?", SourceColumn = c, SourceVersion = v };
+            if (yesNo.Contains(c)) p.OleDbType = OleDbType.Boolean;
+            return p;
+        }
         switch (kind)
         {
             case StatementType.Insert:

@@ -32,7 +32,7 @@ namespace AbstractPlus.Tests
         {
             // DataManager.19.vb CreateAuditTable's DDL, DBManager.13.vb's adapter and builder.
             using (var cn = Database("AbsPlus.mdb",
-                "CREATE TABLE [Abstracts] ([AbsRefID] Integer,[NameX] Text(50),[Completed] YesNo,[DateCreated] DateTime,[Seq] SmallInt,[Note] Memo);",
+                "CREATE TABLE [Abstracts] ([AbsRefID] Integer,[NameX] Text(50),[Completed] YesNo,[DateCreated] DateTime,[Seq] SmallInt,[Note] Memo,[Hidden] YesNo NOT NULL DEFAULT 0);",
                 "CREATE INDEX PrimaryKey ON [Abstracts] ([AbsRefID]) WITH PRIMARY"))
             {
                 var Abs = new OleDbDataAdapter("SELECT * FROM Abstracts WHERE 1=2", cn);
@@ -41,7 +41,7 @@ namespace AbstractPlus.Tests
                 Abs.Fill(dt);
                 Assert.Equal(new[] { typeof(int), typeof(string), typeof(bool), typeof(DateTime), typeof(short), typeof(string) },
                     new[] { 0, 1, 2, 3, 4, 5 }.Select(i => dt.Columns[i].DataType));
-                dt.Rows.Add(7, "Smith", true, new DateTime(2020, 1, 16, 10, 0, 0), (short)2, null);
+                dt.Rows.Add(7, "Smith", true, new DateTime(2020, 1, 16, 10, 0, 0), (short)2, null, null);   // a Null Yes/No is stored as No
                 Abs.InsertCommand = cbABS.GetInsertCommand();
                 Assert.Equal(1, Abs.Update(dt));
 
@@ -52,6 +52,7 @@ namespace AbstractPlus.Tests
                 da.Fill(back);
                 var row = back.Rows[0];
                 Assert.True((bool)row["Completed"]);
+                Assert.False((bool)row["Hidden"]);
                 Assert.Equal(new DateTime(2020, 1, 16, 10, 0, 0), (DateTime)row["DateCreated"]);
                 row["NameX"] = "Smythe";
                 da.Update(back);
