@@ -890,6 +890,12 @@ CREATE TABLE [ExtractFields] (
   [seq] LONG
 );
 
+CREATE TABLE [PACKAGEINFO] (
+  [PackageCategory] TEXT(20) COLLATE NOCASE
+);
+
+INSERT INTO [PACKAGEINFO] ([PackageCategory]) VALUES ('NonCER');
+
 CREATE TABLE [FieldCapitalization] (
   [NAACCR_ITEM_NO] LONG,
   [Capitalization] TEXT(1) COLLATE NOCASE
