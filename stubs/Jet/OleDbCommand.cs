@@ -67,6 +67,10 @@ public sealed class OleDbCommand : DbCommand, ICloneable
     SqliteCommand Build(string method)
     {
         var cn = OpenConnection(method);
+        if (cn.Transaction != null && transaction == null)
+            throw new InvalidOperationException(method + " requires the command to have a transaction when the connection assigned to the command is in a pending local transaction.  The Transaction property of the command has not been initialized.");
+        if (transaction != null && transaction != cn.Transaction)
+            throw new InvalidOperationException("The transaction is either not associated with the current connection or has been completed.");
         string text = commandText;
         if (CommandType == CommandType.TableDirect) text = "SELECT * FROM [" + text + "]";
         else if (CommandType == CommandType.StoredProcedure) text = "SELECT * FROM [" + text + "]";
@@ -80,8 +84,7 @@ public sealed class OleDbCommand : DbCommand, ICloneable
         if (jet.Sql == null) return null;
         var cmd = cn.Sqlite.CreateCommand();
         cmd.CommandText = jet.Sql;
-        var tx = transaction ?? cn.Transaction;
-        if (tx?.Sqlite != null) cmd.Transaction = tx.Sqlite;
+        if (transaction != null) cmd.Transaction = transaction.Sqlite;
         foreach (int slot in jet.Slots)
         {
             if (slot >= parameters.Count) throw new OleDbException("No value given for one or more required parameters.", -2147217904);

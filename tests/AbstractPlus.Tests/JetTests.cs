@@ -70,7 +70,9 @@ namespace AbstractPlus.Tests
             {
                 var tran = cn.BeginTransaction();
                 new OleDbCommand("DELETE * FROM Abstracts", cn, tran).ExecuteNonQuery();   // DataManager.14.vb
-                Assert.Equal(0, Scalar(cn, "SELECT COUNT(*) FROM Abstracts"));
+                Assert.Equal(0, new OleDbCommand("SELECT COUNT(*) FROM Abstracts", cn, tran).ExecuteScalar());
+                // As with Jet, a command on the connection must take part in its pending transaction.
+                Assert.Throws<InvalidOperationException>(() => Scalar(cn, "SELECT COUNT(*) FROM Abstracts"));
                 tran.Rollback();
                 Assert.Equal(1, Scalar(cn, "SELECT COUNT(*) FROM Abstracts"));
             }
