@@ -81,6 +81,7 @@ internal sealed class JetSql
         Expressions();
         Top();
         Parameters(parameterNames);
+        if (t[first].Is("SELECT") || t[first].Is("UPDATE") || t[first].Is("DELETE") || t[first].Is("INSERT")) NoCase();
         var sb = new StringBuilder();
         foreach (var k in t) sb.Append(Emit(k));
         Sql = sb.ToString();
@@ -126,6 +127,7 @@ internal sealed class JetSql
             else if (char.IsLetter(c) || c == '_')
             {
                 while (j < n && (char.IsLetterOrDigit(s[j]) || s[j] == '_')) j++;
+                if (j < n && s[j] == '$') j++;   // Mid$, Trim$ ...: the text forms of the functions
                 l.Add(new Tok(K.Word, s.Substring(i, j - i)));
             }
             else if (char.IsDigit(c) || (c == '.' && j < n && char.IsDigit(s[j])))
@@ -436,7 +438,8 @@ internal sealed class JetSql
         }
         if (end < 0 || items.Count < 2) return;
         int table = Next(end);
-        var tableColumns = table >= 0 && (t[table].Kind == K.Word || t[table].Kind == K.Bracket) && !NextIs(table, ".") ? columns(null, Name(t[table])) : new List<string>();
+        List<string> tableColumns = null;
+        List<string> TableColumns() => tableColumns ?? (tableColumns = table >= 0 && (t[table].Kind == K.Word || t[table].Kind == K.Bracket) && !NextIs(table, ".") ? columns(null, Name(t[table])) : new List<string>());
         var aliases = new Dictionary<string, List<Tok>>(StringComparer.OrdinalIgnoreCase);
         var replace = new List<Tuple<int, List<Tok>>>();
         foreach (var item in items)
@@ -446,7 +449,7 @@ internal sealed class JetSql
             {
                 if ((t[j].Kind != K.Word && t[j].Kind != K.Bracket) || !aliases.TryGetValue(Name(t[j]), out var expr)) continue;
                 int p = Prev(j);
-                if ((p >= 0 && t[p].Is(".")) || NextIs(j, "(") || NextIs(j, ".") || tableColumns.Contains(Name(t[j]), StringComparer.OrdinalIgnoreCase)) continue;
+                if ((p >= 0 && t[p].Is(".")) || NextIs(j, "(") || NextIs(j, ".") || TableColumns().Contains(Name(t[j]), StringComparer.OrdinalIgnoreCase)) continue;
                 replace.Add(Tuple.Create(j, expr));
             }
             if (@as >= 0 && t[@as].Is("AS") && (t[last].Kind == K.Word || t[last].Kind == K.Bracket))
@@ -473,6 +476,7 @@ internal sealed class JetSql
             {
                 int p = Prev(i);
                 bool member = p >= 0 && t[p].Is(".");
+                if (!member && NextIs(i, "(") && k.Text.EndsWith("$")) k = t[i] = new Tok(K.Word, k.Text.TrimEnd('$'));
                 if (!member && NextIs(i, "(") && Functions.TryGetValue(k.Text, out var f)) t[i] = new Tok(K.Word, f);
                 else if (!member && !NextIs(i, ".") && (k.Is("TRUE") || k.Is("YES"))) t[i] = new Tok(K.Num, "-1");
                 else if (!member && !NextIs(i, ".") && (k.Is("FALSE") || k.Is("NO"))) t[i] = new Tok(K.Num, "0");
@@ -500,7 +504,7 @@ internal sealed class JetSql
             else if (t[j].Is("(") && --depth == 0)
             {
                 int f = Prev(j);
-                return f >= 0 && t[f].Kind == K.Word && (TextFunctions.Contains(t[f].Text) || t[f].Text.StartsWith("jet_") && TextFunctions.Contains(t[f].Text.Substring(4)) || t[f].Text == "upper" || t[f].Text == "lower");
+                return f >= 0 && t[f].Kind == K.Word && IsTextFunction(t[f].Text);
             }
         }
         return false;
@@ -511,7 +515,14 @@ internal sealed class JetSql
         int n = Next(i);
         if (n < 0) return false;
         if (t[n].Kind == K.Str) return true;
-        return t[n].Kind == K.Word && NextIs(n, "(") && (TextFunctions.Contains(t[n].Text) || t[n].Text.StartsWith("jet_") && TextFunctions.Contains(t[n].Text.Substring(4)) || t[n].Text == "upper" || t[n].Text == "lower");
+        return t[n].Kind == K.Word && NextIs(n, "(") && IsTextFunction(t[n].Text);
+    }
+
+    static bool IsTextFunction(string name)
+    {
+        name = name.TrimEnd('$');
+        if (name.StartsWith("jet_")) name = name.Substring(4);
+        return TextFunctions.Contains(name) || name == "upper" || name == "lower";
     }
 
     /// <summary>SELECT TOP n ... -> SELECT ... LIMIT n (at the end of the select it belongs to).</summary>
@@ -554,6 +565,14 @@ internal sealed class JetSql
             Slots.Add(slot);
             t[i] = new Tok(K.Param, "?");
         }
+    }
+
+    /// <summary>Jet compares text without case: literals and parameters compare NOCASE (columns are declared so).</summary>
+    void NoCase()
+    {
+        for (int i = t.Count - 1; i >= 0; i--)
+            if (t[i].Kind == K.Str || t[i].Kind == K.Param)
+                t.Insert(i + 1, new Tok(K.Word, " COLLATE NOCASE"));
     }
 
     /// <summary>The single table a SELECT reads (for the command builder), or null.</summary>

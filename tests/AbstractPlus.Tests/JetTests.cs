@@ -118,6 +118,9 @@ namespace AbstractPlus.Tests
                 // isnull(x) = false (CompletionReport.vb), Switch (OpenFind.vb).
                 Assert.Equal(0, Scalar(cn, "SELECT COUNT(*) FROM Abstracts WHERE completed = '1' AND isnull(dateoffloaded) = false"));
                 Assert.Equal("Female", Scalar(cn, "SELECT Switch(Sex = '1','Male',Sex='2','Female',Sex='9','Not Stated/Unknown') FROM Abstracts"));
+                var find = new OleDbCommand("SELECT COUNT(*) FROM Abstracts WHERE AbsRefID = 1 AND IIf(ISNULL(NameX), '', Trim$(NameX) = ?)", cn);   // OpenCaseFinding.vb:138
+                find.Parameters.Add(new OleDbParameter("@MedRecNum", "SMITH"));
+                Assert.Equal(1, find.ExecuteScalar());
 
                 // IIF(ISNULL(MAX())) (DataManager.21.vb:56), then DATEADD/NOW (DataManager.21.vb:216).
                 Assert.Equal(1, Scalar(cn, "SELECT  IIF(ISNULL(MAX(GROUPID)),1, MAX(GROUPID)+1 ) AS GID FROM MType_ChangeLog"));
