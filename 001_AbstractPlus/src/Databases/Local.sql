@@ -36,4 +36,19 @@ CREATE TABLE [HospCodes] (
   [Phone] TEXT(10) COLLATE NOCASE
 );
 
+CREATE TABLE [tblcontrol] (
+  [table_name] TEXT(50) COLLATE NOCASE,
+  [sort] TEXT(50) COLLATE NOCASE
+);
+
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('BehaviorTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('ClassCaseTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('DxConfirmTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('HispanicTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('LateralityTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('MaritalTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('RaceTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('SexTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('VitalStatusTab', 'CODE');
+
 COMMIT;

@@ -256,15 +256,15 @@ CREATE TABLE [tblcontrol] (
   [sort] TEXT(50) COLLATE NOCASE
 );
 
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('BehaviorTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('ClassCaseTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('DxConfirmTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('HispanicTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('LateralityTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('MaritalTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('RaceTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('SexTab', 'value');
-INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('VitalStatusTab', 'value');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('BehaviorTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('ClassCaseTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('DxConfirmTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('HispanicTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('LateralityTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('MaritalTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('RaceTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('SexTab', 'CODE');
+INSERT INTO [tblcontrol] ([table_name], [sort]) VALUES ('VitalStatusTab', 'CODE');
 
 CREATE TABLE [CaseSource] (
   [value] TEXT(10) COLLATE NOCASE,

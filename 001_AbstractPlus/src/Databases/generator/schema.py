@@ -257,7 +257,8 @@ lookup('ClassCaseTab', [('00', 'Initial diagnosis at reporting facility AND all 
 lookup('Place_BirthTab', [('USA', 'United States'), ('CAN', 'Canada'), ('MEX', 'Mexico'), ('ZZU', 'Unknown')])
 lookup('Place_DeathTab', [('USA', 'United States'), ('CAN', 'Canada'), ('MEX', 'Mexico'), ('ZZU', 'Unknown')])
 master.append(table('tblcontrol', [('table_name', T(50)), ('sort', T(50))]))
-master.append(insert('tblcontrol', ['table_name', 'sort'], [(t, 'value') for t in sorted(set(TLOOKUP.values()))]))
+TBLCONTROL = [(t, 'CODE') for t in sorted(set(TLOOKUP.values()))]
+master.append(insert('tblcontrol', ['table_name', 'sort'], TBLCONTROL))
 master.append(table('CaseSource', [('value', T(10)), ('Label', T(100))]))
 CASESOURCES = [('PATH', 'Pathology reports'), ('DIS', 'Disease index'), ('RAD', 'Radiation oncology log')]
 master.append(insert('CaseSource', ['value', 'Label'], CASESOURCES))
@@ -283,6 +284,9 @@ DOC = [('DOCID', T(8)), ('LASTNAME', T(35)), ('FIRSTNAME', T(25)), ('ADDRESS1', 
 local.append(table('DoctorQuery', DOC))
 HOSP = [('Value', T(10)), ('Label', T(100)), ('Etiqueta', T(100)), ('NPICode', T(10)), ('ContactName', T(50)), ('Phone', T(10))]
 local.append(table('HospCodes', HOSP))
+# the lookups read their sort order (CODE or DESC) here, on the Local connection
+local.append(table('tblcontrol', [('table_name', T(50)), ('sort', T(50))]))
+local.append(insert('tblcontrol', ['table_name', 'sort'], TBLCONTROL))
 
 # ---------------------------------------------------------------- Audit.mdb (template)
 audit = []
