@@ -81,29 +81,37 @@ INSERT INTO [RPSites] ([value], [Label], [preferred]) VALUES ('C504', 'Upper-out
 INSERT INTO [RPSites] ([value], [Label], [preferred]) VALUES ('C619', 'Prostate gland', -1);
 
 CREATE TABLE [Histology2] (
-  [value] TEXT(10) COLLATE NOCASE,
+  [id] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [value] TEXT(4) COLLATE NOCASE,
+  [strHistologyBehaviour] TEXT(1) COLLATE NOCASE,
   [Label] TEXT(255) COLLATE NOCASE,
   [preferred] YESNO NOT NULL DEFAULT 0
 );
 CREATE TRIGGER [Histology2_yesno_insert] AFTER INSERT ON [Histology2] BEGIN UPDATE [Histology2] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [Histology2_yesno_update] AFTER UPDATE ON [Histology2] BEGIN UPDATE [Histology2] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
-INSERT INTO [Histology2] ([value], [Label], [preferred]) VALUES ('8000', 'Neoplasm, malignant', -1);
-INSERT INTO [Histology2] ([value], [Label], [preferred]) VALUES ('8140', 'Adenocarcinoma, NOS', -1);
-INSERT INTO [Histology2] ([value], [Label], [preferred]) VALUES ('8500', 'Infiltrating duct carcinoma', -1);
+INSERT INTO [Histology2] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8000', '3', 'Neoplasm, malignant', -1);
+INSERT INTO [Histology2] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8140', '2', 'Adenocarcinoma in situ', -1);
+INSERT INTO [Histology2] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8140', '3', 'Adenocarcinoma, NOS', -1);
+INSERT INTO [Histology2] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8500', '2', 'Intraductal carcinoma, noninfiltrating, NOS', -1);
+INSERT INTO [Histology2] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8500', '3', 'Infiltrating duct carcinoma', -1);
 
 CREATE TABLE [Histology3] (
-  [value] TEXT(10) COLLATE NOCASE,
+  [id] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [value] TEXT(4) COLLATE NOCASE,
+  [strHistologyBehaviour] TEXT(1) COLLATE NOCASE,
   [Label] TEXT(255) COLLATE NOCASE,
   [preferred] YESNO NOT NULL DEFAULT 0
 );
 CREATE TRIGGER [Histology3_yesno_insert] AFTER INSERT ON [Histology3] BEGIN UPDATE [Histology3] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [Histology3_yesno_update] AFTER UPDATE ON [Histology3] BEGIN UPDATE [Histology3] SET [preferred] = CASE WHEN [preferred] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
-INSERT INTO [Histology3] ([value], [Label], [preferred]) VALUES ('8000', 'Neoplasm, malignant', -1);
-INSERT INTO [Histology3] ([value], [Label], [preferred]) VALUES ('8070', 'Squamous cell carcinoma, NOS', -1);
-INSERT INTO [Histology3] ([value], [Label], [preferred]) VALUES ('8140', 'Adenocarcinoma, NOS', -1);
-INSERT INTO [Histology3] ([value], [Label], [preferred]) VALUES ('8500', 'Infiltrating duct carcinoma, NOS', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8000', '3', 'Neoplasm, malignant', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8070', '3', 'Squamous cell carcinoma, NOS', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8140', '2', 'Adenocarcinoma in situ, NOS', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8140', '3', 'Adenocarcinoma, NOS', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8500', '2', 'Ductal carcinoma in situ, NOS', -1);
+INSERT INTO [Histology3] ([value], [strHistologyBehaviour], [Label], [preferred]) VALUES ('8500', '3', 'Infiltrating duct carcinoma, NOS', -1);
 
 CREATE TABLE [SexTab] (
   [value] TEXT(10) COLLATE NOCASE,

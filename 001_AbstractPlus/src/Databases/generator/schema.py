@@ -241,8 +241,14 @@ def lookup(name, rows):
     master.append(table(name, [('value', T(10)), ('Label', T(255)), ('preferred', Y)]))
     master.append(insert(name, ['value', 'Label', 'preferred'], [(v, l, True) for v, l in rows]))
 lookup('RPSites', [('C180', 'Cecum'), ('C341', 'Upper lobe, lung'), ('C500', 'Nipple'), ('C504', 'Upper-outer quadrant of breast'), ('C619', 'Prostate gland')])
-lookup('Histology2', [('8000', 'Neoplasm, malignant'), ('8140', 'Adenocarcinoma, NOS'), ('8500', 'Infiltrating duct carcinoma')])
-lookup('Histology3', [('8000', 'Neoplasm, malignant'), ('8070', 'Squamous cell carcinoma, NOS'), ('8140', 'Adenocarcinoma, NOS'), ('8500', 'Infiltrating duct carcinoma, NOS')])
+# histology with behavior: value + '/' + strHistologyBehaviour is the code the grids show
+HIST = [('id', C), ('value', T(4)), ('strHistologyBehaviour', T(1)), ('Label', T(255)), ('preferred', Y)]
+for t, rows in (('Histology2', [('8000', '3', 'Neoplasm, malignant'), ('8140', '2', 'Adenocarcinoma in situ'), ('8140', '3', 'Adenocarcinoma, NOS'),
+                                ('8500', '2', 'Intraductal carcinoma, noninfiltrating, NOS'), ('8500', '3', 'Infiltrating duct carcinoma')]),
+                ('Histology3', [('8000', '3', 'Neoplasm, malignant'), ('8070', '3', 'Squamous cell carcinoma, NOS'), ('8140', '2', 'Adenocarcinoma in situ, NOS'),
+                                ('8140', '3', 'Adenocarcinoma, NOS'), ('8500', '2', 'Ductal carcinoma in situ, NOS'), ('8500', '3', 'Infiltrating duct carcinoma, NOS')])):
+    master.append(table(t, HIST))
+    master.append(insert(t, ['value', 'strHistologyBehaviour', 'Label', 'preferred'], [r + (True,) for r in rows]))
 lookup('SexTab', [('1', 'Male'), ('2', 'Female'), ('3', 'Other (intersex, disorders of sexual development/DSD)'), ('4', 'Transsexual, NOS'), ('9', 'Not stated/Unknown')])
 lookup('MaritalTab', [('1', 'Single (never married)'), ('2', 'Married'), ('3', 'Separated'), ('4', 'Divorced'), ('5', 'Widowed'), ('9', 'Unknown')])
 lookup('RaceTab', [('01', 'White'), ('02', 'Black'), ('03', 'American Indian, Aleutian, or Eskimo'), ('04', 'Chinese'), ('99', 'Unknown')])
