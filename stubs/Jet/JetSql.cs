@@ -471,6 +471,7 @@ internal sealed class JetSql
         {
             var k = t[i];
             if (k.Kind == K.Date) { t[i] = new Tok(K.Str, JetValue.DateText(JetValue.ToDate(k.Text))); continue; }
+            if (k.Kind == K.Str) { t[i] = new Tok(K.Str, JetValue.NormalDate(k.Text)); continue; }
             if (k.Kind == K.Identity) { t[i] = new Tok(K.Word, "last_insert_rowid()"); continue; }
             if (k.Kind == K.Word)
             {

@@ -44,6 +44,9 @@ internal static class JetValue
     static readonly System.Text.RegularExpressions.Regex DateLike = new System.Text.RegularExpressions.Regex(
         @"^\s*\d{1,2}/\d{1,2}/\d{4}( \d{1,2}:\d{2}(:\d{2})?( ?[AaPp][Mm])?)?\s*$");
 
+    /// <summary>A date written out as text (DateTime.Now &amp; "") is kept like a date, as Jet converts it.</summary>
+    public static string NormalDate(string text) => DateLike.IsMatch(text) && TryDate(text, out var d) ? DateText(d) : text;
+
     /// <summary>Jet's True is -1.</summary>
     public static bool ToBool(object v)
     {
@@ -74,8 +77,7 @@ internal static class JetValue
                 if (!(v is bool) && !(v is string s0 && s0.Length == 0)) v = ToBool(v);
                 break;
         }
-        // A date written out as text (DateTime.Now & "") is kept like a date, as Jet converts it.
-        if (v is string text && DateLike.IsMatch(text) && TryDate(text, out var td)) return DateText(td);
+        if (v is string text) v = NormalDate(text);
         switch (v)
         {
             case DateTime d: return DateText(d);

@@ -125,7 +125,7 @@ namespace AbstractPlus.Tests
                 // IIF(ISNULL(MAX())) (DataManager.21.vb:56), then DATEADD/NOW (DataManager.21.vb:216).
                 Assert.Equal(1, Scalar(cn, "SELECT  IIF(ISNULL(MAX(GROUPID)),1, MAX(GROUPID)+1 ) AS GID FROM MType_ChangeLog"));
                 var old = new OleDbCommand("INSERT INTO MType_ChangeLog VALUES (1, ?)", cn);
-                old.Parameters.AddWithValue("@d", DateTime.Now.AddMonths(-7));
+                old.Parameters.AddWithValue("@DateRecorded", DateTime.Now.AddMonths(-7) + "");   // a date as text (DataManager.21.vb:277)
                 old.ExecuteNonQuery();
                 new OleDbCommand("INSERT INTO MType_ChangeLog VALUES (2, Now())", cn).ExecuteNonQuery();
                 Assert.Equal(1, new OleDbCommand("DELETE FROM MTYPE_CHANGELOG WHERE DATERECORDED <= DATEADD (\"M\",-6, NOW())", cn).ExecuteNonQuery());
