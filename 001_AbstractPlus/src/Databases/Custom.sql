@@ -946,6 +946,18 @@ CREATE TABLE [ExtractFields] (
   [seq] LONG
 );
 
+CREATE TABLE [Database_Version] (
+  [NorthConVersion] TEXT(20) COLLATE NOCASE,
+  [CSVersion] TEXT(20) COLLATE NOCASE,
+  [EDITS_Version] TEXT(20) COLLATE NOCASE,
+  [DBVersion] TEXT(20) COLLATE NOCASE,
+  [SuppressInit] YESNO NOT NULL DEFAULT 0
+);
+CREATE TRIGGER [Database_Version_yesno_insert] AFTER INSERT ON [Database_Version] BEGIN UPDATE [Database_Version] SET [SuppressInit] = CASE WHEN [SuppressInit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+CREATE TRIGGER [Database_Version_yesno_update] AFTER UPDATE ON [Database_Version] BEGIN UPDATE [Database_Version] SET [SuppressInit] = CASE WHEN [SuppressInit] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
+
+INSERT INTO [Database_Version] ([NorthConVersion], [CSVersion], [EDITS_Version], [DBVersion], [SuppressInit]) VALUES ('2.1', '020550', '21D', '21.0', 0);
+
 CREATE TABLE [PACKAGEINFO] (
   [PackageCategory] TEXT(20) COLLATE NOCASE
 );

@@ -117,6 +117,9 @@ custom.append(insert('CriticalFields', ['DisplayID', 'NAACCR_Item_No'], CF_ROWS)
 custom.append(table('EditConfigExceptions', [('DisplayID', L), ('EditName', T(100)), ('NoSkip', Y), ('SkipEmpty', Y),
     ('SkipFail', Y), ('Suppress', Y), ('SuppressWarn', Y)]))
 custom.append(table('ExtractFields', [('ExtractID', L), ('Field', L), ('ExtractName', T(50)), ('seq', L)]))
+# the DAL sets SuppressInit here (Custom); the versions themselves are read from Master
+custom.append(table('Database_Version', [('NorthConVersion', T(20)), ('CSVersion', T(20)), ('EDITS_Version', T(20)), ('DBVersion', T(20)), ('SuppressInit', Y)]))
+custom.append(insert('Database_Version', ['NorthConVersion', 'CSVersion', 'EDITS_Version', 'DBVersion', 'SuppressInit'], [('2.1', '020550', '21D', '21.0', False)]))
 custom.append(table('PACKAGEINFO', [('PackageCategory', T(20))]))
 custom.append(insert('PACKAGEINFO', ['PackageCategory'], [('NonCER',)]))
 custom.append(table('FieldCapitalization', [('NAACCR_ITEM_NO', L), ('Capitalization', T(1))]))
