@@ -86,6 +86,9 @@ public sealed class OleDbCommandBuilder : DbCommandBuilder
     protected override string GetParameterName(string parameterName) => "?";
     protected override string GetParameterPlaceholder(int parameterOrdinal) => "?";
     public override string QuoteIdentifier(string unquotedIdentifier) => "[" + unquotedIdentifier + "]";
+    public string QuoteIdentifier(string unquotedIdentifier, OleDbConnection connection) => QuoteIdentifier(unquotedIdentifier);
+    public override string UnquoteIdentifier(string quotedIdentifier) => quotedIdentifier.StartsWith("[") && quotedIdentifier.EndsWith("]") ? quotedIdentifier.Substring(1, quotedIdentifier.Length - 2) : quotedIdentifier;
+    public string UnquoteIdentifier(string quotedIdentifier, OleDbConnection connection) => UnquoteIdentifier(quotedIdentifier);
 
     public new OleDbCommand GetInsertCommand() => insert ?? (insert = Build(StatementType.Insert));
     public new OleDbCommand GetInsertCommand(bool useColumnsForParameterNames) => GetInsertCommand();
