@@ -38,6 +38,8 @@ ITEMS = [
  (280,'IndCen','Census Ind Code 1970-2000',183,3,2),
  (290,'OccSrc','Occupation Source',186,1,2),
  (300,'IndSrc','Industry Source',187,1,2),
+ (310,'TxUsualOcc','Text--Usual Occupation',188,100,2),
+ (320,'TxUsualInd','Text--Usual Industry',288,100,2),
  (330,'OccIndCodSys','Census Occ/Ind Sys 70-00',388,1,2),
  (191,'NHIA','NHIA Derived Hisp Origin',389,1,2),
  (192,'IHSLink','IHS Link',391,1,2),

@@ -49,3 +49,4 @@ IDS.update({3440:'derivedPrerx7T',3442:'derivedPrerx7TDescrip',3450:'derivedPrer
 3492:'derivedPostrx7StgeGrp',3600:'derivedNeoadjuvRxFlag',1632:'neoadjuvantTherapy',1633:'neoadjuvantTherapyClinicalResponse',
 1634:'neoadjuvantTherapyTreatmentEffect',1068:'gradePostTherapyClin',2610:'rxTextSurgery',2620:'rxTextRadiation',2630:'rxTextRadiationOther',
 2640:'rxTextChemo',2650:'rxTextHormone',2660:'rxTextBrm',2670:'rxTextOther'})
+IDS.update({310:'textUsualOccupation',320:'textUsualIndustry'})
