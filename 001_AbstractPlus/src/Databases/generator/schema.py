@@ -71,7 +71,8 @@ custom.append(insert('NAACCRParameters', [c for c, t in NP], [
 
 custom.append(table('NCCRV210', LAYOUT_COLS, pk=['NAACCR_Item_No']))
 custom.append(insert('NCCRV210', [c for c, t in LAYOUT_COLS], layout_rows(ITEMS, 210)))
-V18 = [i for i in ITEMS if i[0] not in (2158, 2159, 1031, 1032, 1034, 1035)]
+# the items that came with v21 (neoadjuvant therapy, yc grade, the AJCC cancer surveillance API versions) are not in v18
+V18 = [i for i in ITEMS if i[0] not in (1068, 1632, 1633, 1634, 2158, 2159)]
 custom.append(table('NCCRV180', LAYOUT_COLS, pk=['NAACCR_Item_No']))
 custom.append(insert('NCCRV180', [c for c, t in LAYOUT_COLS], layout_rows(V18, 180)))
 
