@@ -351,7 +351,7 @@ internal sealed class JetSql
                 int c = Next(w);   // WITH COMPRESSION / WITH COMP
                 t.RemoveRange(after + 1, c - after);
             }
-            t.Insert(after + 1, new Tok(K.Word, " COLLATE NOCASE"));
+            if (!NextIs(after, "COLLATE")) t.Insert(after + 1, new Tok(K.Word, " COLLATE NOCASE"));
         }
     }
 

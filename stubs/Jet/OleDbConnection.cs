@@ -126,6 +126,38 @@ public sealed class OleDbConnection : DbConnection, ICloneable
 
     public object Clone() => new OleDbConnection(connectionString);
 
+    public override DataTable GetSchema(string collectionName) => GetSchema(collectionName, null);
+
+    /// <summary>The OLE DB schema "Tables" (restrictions: catalog, schema, table name, table type).</summary>
+    public override DataTable GetSchema(string collectionName, string[] restrictionValues)
+    {
+        if (!string.Equals(collectionName, "Tables", StringComparison.OrdinalIgnoreCase))
+            throw new ArgumentException("The requested collection (" + collectionName + ") is not defined.");
+        var table = new DataTable("Tables");
+        foreach (var c in new[] { "TABLE_CATALOG", "TABLE_SCHEMA", "TABLE_NAME", "TABLE_TYPE", "TABLE_GUID", "DESCRIPTION" }) table.Columns.Add(c, typeof(string));
+        table.Columns.Add("TABLE_PROPID", typeof(long));
+        table.Columns.Add("DATE_CREATED", typeof(DateTime));
+        table.Columns.Add("DATE_MODIFIED", typeof(DateTime));
+        string name = restrictionValues != null && restrictionValues.Length > 2 ? restrictionValues[2] : null;
+        string type = restrictionValues != null && restrictionValues.Length > 3 ? restrictionValues[3] : null;
+        var rows = new List<Tuple<string, string>>();
+        using (var cmd = Sqlite.CreateCommand())
+        {
+            cmd.CommandText = "SELECT name, type FROM sqlite_master WHERE type IN ('table', 'view')";
+            using (var r = cmd.ExecuteReader())
+                while (r.Read())
+                {
+                    string n = r.GetString(0);
+                    string t = r.GetString(1) == "view" ? "VIEW" : n.StartsWith("sqlite_", StringComparison.OrdinalIgnoreCase) ? "SYSTEM TABLE" : "TABLE";
+                    if ((name == null || string.Equals(n, name, StringComparison.OrdinalIgnoreCase)) && (type == null || string.Equals(t, type, StringComparison.OrdinalIgnoreCase)))
+                        rows.Add(Tuple.Create(n, t));
+                }
+        }
+        foreach (var x in rows.OrderBy(x => x.Item2).ThenBy(x => x.Item1, StringComparer.OrdinalIgnoreCase))
+            table.Rows.Add(null, null, x.Item1, x.Item2, null, null, null, DBNull.Value, DBNull.Value);
+        return table;
+    }
+
     /// <summary>The schema alias of an external database (Jet's IN '<file>'), attached on first use.</summary>
     internal string Attach(string file)
     {

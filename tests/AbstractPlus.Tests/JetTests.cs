@@ -204,6 +204,12 @@ namespace AbstractPlus.Tests
                 "INSERT INTO Custom_Sections VALUES (1, 'Patient', False, #1/2/2021#)"))
             using (var dst = Database("Custom.mdb")) { }
             string target = Path.Combine(dir, "Custom.mdb");
+            using (var conn = new OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" + Path.Combine(dir, "update.mdb")))
+            {
+                conn.Open();   // 002 AccessDatabase: the tables of an update database, and one by name.
+                Assert.Equal("Custom_Sections", conn.GetSchema("Tables", new string[] { null, null, null, "Table" }).Rows[0][2]);
+                Assert.Empty(conn.GetSchema("TABLES", new string[3] { null, null, "Custom_Fields" }).Rows);
+            }
 
             // The ADODB/ADOX calls of 002 AccessDatabase.CopyTableSchema.
             ADODB.Connection cnSource = new ADODB.Connection();
