@@ -365,7 +365,7 @@ namespace JRO
         public void CompactDatabase(string SourceConnection, string Destconnection)
         {
             string source = OleDbConnection.ResolvePath(new OleDbConnection(SourceConnection).DataSource);
-            string dest = new OleDbConnection(Destconnection).DataSource.Trim().Replace('\\', '/');
+            string dest = OleDbConnection.ResolvePath(new OleDbConnection(Destconnection).DataSource);
             if (!File.Exists(source)) throw new OleDbException(string.Format("Could not find file '{0}'.", source), -2147467259);
             if (File.Exists(dest)) throw new OleDbException("Database already exists.", -2147217897);
             using (var c = new SqliteConnection("Data Source=" + source + ";Version=3;FailIfMissing=True"))

@@ -60,6 +60,7 @@ public sealed class OleDbConnection : DbConnection, ICloneable
     internal static string ResolvePath(string path)
     {
         path = path.Trim().Replace('\\', '/');
+        if (path.Length > 2 && path[1] == ':' && path[2] == '/' && char.IsLetter(path[0])) path = path.Substring(2);   // a drive letter, as MONO_IOMAP drops it
         if (File.Exists(path) || path.Length == 0) return path;
         string full = Path.GetFullPath(path);
         string root = Path.GetPathRoot(full);
