@@ -2830,6 +2830,16 @@ INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_Hist', 'Histology discrepancies');
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_Psite', 'Primary site discrepancies');
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_RX', 'Treatment discrepancies');
+INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('CaseSource', 'Case sources');
+
+CREATE TABLE [CaseSource] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+INSERT INTO [CaseSource] ([Label]) VALUES ('Pathology reports');
+INSERT INTO [CaseSource] ([Label]) VALUES ('Disease index');
+INSERT INTO [CaseSource] ([Label]) VALUES ('Radiation oncology log');
 
 CREATE TABLE [Classification] (
   [ID] INTEGER PRIMARY KEY AUTOINCREMENT,

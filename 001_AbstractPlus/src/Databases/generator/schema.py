@@ -219,7 +219,10 @@ DISC = [('Classification', 'Classifications', ['Major', 'Minor', 'No error']),
         ('Discrepancy_Psite', 'Primary site discrepancies', ['Laterality', 'Subsite']),
         ('Discrepancy_RX', 'Treatment discrepancies', ['Chemotherapy', 'Radiation', 'Surgery'])]
 absplus.append(table('AuditDiscrepancyTables', [('TableName', T(50)), ('TableDescription', T(100))]))
-absplus.append(insert('AuditDiscrepancyTables', ['TableName', 'TableDescription'], [(t, d) for t, d, v in DISC]))
+absplus.append(insert('AuditDiscrepancyTables', ['TableName', 'TableDescription'], [(t, d) for t, d, v in DISC] + [('CaseSource', 'Case sources')]))
+# the audit-table screen edits the case sources here (on AbsPlus) before copying Master's into the audit databases
+absplus.append(table('CaseSource', [('ID', C), ('Label', T(100))]))
+absplus.append(insert('CaseSource', ['Label'], [('Pathology reports',), ('Disease index',), ('Radiation oncology log',)]))
 for t, d, v in DISC:
     absplus.append(table(t, [('ID', C), ('Label', T(100))]))
     absplus.append(insert(t, ['Label'], [(x,) for x in v]))
