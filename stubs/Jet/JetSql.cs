@@ -204,7 +204,7 @@ internal sealed class JetSql
         return t.Count - 1;
     }
 
-    static string Name(Tok k) => k.Kind == K.Bracket ? k.Text : k.Text;
+    static string Name(Tok k) => k.Text;
 
     // ---- DDL ----
 
@@ -254,7 +254,7 @@ internal sealed class JetSql
         for (int j = close + 1; j < t.Count; j++) if (t[j].Is("PRIMARY")) primary = true;
         t.RemoveRange(close + 1, t.Count - close - 1);   // WITH PRIMARY | DISALLOW NULL | IGNORE NULL
         t[name] = new Tok(K.Bracket, IndexName(Name(t[table]), Name(t[name])));
-        if (primary && !unique) t.Insert(idx, new Tok(K.Word, "UNIQUE ")); 
+        if (primary && !unique) t.Insert(idx, new Tok(K.Word, "UNIQUE "));
     }
 
     void CreateTable(int tableWord)
