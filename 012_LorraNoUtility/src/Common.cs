@@ -12,5 +12,6 @@ namespace AbstractPlus.Utility
     public static string g_ConfigFilePath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "MyConfig.cfg");
     public static Configuration myconfig = new Configuration();
     public static Logger objLogger = new Logger();
+    internal static MyConfig objMyConfig = new MyConfig();
   }
 }

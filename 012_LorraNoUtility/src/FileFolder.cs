@@ -7,7 +7,7 @@ using System.Windows.Forms;
 using System.Data.SqlClient;
 using Ionic.Zip;
 
-namespace AbstractPlus.UpgradeEngine
+namespace AbstractPlus.Utility
 {
     public class FileFolder
     {

@@ -1,10 +1,10 @@
-namespace LorraNo.Updater
+namespace AbstractPlus.Utility
 {
     /// <summary>
     /// 将 config 配置文件里的数据，映射到实体类 MyConfig 的字段上
     /// 例如 IsDebugMode = bool.Parse(ConfigurationManager.AppSettings["IsDebugMode"]);
     /// </summary>
-    public class MyConfig
+    internal class MyConfig
     {
         /// <summary>
         /// 是否调试模式
