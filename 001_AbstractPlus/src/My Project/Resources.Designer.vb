@@ -1083,7 +1083,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Edit: .
+        '''  Looks up a localized string similar to Edit description: .
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditDesc() As String
             Get
@@ -1092,7 +1092,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Description:.
+        '''  Looks up a localized string similar to Show the description of this edit.
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditDescLabel() As String
             Get
@@ -1137,7 +1137,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to  (fields).
+        '''  Looks up a localized string similar to Fields involved:.
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditFields() As String
             Get
