@@ -1348,7 +1348,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to The user ID must be 3 to 10 characters long..
+        '''  Looks up a localized string similar to The user ID must have at least 5 characters..
         '''</summary>
         Friend ReadOnly Property EditUsersIDSize() As String
             Get
@@ -1375,7 +1375,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Initials must be 2 or 3 characters long..
+        '''  Looks up a localized string similar to Initials must have at least 3 characters..
         '''</summary>
         Friend ReadOnly Property EditUsersInitalsSize() As String
             Get
@@ -1429,7 +1429,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to The user name can have at most 50 characters..
+        '''  Looks up a localized string similar to The user name must have at least 5 characters..
         '''</summary>
         Friend ReadOnly Property EditUsersNameSize() As String
             Get
@@ -4713,7 +4713,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to The user ID must be 3 to 10 characters long..
+        '''  Looks up a localized string similar to The user ID must be 5 to 10 characters long..
         '''</summary>
         Friend ReadOnly Property UserIDSizeError() As String
             Get
