@@ -1984,7 +1984,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Enter a valid date as MM/DD/YYYY..
+        '''  Looks up a localized string similar to Enter a valid date as YYYY/MM/DD (year, month and day)..
         '''</summary>
         Friend ReadOnly Property InvalidDate() As String
             Get
