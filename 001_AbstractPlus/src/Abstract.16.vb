@@ -148,9 +148,9 @@ Partial Module Abstract
 
 
                     If GetTNMChangeCategory(CType(sender.tag.ToString.Trim, Integer)) = "Path" Then
-                        CalculatePathTNMStaging(sender, e)
+                        TNM7_Method.CalculatePathTNMStaging(sender, e)
                     ElseIf GetTNMChangeCategory(CType(sender.tag.ToString.Trim, Integer)) = "Clin" Then
-                        CalculateCliTNMStaging(sender, e)
+                        TNM7_Method.CalculateCliTNMStaging(sender, e)
                     End If
 
 

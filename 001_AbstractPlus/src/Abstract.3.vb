@@ -74,7 +74,7 @@ Partial Module Abstract
             End With
         Catch ex As Exception
             ' Logged here, then passed to the caller.
-            Log.Write("AbstractPlus\Abstract.CreateAbstractFields", ex.Message, True)
+            Logger.Log.Write("AbstractPlus\Abstract.CreateAbstractFields", ex.Message, True)
             Throw ex
         End Try
     End Sub

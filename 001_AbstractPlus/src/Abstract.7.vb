@@ -343,15 +343,15 @@ Partial Module Abstract
         Dim tnmSchemaInfo As New Object
         Dim dxYear As String = ""
         Try
-            dxYear = GetFieldValue(390)
+            dxYear = TNM9_Method.GetFieldValue(390)
             If dxYear.Trim.Length >= 4 Then
                 TNMFieldSet(dxYear.Trim.Substring(0, 4))
 
                 ' A non-numeric year makes CDbl throw. The error is logged and rethrown. Years
                 ' before 2016 select no schema.
-                If CDbl(GetFieldValue(390).Substring(0, 4)) < 2016 Then
+                If CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) < 2016 Then
 
-                ElseIf CDbl(GetFieldValue(390).Substring(0, 4)) >= 2016 And CDbl(GetFieldValue(390).Substring(0, 4)) < 2018 Then
+                ElseIf CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) >= 2016 And CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) < 2018 Then
                     ' Diagnosis years 2016 and 2017 use the TNM7 basic schema.
                     errorCode_7 = TNM7_GetBasicSchema()
                     If TNM7_Schema Is Nothing Then
@@ -359,7 +359,7 @@ Partial Module Abstract
                                             $"Please select appropriate value for the following fields{vbCrLf}Primary Site{vbCrLf}Histologic{vbCrLf}ICDO3",
                                             "Schema", MessageBoxButtons.OK)
                     End If
-                ElseIf CDbl(GetFieldValue(390).Substring(0, 4)) >= 2018 Then
+                ElseIf CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) >= 2018 Then
                     ' From 2018 on, TNM9 is selected only when IsReadyForBasicSchema allows it. If
                     ' no schema number results, the user is prompted.
                     If IsReadyForBasicSchema() Then

@@ -123,7 +123,7 @@ Partial Public Class AbstractPlusMDI
                     ' as VB. Designer properties are loaded before Design opens the designer.
                     .ScriptLanguage = StiReportLanguageType.VB
                     .Compile()
-                    Call ReportDesigner.LoadDesignerProperties()
+                    Call New ReportDesigner().LoadDesignerProperties()
                     .Design()
                 End With
             Case Windows.Forms.DialogResult.Cancel
@@ -236,7 +236,7 @@ Partial Public Class AbstractPlusMDI
 
                         .ScriptLanguage = StiReportLanguageType.VB
                         .Compile()
-                        Call ReportDesigner.LoadDesignerProperties()
+                        Call New ReportDesigner().LoadDesignerProperties()
                         .Design()
                     End With
                 Case Windows.Forms.DialogResult.Cancel

@@ -106,7 +106,7 @@ Partial Module General
 
 
                     Dim i = 0
-                    For Each err In errors
+                    For Each err As XMLExchangePlus.ValidationError In errors
                         ' Warnings are neither logged nor counted, so i numbers only the real
                         ' errors.
                         If err.ErrorType <> XMLExchangePlus.ErrType.Warning Then

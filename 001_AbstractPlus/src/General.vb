@@ -568,7 +568,7 @@ Partial Module General
         Dim iTotalTumorAbstract As Integer
         Dim bValidateXML As Boolean
 
-        Dim _XMLAbstract = New AbstractFile
+        Dim _XMLAbstract = New AbstractPlus.Common.AbstractFile
 
         Try
 

@@ -64,7 +64,7 @@ Partial Module TNM7_Method
 
 				Select Case naaccrref
 					Case 440 '"Grade"
-						tmpFieldValue = GetFieldValue(440)
+						tmpFieldValue = General.GetFieldValue(440)
 						' Only the first blank field moves the cursor. If focusField is
 						' already set, a blank value falls to the Else branch and the blank is
 						' written into the data card. The same holds for the other demographic
@@ -75,21 +75,21 @@ Partial Module TNM7_Method
 							TNM7_DataCard.grade = tmpFieldValue
 						End If
 					Case 230 '"Age at Diagnosis"
-						tmpFieldValue = GetFieldValue(230)
+						tmpFieldValue = General.GetFieldValue(230)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 230
 						Else
 							TNM7_DataCard.age = tmpFieldValue
 						End If
 					Case 523 ' "Behavior Code"
-						tmpFieldValue = GetFieldValue(523)
+						tmpFieldValue = General.GetFieldValue(523)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 523
 						Else
 							TNM7_DataCard.behavior = tmpFieldValue
 						End If
 					Case 220 '"Sex"
-						tmpFieldValue = GetFieldValue(220)
+						tmpFieldValue = General.GetFieldValue(220)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 220
 						Else
@@ -102,7 +102,7 @@ Partial Module TNM7_Method
 				If TNMType.ToLower = "clinical" Then
 					Select Case naaccrref
 						Case 940 '"T Category7"
-							tmpFieldValue = GetFieldValue(940)
+							tmpFieldValue = General.GetFieldValue(940)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Clinical  T")
 								' Missing T, N, M and stage-group items always add to the
@@ -115,7 +115,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.clinical_T = tmpFieldValue
 							End If
 						Case 950 '"N Category7"
-							tmpFieldValue = GetFieldValue(950)
+							tmpFieldValue = General.GetFieldValue(950)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Clinical  N")
 								If focusField = 0 Then
@@ -125,7 +125,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.clinical_N = tmpFieldValue
 							End If
 						Case 960 '"M Category7"
-							tmpFieldValue = GetFieldValue(960)
+							tmpFieldValue = General.GetFieldValue(960)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Clinical  M")
 								If focusField = 0 Then
@@ -135,7 +135,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.clinical_M = tmpFieldValue
 							End If
 						Case 970 '"Clinical Stage Group7"
-							tmpFieldValue = GetFieldValue(970)
+							tmpFieldValue = General.GetFieldValue(970)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Clin Stage Group")
 								If focusField = 0 Then
@@ -149,7 +149,7 @@ Partial Module TNM7_Method
 				If TNMType.ToLower = "pathological" Then
 					Select Case naaccrref
 						Case 880 '"pT Category7"
-							tmpFieldValue = GetFieldValue(880)
+							tmpFieldValue = General.GetFieldValue(880)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Pathological T")
 								If focusField = 0 Then
@@ -159,7 +159,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.path_T = tmpFieldValue
 							End If
 						Case 890 '"pN Category7"
-							tmpFieldValue = GetFieldValue(890)
+							tmpFieldValue = General.GetFieldValue(890)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Pathological N")
 								If focusField = 0 Then
@@ -169,7 +169,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.path_N = tmpFieldValue
 							End If
 						Case 900 '"pM Category7"
-							tmpFieldValue = GetFieldValue(900)
+							tmpFieldValue = General.GetFieldValue(900)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Pathological M")
 								If focusField = 0 Then
@@ -179,7 +179,7 @@ Partial Module TNM7_Method
 								TNM7_DataCard.path_M = tmpFieldValue
 							End If
 						Case 910 ' "Pathological Stage Group7"
-							tmpFieldValue = GetFieldValue(910)
+							tmpFieldValue = General.GetFieldValue(910)
 							If tmpFieldValue.Trim.Length = 0 Then
 								strbld.Append(vbCrLf & "TNM Path Stage Group")
 								If focusField = 0 Then
@@ -198,175 +198,175 @@ Partial Module TNM7_Method
 				' copied as blank.
 				Select Case naaccrref
 					Case 2880 '"SSF1"
-						tmpFieldValue = GetFieldValue(2880)
+						tmpFieldValue = General.GetFieldValue(2880)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2880
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf1 = tmpFieldValue
 						End If
 					Case 2890 '"SSF2"
-						tmpFieldValue = GetFieldValue(2890)
+						tmpFieldValue = General.GetFieldValue(2890)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2890
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf2 = tmpFieldValue
 						End If
 					Case 2900 '"SSF3"
-						tmpFieldValue = GetFieldValue(2900)
+						tmpFieldValue = General.GetFieldValue(2900)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2900
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf3 = tmpFieldValue
 						End If
 					Case 2910 '"SSF4"
-						tmpFieldValue = GetFieldValue(2910)
+						tmpFieldValue = General.GetFieldValue(2910)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2910
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf4 = tmpFieldValue
 						End If
 					Case 2920 '"SSF5"
-						tmpFieldValue = GetFieldValue(2920)
+						tmpFieldValue = General.GetFieldValue(2920)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2920
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf5 = tmpFieldValue
 						End If
 					Case 2930 '"SSF6"
-						tmpFieldValue = GetFieldValue(2930)
+						tmpFieldValue = General.GetFieldValue(2930)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2930
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf6 = tmpFieldValue
 						End If
 					Case 2861 '"SSF7"
-						tmpFieldValue = GetFieldValue(2861)
+						tmpFieldValue = General.GetFieldValue(2861)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2861
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf7 = tmpFieldValue
 						End If
 					Case 2862 '"SSF8"
-						tmpFieldValue = GetFieldValue(2862)
+						tmpFieldValue = General.GetFieldValue(2862)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2862
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf8 = tmpFieldValue
 						End If
 					Case 2863 '"SSF9"
-						tmpFieldValue = GetFieldValue(2863)
+						tmpFieldValue = General.GetFieldValue(2863)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2863
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf9 = tmpFieldValue
 						End If
 					Case 2864 '"SSF10"
-						tmpFieldValue = GetFieldValue(2864)
+						tmpFieldValue = General.GetFieldValue(2864)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2864
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf10 = tmpFieldValue
 						End If
 					Case 2865 '"SSF11"
-						tmpFieldValue = GetFieldValue(2865)
+						tmpFieldValue = General.GetFieldValue(2865)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2865
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf11 = tmpFieldValue
 						End If
 					Case 2866 '"SSF12"
-						tmpFieldValue = GetFieldValue(2866)
+						tmpFieldValue = General.GetFieldValue(2866)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2866
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf12 = tmpFieldValue
 						End If
 					Case 2867 '"SSF13"
-						tmpFieldValue = GetFieldValue(2867)
+						tmpFieldValue = General.GetFieldValue(2867)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2867
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf13 = tmpFieldValue
 						End If
 					Case 2868 '"SSF14"
-						tmpFieldValue = GetFieldValue(2868)
+						tmpFieldValue = General.GetFieldValue(2868)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2868
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf14 = tmpFieldValue
 						End If
 					Case 2869 '"SSF15"
-						tmpFieldValue = GetFieldValue(2869)
+						tmpFieldValue = General.GetFieldValue(2869)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2869
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf15 = tmpFieldValue
 						End If
 					Case 2870 '"SSF16"
-						tmpFieldValue = GetFieldValue(2870)
+						tmpFieldValue = General.GetFieldValue(2870)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2870
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf16 = tmpFieldValue
 						End If
 					Case 2871 '"SSF17"
-						tmpFieldValue = GetFieldValue(2871)
+						tmpFieldValue = General.GetFieldValue(2871)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2871
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf17 = tmpFieldValue
 						End If
 					Case 2872 '"SSF18"
-						tmpFieldValue = GetFieldValue(2872)
+						tmpFieldValue = General.GetFieldValue(2872)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2872
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf18 = tmpFieldValue
 						End If
 					Case 2873 '"SSF19"
-						tmpFieldValue = GetFieldValue(2873)
+						tmpFieldValue = General.GetFieldValue(2873)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2873
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf19 = tmpFieldValue
 						End If
 					Case 2874 '"SSF20"
-						tmpFieldValue = GetFieldValue(2874)
+						tmpFieldValue = General.GetFieldValue(2874)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2874
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf20 = tmpFieldValue
 						End If
 					Case 2875 '"SSF21"
-						tmpFieldValue = GetFieldValue(2875)
+						tmpFieldValue = General.GetFieldValue(2875)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2875
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf21 = tmpFieldValue
 						End If
 					Case 2876 '"SSF22"
-						tmpFieldValue = GetFieldValue(2876)
+						tmpFieldValue = General.GetFieldValue(2876)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2876
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf22 = tmpFieldValue
 						End If
 					Case 2877 '"SSF23"
-						tmpFieldValue = GetFieldValue(2877)
+						tmpFieldValue = General.GetFieldValue(2877)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2877
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf23 = tmpFieldValue
 						End If
 					Case 2878 '"SSF24"
-						tmpFieldValue = GetFieldValue(2878)
+						tmpFieldValue = General.GetFieldValue(2878)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2878
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
 							TNM7_DataCard.ssf24 = tmpFieldValue
 						End If
 					Case 2879 ' "SSF25"
-						tmpFieldValue = GetFieldValue(2879)
+						tmpFieldValue = General.GetFieldValue(2879)
 						If tmpFieldValue.Trim.Length = 0 AndAlso focusField = 0 Then
 							focusField = 2879
 						ElseIf tmpFieldValue.Trim <> blankSSFValue Then
@@ -398,16 +398,16 @@ Partial Module TNM7_Method
 
 		Try
 
-			If GetFieldValue(390).Trim.Length = 0 Then
+			If General.GetFieldValue(390).Trim.Length = 0 Then
 				strbuilder.Append(vbCrLf & "Date of Diagnosis")
 				If focusField = 0 Then focusField = 390
 			End If
-			If GetFieldValue(400).Trim.Length = 0 Then
+			If General.GetFieldValue(400).Trim.Length = 0 Then
 				strbuilder.Append(vbCrLf & "Primary Site")
 				If focusField = 0 Then focusField = 400
 			End If
 			'05/04/2012  TFS-2814
-			If GetFieldValue(522).Trim.Length = 0 Then
+			If General.GetFieldValue(522).Trim.Length = 0 Then
 				strbuilder.Append(vbCrLf & "Histologic Type ICD-0-3")
 				If focusField = 0 Then focusField = 522
 			End If
@@ -429,14 +429,14 @@ Partial Module TNM7_Method
 			If TNMType.ToLower = "clinical" Then
 				' The colon puts both statements inside the single-line If, so the focus is
 				' set only when this field is blank.
-				If GetFieldValue(940).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  T") : If focusField = 0 Then focusField = 940
-				If GetFieldValue(950).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  N") : If focusField = 0 Then focusField = 950
-				If GetFieldValue(960).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  M") : If focusField = 0 Then focusField = 960
+				If General.GetFieldValue(940).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  T") : If focusField = 0 Then focusField = 940
+				If General.GetFieldValue(950).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  N") : If focusField = 0 Then focusField = 950
+				If General.GetFieldValue(960).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Clinical  M") : If focusField = 0 Then focusField = 960
 			End If
 			If TNMType.ToLower = "pathological" Then
-				If GetFieldValue(880).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological T") : If focusField = 0 Then focusField = 880
-				If GetFieldValue(890).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological N") : If focusField = 0 Then focusField = 890
-				If GetFieldValue(900).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological M") : If focusField = 0 Then focusField = 900
+				If General.GetFieldValue(880).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological T") : If focusField = 0 Then focusField = 880
+				If General.GetFieldValue(890).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological N") : If focusField = 0 Then focusField = 890
+				If General.GetFieldValue(900).Trim.Length = 0 Then strbuilder.Append(vbCrLf & "TNM Pathological M") : If focusField = 0 Then focusField = 900
 			End If
 
 			If strbuilder.ToString.Trim.Length > 0 Then

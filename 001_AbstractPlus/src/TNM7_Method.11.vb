@@ -132,19 +132,19 @@ Partial Module TNM7_Method
             tbl.Columns.Add("NAACCRItemNumber")
             tbl.Columns.Add("DataElementName")
             '2017_08_15: as a bare minimum need to check presence of required data items for TNM stage calculation
-            sItemvalue = GetFieldValue(390)
+            sItemvalue = General.GetFieldValue(390)
             If sItemvalue.Trim.Length = 0 Then
                 sMsg.Append("" & vbCrLf & "Date of Diagnosis")
                 ' Only the first blank item sets focusField, so the earliest check decides which
                 ' control gets focus.
                 If focusField = 0 Then focusField = 390
             End If
-            sItemvalue = GetFieldValue(400)
+            sItemvalue = General.GetFieldValue(400)
             If sItemvalue.Trim.Length = 0 Then
                 sMsg.Append("" & vbCrLf & "Primary Site")
                 If focusField = 0 Then focusField = 400
             End If
-            sItemvalue = GetFieldValue(522)
+            sItemvalue = General.GetFieldValue(522)
             If sItemvalue.Trim.Length = 0 Then
                 sMsg.Append("" & vbCrLf & "Histologic Type ICD-0-3")
                 If focusField = 0 Then focusField = 522
@@ -171,25 +171,25 @@ Partial Module TNM7_Method
             For Each oRow As DataRow In tbl.Rows
                 Select Case Integer.Parse(oRow("NAACCRItemNumber").ToString)
                     Case 220
-                        sItemvalue = GetFieldValue(220)
+                        sItemvalue = General.GetFieldValue(220)
                         If sItemvalue.Trim.Length = 0 Then
                             sMsg.Append("" & vbCrLf & "Sex")
                             If focusField = 0 Then focusField = 220
                         End If
                     Case 230
-                        sItemvalue = GetFieldValue(230)
+                        sItemvalue = General.GetFieldValue(230)
                         If sItemvalue.Trim.Length = 0 Then
                             sMsg.Append("" & vbCrLf & "Age")
                             If focusField = 0 Then focusField = 230
                         End If
                     Case 440
-                        sItemvalue = GetFieldValue(440)
+                        sItemvalue = General.GetFieldValue(440)
                         If sItemvalue.Trim.Length = 0 Then
                             sMsg.Append("" & vbCrLf & "Grade")
                             If focusField = 0 Then focusField = 440
                         End If
                     Case 523
-                        sItemvalue = GetFieldValue(523)
+                        sItemvalue = General.GetFieldValue(523)
                         If sItemvalue.Trim.Length = 0 Then
                             sMsg.Append("" & vbCrLf & "Behavior Code ICD-O-3")
                             If focusField = 0 Then focusField = 523
@@ -203,32 +203,32 @@ Partial Module TNM7_Method
                 For Each oRow As DataRow In tbl.Rows
                     Select Case Integer.Parse(oRow("NAACCRItemNumber").ToString)
                         Case 940
-                            sItemvalue = GetFieldValue(940)
+                            sItemvalue = General.GetFieldValue(940)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Clinical  T")
                                 If focusField = 0 Then focusField = 940
                             End If
                         Case 950
-                            sItemvalue = GetFieldValue(950)
+                            sItemvalue = General.GetFieldValue(950)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Clinical  N")
                                 If focusField = 0 Then focusField = 950
                             End If
                         Case 960
-                            sItemvalue = GetFieldValue(960)
+                            sItemvalue = General.GetFieldValue(960)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Clinical  M")
                                 If focusField = 0 Then focusField = 960
                             End If
 
                         Case 970
-                            sItemvalue = GetFieldValue(970)
+                            sItemvalue = General.GetFieldValue(970)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Clinical  Stage Group")
                                 If focusField = 0 Then focusField = 970
                             End If
                         Case 980
-                            sItemvalue = GetFieldValue(980)
+                            sItemvalue = General.GetFieldValue(980)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Clin Descriptor")
                                 If focusField = 0 Then focusField = 980
@@ -240,31 +240,31 @@ Partial Module TNM7_Method
                 For Each oRow As DataRow In tbl.Rows
                     Select Case Integer.Parse(oRow("NAACCRItemNumber").ToString)
                         Case 880
-                            sItemvalue = GetFieldValue(880)
+                            sItemvalue = General.GetFieldValue(880)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Pathological T")
                                 If focusField = 0 Then focusField = 880
                             End If
                         Case 890
-                            sItemvalue = GetFieldValue(890)
+                            sItemvalue = General.GetFieldValue(890)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Pathological N")
                                 If focusField = 0 Then focusField = 890
                             End If
                         Case 900
-                            sItemvalue = GetFieldValue(900)
+                            sItemvalue = General.GetFieldValue(900)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Pathological M")
                                 If focusField = 0 Then focusField = 900
                             End If
                         Case 910
-                            sItemvalue = GetFieldValue(910)
+                            sItemvalue = General.GetFieldValue(910)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Path Stage Group")
                                 If focusField = 0 Then focusField = 910
                             End If
                         Case 920
-                            sItemvalue = GetFieldValue(920)
+                            sItemvalue = General.GetFieldValue(920)
                             If sItemvalue.Trim.Length = 0 Then
                                 sMsg.Append("" & vbCrLf & "TNM Path Descriptor")
                                 If focusField = 0 Then focusField = 920
@@ -276,7 +276,7 @@ Partial Module TNM7_Method
             For Each oRow As DataRow In tbl.Rows
                 Select Case Integer.Parse(oRow("NAACCRItemNumber").ToString)
                     Case 2880
-                        sItemvalue = GetFieldValue(2880)
+                        sItemvalue = General.GetFieldValue(2880)
                         ' The value is trimmed before both tests, so " 988 " counts the same as
                         ' "988" or a blank.
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
@@ -284,31 +284,31 @@ Partial Module TNM7_Method
                             If focusField = 0 Then focusField = 2880
                         End If
                     Case 2890
-                        sItemvalue = GetFieldValue(2890)
+                        sItemvalue = General.GetFieldValue(2890)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 2")
                             If focusField = 0 Then focusField = 2890
                         End If
                     Case 2900
-                        sItemvalue = GetFieldValue(2900)
+                        sItemvalue = General.GetFieldValue(2900)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 3")
                             If focusField = 0 Then focusField = 2900
                         End If
                     Case 2910
-                        sItemvalue = GetFieldValue(2910)
+                        sItemvalue = General.GetFieldValue(2910)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 4")
                             If focusField = 0 Then focusField = 2910
                         End If
                     Case 2920
-                        sItemvalue = GetFieldValue(2920)
+                        sItemvalue = General.GetFieldValue(2920)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 5")
                             If focusField = 0 Then focusField = 2920
                         End If
                     Case 2930
-                        sItemvalue = GetFieldValue(2930)
+                        sItemvalue = General.GetFieldValue(2930)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 6")
                             If focusField = 0 Then focusField = 2930
@@ -316,115 +316,115 @@ Partial Module TNM7_Method
                     ' Items 2861 to 2879 are reported as factors 7 to 25. The numbers do not
                     ' continue from 2930.
                     Case 2861
-                        sItemvalue = GetFieldValue(2861)
+                        sItemvalue = General.GetFieldValue(2861)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 7")
                             If focusField = 0 Then focusField = 2861
                         End If
                     Case 2862
-                        sItemvalue = GetFieldValue(2862)
+                        sItemvalue = General.GetFieldValue(2862)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 8")
                             If focusField = 0 Then focusField = 2862
                         End If
                     Case 2863
-                        sItemvalue = GetFieldValue(2863)
+                        sItemvalue = General.GetFieldValue(2863)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 9")
                             If focusField = 0 Then focusField = 2863
                         End If
                     Case 2864
-                        sItemvalue = GetFieldValue(2864)
+                        sItemvalue = General.GetFieldValue(2864)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 10")
                             If focusField = 0 Then focusField = 2864
                         End If
                     Case 2865
-                        sItemvalue = GetFieldValue(2865)
+                        sItemvalue = General.GetFieldValue(2865)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 11")
                             If focusField = 0 Then focusField = 2865
                         End If
                     Case 2866
-                        sItemvalue = GetFieldValue(2866)
+                        sItemvalue = General.GetFieldValue(2866)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 12")
                             If focusField = 0 Then focusField = 2866
                         End If
                     Case 2867
-                        sItemvalue = GetFieldValue(2867)
+                        sItemvalue = General.GetFieldValue(2867)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 13")
                             If focusField = 0 Then focusField = 2867
                         End If
                     Case 2868
-                        sItemvalue = GetFieldValue(2868)
+                        sItemvalue = General.GetFieldValue(2868)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 14")
                             If focusField = 0 Then focusField = 2868
                         End If
                     Case 2869
-                        sItemvalue = GetFieldValue(2869)
+                        sItemvalue = General.GetFieldValue(2869)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 15")
                             If focusField = 0 Then focusField = 2869
                         End If
                     Case 2870
-                        sItemvalue = GetFieldValue(2870)
+                        sItemvalue = General.GetFieldValue(2870)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 16")
                             If focusField = 0 Then focusField = 2870
                         End If
                     Case 2871
-                        sItemvalue = GetFieldValue(2871)
+                        sItemvalue = General.GetFieldValue(2871)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 17")
                             If focusField = 0 Then focusField = 2871
                         End If
                     Case 2872
-                        sItemvalue = GetFieldValue(2872)
+                        sItemvalue = General.GetFieldValue(2872)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 18")
                             If focusField = 0 Then focusField = 2872
                         End If
                     Case 2873
-                        sItemvalue = GetFieldValue(2873)
+                        sItemvalue = General.GetFieldValue(2873)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 19")
                             If focusField = 0 Then focusField = 2873
                         End If
                     Case 2874
-                        sItemvalue = GetFieldValue(2874)
+                        sItemvalue = General.GetFieldValue(2874)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 20")
                             If focusField = 0 Then focusField = 2874
                         End If
                     Case 2875
-                        sItemvalue = GetFieldValue(2875)
+                        sItemvalue = General.GetFieldValue(2875)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 21")
                             If focusField = 0 Then focusField = 2875
                         End If
                     Case 2876
-                        sItemvalue = GetFieldValue(2876)
+                        sItemvalue = General.GetFieldValue(2876)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 22")
                             If focusField = 0 Then focusField = 2876
                         End If
                     Case 2877
-                        sItemvalue = GetFieldValue(2877)
+                        sItemvalue = General.GetFieldValue(2877)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 23")
                             If focusField = 0 Then focusField = 2877
                         End If
                     Case 2878
-                        sItemvalue = GetFieldValue(2878)
+                        sItemvalue = General.GetFieldValue(2878)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 24")
                             If focusField = 0 Then focusField = 2878
                         End If
                     Case 2879
-                        sItemvalue = GetFieldValue(2879)
+                        sItemvalue = General.GetFieldValue(2879)
                         If sItemvalue.Trim.Length = 0 Or sItemvalue.Trim = "988" Then
                             sMsg.Append("" & vbCrLf & "Site Specific Factor 25")
                             If focusField = 0 Then focusField = 2879

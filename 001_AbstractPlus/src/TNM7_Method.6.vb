@@ -16,8 +16,8 @@ Partial Module TNM7_Method
             ' Field 390 holds the Date of Diagnosis. Its first four characters are read as the
             ' year, so "20170315" gives 2017. A blank date exits silently. A non-numeric prefix
             ' makes CDbl throw, which ends in the catch block.
-            sDateOfDiagnosis = GetFieldValue(390).Trim
-            sYear = GetFieldValue(390).Trim
+            sDateOfDiagnosis = General.GetFieldValue(390).Trim
+            sYear = General.GetFieldValue(390).Trim
             If sYear.Length >= 4 Then
                 sYear = sYear.Substring(0, 4)
             End If
@@ -96,7 +96,7 @@ Partial Module TNM7_Method
             ' TNM fields need a non-blank Date of Diagnosis before any lookup goes ahead.
             If IsTNMField(CInt(g_strFieldName)) Then
                 If g_pnlMain.Controls.Find("390", True).Length > 0 Then
-                    sDateOfDiagnosis = GetFieldValue(CInt("390"))
+                    sDateOfDiagnosis = General.GetFieldValue(CInt("390"))
 
                     If sDateOfDiagnosis.Trim.Length = 0 Then
                         System.Windows.Forms.MessageBox.Show("Date of Diagnosis is blank", "Date of Diagnosis", System.Windows.Forms.MessageBoxButtons.OK)

@@ -1,6 +1,6 @@
 Imports System.IO
 
-Friend Module TNM7_Method
+Partial Friend Module TNM7_Method
 #Region "TNM_Staging"
     ''' <summary>
     ''' Most current version of the errorCode class from CRS calculations, for TNM7

@@ -1,4 +1,4 @@
-Imports LorraNo.Entities
+Imports AbstractPlus.Entities
 Imports Stimulsoft
 Imports Stimulsoft.Report
 Imports Stimulsoft.Report.Design

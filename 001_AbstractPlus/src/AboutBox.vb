@@ -1,0 +1,4 @@
+Public Class AboutBox
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class BackupDB
+    Inherits Form
+
+End Class

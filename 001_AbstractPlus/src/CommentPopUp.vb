@@ -1,0 +1,4 @@
+Public Class CommentPopUp
+    Inherits Form
+
+End Class

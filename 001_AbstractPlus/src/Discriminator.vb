@@ -1,0 +1,4 @@
+Public Class Discriminator
+    Inherits Form
+
+End Class

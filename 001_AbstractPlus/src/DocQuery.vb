@@ -1,0 +1,4 @@
+Public Class DocQuery
+    Inherits Form
+
+End Class

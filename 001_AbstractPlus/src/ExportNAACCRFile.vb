@@ -1,0 +1,4 @@
+Public Class ExportNAACCRFile
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ImportNAACCRFile
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class LanguageSelection
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ManageAuditDatabase
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class PicklistForm
+    Inherits Form
+
+End Class

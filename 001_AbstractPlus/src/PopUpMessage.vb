@@ -1,0 +1,4 @@
+Public Class PopUpMessage
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ReportVideo
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class ReportViewer
+    Inherits Form
+
+End Class

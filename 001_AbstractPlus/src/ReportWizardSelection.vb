@@ -1,0 +1,4 @@
+Public Class ReportWizardSelection
+    Inherits Form
+
+End Class

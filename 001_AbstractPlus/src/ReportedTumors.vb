@@ -1,0 +1,4 @@
+Public Class ReportedTumors
+    Inherits Form
+
+End Class

@@ -1,0 +1,4 @@
+Public Class RestoreAbstracts
+    Inherits Form
+
+End Class

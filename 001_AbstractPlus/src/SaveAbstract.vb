@@ -1,0 +1,4 @@
+Public Class SaveAbstract
+    Inherits Form
+
+End Class

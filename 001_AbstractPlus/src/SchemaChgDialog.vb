@@ -1,0 +1,4 @@
+Public Class SchemaChgDialog
+    Inherits Form
+
+End Class

@@ -1,0 +1,6 @@
+Namespace TNM9
+    Public Class TNM9LookupForm
+        Inherits Form
+
+    End Class
+End Namespace
