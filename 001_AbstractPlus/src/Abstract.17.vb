@@ -323,7 +323,7 @@ Partial Module Abstract
                 ' A SchemaID made only of spaces counts as blank, so no SSDI fields are
                 ' created.
                 If Not schemaAJCCObj.SchemaID Is Nothing AndAlso schemaAJCCObj.SchemaID.Trim <> "" Then
-                    Dim ssdiValues As List(Of DataItem) = schemaAJCCObj.SSDIField
+                    Dim ssdiValues As List(Of TNM9_Staging.DataItem) = schemaAJCCObj.SSDIField
 
                     'build SSDI value + order data buffer
                     objSSDIBuffer = TNM9_Method.GetSSDIBuffer(ssdiValues, g_lDisplayID)
@@ -354,7 +354,7 @@ Partial Module Abstract
         Dim dt As DataTable
         Dim dr As DataRow
         Dim li As ListItem
-        Dim connection As SqlConnection
+        Dim connection As OleDbConnection
 
         Try
             If g_bAudit Or g_bCaseFind Then

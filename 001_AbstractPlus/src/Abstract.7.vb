@@ -111,7 +111,7 @@ Partial Module Abstract
         Dim patientNameMiddle As String = String.Empty
         Dim fieldDefault As String = String.Empty
         Dim retVal As Boolean
-        Dim ajccVersionInfo As TNM9.AjccVersion
+        Dim ajccVersionInfo As TNM9_Staging.AjccVersion
 
         Try
             g_bLoadingAbstract = True
@@ -272,7 +272,7 @@ Partial Module Abstract
     ''' For items 2157, 2159 and 2118 the version is filled in only when the value is blank. Any
     ''' other item is returned unchanged.
     ''' </summary>
-    Private Function GetVersionInfo(ajccVersionInfo As TNM9.AjccVersion, naaccrItemNumber As String, currentValue As String) As String
+    Private Function GetVersionInfo(ajccVersionInfo As TNM9_Staging.AjccVersion, naaccrItemNumber As String, currentValue As String) As String
         Try
             Select Case naaccrItemNumber
                 Case "2156"
@@ -312,7 +312,7 @@ Partial Module Abstract
     ''' Fills the SSDI panel from objbuffer. An item with no row gets an empty value, and an item
     ''' with no control of that name is skipped.
     ''' </summary>
-    Public Sub LoadSSDIValues(pnlSSDI As Panel, ssdis As List(Of DataItem))
+    Public Sub LoadSSDIValues(pnlSSDI As Panel, ssdis As List(Of TNM9_Staging.DataItem))
         Dim dt As DataTable
         Dim strItem As String
         Try

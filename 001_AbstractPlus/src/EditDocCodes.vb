@@ -28,7 +28,7 @@ Public Class EditDocCodes
         DeletedNPICode = New DataTable
         DeletedNPICode.Columns.Add("NPICode")
 
-        Dim objData As DBManager
+        Dim objData As DAL.DataManager
         ' These stay disabled while the form is open and are re-enabled in FormClosing.
         DisableMDIMenu()
         DisableMDIToolbar()
@@ -53,7 +53,7 @@ Public Class EditDocCodes
 
     Private Sub btnSave_Click(sender As Object, e As EventArgs) Handles btnSave.Click
         Try
-            Dim objData As DBManager
+            Dim objData As DAL.DataManager
             Dim row As DataGridViewRow
             Dim doc As New Doctors
             Dim sDupID As String = String.Empty

@@ -226,7 +226,7 @@ Partial Module General
         Dim lRegistryId As Long
 
         Try
-            Dim dbConn As DAL.DatabaseConnection
+            Dim dbConn As OleDbConnection
             If g_bAudit = True Or g_bCaseFind = True Then
                 dbConn = GlobalVariables.dbConnection.Audit
             Else

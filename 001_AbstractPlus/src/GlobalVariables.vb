@@ -49,19 +49,13 @@ Public Module GlobalVariables
 #End Region
 
 #Region "Services"
-    Public dbConnection As New DBConnection
     Public objApp As New ApplicationSetting
     Public objAppConfig As AppConfiguration
-    Public objCustomInfo As New CustomInfo
+    Public objCustomInfo As New Entities.CustomInfo
     Public objHelpFile As New HelpFile
-    Public objFileFolder As New AbstractPlus.Utility.FileFolder
     Public objDBManager As DataManager
-    Public objDatamanager As New DataManager
     Public objProxy As DBProxy
     Public objDisplayHandler As DisplayHandler
-    Public objLookupHandler As New LookupsHandler
-    Public objNAACCRDict As New NAACCRDictionary
-    Public objCStage As New CStage
     Public objEditHelper As EditHelper.EditHelper
     Public objEdset As Editset
     Public objEditsetPref As EditsetPreference
@@ -71,6 +65,71 @@ Public Module GlobalVariables
     Public DefaultDispalySet As String
     Public g_strCCRName As String = String.Empty
     Public g_strVendor As String = String.Empty
+#End Region
+
+#Region "Services made on first use"
+    ' These read MyConfig or the databases when they are made, so they are made when first used
+    ' (after Main.MainEvents has read MyConfig.cfg), not when the module is.
+    Private m_dbConnection As DBConnection
+    Public Property dbConnection As DBConnection
+        Get
+            If m_dbConnection Is Nothing Then m_dbConnection = New DBConnection
+            Return m_dbConnection
+        End Get
+        Set(value As DBConnection)
+            m_dbConnection = value
+        End Set
+    End Property
+    Private m_objDatamanager As DataManager
+    Public Property objDatamanager As DataManager
+        Get
+            If m_objDatamanager Is Nothing Then m_objDatamanager = New DataManager
+            Return m_objDatamanager
+        End Get
+        Set(value As DataManager)
+            m_objDatamanager = value
+        End Set
+    End Property
+    Private m_objLookupHandler As LookupsHandler
+    Public Property objLookupHandler As LookupsHandler
+        Get
+            If m_objLookupHandler Is Nothing Then m_objLookupHandler = New LookupsHandler
+            Return m_objLookupHandler
+        End Get
+        Set(value As LookupsHandler)
+            m_objLookupHandler = value
+        End Set
+    End Property
+    Private m_objNAACCRDict As BLL.NAACCRDictionary
+    Public Property objNAACCRDict As BLL.NAACCRDictionary
+        Get
+            If m_objNAACCRDict Is Nothing Then m_objNAACCRDict = New BLL.NAACCRDictionary
+            Return m_objNAACCRDict
+        End Get
+        Set(value As BLL.NAACCRDictionary)
+            m_objNAACCRDict = value
+        End Set
+    End Property
+    Private m_objCStage As CStage
+    Public Property objCStage As CStage
+        Get
+            If m_objCStage Is Nothing Then m_objCStage = New CStage
+            Return m_objCStage
+        End Get
+        Set(value As CStage)
+            m_objCStage = value
+        End Set
+    End Property
+    Private m_objFileFolder As AbstractPlus.Utility.FileFolder
+    Public Property objFileFolder As AbstractPlus.Utility.FileFolder
+        Get
+            If m_objFileFolder Is Nothing Then m_objFileFolder = New AbstractPlus.Utility.FileFolder
+            Return m_objFileFolder
+        End Get
+        Set(value As AbstractPlus.Utility.FileFolder)
+            m_objFileFolder = value
+        End Set
+    End Property
 #End Region
 
 #Region "Layout, dictionary and buffers"

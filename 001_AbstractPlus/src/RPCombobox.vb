@@ -33,6 +33,33 @@ Namespace RPCombobox
             Return MyBase.FindString(value)
         End Function
 
+        ''' <summary>The characters typed since the field was entered, matched against the items' text.</summary>
+        Private m_SearchText As String = String.Empty
+
+        ''' <summary>Starts the typed search again (when the field is entered).</summary>
+        Public Sub ResetSearchText()
+            m_SearchText = String.Empty
+        End Sub
+
+        ''' <summary>
+        ''' Typing selects the first item whose text starts with all the characters typed so far;
+        ''' Backspace takes the last one back.
+        ''' </summary>
+        Protected Overrides Sub OnKeyPress(e As KeyPressEventArgs)
+            If e.KeyChar = ControlChars.Back Then
+                If m_SearchText.Length > 0 Then m_SearchText = m_SearchText.Substring(0, m_SearchText.Length - 1)
+            ElseIf Not Char.IsControl(e.KeyChar) Then
+                m_SearchText &= e.KeyChar
+            Else
+                MyBase.OnKeyPress(e)
+                Exit Sub
+            End If
+            Dim i As Integer = If(m_SearchText.Length = 0, -1, MyBase.FindString(m_SearchText))
+            If i >= 0 Then SelectedIndex = i
+            e.Handled = True
+            MyBase.OnKeyPress(e)
+        End Sub
+
         Private Shared Function ItemValue(ByVal item As Object) As String
             If TypeOf item Is ListItem Then Return CType(item, ListItem).Value
             Return If(item Is Nothing, String.Empty, item.ToString())

@@ -142,7 +142,7 @@ Public Class SecurityQuestions
 
         With g_UserInfo
             .PasswordExpires = Now.AddDays(objApp.PswdExpires).Date
-            .Password = Utility.Encryption.GenerateHashDigest(.Salt, txtConfirmPassword.Text)
+            .Password = Encryption.GenerateHashDigest(.Salt, txtConfirmPassword.Text)
 
             'password history
             If objDBManager.GetUsersPasswordHistory(g_UserInfo) Then
