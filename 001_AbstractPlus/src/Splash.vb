@@ -265,6 +265,7 @@ Public NotInheritable Class Splash
             strMessage = "Initilizing Connection Strings, Objects"
 
             objDBManager = New DAL.DataManager
+            objDBManager.conAbsPlus = dbConnection.AbsPlus
 
             objDBManager.conMaster = dbConnection.Master
             objDBManager.conCustom = dbConnection.Custom
