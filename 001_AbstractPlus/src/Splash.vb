@@ -288,7 +288,7 @@ Public NotInheritable Class Splash
             NAACCRDictionary.ControlTableName = dtNAACCRParameters.Rows(0)("controltablename")
             NAACCRDictionary.LayoutName = dtNAACCRParameters.Rows(0)("NAACCRDATAEXCHG")
 
-            NAACCRDictionary.MetaFileName = Path.Combine(Environment.CurrentDirectory, "Edits", dtNAACCRParameters.Rows(0)("NAACCRMETAFILE"))
+            NAACCRDictionary.MetaFileName = Path.Combine(Environment.CurrentDirectory, "EDITS", dtNAACCRParameters.Rows(0)("NAACCRMETAFILE"))
             NAACCRDictionary.NAACCRVersionPrevious = dtNAACCRParameters.Rows(0)("iNAACCRVersion")
 
             NAACCRDictionary.BaseDictCurrentFilename = Path.Combine(BaseDictPath, dtNAACCRParameters.Rows(0)("BaseDictionary").ToString)
