@@ -78,9 +78,9 @@ Module GlobalVariables
     Friend PrevControlTableName As String = "NCCRV180"
 
 
-    Public LanguageEnglishType As String = My.Resources.ResourceManager.GetString("LanguageEnglishType")  'This will force to put English as one of the language regarding the Lookup files.
+    Public LanguageEnglishType As String = My.Resources.AUResources.ResourceManager.GetString("LanguageEnglishType")  'This will force to put English as one of the language regarding the Lookup files.
 
-    Public YearFormat As String = My.Resources.ResourceManager.GetString("YearFormat")
+    Public YearFormat As String = My.Resources.AUResources.ResourceManager.GetString("YearFormat")
 
     Friend objDictionary_Prev As New DataTable
     Friend objDictionary_Current As New DataTable
