@@ -248,6 +248,20 @@ Public Class AutoConversion
                     ' whose NAACCRRecVer is not '210'.
                     target180abstract(50).DataValue = "210"
 
+                    ' Each item the converter could not carry over whole ("item: reason") is a row of
+                    ' the review log, and the completion message then points to the log.
+                    For Each review As String In northcon.ManualReview
+                        Dim parts As String() = review.Split(New String() {": "}, 2, StringSplitOptions.None)
+                        writeReview.WriteLine(String.Join("," & vbTab, New String() {CStr(nAbsRefID),
+                            ReviewValue(target180abstract, 20), ReviewValue(target180abstract, 380),
+                            ReviewValue(target180abstract, 3769), ReviewValue(target180abstract, 540),
+                            ReviewValue(target180abstract, 550), ReviewValue(target180abstract, 560),
+                            ReviewValue(target180abstract, 390), ReviewValue(target180abstract, 3800),
+                            parts(0), parts(parts.Length - 1), ""}))
+                        showReviewMessage = True
+                    Next
+                    northcon.ClearManualReview()
+
                     Dim strTempString As Integer
                     GlobalVariables.dal.UpdateV210Abstract(AbsId, target180abstract, controlTable, strTempString, True)
 
@@ -272,6 +286,10 @@ Public Class AutoConversion
             daAbs.Dispose()
         End Try
     End Sub
+
+    Private Shared Function ReviewValue(items As Dictionary(Of Integer, XMLExchangePlus.NAACCRItem), itemNumber As Integer) As String
+        Return If(items.ContainsKey(itemNumber), items(itemNumber).DataValue, "")
+    End Function
 
     Private Sub bWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs)
         Dim msgBox As String
