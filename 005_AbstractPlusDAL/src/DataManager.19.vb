@@ -143,7 +143,7 @@ Partial Public Class DataManager
         End Try
     End Function
 
-    Public Sub CopyCaseSourceTableToAudit(ByVal cnFrom As OleDbConnection, ByVal cnTo As OleDbConnection)
+    Public Function CopyCaseSourceTableToAudit(ByVal cnFrom As OleDbConnection, ByVal cnTo As OleDbConnection) As Boolean
         Dim cmd As New OleDbCommand("DELETE FROM CaseSource", cnTo)
         Dim whereClause As String = String.Empty
 
@@ -155,12 +155,13 @@ Partial Public Class DataManager
             cmd.CommandText = String.Format("INSERT INTO [CaseSource] SELECT * FROM [CaseSource] IN '{0}' {1}",
                                             cnFrom.DataSource, whereClause)
             cmd.ExecuteNonQuery()
+            Return True
         Catch ex As Exception
             Throw
         Finally
             cmd.Dispose()
         End Try
-    End Sub
+    End Function
 
     ''' <summary>
     ''' The table is built on _conAbsPlus, not on a passed connection. Failures are shown in a

@@ -356,12 +356,10 @@ Partial Public Class DataManager
         Dim PasswordCnstrng As String = cn.ConnectionString
         Dim cnBuilder As System.Text.StringBuilder = New System.Text.StringBuilder
         Try
+            Config.Initialize(ConfigFileLocation)
             cnBuilder.Append(Config.GetOption("Provider") & ";")
-            If cnString.IndexOf("Master.mdb") < 0 Then
-                cnBuilder.Append("Data Source=" & Config.GetOption("DataSourcePath") & "\Master.mdb;")
-            ElseIf cnString.IndexOf("Absplus.mdb") < 0 Then
-                cnBuilder.Append("Data Source=" & Config.GetOption("DataSourcePath") & "\Absplus.mdb;")
-            End If
+            ' The compacted copy is written to the temporary file that replaces the original below.
+            cnBuilder.Append("Data Source=" & sTempFileName & ";")
             cnBuilder.Append("Jet OLEDB:Database Password=YOUR_DB_PASSWORD;")
             sCnTarget = cnBuilder.ToString
             ' Jet compaction needs the source file with no open connections, so the connection is
@@ -374,7 +372,7 @@ Partial Public Class DataManager
             If cn.ConnectionString.IndexOf(";Password=") > 0 Then
                 JetEng.CompactDatabase(PasswordCnstrng, sCnTarget)
             Else
-                JetEng.CompactDatabase(String.Format("{0}Password={1};, sCN, strPassword"), sCnTarget)
+                JetEng.CompactDatabase(String.Format("{0}Password={1};", PasswordCnstrng, strPassword), sCnTarget)
             End If
 
             '========================================
