@@ -36,7 +36,7 @@ def layout_rows(items, version):
         rows.append((10020 + i, 'PROJECT%d' % i, 'PROJECT %d' % i, None, 614 + i, 614 + i, 1, 'L', None, None, None, 1, 1,
                      None, None, False, None, 1, True, 1000 + i, None, True))
     # key rows the layout manager always keeps
-    rows.append((10000, 'absrefid', 'Abstract Reference ID', None, 605, 614, 10, 'Y', 'X', None, None, 1, 1, None, None, True, None, 1, False, 0, None, True))
+    rows.append((10000, 'absrefid', 'Abstract Reference ID', None, 605, 614, 10, 'Y', 'X', None, None, 31, 31, None, None, True, None, 1, False, 0, None, True))
     rows.append((10001, 'medrefid', 'Medical Reference ID', None, 0, 0, 0, 'L', 'X', None, None, 1, 1, None, None, True, None, 0, False, 0, None, True))
     return rows
 
@@ -163,10 +163,10 @@ def abstract_cols(tab, extra):
         if t == tab: cols.append((name, T(length) if length <= 255 else M))
     return cols + extra
 EXTRA = {
- 1: [('NameX', T(100))] + [('PROJECT%d' % i, T(1)) for i in range(1, 21)] + [ ('Completed', T(1)),
+ 1: [('NameX', T(100))] + [('PROJECT%d' % i, T(1)) for i in range(1, 21)] + [ ('Completed', T(1)), ('DateCaseInitiated', T(8)),
      ('DateCreated', D), ('DateOffLoaded', D), ('AuditAbsRefID', L), ('AuditErrorCount', L), ('CaseFound', L), ('CaseSource', T(50)),
      ('AuditorComment', M), ('ReconcileComment', M), ('CountAsNotReported', Y), ('grpSite1', T(5)), ('grpSite2', T(5)), ('grpSite3', T(5))],
- 2: [] +
+ 2: [('VendorName', T(10))] +
     [('CSSSF%dFlag' % i, Y) for i in range(1, 26)],
  3: [('DateFacUpdated', D)],
  4: [],
