@@ -154,7 +154,7 @@ Partial Public Class DataManager
                             ' "Y" pads with leading zeros, e.g. length 3 and "7" give "007". Blank
                             ' values stay blank, and too-long values throw as with "R".
                             If FieldValue.Trim.Length > 0 Then
-                                FieldValue = StrDup(filteredRow(0)("FieldLength") - FieldValue.Trim.Length, "0") & FieldValue.Trim
+                                FieldValue = StrDup(CInt(filteredRow(0)("FieldLength") - FieldValue.Trim.Length), "0") & FieldValue.Trim
                             End If
 
                         End If

@@ -174,7 +174,7 @@ Partial Public Class DataManager
                         If newItemRows(0)("FieldJustify").ToString = "Y" AndAlso sNaaccrItemDataValue.Trim.Length > 0 Then
                             ' Zero-fill applies only to non-blank values. For example, length 5
                             ' turns "42" into "00042". The same length limit applies as above.
-                            sNaaccrItemDataValue = StrDup(newItemRows(0)("FieldLength") - sNaaccrItemDataValue.Trim.Length, "0") & sNaaccrItemDataValue.Trim
+                            sNaaccrItemDataValue = StrDup(CInt(newItemRows(0)("FieldLength") - sNaaccrItemDataValue.Trim.Length), "0") & sNaaccrItemDataValue.Trim
                         End If
                     End If
 

@@ -91,7 +91,7 @@ Partial Public Class DataManager
                     If objBuffer.Rows(iCtr).Item("FieldJustify") = "R" Then sNewVal = String.Format("{0}{1}", Space(objBuffer.Rows(iCtr).Item("FieldLength") - sNewVal.Trim.Length), sNewVal.Trim)
                     ' Zero fill applies only to non-blank values, so "42" with length 5
                     ' becomes "00042" while blank stays blank.
-                    If objBuffer.Rows(iCtr).Item("FieldJustify") = "Y" AndAlso sNewVal.Trim.Length > 0 Then sNewVal = String.Format("{0}{1}", StrDup(objBuffer.Rows(iCtr).Item("FieldLength") - sNewVal.Trim.Length, "0"), sNewVal.Trim)
+                    If objBuffer.Rows(iCtr).Item("FieldJustify") = "Y" AndAlso sNewVal.Trim.Length > 0 Then sNewVal = String.Format("{0}{1}", StrDup(CInt(objBuffer.Rows(iCtr).Item("FieldLength") - sNewVal.Trim.Length), "0"), sNewVal.Trim)
                 End If
 
                 Select Case sFldName.ToUpper

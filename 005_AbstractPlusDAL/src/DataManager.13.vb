@@ -134,7 +134,7 @@ Partial Public Class DataManager
                             ' Zero fill works like right justification but pads with "0". For
                             ' example, "7" with length 3 becomes "007". Blank values stay
                             ' blank instead of becoming all zeros.
-                            strOldValue = StrDup(objBuffer.Rows(i)("FieldLength") - strOldValue.Trim.Length, "0") & strOldValue.Trim
+                            strOldValue = StrDup(CInt(objBuffer.Rows(i)("FieldLength") - strOldValue.Trim.Length), "0") & strOldValue.Trim
                         End If
                     End If
 

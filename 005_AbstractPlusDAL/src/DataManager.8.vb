@@ -122,7 +122,7 @@ Partial Public Class DataManager
                             ' For example, length 4 and "7" give "0007". A blank value stays
                             ' empty. A value longer than FieldLength throws here in the same way
                             ' as above.
-                            sNewValue = StrDup(objNAACCRLayout.Rows(iCounter)("FieldLength") - sNewValue.Trim.Length, "0") & sNewValue.Trim
+                            sNewValue = StrDup(CInt(objNAACCRLayout.Rows(iCounter)("FieldLength") - sNewValue.Trim.Length), "0") & sNewValue.Trim
                         End If
                     End If
 

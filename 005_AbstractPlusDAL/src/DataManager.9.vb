@@ -131,13 +131,13 @@ Partial Public Class DataManager
                                                 iTrace = 10
 
                                                 If vFieldValue.Trim.Length > 0 Then
-                                                    vFieldValue = StrDup(objNAACCRLayout.Rows(i).Item("FieldLength") - vFieldValue.Trim.Length, "0") & vFieldValue.Trim
+                                                    vFieldValue = StrDup(CInt(objNAACCRLayout.Rows(i).Item("FieldLength") - vFieldValue.Trim.Length), "0") & vFieldValue.Trim
                                                 End If
                                             End If
 
                                             If objNAACCRLayout.Rows(i).Item("FieldJustify") = "B" Then
                                                 If vFieldValue.Trim.Length > 0 Then
-                                                    vFieldValue = StrDup(objNAACCRLayout.Rows(i).Item("FieldLength") - vFieldValue.Trim.Length, " ") & vFieldValue.Trim
+                                                    vFieldValue = StrDup(CInt(objNAACCRLayout.Rows(i).Item("FieldLength") - vFieldValue.Trim.Length), " ") & vFieldValue.Trim
                                                 End If
 
                                             End If

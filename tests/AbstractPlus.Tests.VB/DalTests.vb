@@ -1,0 +1,132 @@
+Imports System.Data.OleDb
+Imports System.Security.Cryptography
+Imports AbstractPlus.BLL
+Imports AbstractPlus.DAL
+Imports AbstractPlus.Entities
+
+''' <summary>
+''' The data layer (005) and its proxy (015) over databases made from the shipped scripts.
+''' </summary>
+Public Class DalTests
+    Implements IDisposable
+
+    Private ReadOnly folder As String = TestDatabases.Create()
+    Private ReadOnly connections As New List(Of OleDbConnection)
+
+    Private Function Connect(name As String) As OleDbConnection
+        Dim cn As New OleDbConnection(TestDatabases.ConnectionString(folder, name))
+        connections.Add(cn)
+        Return cn
+    End Function
+
+    ''' <summary>A data manager as the program sets it up: new, closed connections.</summary>
+    Private Function NewDataManager() As DataManager
+        Return New DataManager() With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
+                                       .conMaster = Connect("Master"), .conLocal = Connect("Local")}
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        For Each cn As OleDbConnection In connections
+            cn.Dispose()
+        Next
+        Try
+            Directory.Delete(folder, True)
+        Catch
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub SavedAbstractLoadsBack()
+        Dim dm As DataManager = NewDataManager()
+        Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+        Dim values As New Dictionary(Of String, String) From {{"PSITE", "C509"}, {"SEX", "2"}, {"DATELASTCONTACT", "20240115"}}
+        For Each row As DataRow In layout.Rows
+            Dim name As String = row("FieldName").ToString.ToUpper
+            row("FieldValue") = If(values.ContainsKey(name), values(name), String.Empty)
+        Next
+
+        Dim id As Long = dm.SaveNewAbstract(0, layout, "ABC", 0, "210")
+        Assert.True(id > 0)
+        For Each row As DataRow In layout.Rows
+            row("FieldValue") = String.Empty
+        Next
+        Assert.True(dm.LoadAbstract(id, layout))
+
+        For Each pair In values
+            Assert.Equal(pair.Value, layout.Select("FieldName = '" & pair.Key & "'")(0)("FieldValue").ToString.Trim)
+        Next
+        Assert.Equal(0, dm.GetAbstractStatus(id))
+        Assert.Equal(id + 1, dm.SaveNewAbstract(0, layout, "ABC", 1, "210"))
+    End Sub
+
+    <Fact>
+    Public Sub LoginMatchesOnlyTheRightPassword()
+        Dim dm As DataManager = NewDataManager()
+        Dim user As New UserInformation With {.Name = "Ann Abstractor", .UserID = "ANNABS", .Initials = "ANN", .Salt = "c2FsdA=="}
+        user.Password = Digest(user.Salt, "Right#Pass1")
+        Assert.True(dm.AddUser(user))
+
+        Dim stored As UserInformation = dm.LogInUser("ANNABS")
+        Assert.Equal(stored.Password, Digest(stored.Salt, "Right#Pass1"))
+        Assert.NotEqual(stored.Password, Digest(stored.Salt, "Wrong#Pass1"))
+        Assert.Null(dm.LogInUser("NOBODY"))
+        Assert.True(dm.IsAnyUserExists())
+    End Sub
+
+    ''' <summary>The program's password digest: SHA-1 of password and salt, base64.</summary>
+    Private Shared Function Digest(salt As String, password As String) As String
+        Using sha As New SHA1CryptoServiceProvider
+            Return Convert.ToBase64String(sha.ComputeHash(New Text.UnicodeEncoding().GetBytes(password & salt)))
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub LookupLabelsACodeWithoutAConnection()
+        Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
+                                                .conMaster = Connect("Master"), .conLocal = Connect("Local")}
+        Assert.Equal(" (Female)", lookups.GetSex("2"))
+        Assert.Equal("", lookups.GetSex(""))
+        Assert.True(lookups.ValidateHistology3Record("8140"))
+        Assert.False(lookups.ValidateHistology3Record("0000"))
+    End Sub
+
+    <Fact>
+    Public Sub AuditTableIsCreatedWithItsKey()
+        Dim dm As DataManager = NewDataManager()
+        Dim tbl As New DataTable("AuditNotes")
+        Dim colID As DataColumn = tbl.Columns.Add("NoteID", GetType(Integer))
+        colID.AutoIncrement = True
+        tbl.Columns.Add("Note", GetType(String)).MaxLength = 50
+        tbl.PrimaryKey = {colID}
+
+        dm.CreateAuditTable(tbl, "AuditNotes")
+
+        Using cmd As New OleDbCommand("INSERT INTO AuditNotes (Note) VALUES ('first')", dm.conAbsPlus)
+            cmd.ExecuteNonQuery()
+            cmd.CommandText = "SELECT NoteID, Note FROM AuditNotes"
+            Using rdr As OleDbDataReader = cmd.ExecuteReader()
+                Assert.True(rdr.Read())
+                Assert.Equal(1, CInt(rdr("NoteID")))
+                Assert.Equal("first", rdr("Note").ToString)
+            End Using
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ApplicationOptionsComeFromTheSeedRows()
+        Dim dm As DataManager = NewDataManager()
+        Dim proxy As New DBProxy(dm.conAbsPlus, dm.conCustom, dm.conMaster) With {.pDBManager = dm}
+        Dim app As New ApplicationSetting
+
+        proxy.GetApplicationOptions(app, dm.conAbsPlus, dm.conCustom, dm.conMaster)
+
+        Assert.Equal("NCCRV210", app.DictionaryTable)
+        Assert.Equal("210", app.RecordVersion)
+        Assert.Equal("NCCRV180", app.PrevDictionaryTable)
+        Assert.Equal("180", app.PrevNAACCRVersion)
+        Assert.Equal("21D", app.EDITSVersion)
+        Assert.True(app.AutoFillAbstractor)
+        Assert.Equal("Flat", app.DefaultExportFormat)
+    End Sub
+
+End Class
