@@ -195,9 +195,11 @@ Partial Public Class DataManager
                 Execute(_conLocal, String.Format("DELETE FROM DoctorQuery WHERE {0} = ?", sKeyColumn), sKey)
             End If
             With objDoc
+                ' The suppress-letter flag comes as the file's or the grid's text (Y, 1, True).
+                Dim bSuppress As Boolean = {"Y", "1", "-1", "TRUE"}.Contains(If(.SurpressLet, String.Empty).Trim.ToUpper)
                 Execute(_conLocal, "INSERT INTO DoctorQuery (DOCID, LASTNAME, FIRSTNAME, ADDRESS1, ADDRESS2, ADDRESSNAME, CITY, STATE, ZIPCODE, PHONE, SPECIALTY, PRACTICE, PATHLOC, SUPRESSLET, NPICode) VALUES (?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?, ?)",
                         .DocID, Unquote(.LastName), Unquote(.FirstName), Unquote(.Addr1), Unquote(.Addr2), Unquote(.AddrName), Unquote(.City), .State, .ZipCode, .Phone,
-                        Unquote(.Specialty), Unquote(.Practice), Unquote(.PathLoc), .SurpressLet, .NPICode)
+                        Unquote(.Specialty), Unquote(.Practice), Unquote(.PathLoc), bSuppress, .NPICode)
             End With
             Return True
         Catch ex As Exception

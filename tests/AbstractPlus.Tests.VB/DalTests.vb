@@ -129,4 +129,65 @@ Public Class DalTests
         Assert.Equal("Flat", app.DefaultExportFormat)
     End Sub
 
+    <Fact>
+    Public Sub DisplayFieldsSavedInSectionsLoadBackInOrder()
+        Dim dm As DataManager = NewDataManager()
+        Dim display As New DisplayHandler("Standard", dm.conAbsPlus, dm.conCustom, dm.conMaster)
+
+        display.AddDisplayFields(1, "%s=Patient|%n=220%p=False%i=False%v=%l= Sex|%s=Tumor|%n=400%p=True%i=True%v=C509%l= Site|")
+
+        Dim fields As DataTable = display.LoadDisplayFields("Standard", 1, "NCCRV210")
+        ' The display's two fields replace the seed ones; the key fields follow them.
+        Assert.Equal(2, fields.Select("SectionName IN ('Patient', 'Tumor')").Length)
+        Assert.Empty(fields.Select("NAACCR_Item_No = '390'"))
+        Assert.Equal("220", fields.Rows(0)("NAACCR_Item_No").ToString)
+        Assert.Equal("Patient", fields.Rows(0)("SectionName").ToString)
+        Assert.Equal("Tumor", fields.Rows(1)("SectionName").ToString)
+        Assert.Equal("C509", fields.Rows(1)("DefaultVal").ToString)
+        Assert.True(CBool(fields.Rows(1)("Invisible")))
+        Assert.True(CBool(fields.Rows(1)("AuditField")))
+    End Sub
+
+    <Fact>
+    Public Sub CodeTablesRefuseADuplicateOnImportAndReplaceOnEdit()
+        Dim dm As DataManager = NewDataManager()
+        Assert.True(dm.SaveDQSRecord(New Doctors With {.DocID = "D100", .LastName = "O''Hara", .FirstName = "Kim"}, False))
+        Assert.False(dm.SaveDQSRecord(New Doctors With {.DocID = "D100", .LastName = "Other"}, False))
+        Assert.True(dm.SaveDQSRecord(New Doctors With {.DocID = "D100", .LastName = "O''Hara", .FirstName = "Lee"}, True))
+        Dim doctors As DataTable = dm.ReadDoctorsRecords()
+        Assert.Equal(1, doctors.Rows.Count)
+        Assert.Equal("O'Hara", doctors.Rows(0)("LASTNAME").ToString)
+        Assert.Equal("Lee", doctors.Rows(0)("FIRSTNAME").ToString)
+
+        dm.DeleteHospitalRecords()
+        Assert.True(dm.SaveFacilityRecord(New Hospitals With {.Code = "0006100001", .HospitalName = "General"}))
+        Assert.False(dm.SaveFacilityRecord(New Hospitals With {.Code = "0006100001", .HospitalName = "Again"}))
+        Assert.Equal(1, dm.ReadHospitalRecords().Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub AnsweredChallengeQuestionStaysUnlessItsAnswersGo()
+        Dim dm As DataManager = NewDataManager()
+        dm.AddChallengeQuestion("What was your first car?")
+        Dim id As Integer = CInt(dm.GetChallengeQuestions().Select("Question = 'What was your first car?'")(0)("ID"))
+        dm.SaveChallengeAnswers("ANNABS", id, "hash")
+
+        Assert.False(dm.RemoveChallengeQuestion(id, False))
+        Assert.Equal(1, dm.GetUsersChallengeQuestions("ANNABS").Rows.Count)
+        Assert.True(dm.RemoveChallengeQuestion(id, True))
+        Assert.Equal(0, dm.GetUsersChallengeQuestions("ANNABS").Rows.Count)
+        Assert.Empty(dm.GetChallengeQuestions().Select("ID = " & id))
+    End Sub
+
+    <Fact>
+    Public Sub ImportLogSelectsTheWholeLastDay()
+        Dim dm As DataManager = NewDataManager()
+        dm.AddImportLog(10, 9, "ANN", "cases.txt")
+        Dim today As Date = Date.Today
+
+        Assert.Equal(1, dm.GetImportLog(today.ToString("M/d/yyyy"), today.ToString("M/d/yyyy")).Rows.Count)
+        Assert.Equal(0, dm.GetImportLog(today.AddDays(-9).ToString("M/d/yyyy"), today.AddDays(-1).ToString("M/d/yyyy")).Rows.Count)
+        Assert.Equal("9", dm.GetImportLog().Rows(0)("RecordsImported").ToString)
+    End Sub
+
 End Class
