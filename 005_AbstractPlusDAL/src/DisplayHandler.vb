@@ -106,8 +106,9 @@ Partial Public Class DisplayHandler
 
            Dim comDisplay As New OleDbCommand("SELECT controltablename FROM naaccrparameters WHERE [current] = 1", _conCustom)
            ' comDisplay's reader stays open while messages are fetched, so messages go through
-           ' this second command, whose text is replaced for each field.
-           Dim comMessages As New OleDbCommand("SELECT controltablename FROM naaccrparameters WHERE [current] = 1", _conCustom)
+           ' this second command, on the master database that holds FieldMessages; its text is
+           ' replaced for each field.
+           Dim comMessages As New OleDbCommand("SELECT controltablename FROM naaccrparameters WHERE [current] = 1", _conMaster)
            Try
 
                ' The control table name is read from the single current naaccrparameters row and
