@@ -647,6 +647,8 @@ namespace AbstractPlus.Autoupdate
         {
             try
             {
+                // Called from the worker too: like SetText, it re-enters itself on the UI thread.
+                if (this.InvokeRequired) { this.Invoke(new SetTextCallback(ShowMessageGenericUpdate), new object[] { messageString }); return; }
                 // Also prepends, and adds one trailing newline to the old text on every call.
                 // Refresh repaints straight away instead of waiting for the message loop.
                 txtGenericUpdateInfo.Text = DateTime.Now + "  " + messageString + Environment.NewLine + Environment.NewLine + txtGenericUpdateInfo.Text+ Environment.NewLine;
@@ -663,6 +665,7 @@ namespace AbstractPlus.Autoupdate
         {
             try
             {
+                if (this.InvokeRequired) { this.Invoke(new SetTextCallback(ShowMessageCustomUpdate), new object[] { messageString }); return; }
                 txtCustomUpdateInfo.Text = DateTime.Now + "  " + messageString + Environment.NewLine + Environment.NewLine + txtCustomUpdateInfo.Text + Environment.NewLine;
                 this.Refresh();
             }
@@ -838,6 +841,8 @@ namespace AbstractPlus.Autoupdate
         /// </summary>
         private void ShowHideScreenObject(int action)
         {
+            // Called from the worker: the layout is set on the UI thread, as SetText does.
+            if (this.InvokeRequired) { this.Invoke(new Action<int>(ShowHideScreenObject), action); return; }
             if (action == 1)
             {
                 this.Width = 777;

@@ -173,7 +173,9 @@ namespace AbstractPlus.Autoupdate
         {
             try
             {
-                var writeAllow = new FileIOPermission(FileIOPermissionAccess.Write, folderPath);
+                // The permission takes an absolute path; MyConfig.cfg may name the database folder
+                // relative to the working directory.
+                var writeAllow = new FileIOPermission(FileIOPermissionAccess.Write, Path.GetFullPath(folderPath));
                 var permSetAllow = new PermissionSet(PermissionState.None);
                 permSetAllow.AddPermission(writeAllow);
                 if (permSetAllow.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet) == true)

@@ -41,7 +41,10 @@ namespace AbstractPlus.Autoupdate
                 releaseModeFromDB = sqlCMD.ExecuteScalar().ToString();
 
 
-                dtRecords.Rows[0]["ReleaseMode"] = releaseModeFromDB.Trim();
+                // No package of this kind applied yet (no custom package at a new install): the
+                // callers read an empty table as version 0.
+                if (dtRecords.Rows.Count > 0)
+                    dtRecords.Rows[0]["ReleaseMode"] = releaseModeFromDB.Trim();
 
 
                 return dtRecords;

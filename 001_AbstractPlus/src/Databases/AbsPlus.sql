@@ -47,7 +47,7 @@ CREATE TABLE [AutoupdateLog] (
 CREATE TRIGGER [AutoupdateLog_yesno_insert] AFTER INSERT ON [AutoupdateLog] BEGIN UPDATE [AutoupdateLog] SET [IsCustomPackage] = CASE WHEN [IsCustomPackage] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 CREATE TRIGGER [AutoupdateLog_yesno_update] AFTER UPDATE ON [AutoupdateLog] BEGIN UPDATE [AutoupdateLog] SET [IsCustomPackage] = CASE WHEN [IsCustomPackage] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
-INSERT INTO [AutoupdateLog] ([UpdatedOn], [PackageVersion], [IsCustomPackage], [PrereqPackageVersion], [PackageDescription], [RequiredNAACCRVersion], [PackageDownloadPath], [ReleaseMode]) VALUES ('2021-01-01 00:00:00', '21.0.0', 0, '', 'Initial installation', '210', '', 'Production');
+INSERT INTO [AutoupdateLog] ([UpdatedOn], [PackageVersion], [IsCustomPackage], [PrereqPackageVersion], [PackageDescription], [RequiredNAACCRVersion], [PackageDownloadPath], [ReleaseMode]) VALUES ('2021-01-01 00:00:00', '1', 0, '0', 'Initial installation', '210', '', 'Production');
 
 CREATE TABLE [Users] (
   [Name] TEXT(50) COLLATE NOCASE,
