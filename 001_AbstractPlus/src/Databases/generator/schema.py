@@ -33,11 +33,11 @@ def layout_rows(items, version):
     # the program's own project flags (user-defined items 10021-10040, PROJECT1..PROJECT20 in Abstracts),
     # kept in the record after its abstract key
     for i in range(1, 21):
-        rows.append((10020 + i, 'PROJECT%d' % i, 'PROJECT %d' % i, None, 614 + i, 614 + i, 1, 'L', None, None, None, 1, 1,
+        rows.append((10020 + i, 'PROJECT%d' % i, 'PROJECT %d' % i, 'project%d' % i, 614 + i, 614 + i, 1, 'L', None, None, None, 1, 1,
                      None, None, False, None, 1, True, 1000 + i, None, True))
     # key rows the layout manager always keeps
-    rows.append((10000, 'absrefid', 'Abstract Reference ID', None, 605, 614, 10, 'Y', 'X', None, None, 31, 31, None, None, True, None, 1, False, 0, None, True))
-    rows.append((10001, 'medrefid', 'Medical Reference ID', None, 0, 0, 0, 'L', 'X', None, None, 1, 1, None, None, True, None, 0, False, 0, None, True))
+    rows.append((10000, 'absrefid', 'Abstract Reference ID', 'absRefId', 605, 614, 10, 'Y', 'X', None, None, 31, 31, None, None, True, None, 1, False, 0, None, True))
+    rows.append((10001, 'medrefid', 'Medical Reference ID', 'medRefId', 0, 0, 0, 'L', 'X', None, None, 1, 1, None, None, True, None, 0, False, 0, None, True))
     return rows
 
 # ---------------------------------------------------------------- Custom.mdb
