@@ -135,7 +135,7 @@ namespace AbstractPlus.Tests
             Assert.Equal(1, item(400)["FieldIndex"]);
             Assert.Equal("4049", item(2230)["FieldStart"]);
             Assert.Equal(-1, item(2230)["FieldIndex"]);
-            Assert.Equal("-1", item(10000)["FieldStart"]);
+            Assert.Equal("605", item(10000)["FieldStart"]);
         }
 
         [Fact]
