@@ -137,6 +137,7 @@ Partial Public Class ManageAuditDisplayTypes
         objEdset = New Editset
 
         GlobalVariables.objEditsetPref = GlobalVariables.objEditHelper.GetEditsetPreference(GlobalVariables.g_lDisplayID)
+        mrpEdits = GlobalVariables.objEditHelper
         mrpEdits.LoadConfiguration(objEdset, GlobalVariables.objEditsetPref, False)
         lblEditSetIE.Text = String.Format("{0} ({1} Edits)", mobjEdset.Name, mobjEdset.NumEdits)
         With tblIndividualEDITS

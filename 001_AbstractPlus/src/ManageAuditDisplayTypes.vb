@@ -84,8 +84,7 @@ Partial Public Class ManageAuditDisplayTypes
     Private bchanges As Boolean
     Private iDisplayDefault As Integer
     ''' <summary>
-    ''' No declaration gives this a value, so it starts as Nothing. Code that reads it must run
-    ''' after it is assigned.
+    ''' The program's edit helper, taken when the edit set configuration is loaded.
     ''' </summary>
     Private mrpEdits As AbstractPlus.EditHelper.EditHelper
     ''' <summary>
