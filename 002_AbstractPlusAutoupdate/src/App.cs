@@ -35,11 +35,16 @@ namespace AbstractPlus.Autoupdate
                 foreach (Process p in Process.GetProcesses())
                 {
                     // The match ignores case and uses the name without ".exe", so appName must be
-                    // given without the extension.
-                    if (string.Compare(p.ProcessName.ToLower(), appName, true) == 0)
+                    // given without the extension. Mono reads a process's name only when asked,
+                    // and one that has exited since the list was taken has none: it is skipped.
+                    try
                     {
-                        p.Kill();
+                        if (string.Compare(p.ProcessName.ToLower(), appName, true) == 0)
+                        {
+                            p.Kill();
+                        }
                     }
+                    catch (InvalidOperationException) { }
                 }
                 // Returns true whether or not any process matched.
                 return true;

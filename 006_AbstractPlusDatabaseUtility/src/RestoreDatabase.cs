@@ -91,7 +91,10 @@ namespace AbstractPlus.DatabaseUtility
                 {
                     AppConfiguration.DatabasePath = myDocDatabasePath;
                 }
-                else if (AppConfiguration.DatabasePath.IndexOf("MDBS") == 0)
+                // A folder named relative to the working directory ("MDBS", or "Data" as shipped)
+                // is made absolute: the paths below join it with '\', which Mono's path mapping
+                // reads as a folder only in a path that also holds a '/'.
+                else if (!Path.IsPathRooted(AppConfiguration.DatabasePath))
                 {
                     AppConfiguration.DatabasePath = Path.Combine(applicationPath, AppConfiguration.DatabasePath);
                 }
@@ -345,10 +348,16 @@ namespace AbstractPlus.DatabaseUtility
             Process[] proc = Process.GetProcesses();
             foreach (Process p in proc)
             {
-                if (p.ProcessName == appName)
+                // Mono reads a process's name only when asked, and one that has exited since the
+                // list was taken has none (Windows takes the names with the list): it is skipped.
+                try
                 {
-                    return true;
+                    if (p.ProcessName == appName)
+                    {
+                        return true;
+                    }
                 }
+                catch (InvalidOperationException) { }
             }
             return false;
         }
