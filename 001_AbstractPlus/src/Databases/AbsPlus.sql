@@ -155,6 +155,7 @@ CREATE TABLE [Abstracts] (
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
+  [MedRefID] TEXT(10) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 CREATE TRIGGER [Abstracts_yesno_insert] AFTER INSERT ON [Abstracts] BEGIN UPDATE [Abstracts] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
@@ -532,6 +533,7 @@ CREATE TABLE [Audit] (
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
+  [MedRefID] TEXT(10) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
 CREATE TRIGGER [Audit_yesno_insert] AFTER INSERT ON [Audit] BEGIN UPDATE [Audit] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;

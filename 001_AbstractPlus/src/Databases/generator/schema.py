@@ -165,7 +165,7 @@ def abstract_cols(tab, extra):
 EXTRA = {
  1: [('NameX', T(100))] + [('PROJECT%d' % i, T(1)) for i in range(1, 21)] + [ ('Completed', T(1)), ('DateCaseInitiated', T(8)),
      ('DateCreated', D), ('DateOffLoaded', D), ('AuditAbsRefID', L), ('AuditErrorCount', L), ('CaseFound', L), ('CaseSource', T(50)),
-     ('AuditorComment', M), ('ReconcileComment', M), ('CountAsNotReported', Y), ('grpSite1', T(5)), ('grpSite2', T(5)), ('grpSite3', T(5))],
+     ('AuditorComment', M), ('ReconcileComment', M), ('CountAsNotReported', Y), ('grpSite1', T(5)), ('grpSite2', T(5)), ('grpSite3', T(5)), ('MedRefID', T(10))],
  2: [('VendorName', T(10))] +
     [('CSSSF%dFlag' % i, Y) for i in range(1, 26)],
  3: [('DateFacUpdated', D)],
