@@ -1,11 +1,27 @@
 Imports System.ComponentModel
 Imports System.Reflection
+Imports System.Threading
+Imports System.Xml.Linq
 Imports AbstractPlus.Conversion
 
 Public Class ConversionTests
 
-    ''' <summary>The shipped databases with the v18 abstracts and the registry item of Data/*180.sql.</summary>
+    ''' <summary>
+    ''' The shipped databases with the v18 abstracts and the registry item of Data/*180.sql, and the
+    ''' registry's user dictionaries that Custom180.sql names: the shipped ones with item 9510,
+    ''' which v21 narrows from 10 characters to 5.
+    ''' </summary>
     Private Shared Function Make180Databases() As String
+        Dim dictionaries As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data_Dictionary")
+        For Each version As String In {"180", "210"}
+            Dim dictionary As XDocument = XDocument.Load(Path.Combine(dictionaries, "user-defined-naaccr-dictionary-" & version & ".xml"))
+            Dim ns As XNamespace = dictionary.Root.Name.Namespace
+            dictionary.Root.Element(ns + "ItemDefs").Add(New XElement(ns + "ItemDef",
+                New XAttribute("naaccrId", "stateItem1"), New XAttribute("naaccrNum", 9510), New XAttribute("naaccrName", "State Item 1"),
+                New XAttribute("startColumn", 2400), New XAttribute("length", If(version = "180", 10, 5)),
+                New XAttribute("recordTypes", "A,M,C,I"), New XAttribute("sourceOfStandard", "Registry"), New XAttribute("parentXmlElement", "Tumor")))
+            dictionary.Save(Path.Combine(dictionaries, "conversion-user-dictionary-" & version & ".xml"))
+        Next
         Dim folder As String = TestDatabases.Create()
         For Each name As String In {"AbsPlus", "Custom"}
             TestDatabases.Make(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", name & "180.sql"), Path.Combine(folder, name & ".mdb"))
@@ -36,8 +52,20 @@ Public Class ConversionTests
         Try
             Using form As New AutoConversion With {.ApplicationPath = folder}
                 Assert.True(form.Initialize())
-                GetType(AutoConversion).GetMethod("bWorker_DoWork", BindingFlags.Instance Or BindingFlags.NonPublic).
-                    Invoke(form, New Object() {form, New DoWorkEventArgs(Nothing)})
+                ' A message box on the way would wait for a click for ever: the work runs on a
+                ' thread of its own, and a run that does not end fails.
+                Dim failure As Exception = Nothing
+                Dim work As New Thread(Sub()
+                                           Try
+                                               GetType(AutoConversion).GetMethod("bWorker_DoWork", BindingFlags.Instance Or BindingFlags.NonPublic).
+                                                   Invoke(form, New Object() {form, New DoWorkEventArgs(Nothing)})
+                                           Catch ex As TargetInvocationException
+                                               failure = ex.InnerException
+                                           End Try
+                                       End Sub) With {.IsBackground = True}
+                work.Start()
+                Assert.True(work.Join(TimeSpan.FromSeconds(60)), "the conversion waits on a message box")
+                If failure IsNot Nothing Then Throw failure
             End Using
         Finally
             For i As Integer = options.Rows.Count - 1 To earlier Step -1
