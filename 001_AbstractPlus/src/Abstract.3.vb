@@ -32,9 +32,10 @@ Partial Module Abstract
 
             With AbstractPlusMain
                 ' Each side panel is 15 pixels narrower than its split panel, so a 500-pixel
-                ' panel gives 485.
-                .pnlAbstract.Width = .SplitContainer1.Panel1.Width - 15
-                .pnlText.Width = .SplitContainer1.Panel2.Width - 15
+                ' panel gives 485. The split panels' widths are taken from the splitter, as the
+                ' container is hidden here (Mono gives a hidden container's panels no width).
+                .pnlAbstract.Width = .SplitContainer1.SplitterDistance - 15
+                .pnlText.Width = .SplitContainer1.ClientSize.Width - .SplitContainer1.SplitterRectangle.Right - 15
                 g_pnlMain = .pnlAbstract
                 g_pnlAlternate = .pnlText
             End With
@@ -48,7 +49,7 @@ Partial Module Abstract
                 ' Hidden while its controls are cleared and rebuilt.
                 .Visible = False
                 .Controls.Clear()
-                .Width = AbstractPlusMain.SplitContainer1.Panel1.Width - 15
+                .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                 .AutoScrollPosition = New Point(1, 1)
                 .VerticalScroll.SmallChange = 20
@@ -57,7 +58,7 @@ Partial Module Abstract
             With g_pnlAlternate
                 .Visible = False
                 .Controls.Clear()
-                .Width = AbstractPlusMain.SplitContainer1.Panel2.Width - 15
+                .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15
                 .AutoScrollPosition = New Point(1, 1)
             End With
 

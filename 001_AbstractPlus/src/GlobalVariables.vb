@@ -181,8 +181,8 @@ Public Module GlobalVariables
     Public isF4KeyPressed As Boolean
     Public IsProgrammaticUpdate As Boolean
     ''' <summary>The names of the display-type sections that hold the SSDI fields.</summary>
-    Public Const ssdiPnlName1 As String = "SSDI"
-    Public Const ssdiPnlName2 As String = "Site Specific Data Items"
+    Public Const ssdiPnlName1 As String = "SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD"
+    Public Const ssdiPnlName2 As String = "SSDI - 2018 FORWARD"
 #End Region
 
 #Region "Session"

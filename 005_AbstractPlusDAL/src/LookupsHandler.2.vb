@@ -82,8 +82,17 @@ Partial Public Class LookupsHandler
         Return GetSex(strSex, _conMaster)
     End Function
 
+    ''' <summary>The display's sections with the SectionID the entry screen tags them with, in section order.</summary>
     Public Function GetDistinctSections(ByVal iDisplayType As Short) As DataSet
-        Return GetDistinctSections(iDisplayType, _conCustom)
+        Dim ds As New DataSet
+        Using command As New OleDbCommand("SELECT DISTINCT d.SectionName, s.SectionID, s.SectionOrder FROM DisplayFields d LEFT JOIN Sections s ON d.SectionName = s.SectionName WHERE d.DisplayID = ? ORDER BY s.SectionOrder, s.SectionID", _conCustom)
+            command.Parameters.AddWithValue("@DisplayID", iDisplayType)
+            ds.Tables.Add(New DataTable)
+            Using da As New OleDbDataAdapter(command)
+                da.Fill(ds.Tables(0))
+            End Using
+        End Using
+        Return ds
     End Function
 
     Public Function GetLookup(ByVal NAACCRItemNumber As Integer, ByVal strTable As String) As DataTable
