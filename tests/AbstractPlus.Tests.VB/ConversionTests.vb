@@ -31,7 +31,7 @@ Public Class ConversionTests
 
     ''' <summary>
     ''' Loads the converter on the databases in folder and runs the work its Convert Now button
-    ''' starts, on this thread. The dictionaries and the metafile are read from the working
+    ''' starts. The dictionaries and the metafile are read from the working
     ''' directory, and the log folders are the ones AbstractPlus makes at its start.
     ''' </summary>
     Private Shared Sub Convert(folder As String)
