@@ -59,8 +59,9 @@ Public Class Autoupdate
         Dim startInfo As ProcessStartInfo = New ProcessStartInfo
         Try
             Logger.Log.Write("AbstractPlus\Autoupdate.ApplyAutoupdate", "Starting AbstractPlus.Autoupdate.exe ", False)
-            ' The updater path is built from the process working directory.
-            startInfo.FileName = Environment.CurrentDirectory & "\AbstractPlus.Autoupdate.exe"
+            ' The updater path is built from the process working directory, joined as the splash
+            ' joins it (Mono finds a program's .config and folder only in a path joined with '/').
+            startInfo.FileName = System.IO.Path.Combine(Environment.CurrentDirectory, "AbstractPlus.Autoupdate.exe")
             startInfo.WindowStyle = ProcessWindowStyle.Normal
             ' This waits until the updater's window is ready for input.
             Process.Start(startInfo).WaitForInputIdle()
