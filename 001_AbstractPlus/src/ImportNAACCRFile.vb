@@ -123,7 +123,7 @@ Public Class ImportNAACCRFile
             If Integer.TryParse(dr("FieldNumber").ToString, iItem) AndAlso Integer.TryParse(dr("FieldStart").ToString, iStart) Then starts(iItem) = iStart
         Next
         Dim sFlat As String = Path.Combine(Path.GetTempPath(), Path.GetFileNameWithoutExtension(sXmlFile) & "_flat.txt")
-        Using writer As New StreamWriter(sFlat)
+        Using writer As New StreamWriter(sFlat) With {.NewLine = vbCrLf}
             Dim iRecord As Integer = -1
             Dim arr() As Char = Nothing
             For Each dr As DataRow In dtItems.Rows

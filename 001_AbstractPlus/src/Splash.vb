@@ -688,6 +688,10 @@ Public NotInheritable Class Splash
                 Directory.CreateDirectory(abstractLogDir)
             End If
 
+            For Each sFolder As String In {GlobalVariables.g_DefaultAuditDatabasePath, GlobalVariables.g_DefaultBackupPath, GlobalVariables.g_DefaultImportFilePath, GlobalVariables.g_DefaultExportFilePath}
+                Directory.CreateDirectory(sFolder)
+            Next
+
             bolRequiredTask = True
         Catch ex As Exception
             ' Any failure shows the message and returns the default False, which stops the load.

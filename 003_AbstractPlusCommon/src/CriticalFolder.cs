@@ -60,10 +60,8 @@ namespace AbstractPlus.Common
                     if (!Directory.Exists(_LogPath))
                     {
                         Directory.CreateDirectory(_LogPath);
-                        // LogFilePath is set only when the Logs folder is newly created, so on
-                        // later runs it stays unset by this method.
-                        FileFolderPath.LogFilePath = _LogPath;
                     }
+                    FileFolderPath.LogFolderPath = FileFolderPath.LogFilePath = _LogPath;
 
                     string _systemLogPath = Path.Combine(rootPath, "Logs", "System");
                     if (!Directory.Exists(_systemLogPath))

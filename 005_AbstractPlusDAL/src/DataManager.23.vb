@@ -78,7 +78,7 @@ Partial Public Class DataManager
 
     Public Function GetImportLog() As DataTable
         Try
-            Return FillTable(_conAbsPlus, "SELECT ImportDate, UserID, FileName, TotalRecords, RecordsImported FROM ImportLog ORDER BY ImportDate DESC")
+            Return FillTable(_conAbsPlus, "SELECT ImportDate AS DateImported, UserID AS AuthID, FileName, TotalRecords AS AbsCount, RecordsImported AS AbsImported FROM ImportLog ORDER BY ImportDate DESC")
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetImportLog", ex.Message, True)
             Throw
@@ -90,7 +90,7 @@ Partial Public Class DataManager
     ''' </summary>
     Public Function GetImportLog(ByVal sStartDate As String, ByVal sEndDate As String) As DataTable
         Try
-            Return FillTable(_conAbsPlus, "SELECT ImportDate, UserID, FileName, TotalRecords, RecordsImported FROM ImportLog WHERE ImportDate >= ? AND ImportDate < ? ORDER BY ImportDate DESC",
+            Return FillTable(_conAbsPlus, "SELECT ImportDate AS DateImported, UserID AS AuthID, FileName, TotalRecords AS AbsCount, RecordsImported AS AbsImported FROM ImportLog WHERE ImportDate >= ? AND ImportDate < ? ORDER BY ImportDate DESC",
                              CDate(sStartDate).Date, CDate(sEndDate).Date.AddDays(1))
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetImportLog", ex.Message, True)
@@ -98,7 +98,7 @@ Partial Public Class DataManager
         End Try
     End Function
 
-    Private Const EXPORT_LOG_SELECT As String = "SELECT DateExported, UserID, Type, ExportFieldsID, RecordCount, FileName, SQLtext, RegIDs, Comments, ExportLogID FROM ExportLog"
+    Private Const EXPORT_LOG_SELECT As String = "SELECT DateExported, UserID AS AuthID, Type, ExportFieldsID, RecordCount AS AbsCount, RecordCount AS Marked, FileName, SQLtext, RegIDs, Comments, ExportLogID AS OffloadID FROM ExportLog"
 
     Public Function GetExportLog() As DataTable
         Try

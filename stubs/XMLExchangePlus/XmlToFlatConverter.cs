@@ -52,11 +52,13 @@ namespace XMLExchangePlus
 
         /// <summary>
         /// The selected dictionary items, keyed by item number, each holding its value from the
-        /// file header, the current patient or the current tumor ("" when absent).
+        /// root element's attributes, the file header, the current patient or the current tumor
+        /// ("" when absent).
         /// </summary>
         public Dictionary<int, NAACCRItem> GetDataBuffer()
         {
-            var values = new Dictionary<string, string>();
+            // The record type and version are attributes of the root element, not Item elements.
+            var values = new Dictionary<string, string> { { "recordType", file.RecordType }, { "naaccrRecordVersion", file.NaaccrVersion } };
             foreach (XElement element in file.CurrentItems())
                 values[(string)element.Attribute("naaccrId") ?? ""] = element.Value;
 

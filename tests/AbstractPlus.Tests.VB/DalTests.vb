@@ -187,7 +187,7 @@ Public Class DalTests
 
         Assert.Equal(1, dm.GetImportLog(today.ToString("M/d/yyyy"), today.ToString("M/d/yyyy")).Rows.Count)
         Assert.Equal(0, dm.GetImportLog(today.AddDays(-9).ToString("M/d/yyyy"), today.AddDays(-1).ToString("M/d/yyyy")).Rows.Count)
-        Assert.Equal("9", dm.GetImportLog().Rows(0)("RecordsImported").ToString)
+        Assert.Equal("9", dm.GetImportLog().Rows(0)("AbsImported").ToString)
     End Sub
 
 End Class
