@@ -171,10 +171,14 @@ namespace Stimulsoft.Report
             var bar = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 32 };
             var prev = new Button { Text = "<" };
             var next = new Button { Text = ">" };
+            var close = new Button { Text = "Close" };
             prev.Click += (s, e) => Go(index - 1);
             next.Click += (s, e) => Go(index + 1);
+            close.Click += (s, e) => Close();
+            CancelButton = close;
             pageNo.AutoSize = true;
-            bar.Controls.AddRange(new Control[] { prev, next, pageNo });
+            bar.Controls.AddRange(new Control[] { prev, next, close, pageNo });
+            Shown += (s, e) => page.Select(0, 0);
             Controls.Add(page);
             Controls.Add(bar);
             Go(0);
@@ -259,11 +263,11 @@ namespace Stimulsoft.Report.Dictionary
         public StiDataSourcesCollection DataSources { get; } = new StiDataSourcesCollection();
         public StiVariablesCollection Variables { get; } = new StiVariablesCollection();
 
-        /// <summary>Sets a variable, adding it when the template lacks it.</summary>
+        /// <summary>Sets a variable the template names; one it does not name has no place on its pages.</summary>
         public object this[string variable]
         {
             get { return Variables[variable]?.Value; }
-            set { var v = Variables[variable]; if (v == null) Variables.Add(new StiVariable(variable, value)); else v.Value = value; }
+            set { var v = Variables[variable]; if (v != null) v.Value = value; }
         }
 
         /// <summary>The stand-in keeps no column cache, so there is nothing to bring in step.</summary>
