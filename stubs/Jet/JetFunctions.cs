@@ -239,6 +239,13 @@ internal static class JetFunctions
         }
     }
 
+    // Jet's IIf may leave out its false part (then Null), which SQLite's own iif does not take.
+    [SqliteFunction(Name = "jet_iif", Arguments = -1, FuncType = FunctionType.Scalar)]
+    public sealed class IifF : SqliteFunction
+    {
+        public override object Invoke(object[] a) => !Null(a[0]) && JetValue.ToBool(a[0]) ? a[1] : a.Length > 2 ? a[2] : DBNull.Value;
+    }
+
     [SqliteFunction(Name = "jet_switch", Arguments = -1, FuncType = FunctionType.Scalar)]
     public sealed class SwitchF : SqliteFunction
     {

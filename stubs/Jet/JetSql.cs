@@ -39,7 +39,7 @@ internal sealed class JetSql
         ["WEEKDAY"] = "jet_weekday", ["DATEADD"] = "jet_dateadd", ["DATEDIFF"] = "jet_datediff",
         ["DATEPART"] = "jet_datepart", ["DATEVALUE"] = "jet_datevalue", ["DATESERIAL"] = "jet_dateserial",
         ["SWITCH"] = "jet_switch", ["SPACE"] = "jet_space", ["STR"] = "jet_str", ["UCASE"] = "upper", ["LCASE"] = "lower",
-        ["CHR"] = "char", ["ASC"] = "unicode", ["IIF"] = "iif", ["SGN"] = "sign",
+        ["CHR"] = "char", ["ASC"] = "unicode", ["IIF"] = "jet_iif", ["SGN"] = "sign",
     };
 
     // Functions whose result is text: a + beside them is Jet's string concatenation.
@@ -573,7 +573,7 @@ internal sealed class JetSql
     {
         for (int i = t.Count - 1; i >= 0; i--)
             if (t[i].Kind == K.Str || t[i].Kind == K.Param)
-                t.Insert(i + 1, new Tok(K.Word, " COLLATE NOCASE"));
+                t.Insert(i + 1, new Tok(K.Word, " COLLATE NOCASE "));   // Jet reads '2026'AND: the word after stays apart
     }
 
     /// <summary>The single table a SELECT reads (for the command builder), or null.</summary>
