@@ -115,6 +115,7 @@ Public Class DBProxy
                 .ShowEDITErrors = CBool(dr("ShowEDITSErrors").ToString)
                 .ShowFieldMsg = CBool(dr("ShowFieldMsg").ToString)
                 .ReportState = dr("ReportState").ToString
+                .ReportDateFormat = dr("ReportDateFormat").ToString
             End With
             Return app
         Catch ex As Exception
