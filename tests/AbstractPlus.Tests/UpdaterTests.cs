@@ -148,6 +148,79 @@ namespace AbstractPlus.Tests
             Assert.Equal(new[] { "1|False", "2|False" }, Query("AbsPlus", "SELECT PackageVersion, IsCustomPackage FROM AutoupdateLog ORDER BY ID"));
         }
 
+        /// <summary>Serves the test source on 127.0.0.1 (a free port, written into the update info
+        /// in place of 8765) while the action runs; Master.mdb's AutoupdateSource names it.</summary>
+        void WithUpdateServer(Action<int> action)
+        {
+            var probe = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            probe.Start();
+            int port = ((System.Net.IPEndPoint)probe.LocalEndpoint).Port;
+            probe.Stop();
+            var listener = new System.Net.HttpListener();
+            listener.Prefixes.Add("http://127.0.0.1:" + port + "/");
+            listener.Start();
+            var serving = new System.Threading.Thread(() =>
+            {
+                try
+                {
+                    while (true)
+                    {
+                        var context = listener.GetContext();
+                        string file = Path.Combine(Source, context.Request.Url.AbsolutePath.TrimStart('/'));
+                        byte[] body = File.Exists(file) ? File.ReadAllBytes(file) : null;
+                        if (body != null && file.EndsWith(".xml"))
+                            body = System.Text.Encoding.UTF8.GetBytes(File.ReadAllText(file).Replace(":8765/", ":" + port + "/"));
+                        context.Response.StatusCode = body == null ? 404 : 200;
+                        if (body != null) context.Response.OutputStream.Write(body, 0, body.Length);
+                        context.Response.Close();
+                    }
+                }
+                catch (Exception) { }   // the listener was stopped
+            }) { IsBackground = true };
+            serving.Start();
+            try
+            {
+                using (var cn = new OleDbConnection(TestDatabases.ConnectionString(folder, "Master")))
+                {
+                    cn.Open();
+                    var cmd = new OleDbCommand("UPDATE AutoupdateSource SET UpdateCheckURL = ?", cn);
+                    cmd.Parameters.AddWithValue("?", "http://127.0.0.1:" + port + "/AvailableUpdateInfo.xml");
+                    cmd.ExecuteNonQuery();
+                }
+                string msg = string.Empty;
+                new OnLoadPreparation().Initialize(ref msg);
+                action(port);
+            }
+            finally
+            {
+                listener.Stop();
+                serving.Join(5000);
+            }
+        }
+
+        [Fact]
+        public void APackageIsDownloadedFromTheUpdateServerAndApplied()
+        {
+            WithUpdateServer(port =>
+            {
+                string msg = string.Empty;
+                Assert.True(new Update().DownloadAutoupdateInfo((string)GetCommon("updatePackageDir"), ref msg));
+                SetCommon("objCurrentApplicationGenericInfo", new Update().GetCurrentGenericPackageVersionInfo());
+                bool isAppUpgrade = false;
+                var package = new UpdatePackage();
+                Assert.True(new GenericUpdate().IsUpdateAvailable(ref isAppUpgrade, "Generic", ref msg, ref package));
+                Assert.Equal("http://127.0.0.1:" + port + "/GenericUpdate/Generic2.ZIP", package.PackageDownloadPath);
+
+                Assert.True(new GenericUpdate().ApplyUpdate(package, false, ref msg));   // method 1: online
+                Assert.True(File.Exists(Path.Combine(appFolder, "ReleaseNotes_2.txt")));
+                Assert.Equal(new[] { "Reports21.chm" }, Query("Master", "SELECT ReportHelp FROM HelpFile"));
+
+                // A package the server does not have stops the update.
+                package.PackageDownloadPath = "http://127.0.0.1:" + port + "/GenericUpdate/Generic3.ZIP";
+                Assert.ThrowsAny<Exception>(() => new GenericUpdate().ApplyUpdate(package, false, ref msg));
+            });
+        }
+
         [Fact]
         public void ADatabaseUpdateTableReplacesItsTargetTable()
         {
