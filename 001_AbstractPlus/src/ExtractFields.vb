@@ -10,6 +10,7 @@ Public Class ExtractFields
     Private Sub btnSaveAs_Click(sender As Object, e As EventArgs) Handles btnSaveAs.Click
         Dim sRecords As New StringBuilder
         Dim extractItem As ListItem
+        Dim fields As List(Of ListItem) = Me.lstTo.Items.Cast(Of ListItem).ToList()
         Try
             With Me.lstExtracts
                 ' InputBox returns an empty string on Cancel, so cancelling takes the error branch
@@ -28,7 +29,7 @@ Public Class ExtractFields
                     .Items.Insert(.Items.Count, extractItem)
                     .Refresh()
                     ' Setting SelectedIndex raises SelectedIndexChanged, which reloads lstTo and
-                    ' lstFrom for the new item before the loop below reads lstTo.
+                    ' lstFrom for the new item; the fields saved are those taken before.
                     .SelectedIndex = .Items.Count - 1
                 ElseIf String.IsNullOrEmpty(extChangedName) Then
                     MessageBox.Show(My.Resources.ExtractFieldsName, My.Resources.ExtractFieldsNameTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
@@ -36,16 +37,14 @@ Public Class ExtractFields
                 End If
                 'changed to a string then call dataHandler event to write values to the database
                 With sRecords
-                    For Each extractItem In Me.lstTo.Items
+                    For Each extractItem In fields
                         .Append(extractItem.Value).Append("|")
                     Next
-                    ' Drops the trailing separator, so selected field values 10, 20 and 30 are
-                    ' stored as "10|20|30".
-                    .Remove(.Length - 1, 1)
                 End With
                 ' If the name was left unchanged, this saves over the selected extract; otherwise
                 ' it saves under the item just added.
                 objDisplayHandler.AddExtractFields(.SelectedItem.Value, sRecords.ToString, .SelectedItem.Text)
+                Loadlists()
             End With
             ' to insert a new record into the cache database so that a reload when exporting is removed
             g_bUpdateDBMwAbs = True

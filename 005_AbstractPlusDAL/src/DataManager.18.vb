@@ -398,18 +398,18 @@ L1:
         cmdSourceInsert = New OleDbCommand
 
         Try
-            ' The clear always runs on _conCustom, whatever cnTo is. The SQL branch then writes
-            ' through cnTo. The delete runs before the copy with no transaction, so a failed copy
-            ' leaves ExtractFields empty.
+            ' The copy is cleared and refilled through cnTo. The delete runs before the copy with
+            ' no transaction, so a failed copy leaves ExtractFields empty.
             cmdSourceInsert.CommandText = "DELETE FROM ExtractFields"
-            cmdSourceInsert.Connection = _conCustom
+            cmdSourceInsert.Connection = cnTo
+            If cnTo.State <> ConnectionState.Open Then cnTo.Open()
 
             cmdSourceInsert.ExecuteNonQuery()
 
             If App.DBType = My.Resources.DBTypeAccess Then
                 ' Jet external-database syntax: the doubled quotes produce an empty database name
                 ' followed by the bracketed connect string. Rows are read from cnFrom's file into
-                ' the table on _conCustom.
+                ' the table on cnTo.
                 cmdSourceInsert.CommandText = String.Format("INSERT INTO [ExtractFields] SELECT * FROM [ExtractFields] IN """"[MS Access;DATABASE={0};PWD={1};]", cnFrom.DataSource, My.Resources.DBPassword)
                 cmdSourceInsert.ExecuteNonQuery()
             Else

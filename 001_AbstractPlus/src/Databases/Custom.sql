@@ -990,6 +990,15 @@ CREATE TABLE [ExtractFields] (
   [seq] LONG
 );
 
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 20, 'Standard', 1);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 540, 'Standard', 2);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 550, 'Standard', 3);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 560, 'Standard', 4);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 390, 'Standard', 5);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 400, 'Standard', 6);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 522, 'Standard', 7);
+INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 523, 'Standard', 8);
+
 CREATE TABLE [Database_Version] (
   [NorthConVersion] TEXT(20) COLLATE NOCASE,
   [CSVersion] TEXT(20) COLLATE NOCASE,

@@ -16,6 +16,13 @@ CREATE TABLE [Database_Version] (
 
 INSERT INTO [Database_Version] ([NorthConVersion], [CSVersion], [EDITS_Version], [DBVersion]) VALUES ('2.1', '020550', '21D', '21.0');
 
+CREATE TABLE [ExtractFields] (
+  [ExtractID] LONG,
+  [Field] LONG,
+  [ExtractName] TEXT(50) COLLATE NOCASE,
+  [seq] LONG
+);
+
 CREATE TABLE [HelpFile] (
   [ContextSensitiveHelp] TEXT(255) COLLATE NOCASE,
   [LocalDataDictionary] TEXT(255) COLLATE NOCASE,
