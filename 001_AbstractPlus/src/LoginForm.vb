@@ -198,6 +198,7 @@ Public Class LoginForm
                                 txtNewPassword.Focus()
                                 Exit Sub
                             End If
+                        End If
                             'Check for password expiation
                             If .PasswordExpires < DateString Then
                                 MessageBox.Show(My.Resources.PswdExpired + vbNewLine + objApp.PolicyDesc, My.Resources.LoginMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -231,7 +232,6 @@ Public Class LoginForm
                                     Exit Sub
                                 End If
                             End If
-                        End If
                     End If
                 End With
             End If

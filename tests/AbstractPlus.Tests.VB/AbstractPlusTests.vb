@@ -78,12 +78,21 @@ Public Class AbstractPlusTests
         CType(Member(login, "txtNewPassword"), TextBox).Text = "Registrar2026"
         CType(Member(login, "txtConfirmPassword"), TextBox).Text = "Registrar2026"
         Click(login, "btnOK_Click")
-        splash.Close()
-        dismiss.Stop()
-
         Assert.True(GlobalVariables.g_bLogOnSuccessful)
         Assert.Equal("TESTER", GlobalVariables.g_UserInfo.UserID)
         Assert.Equal("TRG", GlobalVariables.g_UserInfo.Initials)
+
+        ' A later login takes the changed password, also where strong passwords are not enforced.
+        GlobalVariables.g_bLogOnSuccessful = False
+        GlobalVariables.objApp.EnforceStgPswd = False
+        login = New LoginForm()
+        login.Show()
+        CType(Member(login, "txtUsername"), TextBox).Text = "TESTER"
+        CType(Member(login, "txtPassword"), TextBox).Text = "Registrar2026"
+        Click(login, "btnOK_Click")
+        splash.Close()
+        dismiss.Stop()
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
         ' The only message allowed is the EDITS version check's: the test reads EDITS50.dll beside
         ' the test runner, not beside the program.
         Assert.All(captions, Sub(c) Assert.Equal(Resource("VerCheckVersionDLLTitle"), c))
