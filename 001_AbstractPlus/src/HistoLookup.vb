@@ -20,7 +20,9 @@ Public Class HistoLookup
         ' ** instead it will just be hidden 
 
         ' ** The hide code
-        e.Cancel = True
+        ' A modal lookup is hidden, not disposed, by its own close, which is let through (Mono
+        ' enables the owner again only at a real close of the dialog).
+        e.Cancel = Not Me.Modal
         Me.Hide()
 
     End Sub
