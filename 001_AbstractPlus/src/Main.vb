@@ -203,7 +203,7 @@ Module Main
                 ' If the edit set configuration fails to load, the app keeps running in a reduced
                 ' state. Only Exit, Display Types and Admin are re-enabled, and Audit Display is
                 ' kept off. The flag lets LoadLogin apply the same state again.
-                If Not objEditHelper.LoadConfiguration(New WindowsWrapper.Editset, editsetPreference, False) Then
+                If Not objEditHelper.LoadConfiguration(objEdset, editsetPreference, False) Then
                     m_bDisableMenus = True
                     DisableMDIMenu()
                     DisableMDIToolbar()
