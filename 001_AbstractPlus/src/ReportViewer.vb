@@ -16,6 +16,7 @@ Public Class ReportViewer
     Friend WithEvents btnPrevious As New Button
     Friend WithEvents btnNext As New Button
     Friend WithEvents btnPrint As New Button
+    Friend WithEvents btnClose As New Button
     Friend WithEvents lblPage As New Label
 
     Public Sub New()
@@ -28,7 +29,10 @@ Public Class ReportViewer
         btnNext.SetBounds(52, 6, 40, 25)
         btnPrint.Text = "&Print"
         btnPrint.SetBounds(100, 6, 75, 25)
-        lblPage.SetBounds(184, 10, 300, 20)
+        btnClose.Text = "Close"
+        btnClose.SetBounds(181, 6, 75, 25)
+        CancelButton = btnClose
+        lblPage.SetBounds(264, 10, 300, 20)
         txtPage.SetBounds(8, 36, 884, 606)
         txtPage.Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
         txtPage.Multiline = True
@@ -36,7 +40,7 @@ Public Class ReportViewer
         txtPage.WordWrap = False
         txtPage.ScrollBars = ScrollBars.Both
         txtPage.Font = New Font(FontFamily.GenericMonospace, 9.0!)
-        Controls.AddRange(New Control() {btnPrevious, btnNext, btnPrint, lblPage, txtPage})
+        Controls.AddRange(New Control() {btnPrevious, btnNext, btnPrint, btnClose, lblPage, txtPage})
     End Sub
 
     Private Sub ReportViewer_Load(sender As Object, e As EventArgs) Handles MyBase.Load
@@ -64,6 +68,10 @@ Public Class ReportViewer
 
     Private Sub btnNext_Click(sender As Object, e As EventArgs) Handles btnNext.Click
         ShowPage(m_Page + 1)
+    End Sub
+
+    Private Sub btnClose_Click(sender As Object, e As EventArgs) Handles btnClose.Click
+        Close()
     End Sub
 
     Private Sub btnPrint_Click(sender As Object, e As EventArgs) Handles btnPrint.Click

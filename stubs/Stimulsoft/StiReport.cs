@@ -78,7 +78,9 @@ namespace Stimulsoft.Report
             foreach (var ds in Dictionary.DataSources)
             {
                 var table = Fill(ds);
-                var cols = table.Columns.Cast<DataColumn>().ToList();
+                var cols = table.Columns.Cast<DataColumn>()
+                    .Where(c => ds.Columns.Count == 0 || ds.Columns.Contains(c.ColumnName, StringComparer.OrdinalIgnoreCase))
+                    .OrderBy(c => ds.Columns.Count == 0 ? c.Ordinal : ds.Columns.FindIndex(n => string.Equals(n, c.ColumnName, StringComparison.OrdinalIgnoreCase))).ToList();
                 var widths = cols.Select(c => Math.Min(40, Math.Max(c.ColumnName.Length,
                     table.Rows.Cast<DataRow>().Select(r => Convert.ToString(r[c]).Length).DefaultIfEmpty(0).Max()))).ToList();
                 string Line(Func<int, string> cell) => string.Join("  ", cols.Select((c, i) => Fit(cell(i), widths[i])));
@@ -91,7 +93,7 @@ namespace Stimulsoft.Report
                         page = new StringBuilder(header.ToString());
                         page.AppendLine(ds.Name).AppendLine(Line(i => cols[i].ColumnName));
                     }
-                    page.AppendLine(Line(i => Convert.ToString(r[i])));
+                    page.AppendLine(Line(i => Convert.ToString(r[cols[i]])));
                     if (++pageRows == RowsPerPage) { RenderedPages.Add(page.ToString()); page = null; pageRows = 0; }
                 }
                 if (page != null) RenderedPages.Add(page.ToString());
@@ -230,6 +232,8 @@ namespace Stimulsoft.Report.Dictionary
         /// <summary>The name of the database the SQL runs on.</summary>
         public string NameInSource { get; set; }
         public string SqlCommand { get; set; }
+        /// <summary>The columns the template places on its pages, in order; none named: every column.</summary>
+        public List<string> Columns { get; } = new List<string>();
     }
 
     public class StiOleDbSource : StiDataSource
@@ -280,7 +284,11 @@ namespace Stimulsoft.Report.Dictionary
             foreach (var x in e.Element("Databases")?.Elements() ?? Enumerable.Empty<XElement>())
                 d.Databases.Add(new StiOleDbDatabase((string)x.Attribute("Name"), (string)x.Attribute("ConnectionString")));
             foreach (var x in e.Element("DataSources")?.Elements() ?? Enumerable.Empty<XElement>())
-                d.DataSources.Add(new StiOleDbSource((string)x.Attribute("NameInSource"), (string)x.Attribute("Name"), (string)x.Attribute("SqlCommand") ?? x.Value));
+            {
+                var ds = new StiOleDbSource((string)x.Attribute("NameInSource"), (string)x.Attribute("Name"), (string)x.Attribute("SqlCommand") ?? x.Value);
+                ds.Columns.AddRange(((string)x.Attribute("Columns") ?? "").Split(new[] { ',' }, StringSplitOptions.RemoveEmptyEntries).Select(c => c.Trim()));
+                d.DataSources.Add(ds);
+            }
             foreach (var x in e.Element("Variables")?.Elements() ?? Enumerable.Empty<XElement>())
                 d.Variables.Add(new StiVariable((string)x.Attribute("Name"), (string)x.Attribute("Value")));
             return d;
@@ -292,7 +300,7 @@ namespace Stimulsoft.Report.Dictionary
                 new XElement("Databases", Databases.OfType<StiOleDbDatabase>().Select(x =>
                     new XElement("StiOleDbDatabase", new XAttribute("Name", x.Name ?? ""), new XAttribute("ConnectionString", x.ConnectionString ?? "")))),
                 new XElement("DataSources", DataSources.Select(x =>
-                    new XElement("StiOleDbSource", new XAttribute("Name", x.Name ?? ""), new XAttribute("NameInSource", x.NameInSource ?? ""), new XAttribute("SqlCommand", x.SqlCommand ?? "")))),
+                    new XElement("StiOleDbSource", new XAttribute("Name", x.Name ?? ""), new XAttribute("NameInSource", x.NameInSource ?? ""), new XAttribute("SqlCommand", x.SqlCommand ?? ""), new XAttribute("Columns", string.Join(",", x.Columns))))),
                 new XElement("Variables", Variables.Select(x =>
                     new XElement("StiVariable", new XAttribute("Name", x.Name ?? ""), new XAttribute("Value", Convert.ToString(x.Value) ?? "")))));
         }
