@@ -1,0 +1,174 @@
+Imports System.Data.OleDb
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports AbstractPlus
+Imports AbstractPlus.Common
+
+''' <summary>
+''' Part 001's import and export jobs on databases made from the shipped scripts, after the
+''' program's own start (splash, globals): NAACCR v21 flat, XML and previous-version imports with
+''' their import log, the extract (flat and XML) with its export log, the extract definitions.
+''' </summary>
+Public Class ImportExportTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private ReadOnly captions As New List(Of String)
+    Private ReadOnly folder As String
+    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+
+    ''' <summary>Starts the program on new databases, as its splash and Main do, with a user signed in.</summary>
+    Public Sub New()
+        AddHandler dismiss.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If f.GetType().Name = "MessageBoxForm" Then
+                                             captions.Add(f.Text)
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        dismiss.Start()
+        folder = TestDatabases.Create()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        ' A second MyConfig read in a process merges into the first: this start's folder is set.
+        MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
+        MyConfig.SetOption("AccessDatabasePath", folder)
+        AppConfiguration.LoadAppConfig()
+        ' The program makes its connection strings once a process, from MyConfig.
+        GlobalVariables.dbConnection = Nothing
+        Dim splash As New Splash()
+        splash.Show()
+        GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)
+        splash.Close()
+        GlobalVariables.g_UserInfo = New Entities.UserInformation With {.UserID = "TESTER", .Initials = "TRG"}
+        captions.Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        dismiss.Stop()
+    End Sub
+
+    ''' <summary>A file of tests/data/import.</summary>
+    Private Shared Function DataFile(ByVal name As String) As String
+        Return Path.Combine(TestDatabases.ScriptFolder, "..", "..", "..", "tests", "data", "import", name)
+    End Function
+
+    Private Function Table(ByVal sql As String) As DataTable
+        Dim dt As New DataTable
+        Using cn As OleDbConnection = GlobalVariables.dbConnection.AbsPlus
+            cn.Open()
+            Using da As New OleDbDataAdapter(sql, cn)
+                da.Fill(dt)
+            End Using
+        End Using
+        Return dt
+    End Function
+
+    ''' <summary>Calls a member of the program's General module (a Friend module) with the arguments given; ByRef ones come back in args.</summary>
+    Private Shared Function General(ByVal name As String, ByVal args As Object()) As Object
+        Return GetType(Splash).Assembly.GetType("AbstractPlus.General").GetMethod(name, Flags).Invoke(Nothing, args)
+    End Function
+
+    ''' <summary>A control of a form (its WithEvents fields are Friend).</summary>
+    Private Shared Function Ctl(ByVal form As Form, ByVal name As String) As Control
+        Return CType(form.GetType().GetProperty(name, Flags).GetValue(form), Control)
+    End Function
+
+    Private Shared Function Names(ByVal dt As DataTable) As String()
+        Return dt.Rows.Cast(Of DataRow).Select(Function(r) r("NameX").ToString).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub FlatFileImportsThenExtractsToTheSameColumns()
+        Dim file As String = DataFile("naaccr21.txt")
+        Dim lblCrLf As New Label, lblImported As New Label, lblTotal As New Label, lblVersion As New Label, lblType As New Label, lblRead As New Label
+        Dim args As Object() = {file, lblCrLf, lblImported, lblTotal, lblVersion, lblType, True}
+        Assert.True(CBool(General("xValidateImportFile", args)))
+        Assert.Equal({"210", "A", "Yes", "2"}, {lblVersion.Text, lblType.Text, lblCrLf.Text, lblTotal.Text})
+        Assert.False(CBool(args(6)))
+
+        General("ImportAbstracts", {False, file, lblRead, lblImported, lblTotal, 0, False})
+        Assert.Equal({"SMITH, JANE", "JONES, ROBERT"}, Names(Table("SELECT NameX FROM Abstracts ORDER BY AbsRefID")))
+        Dim log As DataRow = GlobalVariables.objDBManager.GetImportLog().Rows(0)
+        Assert.Equal({"2", "2", "TRG"}, {log("AbsCount").ToString, log("AbsImported").ToString, log("AuthID").ToString})
+
+        Dim extract As New ExportNAACCRFile()
+        Dim unexported As String = CStr(GetType(ExportNAACCRFile).GetProperty("strWhere", Flags).GetValue(extract))
+        Dim outFile As String = Path.Combine(folder, "extract.txt")
+        Assert.Equal(2, ExportNAACCRFile.WriteRecords(outFile, unexported, "AccNumHosp"))
+        Dim input As String() = IO.File.ReadAllLines(file)
+        Dim output As String() = IO.File.ReadAllLines(outFile)
+        Assert.Equal(2, output.Length)
+        ' Ordered by accession number, the 2023 case (the file's second record) comes first. Each
+        ' item keeps its v21 columns: record type and version, patient ID, diagnosis date, site,
+        ' histology, behavior, facility, accession, names.
+        For Each col As Integer() In {({1, 1}), ({17, 3}), ({42, 8}), ({544, 8}), ({554, 4}), ({564, 4}), ({568, 1}), ({736, 10}), ({746, 9}), ({4049, 40}), ({4089, 40})}
+            Assert.Equal(input(1).Substring(col(0) - 1, col(1)), output(0).Substring(col(0) - 1, col(1)))
+            Assert.Equal(input(0).Substring(col(0) - 1, col(1)), output(1).Substring(col(0) - 1, col(1)))
+        Next
+
+        ' Exported abstracts are marked: a second extract of those not yet exported finds none.
+        Assert.Equal(0, ExportNAACCRFile.WriteRecords(Path.Combine(folder, "again.txt"), unexported, "AccNumHosp"))
+        ' The export log row re-selects exactly the exported abstracts, as its screen and
+        ' transmittal do.
+        Dim export As DataRow = GlobalVariables.objDBManager.GetExportLog().Rows(0)
+        Assert.Equal({"1", "2", outFile}, {export("Type").ToString, export("AbsCount").ToString, export("FileName").ToString})
+        Dim exported As DataTable = GlobalVariables.objDBManager.GetAbstractsForExportPreview("", export("RegIDs").ToString, "AccNumHosp", False)
+        Assert.Equal({"JONES, ROBERT", "SMITH, JANE"}, Names(exported))
+        Assert.Equal(1, GlobalVariables.objDBManager.GetExportLog(CStr(exported.Rows(0)("AbsRefID"))).Rows.Count)
+    End Sub
+
+    <Fact>
+    Public Sub XmlFileImportsThroughTheImportScreenAndExtractsBackAsXml()
+        Dim screen As New ImportNAACCRFile()
+        Assert.True(CBool(GetType(ImportNAACCRFile).GetMethod("CheckFile", Flags).Invoke(screen, {DataFile("naaccr21.xml")})))
+        Ctl(screen, "txtImportFile").Text = DataFile("naaccr21.xml")
+        GetType(ImportNAACCRFile).GetMethod("btnImport_Click", Flags).Invoke(screen, {screen, EventArgs.Empty})
+        Assert.Empty(captions)
+        Assert.Equal("2", Ctl(screen, "lblTotalImported").Text)
+        Dim dt As DataTable = Table("SELECT NameX, AccNumHosp, PSite, Abstracts_2.NAACCRRecVer FROM Abstracts, Abstracts_2 WHERE Abstracts.AbsRefID = Abstracts_2.AbsRefID ORDER BY Abstracts.AbsRefID")
+        Assert.Equal({"SMITH, JANE|202400009|C504|210", "JONES, ROBERT|202300009|C619|210"},
+                     dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray())
+
+        Dim outFile As String = Path.Combine(folder, "extract.xml")
+        Assert.Equal(2, ExportNAACCRFile.WriteRecords(outFile, "", "AccNumHosp", True))
+        Dim v210 As New AbstractPlus.XMLAbstract.Version210("210", AbstractPlus.Common.NAACCRDictionary.LayoutName, AbstractPlus.Common.NAACCRDictionary.MetaFileName)
+        Dim items As DataTable = v210.ImportAbstract(outFile)
+        Dim sites As String() = items.Select("NAACCRItemNumber = 400", "RecordID").Select(Function(r) r("FieldValue").ToString).ToArray()
+        Assert.Equal({"C619", "C504"}, sites)
+        Assert.Equal("12", GlobalVariables.objDBManager.GetExportLog().Rows(0)("Type").ToString)
+    End Sub
+
+    <Fact>
+    Public Sub PreviousVersionFileTakesThePreviousVersionPathAndOthersAreRefused()
+        Dim lblCrLf As New Label, lblImported As New Label, lblTotal As New Label, lblVersion As New Label, lblType As New Label, lblRead As New Label
+        Dim file As String = DataFile("naaccr18.txt")
+        Dim args As Object() = {file, lblCrLf, lblImported, lblTotal, lblVersion, lblType, False}
+        Assert.True(CBool(General("xValidateImportFile", args)))
+        Assert.True(CBool(args(6)))
+        Assert.True(CBool(General("ImportPreviousNAACCRVersionRecords", {file, False, file, lblRead, lblImported, lblTotal, 0, False})))
+        Assert.Equal({"JONES, ROBERT"}, Names(Table("SELECT NameX FROM Abstracts")))
+        Assert.Equal("1", GlobalVariables.objDBManager.GetImportLog().Rows(0)("AbsImported").ToString)
+
+        ' A record version neither current nor previous is refused with a message.
+        Dim v17 As String = Path.Combine(folder, "naaccr17.txt")
+        Dim record As String = IO.File.ReadAllText(file)
+        IO.File.WriteAllText(v17, record.Substring(0, 16) & "170" & record.Substring(19))
+        Assert.False(CBool(General("xValidateImportFile", {v17, lblCrLf, lblImported, lblTotal, lblVersion, lblType, False})))
+        Assert.Single(captions)
+    End Sub
+
+    <Fact>
+    Public Sub ClosingExtractFieldsCopiesTheDefinitionsAndKeepsThem()
+        Dim handler As DAL.DisplayHandler = GlobalVariables.objDisplayHandler
+        handler.AddExtractFields(2, "10|20|400|", "Mine")
+        GlobalVariables.objDBManager.CopyExtractFields(GlobalVariables.dbConnection.Custom, GlobalVariables.dbConnection.Master)
+        Assert.Equal({"1|Standard", "2|Mine"}, handler.GetExtractDefinitions().Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString).ToArray())
+        Assert.Equal({"10", "20", "400"}, handler.LoadExtractFields(2, "NCCRV210").Rows.Cast(Of DataRow).Select(Function(r) r("field").ToString).ToArray())
+        Using cn As OleDbConnection = GlobalVariables.dbConnection.Master
+            cn.Open()
+            Assert.Equal(11, CInt(New OleDbCommand("SELECT COUNT(*) FROM ExtractFields", cn).ExecuteScalar()))
+        End Using
+    End Sub
+
+End Class
