@@ -152,7 +152,7 @@ Public Class OpenCaseFinding
                 Dim dtsData As DataSet
 
                 'Open Query
-                odaData = New OleDbDataAdapter(strSQL, dbConnection.Audit)
+                odaData = New OleDbDataAdapter(strSQL, dbConnection.AbsPlus)
                 odaData.SelectCommand.Parameters.AddRange(lstParameters.ToArray())
 
                 'Create Dataset
@@ -232,7 +232,7 @@ Public Class OpenCaseFinding
             Dim dtsData As DataSet
 
             'Open Query
-            odaData = New OleDbDataAdapter(strSQL, dbConnection.Audit)
+            odaData = New OleDbDataAdapter(strSQL, dbConnection.AbsPlus)
 
             'Create Dataset
             dtsData = New DataSet
