@@ -138,8 +138,10 @@ Partial Public Class ManageAuditDisplayTypes
 
         GlobalVariables.objEditsetPref = GlobalVariables.objEditHelper.GetEditsetPreference(GlobalVariables.g_lDisplayID)
         mrpEdits = GlobalVariables.objEditHelper
-        mrpEdits.LoadConfiguration(objEdset, GlobalVariables.objEditsetPref, False)
-        lblEditSetIE.Text = String.Format("{0} ({1} Edits)", mobjEdset.Name, mobjEdset.NumEdits)
+        mrpEdits.LoadConfiguration(mobjEdset, GlobalVariables.objEditsetPref, False)
+        ' The save reads the individual edits' options from the program's edit set.
+        GlobalVariables.objEdset = mobjEdset
+        lblEditSetIE.Text = String.Format("{0} ({1} Edits)", mobjEdset.Name, mobjEdset.Edits.Count)
         With tblIndividualEDITS
             .Rows.Clear()
             ' The grid stays hidden while rows are rebuilt and is shown again after the exceptions
@@ -150,11 +152,9 @@ Partial Public Class ManageAuditDisplayTypes
 
             Dim rowIND As Integer
             iNumEdits = mobjEdset.NumEdits
-            ' Edits is read from index 1 through NumEdits.
-            For iIndex = 1 To iNumEdits
+            ' Edits holds the edit set's edits by name, each one a row.
+            For Each objEdit As Edit In mobjEdset.Edits.Values
                 rowIND = .Rows.Add()
-                Dim objEdit As Edit
-                objEdit = mobjEdset.Edits(iIndex)
                 tblIndividualEDITS.Rows(rowIND).Cells(0).Value = objEdit.EditName
                 ' EditOption is a bit set, so each And tests one flag. The grid columns are 1
                 ' NoSkip, 2 Suppress, 3 SkipEmpty, 4 SkipFail, 5 SuppressWarn and 6 NOLOGIC. A

@@ -212,7 +212,7 @@ Partial Public Class ManageAuditDisplayTypes
 
     Private Sub SaveEditOptions()
 
-        Dim i, j As Integer
+        Dim i As Integer, j As String
         Dim iOption As Integer = 0
         Dim userOption As Integer
         Dim objEditException As Edit
@@ -318,9 +318,9 @@ Partial Public Class ManageAuditDisplayTypes
                     iOption = userOption
                 End If
 
-                ' The edit collection is walked from index 1 through NumEdits. There is no Exit
-                ' For, so every edit whose name matches the row gets the option.
-                For j = 1 To GlobalVariables.objEdset.NumEdits
+                ' The edit collection is walked by edit name. There is no Exit For, so every edit
+                ' whose name matches the row gets the option.
+                For Each j In GlobalVariables.objEdset.Edits.Keys
 
                     If .Rows(i).Cells(0).Value = GlobalVariables.objEdset.Edits(j).EditName Then
 

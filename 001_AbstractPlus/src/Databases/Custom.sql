@@ -999,6 +999,11 @@ INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES 
 INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 522, 'Standard', 7);
 INSERT INTO [ExtractFields] ([ExtractID], [Field], [ExtractName], [seq]) VALUES (1, 523, 'Standard', 8);
 
+CREATE TABLE [AuditDatabases] (
+  [AuditDBName] TEXT(255) COLLATE NOCASE,
+  [DisplayID] LONG
+);
+
 CREATE TABLE [Database_Version] (
   [NorthConVersion] TEXT(20) COLLATE NOCASE,
   [CSVersion] TEXT(20) COLLATE NOCASE,
