@@ -159,7 +159,7 @@ Partial Module Abstract
             End If
             Dim o As Object
             Dim i As Integer
-            For Each item As Object In lst.SelectedIndices
+            For Each item As Object In lst.SelectedIndices.Cast(Of Object)().ToArray()
                 i = CInt(item)
                 ' The item at index 0 cannot move up and is skipped.
                 If i > 0 Then

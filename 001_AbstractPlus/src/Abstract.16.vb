@@ -260,7 +260,7 @@ Partial Module Abstract
         Try
 
 
-            For Each intIndex As Integer In lst.SelectedIndices()
+            For Each intIndex As Integer In lst.SelectedIndices.Cast(Of Integer)().ToArray()
                 ' Index 0 is never edited, even when it is selected.
                 If intIndex > 0 Then
                     item = lst.Items(intIndex)

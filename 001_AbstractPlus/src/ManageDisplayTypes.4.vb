@@ -54,7 +54,7 @@ Partial Public Class ManageDisplayTypes
             ' preference always comes from the default display, not from the one being edited.
             g_lDisplayID = objEditHelper.DBManager.GetDefaultDisplayType()
 
-            Dim objEDITsetPref = objEditHelper.GetEditsetPreference(g_lDisplayID)
+            objEDITsetPref = objEditHelper.GetEditsetPreference(g_lDisplayID)
 
             ' With exactly one edit set available it becomes the default whatever the stored
             ' preference says.

@@ -2695,6 +2695,8 @@ CREATE TABLE [Projects] (
   [ProjectName] TEXT(50) COLLATE NOCASE
 );
 
+INSERT INTO [Projects] ([ProjectID], [ProjectName]) VALUES (1, 'GENERAL');
+
 CREATE TABLE [AuditDatabases] (
   [AuditDBName] TEXT(255) COLLATE NOCASE,
   [DisplayID] LONG
