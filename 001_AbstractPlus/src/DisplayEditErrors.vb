@@ -601,7 +601,8 @@ Public Class DisplayEditErrors
         For i = 1 To colErrors.Count
 
             ' Only "E" and "W" edits are listed. "M" and any other code add nothing to the panel.
-            Select Case colErrors(i - 1).MsgType.ToString().Trim()
+            ' The engine reports the type by name (Error, Warning, Message): its first letter.
+            Select Case Strings.Left(colErrors(i - 1).MsgType.ToString().Trim(), 1)
                 Case "E"
                     PopulateMessage(i - 1, colErrors)
                 Case "W"

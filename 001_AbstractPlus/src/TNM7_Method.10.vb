@@ -38,7 +38,7 @@ Partial Module TNM7_Method
 
 			' TNM7_StageObject is declared As Object, so these calls are bound at run time. A
 			' wrong member name or argument type fails only when the line runs.
-			schemaId = TNM7_StageObject.GetSchemaNumber(TNM7_DataCard, schemaId, parentNaaccrId)
+			TNM7_StageObject.GetSchemaNumber(TNM7_DataCard, schemaId, parentNaaccrId)
 
 			Dim tiLists As List(Of TNM_Staging.TableInfo) = TNM7_StageObject.GetRequiredDataItems(schemaId)
 
