@@ -50,7 +50,11 @@ Public Class AbstractPlusTests
         Dim folder As String = TestDatabases.Create()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
+        ' A second MyConfig read in a process merges into the first: this start's folder is set.
+        MyConfig.SetOption("AccessDatabasePath", folder)
         AppConfiguration.LoadAppConfig()
+        ' The program makes its connection strings once a process, from MyConfig.
+        GlobalVariables.dbConnection = Nothing
 
         Dim splash As New Splash()
         splash.Show()

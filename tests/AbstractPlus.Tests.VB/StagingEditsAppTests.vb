@@ -1,0 +1,99 @@
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports AbstractPlus
+Imports AbstractPlus.Common
+
+''' <summary>
+''' Part 001's staging and edits jobs on databases made from the shipped scripts, after the
+''' program's own start (splash, globals): edits run on a saved abstract and shown by
+''' DisplayEditErrors, TNM 7 and 2018+ staging through the program's modules.
+''' </summary>
+Public Class StagingEditsAppTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private ReadOnly captions As New List(Of String)
+    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+
+    ''' <summary>Starts the program on new databases, as its splash and Main do, with a user signed in.</summary>
+    Public Sub New()
+        AddHandler dismiss.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If f.GetType().Name = "MessageBoxForm" Then
+                                             captions.Add(f.Text)
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        dismiss.Start()
+        Dim folder As String = TestDatabases.Create()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
+        MyConfig.SetOption("AccessDatabasePath", folder)
+        AppConfiguration.LoadAppConfig()
+        GlobalVariables.dbConnection = Nothing
+        Dim splash As New Splash()
+        splash.Show()
+        GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)
+        splash.Close()
+        GlobalVariables.fieldCapitalizationInfo = GlobalVariables.objDatamanager.GetFieldCapitalization()
+        GlobalVariables.g_UserInfo = New Entities.UserInformation With {.UserID = "TESTER", .Name = "Test Registrar", .Initials = "TRG"}
+        captions.Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GlobalVariables.g_bAbstractChanged = False
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "AbstractPlusMain").ToList()
+            f.Close()
+        Next
+        dismiss.Stop()
+        GlobalVariables.dbConnection = Nothing
+    End Sub
+
+    ''' <summary>A new abstract as File > New opens it, its fields (item number, text) typed in.</summary>
+    Private Shared Sub NewAbstract(ByVal ParamArray items As String())
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_iSelectedAbstract = 0
+        GlobalVariables.g_bNew = True
+        GlobalVariables.g_lDisplayType = 1
+        Run("Abstract", "LoadAbstractPlusMain")
+        For i As Integer = 0 To items.Length - 1 Step 2
+            GlobalVariables.g_pnlMain.Controls.Find(items(i), True)(0).Text = items(i + 1)
+        Next
+    End Sub
+
+    ''' <summary>Calls a member of one of the program's modules (Friend).</summary>
+    Private Shared Function Run(ByVal moduleName As String, ByVal name As String, ByVal ParamArray args As Object()) As Object
+        Return GetType(Splash).Assembly.GetType("AbstractPlus." & moduleName).GetMethods(Flags).First(Function(m) m.Name = name AndAlso m.GetParameters().Length = args.Length).Invoke(Nothing, args)
+    End Function
+
+    ''' <summary>The texts of the labels DisplayEditErrors lists, top to bottom.</summary>
+    Private Shared Function Shown(ByVal form As DisplayEditErrors) As String()
+        Dim panel As Control = form.Controls.Find("pnlError", True)(0)
+        Return panel.Controls.OfType(Of Label)().OrderBy(Function(l) l.Top).ThenBy(Function(l) l.Left).Select(Function(l) l.Text.Trim()).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub EditsOfASavedAbstractAreCountedAndShownByType()
+        ' Saved, then checked as Save does: histology and behavior blank are errors, laterality
+        ' blank a warning; date of diagnosis and site pass.
+        NewAbstract("390", "20190315", "400", "C504")
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Dim count As Integer = CInt(Run("Abstract", "RunEdit", False))
+        Assert.Equal({"Histologic Type ICD-O-3 (NAACCR)|Error", "Behavior Code ICD-O-3 (NAACCR)|Error", "Laterality (NAACCR)|Warning"},
+                     GlobalVariables.colErrors.Select(Function(e) e.EditName & "|" & e.MsgType).ToArray())
+        Assert.Equal(UBound(GlobalVariables.g_sMissingCritical) + 3, count)
+
+        Dim form As New DisplayEditErrors()
+        GetType(DisplayEditErrors).GetField("sField", Flags).SetValue(form, "")
+        form.Show()
+        Dim texts As String() = Shown(form)
+        form.Close()
+        Assert.Contains("Histologic Type ICD-O-3 (NAACCR)", texts)
+        Assert.Contains("Laterality (NAACCR)", texts)
+        Assert.Contains("Behavior Code ICD-O-3 (NAACCR)", texts)
+        Assert.Equal(2, texts.Count(Function(t) t = "Error"))
+        Assert.Equal(1, texts.Count(Function(t) t = "Warning"))
+    End Sub
+
+End Class
