@@ -44,21 +44,30 @@ namespace Stimulsoft.Report
         public void Load(string path)
         {
             var doc = XDocument.Load(path);
-            var root = doc.Root;
             ReportFile = path;
-            ReportName = (string)root.Attribute("ReportName") ?? (string)root.Element("ReportName") ?? Path.GetFileNameWithoutExtension(path);
+            Read(doc.Root);
+        }
+
+        void Read(XElement root)
+        {
+            ReportName = (string)root.Attribute("ReportName") ?? (string)root.Element("ReportName") ?? Path.GetFileNameWithoutExtension(ReportFile);
             ReportAlias = (string)root.Element("ReportAlias") ?? ReportName;
             Dictionary = StiDictionary.FromXml(root.Element("Dictionary"));
             IsCompiled = false;
             IsRendered = false;
         }
 
-        public void Save(string path)
+        XElement ToXml()
         {
-            new XDocument(new XElement("StiSerializer",
+            return new XElement("StiSerializer",
                 new XAttribute("ReportName", ReportName ?? ""),
                 new XElement("ReportAlias", ReportAlias ?? ""),
-                Dictionary.ToXml())).Save(path);
+                Dictionary.ToXml());
+        }
+
+        public void Save(string path)
+        {
+            new XDocument(ToXml()).Save(path);
         }
 
         /// <summary>The template holds no script here: compiling only marks it ready.</summary>
@@ -141,14 +150,38 @@ namespace Stimulsoft.Report
             new StiPreviewForm(this) { Text = "Print - " + ReportAlias }.Show();
         }
 
+        /// <summary>The plain designer: the template's text, edited and saved back to its file.</summary>
         public void Design()
         {
             var f = new Form { Text = "Report Designer - " + ReportName, Width = 800, Height = 600 };
-            f.Controls.Add(new TextBox
+            var text = new TextBox
             {
-                Multiline = true, ReadOnly = true, Dock = DockStyle.Fill, ScrollBars = ScrollBars.Both,
-                Font = new System.Drawing.Font(FontFamilyName, 9f), Text = Dictionary.ToXml().ToString()
-            });
+                Multiline = true, Dock = DockStyle.Fill, ScrollBars = ScrollBars.Both, WordWrap = false, AcceptsReturn = true,
+                Font = new System.Drawing.Font(FontFamilyName, 9f), Text = ToXml().ToString().Replace("\n", "\r\n").Replace("\r\r", "\r")
+            };
+            var bar = new FlowLayoutPanel { Dock = DockStyle.Top, Height = 32 };
+            var save = new Button { Text = "Save" };
+            var close = new Button { Text = "Close" };
+            save.Click += (s, e) =>
+            {
+                try
+                {
+                    var root = XDocument.Parse(text.Text).Root;
+                    if (ReportFile == null)
+                        using (var dlg = new SaveFileDialog { Filter = "Report files (*.mrt)|*.mrt", InitialDirectory = StiOptions.Designer.DefaultTemplatesPath })
+                        {
+                            if (dlg.ShowDialog(f) != DialogResult.OK) return;
+                            ReportFile = dlg.FileName;
+                        }
+                    Read(root);
+                    Save(ReportFile);
+                }
+                catch (Exception ex) { MessageBox.Show(ex.Message, f.Text); }
+            };
+            close.Click += (s, e) => f.Close();
+            bar.Controls.AddRange(new Control[] { save, close });
+            f.Controls.Add(text);
+            f.Controls.Add(bar);
             f.ShowDialog();
         }
 
