@@ -1101,7 +1101,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Error:   .
+        '''  Looks up a localized string similar to Error    .
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditError() As String
             Get
@@ -1146,7 +1146,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to EDITS errors for this abstract.
+        '''  Looks up a localized string similar to EDITS errors for this abstract              .
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditHeader() As String
             Get
@@ -1155,7 +1155,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Message: .
+        '''  Looks up a localized string similar to Message  .
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditMessage() As String
             Get
@@ -1191,7 +1191,7 @@ Namespace My.Resources
         End Property
 
         '''<summary>
-        '''  Looks up a localized string similar to Warning: .
+        '''  Looks up a localized string similar to Warning  .
         '''</summary>
         Friend ReadOnly Property DisplayEditErrorsEditWarning() As String
             Get
