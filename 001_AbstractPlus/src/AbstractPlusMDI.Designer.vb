@@ -169,7 +169,6 @@ Partial Class AbstractPlusMDI
     Me.notepadProcess.StartInfo.StandardErrorEncoding = Nothing
     Me.notepadProcess.StartInfo.StandardOutputEncoding = Nothing
     Me.notepadProcess.StartInfo.UserName = ""
-    Me.notepadProcess.StartInfo.WorkingDirectory = "%system%\system32"
     Me.notepadProcess.SynchronizingObject = Me
     '
     'MenuStrip
