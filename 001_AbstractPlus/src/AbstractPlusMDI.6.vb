@@ -25,7 +25,7 @@ Partial Public Class AbstractPlusMDI
     ''' Because of On Error Resume Next, a failing statement such as Load, Compile or a cast does
     ''' not stop this handler, and later steps run on whatever state the report is left in.
     ''' </summary>
-    Private Sub xMnuEditCustomReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuEditCustomReport.Click
+    Private Sub xMnuEditCustomReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim OpenFileDialogReportDesigner As String
         Dim report As New StiReport
         Dim m_ConnString As String = String.Empty
