@@ -182,6 +182,7 @@ namespace Stimulsoft.Report
             bar.Controls.AddRange(new Control[] { save, close });
             f.Controls.Add(text);
             f.Controls.Add(bar);
+            f.Shown += (s, e) => text.Select(0, 0);
             f.ShowDialog();
         }
 
