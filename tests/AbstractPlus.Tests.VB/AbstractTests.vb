@@ -1,0 +1,194 @@
+Imports System.Data.OleDb
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports AbstractPlus
+Imports AbstractPlus.Common
+Imports AbstractPlus.DAL
+Imports AbstractPlus.Entities
+
+''' <summary>
+''' Part 001's abstracts on databases made from the shipped scripts, through the program's own
+''' classes as its start-up joins them: a new abstract's entry screen and its save, the lookups the
+''' layout names, and the M-type record change rule.
+''' </summary>
+Public Class AbstractTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private ReadOnly folder As String = TestDatabases.Create()
+    Private ReadOnly captions As New List(Of String)
+    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+    Private ReadOnly splash As Splash
+
+    ''' <summary>The program's start-up steps (splash, Main's globals) and a signed-in user.</summary>
+    Public Sub New()
+        AddHandler dismiss.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If f.GetType().Name = "MessageBoxForm" Then
+                                             captions.Add(f.Text)
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        dismiss.Start()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        ' A program starts once: its configuration and connections are made afresh for each
+        ' test's databases.
+        FreshStart()
+        MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
+        GetType(NAACCRDictionary).GetField("dbConnection", Flags).SetValue(Nothing, New DBConnection()) ' the layout's own
+        AppConfiguration.LoadAppConfig()
+        splash = New Splash()
+        splash.Show()
+        Dim main As Type = GetType(Splash).Assembly.GetType("AbstractPlus.Main")
+        Assert.True(CBool(main.GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)))
+        ' What the login sets: the field capitalization (LoginForm_Load) and the signed-in user.
+        GlobalVariables.fieldCapitalizationInfo = GlobalVariables.objDatamanager.GetFieldCapitalization()
+        GlobalVariables.g_UserInfo = New UserInformation With {.UserID = "TESTER", .Name = "Test Registrar", .Initials = "TRG"}
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        GlobalVariables.g_bAbstractChanged = False
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "AbstractPlusMain").ToList()
+            f.Close()
+        Next
+        splash.Close()
+        dismiss.Stop()
+        FreshStart()
+    End Sub
+
+    Private Shared Sub FreshStart()
+        CType(GetType(MyConfig).GetField("DSoptions", Flags).GetValue(Nothing), DataSet).Reset()
+        GlobalVariables.dbConnection = Nothing
+    End Sub
+
+    ''' <summary>Calls a member of one of 001's modules (Friend to the program).</summary>
+    Private Shared Function Run(ByVal moduleName As String, ByVal name As String, ParamArray args As Object()) As Object
+        Return GetType(Splash).Assembly.GetType("AbstractPlus." & moduleName).GetMethod(name, Flags).Invoke(Nothing, args)
+    End Function
+
+    Private Shared Function ModuleField(ByVal moduleName As String, ByVal name As String) As FieldInfo
+        Return GetType(Splash).Assembly.GetType("AbstractPlus." & moduleName).GetField(name, Flags)
+    End Function
+
+    ''' <summary>A new abstract as File > New opens it.</summary>
+    Private Sub NewAbstract()
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_iSelectedAbstract = 0
+        GlobalVariables.g_bNew = True
+        GlobalVariables.g_lDisplayType = 1
+        Run("Abstract", "LoadAbstractPlusMain")
+    End Sub
+
+    Private Shared Function Field(ByVal item As Integer) As Control
+        Return GlobalVariables.g_pnlMain.Controls.Find(CStr(item), True)(0)
+    End Function
+
+    <Fact>
+    Public Sub NewAbstractShowsTheDisplaySectionsAndSavesWithItsSiteRecode()
+        NewAbstract()
+
+        ' Each section of the display is a panel of the entry screen, headed by a label tagged
+        ' with its SectionID, in section order; the section list leaves out the text fields.
+        Dim panels As List(Of Panel) = GlobalVariables.g_pnlMain.Controls.OfType(Of Panel)().ToList()
+        Assert.Equal({"Demographics", "Cancer Identification", "Stage", "SSDI - SITE SPECIFIC DATA ITEMS, 2018 AND FORWARD", "Treatment", "Follow-up", "Administration", "Text Fields"},
+                     panels.Select(Function(p) p.Name).ToArray())
+        Assert.Equal(2, CInt(panels(1).Controls.OfType(Of Label)().First().Tag))
+        Assert.Equal(7, GlobalVariables.g_cboSections.Items.Count)
+        Assert.True(GlobalVariables.g_pnlMain.Width > 0)
+        Assert.True(CBool(ModuleField("Abstract", "enable2018StagingLibrary").GetValue(Nothing)))
+
+        Field(2230).Text = "SMITH"
+        Field(390).Text = "20240310"
+        Field(400).Text = "C504"
+        Field(522).Text = "8500"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+
+        Dim id As Integer = GlobalVariables.g_iSelectedAbstract
+        Assert.True(id > 0)
+        ' Read back as the program reads it, through its data manager's connection.
+        Using cmd As New OleDbCommand("SELECT LastName, PSite, HistTypeICDO3, grpSite1 FROM Abstracts WHERE AbsRefID = " & id, GlobalVariables.objDBManager.conAbsPlus)
+            Using r As OleDbDataReader = cmd.ExecuteReader()
+                Assert.True(r.Read())
+                Assert.Equal("SMITH", r("LastName").ToString.Trim)
+                Assert.Equal("C504", r("PSite").ToString.Trim)
+                Assert.Equal("8500", r("HistTypeICDO3").ToString.Trim)
+                ' The SEER site recode of a breast site is computed on save.
+                Assert.Equal("26000", r("grpSite1").ToString.Trim)
+            End Using
+        End Using
+        ' No message but the start's EDITS version check (the test runs beside the runner, not the program).
+        Dim versionCheck As String = New Resources.ResourceManager("AbstractPlus.Resources", GetType(Splash).Assembly).GetString("VerCheckVersionDLLTitle")
+        Assert.All(captions, Sub(c) Assert.Equal(versionCheck, c))
+    End Sub
+
+    <Fact>
+    Public Sub LookupFieldsNameTheLookupTheProgramHasForThem()
+        NewAbstract()
+        For Each pair In {Tuple.Create(90, "County", "CountyTab"), Tuple.Create(400, "PrimarySite", "RPSites"),
+                          Tuple.Create(420, "Histology2", "Histology2"), Tuple.Create(522, "Histology3", "Histology3")}
+            Dim args As Object() = {CStr(pair.Item1), String.Empty, String.Empty}
+            Run("General", "GetFunction_and_Table", args)
+            Assert.Equal(pair.Item2, args(1))
+            Assert.Equal(pair.Item3, args(2))
+        Next
+
+        ' The county grid lists the counties of the diagnosis state.
+        Field(80).Text = "NY"
+        GlobalVariables.g_strFieldName = "90"
+        Dim grid As New GridLookup With {.sFunctionName = "County", .sTableName = "CountyTab", .ItemNumber = 90}
+        Assert.True(grid.GetGridLookupValues())
+        Dim counties As DataTable = CType(CType(grid.Controls.Find("tblItems", True)(0), DataGridView).DataSource, DataTable)
+        Assert.Equal({"001", "005", "047", "061"}, counties.Rows.Cast(Of DataRow).Select(Function(r) r("CODE").ToString).OrderBy(Function(c) c).ToArray())
+        grid.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub SectionsOfADisplayComeWithTheirIdsInSectionOrder()
+        Dim handler As New LookupsHandler With {.conCustom = New OleDbConnection(TestDatabases.ConnectionString(folder, "Custom"))}
+        Dim dt As DataTable = handler.GetDistinctSections(1).Tables(0)
+        Assert.Equal(8, dt.Rows.Count)
+        Assert.Equal("Demographics", dt.Rows(0)("SectionName").ToString)
+        Assert.Equal(1, CInt(dt.Rows(0)("SectionID")))
+        Assert.Equal({1, 2, 3, 4, 5, 6, 7, 8}, dt.Rows.Cast(Of DataRow).Select(Function(r) CInt(r("SectionID"))).ToArray())
+        Assert.Empty(handler.GetDistinctSections(99).Tables(0).Rows)
+    End Sub
+
+    <Fact>
+    Public Sub MTypeChangesAreThoseOfTrackedFieldsOfAnExportedAbstract()
+        NewAbstract()
+        Field(400).Text = "C504"
+        Field(522).Text = "8500"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Dim id As Integer = GlobalVariables.g_iSelectedAbstract
+        Dim dm As DataManager = GlobalVariables.objDBManager
+        Dim before As DataTable = GlobalVariables.objbuffer.Copy()
+        Dim after As DataTable = GlobalVariables.objbuffer.Copy()
+        after.Select("FieldNumber = 400")(0)("FieldValue") = "C509"
+        after.Select("FieldNumber = 522")(0)("FieldValue") = "8520"
+        Dim changes As DataTable = Nothing
+
+        ' Not exported yet: no M-type record, whatever changed.
+        dm.AddMTypeRecordField("x%f=PSite%n=400|", False)
+        ModuleField("Abstract", "MTypeRecordFields").SetValue(Nothing, dm.GetMTypeRecordField())
+        Dim args As Object() = {id, before, after, changes}
+        Assert.False(CBool(Run("Abstract", "IsMTypeRecord", args)))
+
+        Using cmd As New OleDbCommand("UPDATE Abstracts SET DateOffLoaded = '20261201' WHERE AbsRefID = " & id, dm.conAbsPlus)
+            Assert.Equal(1, cmd.ExecuteNonQuery())
+        End Using
+        ' Exported: only the tracked field's change is an M-type change, with both values.
+        Assert.True(CBool(Run("Abstract", "IsMTypeRecord", args)))
+        changes = CType(args(3), DataTable)
+        Assert.Equal(1, changes.Rows.Count)
+        Assert.Equal("400", changes.Rows(0)("FieldNumber").ToString)
+        Assert.Equal("C504", changes.Rows(0)("PreviousValue").ToString.Trim)
+        Assert.Equal("C509", changes.Rows(0)("NewValue").ToString.Trim)
+
+        ' Logged on save, the change is listed in the change log.
+        GlobalVariables.g_iSelectedAbstract = id
+        Assert.True(CBool(Run("Abstract", "LogMTypeRecordValue", changes)))
+        Assert.Equal(CStr(id), dm.GetChangeLog().Rows(0)("AbsRefID").ToString)
+    End Sub
+
+End Class
