@@ -139,10 +139,11 @@ Public Class ExportNAACCRFile
     ''' <summary>
     ''' Writes the abstracts of the WHERE (in the given order) to the file, one record of the
     ''' program's record length a line, or one patient with its tumor each in NAACCR XML; marks them
-    ''' exported and logs the export; returns how many were written.
+    ''' exported and logs the export; returns how many were written (none: the file is left as it is).
     ''' </summary>
     Public Shared Function WriteRecords(ByVal sFile As String, ByVal sWhere As String, ByVal sOrderBy As String, Optional ByVal bXML As Boolean = False) As Integer
         Dim dtAbsID As DataTable = objDBManager.ReadAbstractsForExport(sWhere, sOrderBy)
+        If dtAbsID.Rows.Count = 0 Then Return 0
         Dim objAbstract As DataTable = objDBManager.GetExtractDictionary(objApp.DictionaryTable)
         Dim objDT As DataTable = objDBManager.GetCaseDictionary(objApp.DictionaryTable)
         Dim records As New List(Of String)
@@ -156,7 +157,7 @@ Public Class ExportNAACCRFile
         Else
             File.WriteAllText(sFile, String.Concat(records.Select(Function(r) r & vbCrLf)))
         End If
-        If dtAbsID.Rows.Count > 0 Then LogExport(sFile, dtAbsID, sOrderBy, If(bXML, "12", "1"))
+        LogExport(sFile, dtAbsID, sOrderBy, If(bXML, "12", "1"))
         Return dtAbsID.Rows.Count
     End Function
 

@@ -30,9 +30,9 @@ Public Class ImportExportTests
         dismiss.Start()
         folder = TestDatabases.Create()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
-        ' A second MyConfig read in a process merges into the first: this start's folder is set.
+        ' A second MyConfig read in a process merges into the first: this start reads afresh.
+        ClearMyConfig()
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
-        MyConfig.SetOption("AccessDatabasePath", folder)
         AppConfiguration.LoadAppConfig()
         ' The program makes its connection strings once a process, from MyConfig.
         GlobalVariables.dbConnection = Nothing
@@ -46,6 +46,11 @@ Public Class ImportExportTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         dismiss.Stop()
+        ClearMyConfig()
+    End Sub
+
+    Private Shared Sub ClearMyConfig()
+        CType(GetType(MyConfig).GetField("DSoptions", Flags).GetValue(Nothing), DataSet).Clear()
     End Sub
 
     ''' <summary>A file of tests/data/import.</summary>
@@ -107,8 +112,10 @@ Public Class ImportExportTests
             Assert.Equal(input(0).Substring(col(0) - 1, col(1)), output(1).Substring(col(0) - 1, col(1)))
         Next
 
-        ' Exported abstracts are marked: a second extract of those not yet exported finds none.
-        Assert.Equal(0, ExportNAACCRFile.WriteRecords(Path.Combine(folder, "again.txt"), unexported, "AccNumHosp"))
+        ' Exported abstracts are marked: a second extract of those not yet exported finds none
+        ' and leaves the file alone.
+        Assert.Equal(0, ExportNAACCRFile.WriteRecords(outFile, unexported, "AccNumHosp"))
+        Assert.Equal(output, IO.File.ReadAllLines(outFile))
         ' The export log row re-selects exactly the exported abstracts, as its screen and
         ' transmittal do.
         Dim export As DataRow = GlobalVariables.objDBManager.GetExportLog().Rows(0)
@@ -156,6 +163,21 @@ Public Class ImportExportTests
         IO.File.WriteAllText(v17, record.Substring(0, 16) & "170" & record.Substring(19))
         Assert.False(CBool(General("xValidateImportFile", {v17, lblCrLf, lblImported, lblTotal, lblVersion, lblType, False})))
         Assert.Single(captions)
+    End Sub
+
+    <Fact>
+    Public Sub ExportCasesSelectsTheCasesFoundAndNotReportedAsCaseFindingMarksThem()
+        General("ImportAbstracts", {False, DataFile("naaccr21.txt"), New Label, New Label, New Label With {.Text = "2"}, 0, False})
+        Using cn As OleDbConnection = GlobalVariables.dbConnection.AbsPlus
+            cn.Open()
+            ' Case finding marks a found case that was not reported with CaseFound 2 and
+            ' CountAsNotReported 1 (DataManager.SaveNewCaseFinding).
+            Dim cmd As New OleDbCommand("UPDATE Abstracts SET CaseFound = 2, CountAsNotReported = ? WHERE NameX = 'JONES, ROBERT'", cn)
+            cmd.Parameters.AddWithValue("@CountAsNotReported", 1)
+            cmd.ExecuteNonQuery()
+        End Using
+        Dim cases As DataTable = GlobalVariables.objDBManager.ReadAbstractsForExport("CaseFound = 2 AND CountAsNotReported = 1", "")
+        Assert.Equal(1, cases.Rows.Count)
     End Sub
 
     <Fact>

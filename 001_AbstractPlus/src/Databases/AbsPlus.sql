@@ -151,15 +151,13 @@ CREATE TABLE [Abstracts] (
   [CaseSource] TEXT(50) COLLATE NOCASE,
   [AuditorComment] MEMO COLLATE NOCASE,
   [ReconcileComment] MEMO COLLATE NOCASE,
-  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
+  [CountAsNotReported] SHORT DEFAULT 0,
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
   [MedRefID] TEXT(10) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
-CREATE TRIGGER [Abstracts_yesno_insert] AFTER INSERT ON [Abstracts] BEGIN UPDATE [Abstracts] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
-CREATE TRIGGER [Abstracts_yesno_update] AFTER UPDATE ON [Abstracts] BEGIN UPDATE [Abstracts] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Abstracts_2] (
   [AbsRefID] LONG,
@@ -529,15 +527,13 @@ CREATE TABLE [Audit] (
   [CaseSource] TEXT(50) COLLATE NOCASE,
   [AuditorComment] MEMO COLLATE NOCASE,
   [ReconcileComment] MEMO COLLATE NOCASE,
-  [CountAsNotReported] YESNO NOT NULL DEFAULT 0,
+  [CountAsNotReported] SHORT DEFAULT 0,
   [grpSite1] TEXT(5) COLLATE NOCASE,
   [grpSite2] TEXT(5) COLLATE NOCASE,
   [grpSite3] TEXT(5) COLLATE NOCASE,
   [MedRefID] TEXT(10) COLLATE NOCASE,
   PRIMARY KEY ([AbsRefID])
 );
-CREATE TRIGGER [Audit_yesno_insert] AFTER INSERT ON [Audit] BEGIN UPDATE [Audit] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
-CREATE TRIGGER [Audit_yesno_update] AFTER UPDATE ON [Audit] BEGIN UPDATE [Audit] SET [CountAsNotReported] = CASE WHEN [CountAsNotReported] IN (0, '0', 'False', 'false') THEN 0 ELSE -1 END WHERE rowid = NEW.rowid; END;
 
 CREATE TABLE [Audit_2] (
   [AbsRefID] LONG,
