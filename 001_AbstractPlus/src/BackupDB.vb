@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.IO.Compression
-
 ''' <summary>
 ''' File > Backup: AbsPlus.mdb into a zip named AbsPlus_yyyyMMdd_HHmmss.zip in the chosen folder
 ''' (the backup path of the preferences), the archive File > Restore reads back.

@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' File > Extract: writes abstracts (those not yet exported, or all) as fixed-width NAACCR records,
 ''' each field at its dictionary position, or as NAACCR XML, to a file the user names, marks them

@@ -1,12 +1,3 @@
-Imports System.IO
-Imports AbstractPlus.Common
-Imports AbstractPlus.DAL
-Imports AbstractPlus.BLL
-Imports AbstractPlus.Entities
-Imports AbstractPlus.InterOp
-Imports AbstractPlus.NAACCRLayout
-Imports AbstractPlus.EDITS50Wrapper
-
 ''' <summary>
 ''' The program-wide state: the databases and their connection strings, the services every screen
 ''' shares, the buffers of the abstract on screen, the flags of the session and the NAACCR item

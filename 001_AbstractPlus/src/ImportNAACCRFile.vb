@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' File > Import: reads a NAACCR file (fixed-width of the current or the previous record version,
 ''' or NAACCR XML) into the abstracts, or into the open audit database.

@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' Admin > Manage audit database: the audit databases in the audit folder (case finding,
 ''' reabstract, recode), which can be deleted when not open.

@@ -1,7 +1,3 @@
-Imports System.IO
-Imports Stimulsoft.Report
-Imports Stimulsoft.Report.Dictionary
-
 ''' <summary>
 ''' Runs one of the program's reports: the template strReportName (a file in the report template
 ''' folder) is loaded, pointed at the current databases (or the open audit database when

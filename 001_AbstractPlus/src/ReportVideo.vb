@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' The report-writing tutorials: the video files of one help folder, each opened with the
 ''' machine's player.

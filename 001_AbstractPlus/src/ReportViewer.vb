@@ -1,5 +1,3 @@
-Imports Stimulsoft.Report
-
 ''' <summary>
 ''' Shows a report (Reports > View custom report): ReportFile is rendered when the window opens
 ''' and its pages are paged through.

@@ -1,5 +1,3 @@
-Imports Stimulsoft.Report
-
 ''' <summary>
 ''' Reports > Report wizard: a new report through the wizard, or a blank one in the designer.
 ''' </summary>

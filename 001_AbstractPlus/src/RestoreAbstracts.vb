@@ -1,6 +1,3 @@
-Imports System.IO
-Imports System.IO.Compression
-
 ''' <summary>
 ''' Restores a database from a backup zip: the live file is renamed with a time stamp and the
 ''' archive's files are extracted into the database folder in its place.

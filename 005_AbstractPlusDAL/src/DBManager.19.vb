@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 Partial Public Class DBManager
 
     ''' <summary>

@@ -1,7 +1,3 @@
-Imports System.Data.OleDb
-Imports AbstractPlus.Entities
-Imports AbstractPlus.Logger
-
 ''' <summary>
 ''' The connections the program sets, the settings it reads and the dictionaries it prints
 ''' from. The program hands the DAL new, closed connections; each is opened when it is set.

@@ -1,7 +1,3 @@
-Imports System.Data.OleDb
-Imports AbstractPlus.Entities
-Imports AbstractPlus.Logger
-
 ''' <summary>
 ''' Logs, doctor and hospital codes, the print tables the reports read, field messages, the
 ''' surgery and neoadjuvant lookups, challenge questions and a few settings.

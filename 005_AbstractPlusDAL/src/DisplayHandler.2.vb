@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The entry, print and edit-set members the screens call.
 ''' </summary>

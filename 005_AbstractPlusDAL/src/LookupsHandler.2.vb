@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The program sets the four connections once (conAbsPlus, conCustom, conMaster, conLocal) and
 ''' calls the lookups without one: each call below hands on to the method above with the

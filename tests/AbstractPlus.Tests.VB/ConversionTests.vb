@@ -1,7 +1,3 @@
-Imports System.ComponentModel
-Imports System.Reflection
-Imports System.Threading
-Imports System.Xml.Linq
 Imports AbstractPlus.Conversion
 
 Public Class ConversionTests
@@ -55,7 +51,7 @@ Public Class ConversionTests
                 ' A message box on the way would wait for a click for ever: the work runs on a
                 ' thread of its own, and a run that does not end fails.
                 Dim failure As Exception = Nothing
-                Dim work As New Thread(Sub()
+                Dim work As New Threading.Thread(Sub()
                                            Try
                                                GetType(AutoConversion).GetMethod("bWorker_DoWork", BindingFlags.Instance Or BindingFlags.NonPublic).
                                                    Invoke(form, New Object() {form, New DoWorkEventArgs(Nothing)})

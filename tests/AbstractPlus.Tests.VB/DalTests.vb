@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Security.Cryptography
 Imports AbstractPlus.BLL
 Imports AbstractPlus.DAL
 Imports AbstractPlus.Entities

@@ -1,6 +1,3 @@
-Imports System.Reflection
-Imports System.Runtime.InteropServices
-
 ' The program's name and version as My.Application.Info, the splash, the login and About show
 ' them; the version is that of the installed package the seed update log records (21.0.0).
 <Assembly: AssemblyTitle("AbstractPlus")>

@@ -1,5 +1,3 @@
-Imports System.Configuration
-
 Namespace My
 
     Partial Friend NotInheritable Class MySettings
