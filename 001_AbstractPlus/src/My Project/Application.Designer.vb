@@ -1,6 +1,3 @@
-Option Strict On
-Option Explicit On
-
 Namespace My
 
     ' The application: a Windows Forms program whose main form is the MDI window. Its Load event
