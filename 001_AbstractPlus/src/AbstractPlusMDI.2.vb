@@ -103,7 +103,7 @@ Partial Public Class AbstractPlusMDI
     End Sub
 
 #Disable Warning IDE1006 ' Naming Styles
-    Private Sub MnuRestore_Click_Old(sender As System.Object, e As System.EventArgs) Handles MnuRestore.Click
+    Private Sub MnuRestore_Click_Old(sender As System.Object, e As System.EventArgs)
 #Enable Warning IDE1006 ' Naming Styles
         Dim strErrMsg As String = String.Empty
         Dim strUserName As String = String.Empty
@@ -118,7 +118,7 @@ Partial Public Class AbstractPlusMDI
             Else
                 If LoginAS.ShowDialog <> False = DialogResult.OK Then
                     'Do impersonate - if user is accessing through application
-                    Dim objImpersonate As New AbstractPlus.Utility.Impersonation(LoginAS.txtUserID.Text.Trim(), LoginAS.txtDomain.Text.Trim(), LoginAS.txtPassword.Text.Trim())
+                    Dim objImpersonate As New AbstractPlus.Utility.Impersonation(LoginAS.txtDomain.Text.Trim(), LoginAS.txtUserID.Text.Trim(), LoginAS.txtPassword.Text.Trim())
                     If objImpersonate.Enter Then
                         RestoreDatabase()
                     Else
