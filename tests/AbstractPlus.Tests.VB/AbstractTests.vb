@@ -1,6 +1,3 @@
-Imports System.Data.OleDb
-Imports System.Reflection
-Imports System.Windows.Forms
 Imports AbstractPlus
 Imports AbstractPlus.Common
 Imports AbstractPlus.DAL
