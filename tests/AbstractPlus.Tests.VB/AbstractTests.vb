@@ -104,7 +104,8 @@ Public Class AbstractTests
         Dim id As Integer = GlobalVariables.g_iSelectedAbstract
         Assert.True(id > 0)
         ' Read back as the program reads it, through its data manager's connection.
-        Using cmd As New OleDbCommand("SELECT LastName, PSite, HistTypeICDO3, grpSite1 FROM Abstracts WHERE AbsRefID = " & id, GlobalVariables.objDBManager.conAbsPlus)
+        Using cmd As New OleDbCommand("SELECT LastName, PSite, HistTypeICDO3, grpSite1 FROM Abstracts WHERE AbsRefID = ?", GlobalVariables.objDBManager.conAbsPlus)
+            cmd.Parameters.AddWithValue("@AbsRefID", id)
             Using r As OleDbDataReader = cmd.ExecuteReader()
                 Assert.True(r.Read())
                 Assert.Equal("SMITH", r("LastName").ToString.Trim)
@@ -171,7 +172,8 @@ Public Class AbstractTests
         Dim args As Object() = {id, before, after, changes}
         Assert.False(CBool(Run("Abstract", "IsMTypeRecord", args)))
 
-        Using cmd As New OleDbCommand("UPDATE Abstracts SET DateOffLoaded = '20261201' WHERE AbsRefID = " & id, dm.conAbsPlus)
+        Using cmd As New OleDbCommand("UPDATE Abstracts SET DateOffLoaded = '20261201' WHERE AbsRefID = ?", dm.conAbsPlus)
+            cmd.Parameters.AddWithValue("@AbsRefID", id)
             Assert.Equal(1, cmd.ExecuteNonQuery())
         End Using
         ' Exported: only the tracked field's change is an M-type change, with both values.
