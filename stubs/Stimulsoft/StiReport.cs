@@ -92,7 +92,8 @@ namespace Stimulsoft.Report
                     .OrderBy(c => ds.Columns.Count == 0 ? c.Ordinal : ds.Columns.FindIndex(n => string.Equals(n, c.ColumnName, StringComparison.OrdinalIgnoreCase))).ToList();
                 var widths = cols.Select(c => Math.Min(40, Math.Max(c.ColumnName.Length,
                     table.Rows.Cast<DataRow>().Select(r => Convert.ToString(r[c]).Length).DefaultIfEmpty(0).Max()))).ToList();
-                string Line(Func<int, string> cell) => string.Join("  ", cols.Select((c, i) => Fit(cell(i), widths[i])));
+                // The last column runs to the end of the line, uncut.
+                string Line(Func<int, string> cell) => string.Join("  ", cols.Select((c, i) => i == cols.Count - 1 ? cell(i) : Fit(cell(i), widths[i])));
                 int pageRows = 0;
                 StringBuilder page = null;
                 foreach (DataRow r in table.Rows)
