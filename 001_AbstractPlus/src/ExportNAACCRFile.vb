@@ -191,8 +191,9 @@ Public Class ExportNAACCRFile
 
     ''' <summary>
     ''' Marks the exported abstracts off-loaded today and adds the export to ExportLog (its type,
-    ''' the extract chosen, the count, the file, the order and the abstract numbers), which the
-    ''' export log and its transmittal read back.
+    ''' the count, the file, the order and the abstract numbers), which the export log and its
+    ''' transmittal read back. Its extract is 0: a NAACCR record carries every item, not the fields
+    ''' of an extract definition (the log joins the abstract tables for those).
     ''' </summary>
     Private Shared Sub LogExport(ByVal sFile As String, ByVal dtAbsID As DataTable, ByVal sOrderBy As String, ByVal sType As String)
         Dim sIDs As String = String.Join(",", dtAbsID.AsEnumerable().Select(Function(dr) dr("AbsRefID").ToString))
@@ -209,7 +210,7 @@ Public Class ExportNAACCRFile
                 cmd.Parameters.AddWithValue("@DateExported", Date.Now)
                 cmd.Parameters.AddWithValue("@UserID", If(g_UserInfo Is Nothing, String.Empty, g_UserInfo.Initials))
                 cmd.Parameters.AddWithValue("@Type", sType)
-                cmd.Parameters.AddWithValue("@ExportFieldsID", g_ExportExtractID)
+                cmd.Parameters.AddWithValue("@ExportFieldsID", 0)
                 cmd.Parameters.AddWithValue("@RecordCount", dtAbsID.Rows.Count)
                 cmd.Parameters.AddWithValue("@FileName", sFile)
                 cmd.Parameters.AddWithValue("@SQLtext", If(sOrderBy.Length > 0, "ORDER BY " & sOrderBy, String.Empty))
