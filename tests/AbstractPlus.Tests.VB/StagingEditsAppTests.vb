@@ -30,6 +30,8 @@ Public Class StagingEditsAppTests
         MyConfig.SetOption("AccessDatabasePath", folder)
         AppConfiguration.LoadAppConfig()
         GlobalVariables.dbConnection = Nothing
+        ' The dictionary builder keeps the connections of the first start in the process.
+        GetType(AbstractPlus.Common.NAACCRDictionary).GetField("dbConnection", Flags).SetValue(Nothing, New DBConnection())
         Dim splash As New Splash()
         splash.Show()
         GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)
