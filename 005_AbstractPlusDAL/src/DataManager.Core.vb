@@ -512,7 +512,7 @@ Partial Public Class DataManager
         Finally
             cmdVersions.Dispose()
             cmdNaaccrParameters.Dispose()
-            ' Both global connections are disposed on every exit, whether the lookup succeeds or
+            ' Both connections are disposed on every exit, whether the lookup succeeds or
             ' fails.
             _conMaster.Dispose()
             _conCustom.Dispose()
