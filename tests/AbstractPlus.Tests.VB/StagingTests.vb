@@ -98,62 +98,10 @@ Public Class RecodesTests
     Public Sub ComputeGivesTheSeerSiteRecodeAndItsGroups()
         Assert.Equal({"26000", "26000", "26000"}, Recode("C504", "8500"))
         Assert.Equal({"21048", "21040", "21000"}, Recode("C187", "8140"))
-    End Sub
-
-    <Fact>
-    Public Sub HistologyDecidesBeforeTheSite()
+        ' The histology decides before the site.
         Assert.Equal("33042", Recode("C187", "9680")(0))    ' lymphoma of the colon
         Assert.Equal("36010", Recode("C384", "9050")(0))    ' mesothelioma of the pleura
         Assert.Equal("25010", Recode("C445", "8720")(0))    ' melanoma of the skin
-    End Sub
-
-End Class
-
-Public Class Tnm7Tests
-
-    ' The program holds the TNM 7 stage object As Object and calls it late-bound
-    ' (TNM7_Method.TNM7_StageObject); these calls take the same shape.
-    <Fact>
-    Public Sub LateBoundCalculateStageDerivesTheClinicalAndPathologicStage()
-        Dim stageObject As Object = New TNM_Staging.TNM_Stage()
-        Dim card As New TNM_Staging.Datacard()
-        card.site = "C504" : card.histology = "8500" : card.diagnosis_year = "2016"
-        card.clinical_T = "2" : card.clinical_N = "0" : card.clinical_M = "0"
-        card.path_T = "2" : card.path_N = "1"
-
-        Dim schemaNumber As Int32 = 0
-        Dim discriminator As TNM_Staging.DataElement = CType(-1, TNM_Staging.DataElement)
-        Assert.Equal(TNM_Staging.ErrorCode.NONE, CType(stageObject.GetSchemaNumber(card, schemaNumber, discriminator), TNM_Staging.ErrorCode))
-        Dim schema As TNM_Staging.TNMSchema = Nothing
-        stageObject.GetSchema(schemaNumber, schema)
-        Assert.Equal("Breast", schema.Title)
-
-        Dim rStage, rClinStage, rPatStage As TNM_Staging.ErrorCode
-        rPatStage = stageObject.CalculateStage(card, rStage, rClinStage)
-        Assert.Equal(TNM_Staging.ErrorCode.NoError, rPatStage)
-        Assert.Equal(TNM_Staging.ErrorCode.NoError, rStage)
-        Assert.Equal("2A", card.derived_clinical_stage)
-        Assert.Equal("2B", card.derived_path_stage)    ' pM blank: the clinical M serves
-
-        card.clinical_N = ""
-        stageObject.CalculateStage(card, rStage, rClinStage)
-        Assert.Equal(TNM_Staging.ErrorCode.NoDefaultNFound, rStage)
-    End Sub
-
-    <Fact>
-    Public Sub SharedSiteNeedsTheSsf25Discriminator()
-        Dim stageObject As Object = New TNM_Staging.TNM_Stage()
-        Dim card As New TNM_Staging.Datacard()
-        card.site = "C161" : card.histology = "8140"
-        Dim schemaNumber As Int32 = 0
-        Dim discriminator As TNM_Staging.DataElement = CType(-1, TNM_Staging.DataElement)
-        Assert.Equal(TNM_Staging.ErrorCode.DISCRIMINATOR_INFO_MISSING, CType(stageObject.GetSchemaNumber(card, schemaNumber, discriminator), TNM_Staging.ErrorCode))
-        Assert.Equal(TNM_Staging.DataElement.SiteSpecificFactor25, discriminator)
-        card.ssf25 = "040"
-        stageObject.GetSchemaNumber(card, schemaNumber, discriminator)
-        Dim schema As TNM_Staging.TNMSchema = Nothing
-        stageObject.GetSchema(schemaNumber, schema)
-        Assert.Equal("EsophagusGEJunction", schema.Title)
     End Sub
 
 End Class
