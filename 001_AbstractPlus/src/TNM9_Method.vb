@@ -462,7 +462,7 @@ Public Module TNM9_Method
         Try
             ' The icon file is loaded before the library check, so Resources\magnifier.png must
             ' exist even when the 2018 staging library is off.
-            tooltipimage = New Bitmap(Application.StartupPath & "\Resources\magnifier.png")
+            tooltipimage = New Bitmap(Path.Combine(Application.StartupPath, "Resources", "magnifier.png"))
             ' With the staging library off, the function ends here and returns Nothing.
             If Not Abstract.enable2018StagingLibrary Then Exit Function
 
@@ -2478,7 +2478,7 @@ Public Module TNM9_Method
                 Exit Sub
             End If
 
-            tooltipimage = New Bitmap(Application.StartupPath & "\Resources\magnifier.png")
+            tooltipimage = New Bitmap(Path.Combine(Application.StartupPath, "Resources", "magnifier.png"))
             'construct datatable
             ssdiTable.Columns.Add("NAACCR_Item_No")
             ssdiTable.Columns.Add("Label")
