@@ -955,7 +955,7 @@ Partial Module Abstract
 
                             Try
                                 'load items from the lookup table here
-                                objLookups = objLookupHandler.GetAuditLookups("Classification", dbConnection.Master, True)
+                                objLookups = objLookupHandler.GetAuditLookups("Classification", dbConnection.AbsPlus, True)
                                 For Each dRow In objLookups.Rows
                                     objListItem = New ListItem
                                     ' Text and Value both come from the label column, so the
@@ -1028,11 +1028,11 @@ Partial Module Abstract
                             Try
                                 'load items from the lookup table here
                                 If IsDBNull(dr("AuditPromptValue")) Then
-                                    objLookups = objLookupHandler.GetAuditLookups("Discrepancy", dbConnection.Master, True)
+                                    objLookups = objLookupHandler.GetAuditLookups("Discrepancy", dbConnection.AbsPlus, True)
                                 ElseIf dr("AuditPromptValue").ToString.Trim.Length > 0 Then
-                                    objLookups = objLookupHandler.GetAuditLookups(CType(dr("AuditPromptValue"), String), dbConnection.Master, True)
+                                    objLookups = objLookupHandler.GetAuditLookups(CType(dr("AuditPromptValue"), String), dbConnection.AbsPlus, True)
                                 Else
-                                    objLookups = objLookupHandler.GetAuditLookups("Discrepancy", dbConnection.Master, True)
+                                    objLookups = objLookupHandler.GetAuditLookups("Discrepancy", dbConnection.AbsPlus, True)
                                 End If
 
                                 For Each dRow In objLookups.Rows
@@ -1097,7 +1097,7 @@ Partial Module Abstract
 
                             Try
                                 'load items from the lookup table here
-                                objLookups = objLookupHandler.GetAuditLookups("Discrepancy_Type", dbConnection.Master, True)
+                                objLookups = objLookupHandler.GetAuditLookups("Discrepancy_Type", dbConnection.AbsPlus, True)
                                 For Each dRow In objLookups.Rows
                                     objListItem = New ListItem
                                     objListItem.Text = CType(dRow(My.Resources.ColumnHeaderLabelField), String)

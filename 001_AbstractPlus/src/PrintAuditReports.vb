@@ -479,7 +479,7 @@ Module PrintAuditReports
 
         ' Old casefinding rows are deleted first, so the saved results hold only this run.
         GlobalVariables.objDBManager.DeleteAuditCasefindingResultsRecords()
-        objAbstract = GlobalVariables.objLookupHandler.GetAuditLookups("CaseSource", GlobalVariables.dbConnection.Master, False)
+        objAbstract = GlobalVariables.objLookupHandler.GetAuditLookups("CaseSource", GlobalVariables.dbConnection.AbsPlus, False)
         ' Slots are filled in the order the count queries return rows, because i advances once per
         ' returned row, not once per lookup row.
         ReDim Preserve AuditCaseResults(objAbstract.Rows.Count)

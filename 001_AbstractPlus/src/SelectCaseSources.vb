@@ -27,7 +27,7 @@ Public Class SelectCaseSources
     End Sub
 
     Private Sub SelectCaseSources_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        Dim dtCaseSources As DataTable = objLookupHandler.GetAuditLookups("CaseSource", dbConnection.Master, False)
+        Dim dtCaseSources As DataTable = objLookupHandler.GetAuditLookups("CaseSource", dbConnection.AbsPlus, False)
 
         Dim row As DataRow
         Dim lst As ListItem
