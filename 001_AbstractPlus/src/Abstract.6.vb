@@ -833,7 +833,7 @@ Partial Module Abstract
                 ' The audit columns exist only for coded rows: agreement checkbox, comments,
                 ' recode, classification, discrepancy and its type. Free-text rows got their
                 ' recode box in the text panel instead.
-                If Not dr("prompting") = "X" Then
+                If Not strPrompt = "X" Then
                     'creates the audit fields during display of audit cases
                     If dr("AuditField") Then
                         'checkbox

@@ -32,6 +32,15 @@ Partial Friend Module Abstract
         '**************************************************
         ' Load the Audit Abstract and display the results 
         '**************************************************
+        ' The audit buffers have the abstract buffer's fields; each is filled from its own audit
+        ' table by the load below.
+        objAuditbuffer = objbuffer.Copy()
+        objACommbuffer = objbuffer.Copy()
+        objRCommbuffer = objbuffer.Copy()
+        objClsbuffer = objbuffer.Copy()
+        objDisbuffer = objbuffer.Copy()
+        objTypbuffer = objbuffer.Copy()
+        objErrbuffer = objbuffer.Copy()
         AbstractLoaded = GlobalVariables.objDBManager.LoadAuditAbstract(g_iSelectedAbstract, objbuffer, objAuditbuffer, objACommbuffer, objRCommbuffer, objClsbuffer, objDisbuffer, objTypbuffer, objErrbuffer)
         pan = g_pnlMain
         Try

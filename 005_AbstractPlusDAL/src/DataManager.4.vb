@@ -307,6 +307,7 @@ Partial Public Class DataManager
                 ' followed by that row's label.
                 Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
                 cmd2.Parameters.AddWithValue("@Value", sFac)
+                If cn2.State = ConnectionState.Closed Then cn2.Open()
                 sFac = CStr(cmd2.ExecuteScalar())
             End If
             Return sFac
@@ -330,6 +331,7 @@ Partial Public Class DataManager
                 ' Same lookup as in GetFacilityForTumorReport, but the code is read from Audit.
                 Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
                 cmd2.Parameters.AddWithValue("@Value", sFac)
+                If cn2.State = ConnectionState.Closed Then cn2.Open()
                 sFac = CStr(cmd2.ExecuteScalar())
             End If
             Return sFac
@@ -354,6 +356,7 @@ Partial Public Class DataManager
             If sFac <> String.Empty Then
                 Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
                 cmd2.Parameters.AddWithValue("@Value", sFac)
+                If cn2.State = ConnectionState.Closed Then cn2.Open()
                 sFac = CStr(cmd2.ExecuteScalar())
             End If
             Return sFac

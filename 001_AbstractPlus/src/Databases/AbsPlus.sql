@@ -2835,6 +2835,7 @@ INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_Psite', 'Primary site discrepancies');
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_RX', 'Treatment discrepancies');
 INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('CaseSource', 'Case sources');
+INSERT INTO [AuditDiscrepancyTables] ([TableName], [TableDescription]) VALUES ('Discrepancy_Type', 'Discrepancy types');
 
 CREATE TABLE [CaseSource] (
   [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
@@ -2905,5 +2906,14 @@ CREATE TABLE [Discrepancy_RX] (
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Chemotherapy');
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Radiation');
 INSERT INTO [Discrepancy_RX] ([Label]) VALUES ('Surgery');
+
+CREATE TABLE [Discrepancy_Type] (
+  [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
+  [Label] TEXT(100) COLLATE NOCASE
+);
+
+INSERT INTO [Discrepancy_Type] ([Label]) VALUES ('Abstracting');
+INSERT INTO [Discrepancy_Type] ([Label]) VALUES ('Coding');
+INSERT INTO [Discrepancy_Type] ([Label]) VALUES ('Documentation');
 
 COMMIT;
