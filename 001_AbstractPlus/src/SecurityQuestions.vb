@@ -19,7 +19,7 @@ Public Class SecurityQuestions
         Dim bSucess As Boolean = False
 
         For Each ctl In pnlQuestions.Controls
-            If ctl.Name IsNot Nothing Then
+            If Not String.IsNullOrEmpty(ctl.Name) Then
                 If ctl.Name.Substring(0, 3) = "lbl" Then
                     iQuestion = CInt(ctl.Name.Substring(3))
                 End If

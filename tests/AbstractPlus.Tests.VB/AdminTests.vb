@@ -1,0 +1,266 @@
+Imports AbstractPlus
+Imports AbstractPlus.Common
+Imports AbstractPlus.Entities
+
+''' <summary>
+''' Part 001's administration and sign-in jobs on databases made from the shipped scripts, after
+''' the program's own start (splash, globals), through its screens' handlers: preferences, display
+''' types with a field's properties and projects, backup, users, the administrator's login, and a
+''' user's login, password change and forgotten password under the password policy, expiry and
+''' history.
+''' </summary>
+Public Class AdminTests
+    Implements IDisposable
+
+    Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
+    Private ReadOnly captions As New List(Of String)
+    Private ReadOnly folder As String
+    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+
+    ''' <summary>Starts the program on new databases; user ADMIN1 (password Registrar2026) is signed in.</summary>
+    Public Sub New()
+        AddHandler dismiss.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                         If f.GetType().Name = "MessageBoxForm" Then
+                                             captions.Add(f.Text)
+                                             f.Close()
+                                         End If
+                                     Next
+                                 End Sub
+        dismiss.Start()
+        folder = TestDatabases.Create()
+        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
+        MyConfig.SetOption("AccessDatabasePath", folder)
+        AppConfiguration.LoadAppConfig()
+        GlobalVariables.dbConnection = Nothing
+        Dim splash As New Splash()
+        splash.Show()
+        GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)
+        splash.Close()
+        AddUser("ADMIN1", "Registrar2026", Date.Today.AddDays(90))
+        GlobalVariables.g_UserInfo = GlobalVariables.objDBManager.LogInUser("ADMIN1")
+        captions.Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        dismiss.Stop()
+    End Sub
+
+    Private Shared Function Hash(ByVal salt As String, ByVal text As String) As String
+        Return CStr(GetType(Splash).Assembly.GetType("AbstractPlus.Encryption").GetMethod("GenerateHashDigest", Flags).Invoke(Nothing, {salt, text}))
+    End Function
+
+    Private Shared Sub AddUser(ByVal id As String, ByVal password As String, ByVal expires As Date)
+        Dim u As New UserInformation With {.Name = "Registrar " & id, .UserID = id, .Initials = id.Substring(0, 3), .Salt = "s" & id, .PasswordExpires = expires, .ForceSetChallengeQuestions = False}
+        u.Password = Hash(u.Salt, password)
+        GlobalVariables.objDBManager.AddUser(u)
+        GlobalVariables.objDBManager.UpdateUserPasswordHistory(u.UserID, u.Password, GlobalVariables.objApp.PasswordHistory)
+    End Sub
+
+    Private Shared Function Resource(ByVal name As String) As String
+        Return CStr(GetType(Splash).Assembly.GetType("AbstractPlus.My.Resources.Resources").GetProperty(name, Flags).GetValue(Nothing))
+    End Function
+
+    Private Shared Sub Click(ByVal target As Object, ByVal handler As String)
+        target.GetType().GetMethod(handler, Flags).Invoke(target, {target, EventArgs.Empty})
+    End Sub
+
+    Private Shared Function Ctl(Of T As Control)(ByVal form As Form, ByVal name As String) As T
+        Return CType(form.GetType().GetProperty(name, Flags).GetValue(form), T)
+    End Function
+
+    Private Function Scalar(ByVal db As String, ByVal sql As String) As Object
+        Using cn As New OleDbConnection(TestDatabases.ConnectionString(folder, db))
+            cn.Open()
+            Using cmd As New OleDbCommand(sql, cn)
+                Return cmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Function Login(ByVal id As String, ByVal password As String) As LoginForm
+        GlobalVariables.g_bLogOnSuccessful = False
+        Dim f As New LoginForm()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtUsername").Text = id
+        Ctl(Of TextBox)(f, "txtPassword").Text = password
+        Click(f, "btnOK_Click")
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub PreferencesStoreThePasswordPolicy()
+        Dim f As New ApplicationProperties()
+        f.Show()
+        ' The expiry days are shown as the number they are.
+        Assert.Equal(ControlChars.NullChar, Ctl(Of TextBox)(f, "txtPasswordExpires").PasswordChar)
+        Assert.Equal("90", Ctl(Of TextBox)(f, "txtPasswordExpires").Text)
+        Ctl(Of TextBox)(f, "txtHistory").Text = "3"
+        Ctl(Of TextBox)(f, "txtPasswordExpires").Text = "30"
+        Click(f, "btnSave_Click")
+        f.Close()
+        Dim row As DataRow = GlobalVariables.objDBManager.ReadDBOptions().Rows(0)
+        Assert.Equal(3, CInt(row("KeepPswdHistory")))
+        Assert.Equal(30, CInt(row("PasswordExpires")))
+        Assert.True(CBool(row("EnforceStrongPasswords")))
+        Assert.Equal({"Application Properties"}, captions)
+    End Sub
+
+    <Fact>
+    Public Sub DisplayTypeSavesAFieldLabelWithItsEditOptions()
+        Dim f As New ManageDisplayTypes()
+        f.Show()
+        Dim fields As ListBox = Ctl(Of ListBox)(f, "lstSelectedDF")
+        ' Item 1 is the first field under the first section heading; Field Properties sets its label.
+        fields.SelectedIndex = 1
+        Dim item As String = CStr(CType(fields.SelectedItem, ListItem).Value)
+        Dim number As String = item.Substring(3, item.IndexOf("%", 1) - 3)
+        GetType(Splash).Assembly.GetType("AbstractPlus.Abstract").GetMethod("SetListItemValues", Flags).Invoke(Nothing, {fields, "l=", True, "Surname"})
+        Click(f, "btnSave_Click")
+        f.Close()
+        Assert.DoesNotContain("Saving Edit Option", captions)
+        Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = " & number)))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectsAddANewProjectAfterTheHighest()
+        Dim f As New Projects()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtProject").Text = "TUMOR BOARD"
+        Click(f, "btnAdd_Click")
+        f.Close()
+        Dim projects As DataTable = GlobalVariables.objDisplayHandler.GetProjects().Tables(0)
+        Assert.Equal(2, CInt(projects.Select("ProjectName = 'TUMOR BOARD'")(0)("ProjectID")))
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
+    Public Sub BackupZipsTheAbstractsDatabase()
+        Dim f As New BackupDB()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtBackupFolder").Text = Path.Combine(folder, "Backup")
+        Click(f, "btnBackup_Click")
+        Dim zip As String = Directory.GetFiles(Path.Combine(folder, "Backup"), "AbsPlus_*.zip").Single()
+        ' A zip archive whose one entry is AbsPlus.mdb (the names stand in plain text in a zip).
+        Dim bytes As Byte() = File.ReadAllBytes(zip)
+        Assert.Equal("PK", Text.Encoding.ASCII.GetString(bytes, 0, 2))
+        Assert.Contains("AbsPlus.mdb", Text.Encoding.ASCII.GetString(bytes))
+    End Sub
+
+    <Fact>
+    Public Sub UsersAddOnlyAValidUserAndKeepTheCurrentOne()
+        Dim f As New EditUsers()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtUser").Text = "Second Registrar"
+        Ctl(Of TextBox)(f, "txtUserID").Text = "SEC"
+        Ctl(Of TextBox)(f, "txtInitals").Text = "SRG"
+        Click(f, "btnAdd_Click")
+        Assert.Equal(1, GlobalVariables.objDBManager.GetUserCount())
+        Ctl(Of TextBox)(f, "txtUserID").Text = "SECOND"
+        Click(f, "btnAdd_Click")
+        Assert.Equal(2, GlobalVariables.objDBManager.GetUserCount())
+        ' The signed-in user cannot be deleted.
+        Ctl(Of TextBox)(f, "txtUserID").Text = "ADMIN1"
+        Click(f, "btnDelete_Click")
+        f.Close()
+        Assert.Equal(2, GlobalVariables.objDBManager.GetUserCount())
+        Assert.Equal({Resource("EditUsersMsgTitle")}, captions)
+    End Sub
+
+    <Fact>
+    Public Sub AdministratorLogsInWithThePasswordSetAndNotOtherwise()
+        ' The administrator's password starts blank; Change Password sets it.
+        Dim f As New AdminLogIn()
+        f.Show()
+        Click(f, "Change_Click")
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Admin123"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Admin123"
+        Click(f, "OK_Click")
+        Assert.True(GlobalVariables.g_bAdminPass)
+        f = New AdminLogIn()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtPassword").Text = "admin123"
+        Click(f, "OK_Click")
+        Assert.False(GlobalVariables.g_bAdminPass)
+        Ctl(Of TextBox)(f, "txtPassword").Text = "Admin123"
+        Click(f, "OK_Click")
+        Assert.True(GlobalVariables.g_bAdminPass)
+        Assert.Equal({Resource("InvalidPassword")}, captions)
+    End Sub
+
+    <Fact>
+    Public Sub UserLoginChecksThePasswordAndItsExpiry()
+        Login("ADMIN1", "Registrar2026").Close()
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
+        Login("ADMIN1", "Registrar2025").Close()
+        Assert.False(GlobalVariables.g_bLogOnSuccessful)
+        Assert.Equal({Resource("InvalidPassword")}, captions)
+
+        ' An expired password is not accepted: the form turns to changing it.
+        captions.Clear()
+        AddUser("OLDUSER", "Registrar2020", Date.Today.AddDays(-1))
+        Dim f As LoginForm = Login("OLDUSER", "Registrar2020")
+        Assert.False(GlobalVariables.g_bLogOnSuccessful)
+        Assert.True(Ctl(Of TextBox)(f, "txtNewPassword").Visible)
+        ' The new password must follow the policy, then it is taken.
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "weakpass"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "weakpass"
+        Click(f, "btnOK_Click")
+        Assert.False(GlobalVariables.g_bLogOnSuccessful)
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Registrar2021"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Registrar2021"
+        Click(f, "btnOK_Click")
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
+        Dim user As UserInformation = GlobalVariables.objDBManager.LogInUser("OLDUSER")
+        Assert.Equal(Hash(user.Salt, "Registrar2021"), user.Password)
+        Assert.True(user.PasswordExpires > Date.Today)
+        Assert.Equal({Resource("LoginMsgTitle"), Resource("LoginMsgTitle")}, captions)
+    End Sub
+
+    <Fact>
+    Public Sub ChangePasswordRefusesARecentPasswordAndKeepsTheHistory()
+        Dim f As New ChangePassword()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtPassword").Text = "Registrar2026"
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Registrar2026"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Registrar2026"
+        Click(f, "btnOK_Click")
+        Assert.Equal({Resource("InvalidPassword")}, captions)
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Registrar2030"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Registrar2030"
+        Click(f, "btnOK_Click")
+        Dim user As UserInformation = GlobalVariables.objDBManager.LogInUser("ADMIN1")
+        Assert.Equal(Hash(user.Salt, "Registrar2030"), user.Password)
+        Assert.Equal(2, CInt(Scalar("AbsPlus", "SELECT COUNT(*) FROM PasswordHistory WHERE UserID = 'ADMIN1'")))
+    End Sub
+
+    <Fact>
+    Public Sub ForgottenPasswordIsResetAfterTheSecurityAnswers()
+        Dim user As UserInformation = GlobalVariables.g_UserInfo
+        For Each row As DataRow In GlobalVariables.objDatamanager.GetChallengeQuestions().Rows
+            GlobalVariables.objDatamanager.SaveChallengeAnswers(user.UserID, CInt(row("ID")), Hash(user.Salt, "ANSWER" & CStr(row("ID"))))
+        Next
+        Dim f As New SecurityQuestions()
+        f.Show()
+        Dim answers As TextBox() = Ctl(Of Panel)(f, "pnlQuestions").Controls.OfType(Of TextBox)().ToArray()
+        Assert.Equal(GlobalVariables.objApp.ChallengeQuestions, answers.Length)
+        ' A wrong answer keeps the password (the error mark it leaves does not stop the next try);
+        ' answers are compared without case.
+        answers(0).Text = "wrong"
+        Click(f, "btnValidate_Click")
+        Assert.False(Ctl(Of GroupBox)(f, "grpPassword").Visible)
+        For Each t As TextBox In answers
+            t.Text = "answer" & t.Name.Substring(3)
+        Next
+        Click(f, "btnValidate_Click")
+        Assert.True(Ctl(Of GroupBox)(f, "grpPassword").Visible)
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Recovered2026"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Recovered2026"
+        Click(f, "btnReset_Click")
+        user = GlobalVariables.objDBManager.LogInUser("ADMIN1")
+        Assert.Equal(Hash(user.Salt, "Recovered2026"), user.Password)
+        Assert.Equal({Resource("SecurityQuesAnswersFailedTitle")}, captions)
+    End Sub
+
+End Class
