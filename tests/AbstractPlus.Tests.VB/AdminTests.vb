@@ -96,6 +96,7 @@ Public Class AdminTests
         ' The expiry days are shown as the number they are.
         Assert.Equal(ControlChars.NullChar, Ctl(Of TextBox)(f, "txtPasswordExpires").PasswordChar)
         Assert.Equal("90", Ctl(Of TextBox)(f, "txtPasswordExpires").Text)
+        Assert.Equal(Resource("ExportFormatA"), Ctl(Of ComboBox)(f, "cboExportFormat").Text)
         Ctl(Of TextBox)(f, "txtHistory").Text = "3"
         Ctl(Of TextBox)(f, "txtPasswordExpires").Text = "30"
         Click(f, "btnSave_Click")

@@ -124,7 +124,7 @@ Public Class DalTests
         Assert.Equal("180", app.PrevNAACCRVersion)
         Assert.Equal("21D", app.EDITSVersion)
         Assert.True(app.AutoFillAbstractor)
-        Assert.Equal("Flat", app.DefaultExportFormat)
+        Assert.Equal("A", app.DefaultExportFormat)
     End Sub
 
     <Fact>
