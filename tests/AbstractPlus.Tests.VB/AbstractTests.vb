@@ -14,20 +14,12 @@ Public Class AbstractTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly folder As String = TestDatabases.Create()
     Private ReadOnly captions As New List(Of String)
-    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+    Private ReadOnly dismiss As Timer
     Private ReadOnly splash As Splash
 
     ''' <summary>The program's start-up steps (splash, Main's globals) and a signed-in user.</summary>
     Public Sub New()
-        AddHandler dismiss.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If f.GetType().Name = "MessageBoxForm" Then
-                                             captions.Add(f.Text)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        dismiss.Start()
+        dismiss = DismissMessageBoxes(captions)
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         ' A program starts once: its configuration and connections are made afresh for each
         ' test's databases.

@@ -15,19 +15,11 @@ Public Class AdminTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly captions As New List(Of String)
     Private ReadOnly folder As String
-    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+    Private ReadOnly dismiss As Timer
 
     ''' <summary>Starts the program on new databases; user ADMIN1 (password Registrar2026) is signed in.</summary>
     Public Sub New()
-        AddHandler dismiss.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If f.GetType().Name = "MessageBoxForm" Then
-                                             captions.Add(f.Text)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        dismiss.Start()
+        dismiss = DismissMessageBoxes(captions)
         folder = TestDatabases.Create()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))

@@ -15,20 +15,12 @@ Public Class AuditTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly folder As String = TestDatabases.Create()
     Private ReadOnly captions As New List(Of String)
-    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+    Private ReadOnly dismiss As Timer
     Private ReadOnly splash As Splash
 
     ''' <summary>The program's start-up steps (splash, Main's globals), a signed-in user and two abstracts.</summary>
     Public Sub New()
-        AddHandler dismiss.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If f.GetType().Name = "MessageBoxForm" Then
-                                             captions.Add(f.Text)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        dismiss.Start()
+        dismiss = DismissMessageBoxes(captions)
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         FreshStart()
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))

@@ -11,19 +11,11 @@ Public Class StagingEditsAppTests
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly captions As New List(Of String)
-    Private ReadOnly dismiss As New Timer With {.Interval = 100}
+    Private ReadOnly dismiss As Timer
 
     ''' <summary>Starts the program on new databases, as its splash and Main do, with a user signed in.</summary>
     Public Sub New()
-        AddHandler dismiss.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                         If f.GetType().Name = "MessageBoxForm" Then
-                                             captions.Add(f.Text)
-                                             f.Close()
-                                         End If
-                                     Next
-                                 End Sub
-        dismiss.Start()
+        dismiss = DismissMessageBoxes(captions)
         Dim folder As String = TestDatabases.Create()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
