@@ -1,4 +1,3 @@
-Imports System.Data.OleDb
 Imports AbstractPlus
 Imports AbstractPlus.Common
 Imports AbstractPlus.Entities
