@@ -340,6 +340,16 @@ CREATE TABLE [NeoadjuvantLookup] (
   [Description] TEXT(255) COLLATE NOCASE,
   [Seq] LONG
 );
+INSERT INTO [NeoadjuvantText] ([TableName], [TextType], [TextValue], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', 'Title', 'Neoadjuvant Therapy--Treatment Effect: Breast', 1);
+INSERT INTO [NeoadjuvantText] ([TableName], [TextType], [TextValue], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', 'Note', 'Code the effect of neoadjuvant therapy as documented in the pathology report of the surgical resection.', 1);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '0', 'No neoadjuvant therapy', 1);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '1', 'Complete pathologic response (ypT0/ypTis ypN0)', 2);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '2', 'Partial response', 3);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '3', 'No response or progressive disease', 4);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '4', 'Response to treatment, not documented as complete or partial', 5);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '6', 'Neoadjuvant therapy completed and surgical resection performed, response to treatment not known', 6);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '7', 'Neoadjuvant therapy completed, planned surgical resection not performed', 7);
+INSERT INTO [NeoadjuvantLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('neoadjuvTherapyRxEffect_Breast', '9', 'Unknown if neoadjuvant therapy given; not documented', 8);
 
 CREATE TABLE [PARRISHTab] (
   [value] TEXT(10) COLLATE NOCASE,
