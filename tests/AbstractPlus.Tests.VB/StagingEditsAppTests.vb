@@ -88,4 +88,36 @@ Public Class StagingEditsAppTests
         Assert.Equal(1, texts.Count(Function(t) t = "Warning"))
     End Sub
 
+    ''' <summary>Picks the item of the field's list whose code is value, as a user does.</summary>
+    Private Shared Sub Pick(ByVal item As Integer, ByVal value As String)
+        Dim box As RPCombobox.RPCombobox = CType(GlobalVariables.g_pnlMain.Controls.Find(CStr(item), True)(0), RPCombobox.RPCombobox)
+        box.SelectedIndex = box.Items.Cast(Of Object)().ToList().FindIndex(Function(i) CStr(CType(i, ListItem).Value).Trim() = value)
+    End Sub
+
+    ''' <summary>Schema ID and AJCC ID as the program finds them for the case on the screen.</summary>
+    Private Shared Function FoundSchema() As String
+        Run("TNM9_Method", "FindSchema")
+        Return GlobalVariables.g_pnlMain.Controls.Find("3800", True)(0).Text & "/" & GlobalVariables.g_pnlMain.Controls.Find("995", True)(0).Text
+    End Function
+
+    <Fact>
+    Public Sub A2018CaseFindsItsSchemaAndAjccId()
+        NewAbstract("390", "20190315", "400", "C504", "522", "8500")
+        Pick(220, "2")
+        Pick(523, "3")
+        Assert.Equal("00480/48.1", FoundSchema())
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
+    Public Sub SchemaDiscriminator1DecidesBetweenSchemasOfOneSite()
+        ' Cardia (C160) adenocarcinoma: esophagus-GE junction or stomach by discriminator 1.
+        NewAbstract("390", "20200105", "400", "C160", "522", "8140", "3926", "1")
+        Pick(220, "1")
+        Pick(523, "3")
+        Assert.Equal("00169/16.2", FoundSchema())
+        GlobalVariables.g_pnlMain.Controls.Find("3926", True)(0).Text = "2"
+        Assert.Equal("00170/17.1", FoundSchema())
+    End Sub
+
 End Class
