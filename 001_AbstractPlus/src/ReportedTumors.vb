@@ -1,6 +1,6 @@
 ''' <summary>
-''' Auditor > Reported tumors: the tumors of the open case-finding audit database that were found
-''' reported (table Audit), listed for review.
+''' Auditor > Reported tumors: the abstracts case finding found reported (CaseFound 1, where the
+''' case-finding screen saves them), listed for review.
 ''' </summary>
 Public Class ReportedTumors
     Inherits Form
@@ -31,7 +31,7 @@ Public Class ReportedTumors
         Dim dt As New DataTable
         Try
             lblAudit.Text = g_strAuditDBName
-            Using cmd As New OleDbCommand("SELECT * FROM Audit", dbConnection.Audit)
+            Using cmd As New OleDbCommand("SELECT * FROM Abstracts WHERE CaseFound = 1", dbConnection.AbsPlus)
                 Using da As New OleDbDataAdapter(cmd)
                     da.Fill(dt)
                 End Using

@@ -100,6 +100,12 @@ Public Class AuditTests
         GlobalVariables.objDBManager.SaveCaseFinding(3, 2, "Disease index", String.Empty, String.Empty, 0)
         Assert.Equal(1.0, CDbl(GlobalVariables.objDBManager.GetCaseFindingRate().Rows(0)("Percentage")), 6)
         Assert.Equal("Pathology reports", CStr(Sql("AbsPlus", "SELECT CaseSource FROM Abstracts WHERE AbsRefID = 1")))
+
+        ' Reported tumors lists the abstracts found reported.
+        Dim reported As New ReportedTumors()
+        reported.Show()
+        Dim rows As DataTable = CType(CType(Member(reported, "dgTumors"), DataGridView).DataSource, DataTable)
+        Assert.Equal({"SMITH, ANNA"}, rows.Rows.Cast(Of DataRow).Select(Function(r) CStr(r("NameX"))).ToArray())
     End Sub
 
     <Fact>
