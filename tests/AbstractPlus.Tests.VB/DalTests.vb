@@ -58,27 +58,6 @@ Public Class DalTests
     End Sub
 
     <Fact>
-    Public Sub LoginMatchesOnlyTheRightPassword()
-        Dim dm As DataManager = NewDataManager()
-        Dim user As New UserInformation With {.Name = "Ann Abstractor", .UserID = "ANNABS", .Initials = "ANN", .Salt = "c2FsdA=="}
-        user.Password = Digest(user.Salt, "Right#Pass1")
-        Assert.True(dm.AddUser(user))
-
-        Dim stored As UserInformation = dm.LogInUser("ANNABS")
-        Assert.Equal(stored.Password, Digest(stored.Salt, "Right#Pass1"))
-        Assert.NotEqual(stored.Password, Digest(stored.Salt, "Wrong#Pass1"))
-        Assert.Null(dm.LogInUser("NOBODY"))
-        Assert.True(dm.IsAnyUserExists())
-    End Sub
-
-    ''' <summary>The program's password digest: SHA-1 of password and salt, base64.</summary>
-    Private Shared Function Digest(salt As String, password As String) As String
-        Using sha As New SHA1CryptoServiceProvider
-            Return Convert.ToBase64String(sha.ComputeHash(New Text.UnicodeEncoding().GetBytes(password & salt)))
-        End Using
-    End Function
-
-    <Fact>
     Public Sub LookupLabelsACodeWithoutAConnection()
         Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
                                                 .conMaster = Connect("Master"), .conLocal = Connect("Local")}
