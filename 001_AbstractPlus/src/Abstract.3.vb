@@ -33,9 +33,13 @@ Partial Module Abstract
             With AbstractPlusMain
                 ' Each side panel is 15 pixels narrower than its split panel, so a 500-pixel
                 ' panel gives 485. The split panels' widths are taken from the splitter, as the
-                ' container is hidden here (Mono gives a hidden container's panels no width).
+                ' container is hidden here (Mono gives a hidden container's panels no width), and
+                ' the side panels' heights from the container (under Mono a hidden container does
+                ' not lay out its anchored panels, which kept the height of the larger window).
                 .pnlAbstract.Width = .SplitContainer1.SplitterDistance - 15
                 .pnlText.Width = .SplitContainer1.ClientSize.Width - .SplitContainer1.SplitterRectangle.Right - 15
+                .pnlAbstract.Height = .SplitContainer1.ClientSize.Height - .pnlAbstract.Top - 6
+                .pnlText.Height = .pnlAbstract.Height
                 g_pnlMain = .pnlAbstract
                 g_pnlAlternate = .pnlText
             End With
