@@ -62,10 +62,13 @@ Public Class AdminTests
         Return CType(form.GetType().GetProperty(name, Flags).GetValue(form), T)
     End Function
 
-    Private Function Scalar(ByVal db As String, ByVal sql As String) As Object
+    Private Function Scalar(ByVal db As String, ByVal sql As String, ByVal ParamArray values As Object()) As Object
         Using cn As New OleDbConnection(TestDatabases.ConnectionString(folder, db))
             cn.Open()
             Using cmd As New OleDbCommand(sql, cn)
+                For Each v As Object In values
+                    cmd.Parameters.AddWithValue("?", v)
+                Next
                 Return cmd.ExecuteScalar()
             End Using
         End Using
@@ -113,7 +116,7 @@ Public Class AdminTests
         Click(f, "btnSave_Click")
         f.Close()
         Assert.DoesNotContain("Saving Edit Option", captions)
-        Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = " & number)))
+        Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = ?", number)))
     End Sub
 
     <Fact>
