@@ -140,6 +140,43 @@ Public Class AbstractTests
     End Sub
 
     <Fact>
+    Public Sub AnAuditCommentIsEditedInItsPopUpAndWrittenBackToItsBox()
+        NewAbstract()
+        Field(2230).Text = "SMITH"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Dim id As Integer = GlobalVariables.g_iSelectedAbstract
+        GlobalVariables.g_bAbstractChanged = False
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "AbstractPlusMain").ToList()
+            f.Close()
+        Next
+
+        ' Reabstracting the abstract: an audited item has its comment box (adt + item number).
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_sAuditType = "Reabstract"
+        GlobalVariables.g_bAudit = True
+        GlobalVariables.g_iSelectedAbstract = id
+        GlobalVariables.g_lDisplayType = 2
+        Try
+            Run("Abstract", "LoadAbstractPlusMain")
+            Dim box As TextBox = CType(GlobalVariables.g_pnlMain.Controls.Find("adt2230", True)(0), TextBox)
+            box.Text = "Name"
+            ' A key typed in the box opens the comment in its pop-up beside it.
+            Run("Abstract", "ShowAuditCommentEnter", box, New KeyEventArgs(Keys.A))
+            Dim popUp As CommentPopUp = GlobalVariables.g_MyComment
+            Assert.True(popUp.Visible)
+            Dim text As TextBox = popUp.Controls.OfType(Of TextBox)().First()
+            Assert.Equal("Name", text.Text)
+            text.Text = "Name spelled as on the pathology report"
+            popUp.GetType().GetMethod("btnOK_Click", Flags).Invoke(popUp, New Object() {popUp, EventArgs.Empty})
+            Assert.Equal("Name spelled as on the pathology report", box.Text)
+        Finally
+            GlobalVariables.g_bAudit = False
+            GlobalVariables.g_sAuditType = String.Empty
+            GlobalVariables.g_lDisplayType = 1
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub SectionsOfADisplayComeWithTheirIdsInSectionOrder()
         Dim handler As New LookupsHandler With {.conCustom = New OleDbConnection(TestDatabases.ConnectionString(folder, "Custom"))}
         Dim dt As DataTable = handler.GetDistinctSections(1).Tables(0)
