@@ -5,7 +5,7 @@ Imports AbstractPlus.Entities
 ''' <summary>
 ''' Part 001's administration and sign-in jobs on databases made from the shipped scripts, after
 ''' the program's own start (splash, globals), through its screens' handlers: preferences, display
-''' types with a field's properties and projects, backup, users, the administrator's login, and a
+''' types with a field's properties and projects, backup, restore, users, the administrator's login, and a
 ''' user's login, password change and forgotten password under the password policy, expiry and
 ''' history.
 ''' </summary>
@@ -142,6 +142,15 @@ Public Class AdminTests
         Dim bytes As Byte() = File.ReadAllBytes(zip)
         Assert.Equal("PK", Text.Encoding.ASCII.GetString(bytes, 0, 2))
         Assert.Contains("AbsPlus.mdb", Text.Encoding.ASCII.GetString(bytes))
+    End Sub
+
+    <Fact>
+    Public Sub RestoreDeclinedLeavesTheProgramAsItWas()
+        ' File > Restore asks before it starts the restore utility; declined, nothing else opens.
+        Dim mdi As New AbstractPlusMDI()
+        CType(mdi.GetType().GetProperty("MnuRestore", Flags).GetValue(mdi), ToolStripMenuItem).PerformClick()
+        Assert.Equal({"Restoring Database"}, captions)
+        Assert.Empty(Application.OpenForms.OfType(Of RestoreAbstracts)())
     End Sub
 
     <Fact>
