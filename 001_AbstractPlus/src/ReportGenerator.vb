@@ -1,8 +1,8 @@
 ''' <summary>
 ''' Runs one of the program's reports: the template strReportName (a file in the report template
 ''' folder) is loaded, pointed at the current databases (or the open audit database when
-''' bDBAudit), its first data source given strSQL (and its second strDisplaySQL), its variables
-''' given the caption, headers, title and totals, and shown.
+''' bDBAudit and one is open), its first data source given strSQL (and its second
+''' strDisplaySQL), its variables given the caption, headers, title and totals, and shown.
 ''' </summary>
 Public Class ReportGenerator
 
@@ -29,7 +29,8 @@ Public Class ReportGenerator
             report.Load(sFile)
             If report.ReportAlias Is Nothing OrElse report.ReportAlias = report.ReportName Then report.ReportAlias = strFullReportName
 
-            If bDBAudit Then
+            ' With no audit database picked, the audit data are the registry's own (AbsPlus).
+            If bDBAudit AndAlso Not String.IsNullOrEmpty(g_strAuditDBNameFull) Then
                 For i As Integer = 0 To report.Dictionary.Databases.Count - 1
                     Dim db As StiOleDbDatabase = CType(report.Dictionary.Databases(i), StiOleDbDatabase)
                     If db.ConnectionString Is Nothing OrElse db.ConnectionString.IndexOf("Master.mdb", StringComparison.OrdinalIgnoreCase) < 0 Then

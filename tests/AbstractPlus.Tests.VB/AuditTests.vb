@@ -5,8 +5,8 @@ Imports AbstractPlus.Entities
 ''' <summary>
 ''' Part 001's audit jobs on databases made from the shipped scripts, through the program's own
 ''' screens and data layer as its start-up joins them: case finding, the audit display type's
-''' individual edits, discrepancy codes offered as case sources, a reabstract audit's abstract and
-''' the audit reports' facility caption.
+''' individual edits, discrepancy codes offered as case sources, a reabstract audit's abstract,
+''' reported tumors, the case-finding report and the audit reports' facility caption.
 ''' </summary>
 Public Class AuditTests
     Implements IDisposable
@@ -159,6 +159,14 @@ Public Class AuditTests
         Assert.Contains("Coding error", Items("dis220"))
         Assert.Contains("Coding", Items("typ400"))
         Assert.NotEmpty(GlobalVariables.g_pnlMain.Controls.Find("chk400", True))
+    End Sub
+
+    <Fact>
+    Public Sub CaseFindingReportCountsTheCasesFoundBySource()
+        GlobalVariables.objDBManager.SaveCaseFinding(1, 1, "Pathology reports", String.Empty, String.Empty, 0)
+        Run("PrintAuditReports", "CreateCasefindingReport", "Case Finding", String.Empty, False)
+        Dim preview As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = "StiPreviewForm")
+        Assert.Contains("Pathology reports", preview.Controls.OfType(Of TextBox)().First().Text)
     End Sub
 
     <Fact>
