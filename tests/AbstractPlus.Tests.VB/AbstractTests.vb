@@ -117,14 +117,16 @@ Public Class AbstractTests
         NewAbstract()
         For Each pair In {Tuple.Create(90, "County", "CountyTab"), Tuple.Create(400, "PrimarySite", "RPSites"),
                           Tuple.Create(420, "Histology2", "Histology2"), Tuple.Create(522, "Histology3", "Histology3"),
-                          Tuple.Create(1634, "SITESPECIFIC", "NeoadjuvantLookup")}
+                          Tuple.Create(1290, "SITESPECIFIC", "SurgeryLookup"), Tuple.Create(1634, "SITESPECIFIC", "NeoadjuvantLookup")}
             Dim args As Object() = {CStr(pair.Item1), String.Empty, String.Empty}
             Run("General", "GetFunction_and_Table", args)
             Assert.Equal(pair.Item2, args(1))
             Assert.Equal(pair.Item3, args(2))
         Next
 
-        ' The neoadjuvant lookup of a breast tumor has its codes and title.
+        ' The surgery and neoadjuvant lookups of a breast tumor have their codes and titles.
+        Assert.Equal(11, GlobalVariables.objDBManager.GetSurgeryLookup("Surgery_BREAST").Rows.Count)
+        Assert.NotEmpty(GlobalVariables.objDBManager.GetSurgeryTitle("Surgery_BREAST"))
         Assert.Equal("neoadjuvTherapyRxEffect_Breast", New Neoadjuvant.NeoadjuvantLookup().getLookupTable("C504", "8500", 2017))
         Assert.Equal(8, GlobalVariables.objDBManager.GetNeoadjuvantLookup("neoadjuvTherapyRxEffect_Breast").Rows.Count)
         Assert.NotEmpty(GlobalVariables.objDBManager.GetNeoadjuvantTitle("neoadjuvTherapyRxEffect_Breast"))

@@ -333,6 +333,18 @@ CREATE TABLE [SurgeryLookup] (
   [Description] TEXT(255) COLLATE NOCASE,
   [Seq] LONG
 );
+INSERT INTO [SurgeryText] ([TableName], [TextType], [TextValue], [Seq]) VALUES ('Surgery_BREAST', 'Title', 'Surgery of Primary Site: Breast (C500-C509)', 1);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '00', 'None; no surgery of primary site; autopsy only', 1);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '19', 'Local tumor destruction, NOS', 2);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '20', 'Partial mastectomy, NOS; less than total mastectomy, NOS', 3);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '30', 'Subcutaneous mastectomy', 4);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '40', 'Total (simple) mastectomy, NOS', 5);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '50', 'Modified radical mastectomy', 6);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '60', 'Radical mastectomy, NOS', 7);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '70', 'Extended radical mastectomy', 8);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '80', 'Mastectomy, NOS', 9);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '90', 'Surgery, NOS', 10);
+INSERT INTO [SurgeryLookup] ([TableName], [Code], [Description], [Seq]) VALUES ('Surgery_BREAST', '99', 'Unknown if surgery performed; death certificate only', 11);
 
 CREATE TABLE [NeoadjuvantLookup] (
   [TableName] TEXT(50) COLLATE NOCASE,
