@@ -39,9 +39,10 @@ Partial Public Class ManageDisplayTypes
         ' than losing the edits.
         If bchanges = True Then e.Cancel = True
 
-        ' The edit-set name is cleared only when a save happened during this session.
+        ' The edit set is cleared only when a save happened during this session: a new, unnamed
+        ' one, as the one held is the edit helper's own, which its name must find again.
         If g_bUpdateDBMwAbs = True Then
-            objEdset.Name = ""
+            objEdset = New EDITS50Wrapper.Editset()
         End If
 
         ' The flag is reset after each close, so the next open starts clean.

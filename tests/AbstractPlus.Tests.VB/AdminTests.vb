@@ -113,9 +113,15 @@ Public Class AdminTests
         Dim item As String = CStr(CType(fields.SelectedItem, ListItem).Value)
         Dim number As String = item.Substring(3, item.IndexOf("%", 1) - 3)
         GetType(Splash).Assembly.GetType("AbstractPlus.Abstract").GetMethod("SetListItemValues", Flags).Invoke(Nothing, {fields, "l=", True, "Surname"})
+        ' Field Properties' OK marks the display types changed for the program.
+        GlobalVariables.g_bUpdateDBMwAbs = True
         Click(f, "btnSave_Click")
         f.Close()
         Assert.DoesNotContain("Saving Edit Option", captions)
+        ' The next abstract reloads the display's edit set by its name.
+        GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("SetEditSet", Flags).Invoke(Nothing, {1, GlobalVariables.dbConnection.Custom, True})
+        Assert.Equal("Hospital Reporting", GlobalVariables.objEditHelper.CurrentEditset.Name)
+        Assert.Empty(captions)
         Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = ?", number)))
     End Sub
 
