@@ -4,7 +4,7 @@ Imports AbstractPlus.Common
 ''' <summary>
 ''' Part 001's staging and edits jobs on databases made from the shipped scripts, after the
 ''' program's own start (splash, globals): edits run on a saved abstract and shown by
-''' DisplayEditErrors, TNM 7 and 2018+ staging through the program's modules.
+''' DisplayEditErrors, CS calculation and 2018+ staging through the program's modules.
 ''' </summary>
 Public Class StagingEditsAppTests
     Implements IDisposable
@@ -118,6 +118,45 @@ Public Class StagingEditsAppTests
         Assert.Equal("00169/16.2", FoundSchema())
         GlobalVariables.g_pnlMain.Controls.Find("3926", True)(0).Text = "2"
         Assert.Equal("00170/17.1", FoundSchema())
+    End Sub
+
+    <Fact>
+    Public Sub CsCalculateDerivesTheStageOfA2010CaseFromItsCsFields()
+        ' The display is given the CS input fields and summary stage 2000, as Display Types adds them.
+        Using cn As OleDbConnection = GlobalVariables.dbConnection.Custom
+            cn.Open()
+            For Each item As Integer In {2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020}
+                Dim cmd As New OleDbCommand("INSERT INTO DisplayFields (DisplayID, NAACCR_Item_No, FieldSequence, Protected, Invisible, SectionName, AuditField, AuditComments, AuditDiscrepancy) VALUES (1, ?, ?, 0, 0, 'Stage', -1, -1, -1)", cn)
+                cmd.Parameters.AddWithValue("@item", item)
+                cmd.Parameters.AddWithValue("@seq", item)
+                cmd.ExecuteNonQuery()
+            Next
+        End Using
+        GlobalVariables.objEdset.Name = ""
+        Run("Main", "SetEditSet", 1, GlobalVariables.dbConnection.Custom, True)
+        NewAbstract("390", "20100315", "400", "C504", "522", "8500", "230", "055", "2800", "025", "2810", "100", "2820", "3",
+                    "2830", "000", "2840", "3", "2850", "00", "2860", "0")
+        Pick(220, "2")
+        Pick(523, "3")
+
+        ' The results window the calculation shows, read and closed as the user reads and closes it.
+        Dim shown As String = Nothing
+        Dim results As New Timer With {.Interval = 100}
+        AddHandler results.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "CSResults").ToList()
+                                         shown = String.Join("|", {"txtAJCC", "txtAJCC7", "txtSEER1997", "txtSEER2000"}.Select(Function(n) f.Controls.Find(n, True)(0).Text.Trim()))
+                                         f.Close()
+                                     Next
+                                 End Sub
+        results.Start()
+        GlobalVariables.g_bShowMsgs = True
+        Run("General", "csCalculateValues")
+        results.Stop()
+        ' The display's CS preference (2) takes summary stage 2000 only: shown as Localized and
+        ' stored as its code; the AJCC parts stay blank.
+        Assert.Equal(2, GlobalVariables.g_iCSCalculation)
+        Assert.Equal("|||L", shown)
+        Assert.Equal("1", GlobalVariables.g_pnlMain.Controls.Find("3020", True)(0).Text.Trim())
     End Sub
 
 End Class
