@@ -120,9 +120,8 @@ Public Class StagingEditsAppTests
         Assert.Equal("00170/17.1", FoundSchema())
     End Sub
 
-    <Fact>
-    Public Sub CsCalculateDerivesTheStageOfA2010CaseFromItsCsFields()
-        ' The display is given the CS input fields and summary stage 2000, as Display Types adds them.
+    ''' <summary>The display is given the CS input fields and summary stage 2000, as Display Types adds them.</summary>
+    Private Shared Sub CsFieldsOnTheDisplay()
         Using cn As OleDbConnection = GlobalVariables.dbConnection.Custom
             cn.Open()
             For Each item As Integer In {2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020}
@@ -134,6 +133,11 @@ Public Class StagingEditsAppTests
         End Using
         GlobalVariables.objEdset.Name = ""
         Run("Main", "SetEditSet", 1, GlobalVariables.dbConnection.Custom, True)
+    End Sub
+
+    <Fact>
+    Public Sub CsCalculateDerivesTheStageOfA2010CaseFromItsCsFields()
+        CsFieldsOnTheDisplay()
         NewAbstract("390", "20100315", "400", "C504", "522", "8500", "230", "055", "2800", "025", "2810", "100", "2820", "3",
                     "2830", "000", "2840", "3", "2850", "00", "2860", "0")
         Pick(220, "2")
@@ -157,6 +161,29 @@ Public Class StagingEditsAppTests
         Assert.Equal(2, GlobalVariables.g_iCSCalculation)
         Assert.Equal("|||L", shown)
         Assert.Equal("1", GlobalVariables.g_pnlMain.Controls.Find("3020", True)(0).Text.Trim())
+    End Sub
+
+    <Fact>
+    Public Sub CsLookupListsTheSchemaTableOfTheFieldAndReturnsTheChosenCode()
+        CsFieldsOnTheDisplay()
+        NewAbstract("390", "20100315", "400", "C504", "522", "8500")
+        Pick(523, "3")
+        ' The lookup window the field's button opens: the breast extension table; the user takes code 400.
+        Dim listed As String() = Nothing
+        Dim lookup As New Timer With {.Interval = 100}
+        AddHandler lookup.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "CSLookup").ToList()
+                                        Dim grid As DataGridView = CType(f.Controls.Find("tblCSLookup", True)(0), DataGridView)
+                                        listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                        grid.CurrentCell = grid.Rows(Array.IndexOf(listed, "400")).Cells(0)
+                                        f.GetType().GetMethod("ReturnSelection", Flags).Invoke(f, Nothing)
+                                    Next
+                                End Sub
+        lookup.Start()
+        Run("Abstract", "btnClick", GlobalVariables.g_pnlMain.Controls.Find("btn2810", True)(0), EventArgs.Empty)
+        lookup.Stop()
+        Assert.Contains("100", listed)
+        Assert.Equal("400", GlobalVariables.g_pnlMain.Controls.Find("2810", True)(0).Text.Trim())
     End Sub
 
 End Class
