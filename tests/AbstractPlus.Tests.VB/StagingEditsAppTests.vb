@@ -4,7 +4,8 @@ Imports AbstractPlus.Common
 ''' <summary>
 ''' Part 001's staging and edits jobs on databases made from the shipped scripts, after the
 ''' program's own start (splash, globals): edits run on a saved abstract and shown by
-''' DisplayEditErrors, CS calculation and 2018+ staging through the program's modules.
+''' DisplayEditErrors, CS calculation and lookup, TNM 7 and 2018+ staging through the program's
+''' modules.
 ''' </summary>
 Public Class StagingEditsAppTests
     Implements IDisposable
@@ -122,16 +123,22 @@ Public Class StagingEditsAppTests
 
     ''' <summary>The display is given the CS input fields and summary stage 2000, as Display Types adds them.</summary>
     Private Shared Sub CsFieldsOnTheDisplay()
+        FieldsOnTheDisplay(2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020)
+    End Sub
+
+    ''' <summary>The display is given these fields in its Stage section, as Display Types adds them.</summary>
+    Private Shared Sub FieldsOnTheDisplay(ByVal ParamArray items As Integer())
         Using cn As OleDbConnection = GlobalVariables.dbConnection.Custom
             cn.Open()
-            For Each item As Integer In {2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020}
+            For Each item As Integer In items
                 Dim cmd As New OleDbCommand("INSERT INTO DisplayFields (DisplayID, NAACCR_Item_No, FieldSequence, Protected, Invisible, SectionName, AuditField, AuditComments, AuditDiscrepancy) VALUES (1, ?, ?, 0, 0, 'Stage', -1, -1, -1)", cn)
                 cmd.Parameters.AddWithValue("@item", item)
                 cmd.Parameters.AddWithValue("@seq", item)
                 cmd.ExecuteNonQuery()
             Next
         End Using
-        GlobalVariables.objEdset.Name = ""
+        ' A new edit set for the display's, as the program's start makes one.
+        GlobalVariables.objEdset = New EDITS50Wrapper.Editset()
         Run("Main", "SetEditSet", 1, GlobalVariables.dbConnection.Custom, True)
     End Sub
 
@@ -161,6 +168,7 @@ Public Class StagingEditsAppTests
         Assert.Equal(2, GlobalVariables.g_iCSCalculation)
         Assert.Equal("|||L", shown)
         Assert.Equal("1", GlobalVariables.g_pnlMain.Controls.Find("3020", True)(0).Text.Trim())
+        Assert.Empty(captions)
     End Sub
 
     <Fact>
@@ -184,6 +192,19 @@ Public Class StagingEditsAppTests
         lookup.Stop()
         Assert.Contains("100", listed)
         Assert.Equal("400", GlobalVariables.g_pnlMain.Controls.Find("2810", True)(0).Text.Trim())
+    End Sub
+
+    <Fact>
+    Public Sub Tnm7ClinicalStagingDerivesTheStageGroupOfA2016Case()
+        FieldsOnTheDisplay(940, 950, 960, 980, 3650)
+        NewAbstract("390", "20160310", "400", "C504", "522", "8500", "440", "2", "230", "055", "940", "2", "950", "0", "960", "0", "980", "0")
+        Pick(220, "2")
+        Pick(523, "3")
+        Dim derived As Control = GlobalVariables.g_pnlMain.Controls.Find("3650", True)(0)
+        Run("TNM7_Method", "CalculateCliTNMStaging", derived, EventArgs.Empty)
+        ' cT2 cN0 cM0 of a breast case: stage group IIA.
+        Assert.Equal("2A", derived.Text.Trim())
+        Assert.Empty(captions)
     End Sub
 
 End Class
