@@ -17,7 +17,14 @@ Public Class StagingEditsAppTests
     ''' <summary>Starts the program on new databases, as its splash and Main do, with a user signed in.</summary>
     Public Sub New()
         dismiss = DismissMessageBoxes(captions)
-        Dim folder As String = TestDatabases.Create()
+        folder = TestDatabases.Create()
+        Start()
+    End Sub
+
+    Private ReadOnly folder As String
+
+    ''' <summary>The program's start on the test databases.</summary>
+    Private Sub Start()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
         MyConfig.SetOption("AccessDatabasePath", folder)
@@ -122,12 +129,12 @@ Public Class StagingEditsAppTests
     End Sub
 
     ''' <summary>The display is given the CS input fields and summary stage 2000, as Display Types adds them.</summary>
-    Private Shared Sub CsFieldsOnTheDisplay()
+    Private Sub CsFieldsOnTheDisplay()
         FieldsOnTheDisplay(2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020)
     End Sub
 
     ''' <summary>The display is given these fields in its Stage section, as Display Types adds them.</summary>
-    Private Shared Sub FieldsOnTheDisplay(ByVal ParamArray items As Integer())
+    Private Sub FieldsOnTheDisplay(ByVal ParamArray items As Integer())
         Using cn As OleDbConnection = GlobalVariables.dbConnection.Custom
             cn.Open()
             For Each item As Integer In items
@@ -137,9 +144,8 @@ Public Class StagingEditsAppTests
                 cmd.ExecuteNonQuery()
             Next
         End Using
-        ' A new edit set for the display's, as the program's start makes one.
-        GlobalVariables.objEdset = New EDITS50Wrapper.Editset()
-        Run("Main", "SetEditSet", 1, GlobalVariables.dbConnection.Custom, True)
+        ' The program started again on the changed display.
+        Start()
     End Sub
 
     <Fact>
@@ -204,6 +210,31 @@ Public Class StagingEditsAppTests
         Run("TNM7_Method", "CalculateCliTNMStaging", derived, EventArgs.Empty)
         ' cT2 cN0 cM0 of a breast case: stage group IIA.
         Assert.Equal("2A", derived.Text.Trim())
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
+    Public Sub Tnm7PicklistOfAFieldListsItsSchemaTableAndReturnsTheChosenCode()
+        FieldsOnTheDisplay(940, 950, 960, 980, 3650)
+        NewAbstract("390", "20170310", "400", "C504", "522", "8500")
+        Pick(220, "2")
+        Pick(523, "3")
+        ' The picklist the Clinical T button opens: the breast clinical T table; the user takes T2.
+        Dim listed As String() = Nothing
+        Dim picklist As New Timer With {.Interval = 100}
+        AddHandler picklist.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "PicklistForm").ToList()
+                                          Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
+                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                          grid.CurrentCell = grid.Rows(Array.IndexOf(listed, "2")).Cells(0)
+                                          f.GetType().GetMethod("btnOK_Click", Flags).Invoke(f, New Object() {f, EventArgs.Empty})
+                                      Next
+                                  End Sub
+        picklist.Start()
+        Run("TNM7_Method", "TNM7_btnClick", GlobalVariables.g_pnlMain.Controls.Find("btn940", True)(0), EventArgs.Empty)
+        picklist.Stop()
+        Assert.Equal({"X", "0", "IS", "1MI", "1A", "1B", "1C", "2", "3", "4A", "4B", "4D", "88"}, listed)
+        Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("940", True)(0).Text.Trim())
         Assert.Empty(captions)
     End Sub
 
