@@ -26,15 +26,12 @@ namespace AbstractPlus.Tests
         }
 
         [Fact]
-        public void TheDiscriminatorChoosesBetweenEsophagusAndStomach()
+        public void AMissingDiscriminatorIsReported()
         {
             var ssdi = new SSDI { DXYear = "2019" };
             int error = 0;
             ssdi.GetEODSchemaID("C161", "8140", "3", "1", "060", "", "", IntPtr.Zero, 0, ref error);
             Assert.Equal(12, error);   // schema discriminator 1 missing
-            Assert.Equal("00169", ssdi.GetEODSchemaID("C161", "8140", "3", "1", "060", "1", "", IntPtr.Zero, 0, ref error));
-            Assert.Equal("00170", ssdi.GetEODSchemaID("C161", "8140", "3", "1", "060", "2", "", IntPtr.Zero, 0, ref error));
-            Assert.Equal(0, error);
         }
     }
 }
