@@ -119,7 +119,7 @@ Partial Module Abstract
                         ' 50.
                         intIncrementor = 80
                     End If
-                    sMsg = GetPrompt(.name, False)
+                    sMsg = GetPrompt(GetDigit(.name), False)
 
                     If (c.Parent.Name = AbstractPlusMain.pnlAbstract.Name) Then
                         ' A text box at Left 200, Top 300, Height 20 on pnlAbstract puts the popup

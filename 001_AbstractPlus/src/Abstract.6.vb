@@ -69,8 +69,12 @@ Partial Module Abstract
         Try
 
             With AbstractPlusMain
-                .pnlAbstract.Width = .SplitContainer1.Panel1.Width - 15
-                .pnlText.Width = .SplitContainer1.Panel2.Width - 15
+                ' The split panels' sizes are taken from the splitter and the container, as the
+                ' container is hidden here (Mono gives a hidden container's panels no size).
+                .pnlAbstract.Width = .SplitContainer1.SplitterDistance - 15
+                .pnlText.Width = .SplitContainer1.ClientSize.Width - .SplitContainer1.SplitterRectangle.Right - 15
+                .pnlAbstract.Height = .SplitContainer1.ClientSize.Height - .pnlAbstract.Top - 6
+                .pnlText.Height = .pnlAbstract.Height
 
                 g_pnlMain = .pnlAbstract
                 g_pnlAlternate = .pnlText
@@ -84,7 +88,7 @@ Partial Module Abstract
                 .Visible = False
                 .Controls.Clear()
                 .AutoScroll = True
-                .Width = AbstractPlusMain.SplitContainer1.Panel1.Width - 15
+                .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
                 ' Scrolled back to the top so that new controls are placed at unshifted positions.
                 .AutoScrollPosition = New Point(1, 1)
@@ -95,7 +99,7 @@ Partial Module Abstract
                 .Visible = False
                 .Controls.Clear()
                 .AutoScroll = True
-                .Width = AbstractPlusMain.SplitContainer1.Panel2.Width - 15
+                .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15
                 .AutoScrollPosition = New Point(1, 1)
             End With
 
