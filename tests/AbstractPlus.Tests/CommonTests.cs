@@ -25,6 +25,10 @@ namespace AbstractPlus.Tests
         public CommonTests()
         {
             Directory.CreateDirectory(Path.Combine(folder, "System"));
+            // The dictionary builder keeps the connections of the first databases read in the
+            // process (another test's, maybe deleted since): it is given this class's.
+            MyConfig.SetOption("AccessDatabasePath", Databases);
+            typeof(NAACCRDictionary).GetField("dbConnection", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Static).SetValue(null, new DBConnection());
             string dictionaries = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data_Dictionary");
             NAACCRDictionary.BaseDictPreviousFilename = Path.Combine(dictionaries, "naaccr-dictionary-180.xml");
             NAACCRDictionary.BaseDictCurrentFilename = Path.Combine(dictionaries, "naaccr-dictionary-210.xml");
