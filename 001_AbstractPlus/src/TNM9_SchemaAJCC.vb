@@ -458,9 +458,9 @@ Public Class TNM9_SchemaAJCC
         Get
             _SchemaID = _Stage.GetSchemaID("eod", Me._DxYear, Me._PrimarySite, Me._Histology, Me._Behavior, Me._Sex, Me._DxAge, Me._SchemaDiscriminator1, Me._SchemaDiscriminator2, _TNMEdition, _SchemaError)
             _SchemaDiscriminator = _Stage.GetSchemaByID("eod", _TNMEdition, _SchemaID)
-            ' A schema is returned on Success, and also when discriminator 1 still needs
-            ' verifying, so the user can pick from it. Every other result gives Nothing.
-            If (Me.SchemaError = TNM9_Staging.ErrorCode.Success Or _SchemaError = TNM9_Staging.ErrorCode.eErrVerifySchemaDisc1) Then
+            ' A schema is returned on Success, and also when discriminator 1 is missing or still
+            ' needs verifying, so the user can pick from it. Every other result gives Nothing.
+            If (Me.SchemaError = TNM9_Staging.ErrorCode.Success Or _SchemaError = TNM9_Staging.ErrorCode.eErrVerifySchemaDisc1 Or _SchemaError = TNM9_Staging.ErrorCode.eErrSchemaDisc1Missing) Then
                 _SchemaDiscriminator = _Stage.GetSchemaByID("eod", _TNMEdition, _SchemaID)
             Else
                 _SchemaDiscriminator = Nothing

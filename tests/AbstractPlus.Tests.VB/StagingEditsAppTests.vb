@@ -128,6 +128,37 @@ Public Class StagingEditsAppTests
         Assert.Equal("00170/17.1", FoundSchema())
     End Sub
 
+    <Fact>
+    Public Sub AMissingSchemaDiscriminatorIsChosenFromItsLookup()
+        NewAbstract("390", "20200105", "400", "C160", "522", "8140")
+        Pick(220, "1")
+        Pick(523, "3")
+        ' The discriminator lookup the schema search opens; the user takes code 2 (stomach).
+        Dim listed As String() = Nothing
+        Dim lookup As New Timer With {.Interval = 100}
+        AddHandler lookup.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "Discriminator").ToList()
+                                        Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
+                                        listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                        grid.Rows(Array.IndexOf(listed, "2")).Selected = True
+                                        f.GetType().GetMethod("btnOK_Click", Flags).Invoke(f, New Object() {f, EventArgs.Empty})
+                                    Next
+                                End Sub
+        lookup.Start()
+        ' The case as the Schema ID button hands it to the lookup.
+        Dim schema As Object = Activator.CreateInstance(GetType(Splash).Assembly.GetType("AbstractPlus.TNM9_SchemaAJCC"))
+        For Each p In {Tuple.Create("AlgorithmType", "eod"), Tuple.Create("DxYear", "2020"), Tuple.Create("Sex", "1"), Tuple.Create("Behavior", "3"),
+                       Tuple.Create("PrimarySite", "C160"), Tuple.Create("Histology", "8140"), Tuple.Create("SchemaDiscriminator1", ""), Tuple.Create("SchemaDiscriminator2", "")}
+            schema.GetType().GetProperty(p.Item1).SetValue(schema, p.Item2)
+        Next
+        Run("TNM9_Method", "ShowDistriminatorLookup", schema)
+        lookup.Stop()
+        Assert.Equal({"0", "1", "2", "9"}, listed)
+        Assert.Equal("00170", GlobalVariables.g_pnlMain.Controls.Find("3800", True)(0).Text)
+        Assert.Equal("17.1", GlobalVariables.g_pnlMain.Controls.Find("995", True)(0).Text)
+        Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("3926", True)(0).Text)
+    End Sub
+
     ''' <summary>The display is given the CS input fields and summary stage 2000, as Display Types adds them.</summary>
     Private Sub CsFieldsOnTheDisplay()
         FieldsOnTheDisplay(2800, 2810, 2820, 2830, 2840, 2850, 2860, 3020)
