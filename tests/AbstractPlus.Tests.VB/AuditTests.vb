@@ -159,6 +159,11 @@ Public Class AuditTests
         Assert.Contains("Coding error", Items("dis220"))
         Assert.Contains("Coding", Items("typ400"))
         Assert.NotEmpty(GlobalVariables.g_pnlMain.Controls.Find("chk400", True))
+
+        ' The reabstracted value is saved as the abstract's audit record.
+        GlobalVariables.g_pnlMain.Controls.Find("txt2230", True)(0).Text = "SMYTH"
+        Run("Abstract", "SaveAbstracts", False)
+        Assert.Equal("SMYTH", CStr(Sql("AbsPlus", "SELECT LastName FROM Audit WHERE AbsRefID = 1")))
     End Sub
 
     <Fact>
