@@ -909,7 +909,7 @@ Public Class CStage
 
             ret = CStage_VB_get_table_pattern(m_iSchema, m_iTable, strPattern, 20)
             'need to figure out the number of columns
-            temp = strPattern.Split("-"c)
+            temp = TrimNullChars(strPattern).Split("-"c)
             iCodes = CInt(temp(0)) + CInt(temp(1)) + CInt(temp(2))
             iDescIndex = CInt(temp(0)) + 1
 
