@@ -469,8 +469,8 @@ Partial Public Class AbstractPlusMDI
 #Region "Options Menu"
     Private Sub MnuShowEDITErrors_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuShowEDITErrors.Click
         Try
-            ' This handler only ever turns the option on; nothing here turns it off.
-            objApp.ShowEDITErrors = True
+            g_bShowEDITErrors = (MnuShowEDITErrors.CheckState = CheckState.Checked)
+            objApp.ShowEDITErrors = g_bShowEDITErrors
         Catch ex As Exception
             Call Log.Write("Problem occurred in AbstractPlusMDI.MnuShowEDITErrors_Click", ex.Message, True)
             MessageBox.Show(ex.Message, "Show EDIT Errors", MessageBoxButtons.OK)
