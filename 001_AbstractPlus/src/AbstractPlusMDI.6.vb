@@ -515,6 +515,11 @@ Partial Public Class AbstractPlusMDI
             ' The path is built from the current working directory, which can differ from the
             ' folder the program runs from.
             Dim fileName As String = IO.Path.Combine(Environment.CurrentDirectory, "Help", pdfFile)
+            With PDFViewer
+                .FilePath = fileName
+                .WindowTitle = $"What's New {curVersion}"
+                .Show(Me)
+            End With
         Catch ex As Exception
             Call Logger.Log.Write("AbstractPlus\AbstractPlusMDI.tsmiWhatsNew_Click", ex.Message, True)
             MessageBox.Show(ex.Message)
