@@ -161,13 +161,13 @@ Public Class RunEdits
                                     ' Blank RepHosp or RegistryID values stay blank rather than
                                     ' becoming all zeros; "123" in a 10-wide field becomes
                                     ' "0000000123".
-                                    sValue = StrDup(drDict("FieldLength") - sValue.Trim.Length, "0") & sValue.Trim
+                                    sValue = StrDup(CInt(drDict("FieldLength") - sValue.Trim.Length), "0") & sValue.Trim
                                 End If
 
                             Else
                                 ' Other "Y" fields are zero-filled even when blank, so an empty
                                 ' field of length 3 becomes "000".
-                                sValue = StrDup(drDict("FieldLength") - sValue.Trim.Length, "0") & sValue.Trim
+                                sValue = StrDup(CInt(drDict("FieldLength") - sValue.Trim.Length), "0") & sValue.Trim
                             End If
 
                         End If
@@ -186,6 +186,7 @@ Public Class RunEdits
 
                 'call EDITS
                 strEdits = objEditHelper.RunEditsBatch(textBlock, colErrors, False)
+                iErrCount = colErrors.Count
 
                 If strEdits <> String.Empty Then
                     MessageBox.Show(strEdits, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
