@@ -76,7 +76,7 @@ Public Module NAACCRItems
     ''' <summary>
     ''' The data items a TNM 7 schema needs to tell it apart (column ItemName: SSF1..SSF25, the
     ''' names TNM7_Method.UpdateSchemaSelection reads); ctrlIndex gets the item number of the first
-    ''' when the caller has none yet.
+    ''' when the caller has none yet and the item has no value on the screen.
     ''' </summary>
     Public Function GetRequiredSchemaDiscriminator(ByVal schemaNumber As Object, ByVal discriminator As TNM_Staging.DataElement, ByRef ctrlIndex As Integer) As DataTable
         Dim dt As New DataTable("SchemaDiscriminator")
@@ -91,7 +91,8 @@ Public Module NAACCRItems
         Dim name As String = discriminator.ToString()
         If name.StartsWith("SiteSpecificFactor") AndAlso Integer.TryParse(name.Substring("SiteSpecificFactor".Length), n) AndAlso n >= 1 AndAlso n <= 25 Then
             dt.Rows.Add("SSF" & n, ssfItems(n - 1))
-            If ctrlIndex = 0 Then ctrlIndex = ssfItems(n - 1)
+            Dim field As Control() = g_pnlMain.Controls.Find(CStr(ssfItems(n - 1)), True)
+            If ctrlIndex = 0 AndAlso (field.Length = 0 OrElse field(0).Text.Trim().Length = 0) Then ctrlIndex = ssfItems(n - 1)
         End If
         Return dt
     End Function
