@@ -5,9 +5,10 @@ Imports AbstractPlus.Entities
 ''' <summary>
 ''' Part 001's administration and sign-in jobs on databases made from the shipped scripts, after
 ''' the program's own start (splash, globals), through its screens' handlers: preferences, display
-''' types with a field's properties and projects, backup, restore, users, the administrator's login, and a
-''' user's login, password change and forgotten password under the password policy, expiry and
-''' history.
+''' types with a field's properties, their edit options and projects, a new display type in New
+''' Abstract, Options > Show EDITS Errors, Batch Recheck EDITS, backup, restore, users, the
+''' administrator's login, and a user's login, password change and forgotten password under the
+''' password policy, expiry and history.
 ''' </summary>
 Public Class AdminTests
     Implements IDisposable
@@ -26,6 +27,8 @@ Public Class AdminTests
         MyConfig.SetOption("AccessDatabasePath", folder)
         AppConfiguration.LoadAppConfig()
         GlobalVariables.dbConnection = Nothing
+        ' The dictionary builder keeps the connections of the first start in the process.
+        GetType(AbstractPlus.Common.NAACCRDictionary).GetField("dbConnection", Flags).SetValue(Nothing, New DBConnection())
         Dim splash As New Splash()
         splash.Show()
         GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("InitProgramGlobals", Flags).Invoke(Nothing, Nothing)
@@ -36,6 +39,10 @@ Public Class AdminTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        GlobalVariables.g_bAbstractChanged = False
+        For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "AbstractPlusMain").ToList()
+            f.Close()
+        Next
         dismiss.Stop()
     End Sub
 
@@ -84,6 +91,20 @@ Public Class AdminTests
         Return f
     End Function
 
+    ''' <summary>File > New Abstract, its fields (item number, then the text, or the code of a list) typed in.</summary>
+    Private Shared Sub NewAbstract(ByVal mdi As AbstractPlusMDI, ByVal ParamArray items As String())
+        Click(mdi, "MnuNewAbstract_Click")
+        For i As Integer = 0 To items.Length - 1 Step 2
+            Dim field As Control = GlobalVariables.g_pnlMain.Controls.Find(items(i), True)(0)
+            If TypeOf field Is ComboBox Then
+                Dim box As ComboBox = CType(field, ComboBox)
+                box.SelectedIndex = box.Items.Cast(Of ListItem)().ToList().FindIndex(Function(li) CStr(li.Value).Trim() = items(i + 1))
+            Else
+                field.Text = items(i + 1)
+            End If
+        Next
+    End Sub
+
     <Fact>
     Public Sub PreferencesStoreThePasswordPolicy()
         Dim f As New ApplicationProperties()
@@ -115,14 +136,95 @@ Public Class AdminTests
         GetType(Splash).Assembly.GetType("AbstractPlus.Abstract").GetMethod("SetListItemValues", Flags).Invoke(Nothing, {fields, "l=", True, "Surname"})
         ' Field Properties' OK marks the display types changed for the program.
         GlobalVariables.g_bUpdateDBMwAbs = True
-        Click(f, "btnSave_Click")
+        ' Individual EDITS: Laterality skips its edit when its field is empty and suppresses its warnings.
+        Dim edits As DataGridView = Ctl(Of DataGridView)(f, "tblIndividualEDITS")
+        Dim laterality = Function() edits.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Laterality (NAACCR)")
+        edits.CurrentCell = laterality().Cells(0)
+        edits.ClearSelection()
+        laterality().Cells(0).Selected = True
+        Ctl(Of CheckBox)(f, "chkSkipEmpty").Checked = True
+        Ctl(Of CheckBox)(f, "chkSupressWarning").Checked = True
+        Click(f, "btnApply_Click")
+        ' Saved, then saved again unchanged: stored as the options shown, and shown again as saved.
+        For Each save As Integer In {1, 2}
+            Click(f, "btnSave_Click")
+            Assert.Equal({False, False, True, False, True, False}, Enumerable.Range(1, 6).Select(Function(c) CBool(laterality().Cells(c).Value)).ToArray())
+            Dim stored As DataRow = GlobalVariables.objDisplayHandler.GetEditExceptions(1).Select("EditName = 'Laterality (NAACCR)'").Single()
+            Assert.Equal({False, False, True, False, True}, {"NoSkip", "Suppress", "SkipEmpty", "SkipFail", "SuppressWarn"}.Select(Function(c) CBool(stored(c))).ToArray())
+        Next
         f.Close()
         Assert.DoesNotContain("Saving Edit Option", captions)
-        ' The next abstract reloads the display's edit set by its name.
+        ' The next abstract reloads the display's edit set by its name, with Laterality's options:
+        ' a record without a laterality raises no laterality warning.
         GetType(Splash).Assembly.GetType("AbstractPlus.Main").GetMethod("SetEditSet", Flags).Invoke(Nothing, {1, GlobalVariables.dbConnection.Custom, True})
         Assert.Equal("Hospital Reporting", GlobalVariables.objEditHelper.CurrentEditset.Name)
+        Dim errors As New List(Of EDITS50Wrapper.EditError)
+        GlobalVariables.objEditHelper.RunEditsBatch(New String(" "c, GlobalVariables.objApp.RecordLength), errors, False)
+        Assert.NotEmpty(errors)
+        Assert.DoesNotContain("Laterality (NAACCR)", errors.Select(Function(e) e.EditName))
         Assert.Empty(captions)
         Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = ?", number)))
+    End Sub
+
+    <Fact>
+    Public Sub ADisplayTypeAddedThroughItsFormsOpensInNewAbstractWithItsFields()
+        Dim f As New ManageDisplayTypes()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtDisplayTypeName").Text = "Oncology"
+        Click(f, "btnAddDT_Click")
+        ' A section, then three fields under it: each goes in above the entry selected in the display.
+        Dim sections As ListBox = Ctl(Of ListBox)(f, "lstSectionDF")
+        Dim available As ListBox = Ctl(Of ListBox)(f, "lstAvailableDF")
+        sections.SelectedIndex = sections.FindString("Demographics")
+        Click(f, "btnRightDF_Click")
+        Ctl(Of ListBox)(f, "lstSelectedDF").SelectedIndex = 1
+        For Each field As String In {"Name--Last [2230]", "Name--First [2240]", "Name--Maiden [2390]"}
+            available.ClearSelected()
+            available.SelectedIndex = available.FindString(field)
+            Click(f, "btnRightDF_Click")
+        Next
+        Click(f, "btnSave_Click")
+        f.Close()
+        ' File > New Abstract; the new display type chosen in the abstract window; File > New Abstract with it.
+        Dim mdi As New AbstractPlusMDI()
+        Click(mdi, "MnuNewAbstract_Click")
+        Dim displays As ComboBox = Ctl(Of ComboBox)(GlobalVariables.g_pnlMain.FindForm(), "cboDisplayTypes")
+        displays.SelectedIndex = displays.FindString("Oncology")
+        Click(mdi, "MnuNewAbstract_Click")
+        Dim shown As Control = GlobalVariables.g_pnlMain.Controls.Find("Demographics", True)(0)
+        Assert.Equal({"2230", "2240", "2390"}, shown.Controls.OfType(Of TextBox)().Select(Function(t) t.Name).OrderBy(Function(n) n).ToArray())
+        Assert.Empty(GlobalVariables.g_pnlMain.Controls.Find("400", True))
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
+    Public Sub ShowEditsErrorsFollowsItsMenuItem()
+        Dim mdi As New AbstractPlusMDI()
+        Dim item As ToolStripMenuItem = CType(mdi.GetType().GetProperty("MnuShowEDITErrors", Flags).GetValue(mdi), ToolStripMenuItem)
+        item.PerformClick()
+        Assert.False(GlobalVariables.objApp.ShowEDITErrors)
+        item.PerformClick()
+        Assert.True(GlobalVariables.objApp.ShowEDITErrors)
+    End Sub
+
+    <Fact>
+    Public Sub BatchRecheckSetsEachAbstractsStatusAsItsEditsSay()
+        Dim mdi As New AbstractPlusMDI()
+        Dim ids As New List(Of Integer)
+        ' A case that passes its edits, and one whose histology fails them; every critical field filled.
+        For Each histology As String In {"8500", "1234"}
+            NewAbstract(mdi, "2230", "CASE" & histology, "220", "2", "390", "20190315", "400", "C504", "410", "2", "522", histology, "523", "3", "540", "0000012345")
+            Click(mdi, "MnuSaveAbstracts_Click")
+            ids.Add(GlobalVariables.g_iSelectedAbstract)
+        Next
+        ' Marked the other way round, as a recheck after a change of the edit set finds them.
+        GlobalVariables.objDBManager.SaveAbstractStatus(ids(0), 0)
+        GlobalVariables.objDBManager.SaveAbstractStatus(ids(1), 1)
+        captions.Clear()
+        Click(New RunEdits(), "btnRun_Click")
+        Assert.Equal(1, GlobalVariables.objDBManager.GetAbstractStatus(ids(0)))
+        Assert.Equal(0, GlobalVariables.objDBManager.GetAbstractStatus(ids(1)))
+        Assert.Equal({Resource("BatchReCheckMsgTitle")}, captions)
     End Sub
 
     <Fact>
