@@ -269,4 +269,29 @@ Public Class StagingEditsAppTests
         Assert.Empty(captions)
     End Sub
 
+    <Fact>
+    Public Sub Tnm7PicklistOfAStomachCaseOpensOnceItsSsf25IsFilled()
+        FieldsOnTheDisplay(940, 950, 960, 2879)
+        NewAbstract("390", "20160310", "400", "C162", "522", "8140", "2879", "030")
+        Pick(220, "1")
+        Pick(523, "3")
+        ' The stomach schema, told apart by SSF25: its Clinical T picklist, the user takes T2.
+        Dim listed As String() = Nothing
+        Dim picklist As New Timer With {.Interval = 100}
+        AddHandler picklist.Tick, Sub()
+                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "PicklistForm").ToList()
+                                          Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
+                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                          grid.CurrentCell = grid.Rows(Array.IndexOf(listed, "2")).Cells(0)
+                                          f.GetType().GetMethod("btnOK_Click", Flags).Invoke(f, New Object() {f, EventArgs.Empty})
+                                      Next
+                                  End Sub
+        picklist.Start()
+        Run("TNM7_Method", "TNM7_btnClick", GlobalVariables.g_pnlMain.Controls.Find("btn940", True)(0), EventArgs.Empty)
+        picklist.Stop()
+        Assert.Equal({"X", "IS", "1A", "1B", "2", "3", "4A", "4B", "88"}, listed)
+        Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("940", True)(0).Text.Trim())
+        Assert.Empty(captions)
+    End Sub
+
 End Class
