@@ -524,6 +524,8 @@ Done:
             AbstractPlusMain.cboDisplayTypes.Enabled = True
             g_bAbstractChanged = False
             g_IsChanged = False
+            ' InitAbstractFields above set it to fill the controls; later edits mark the abstract changed again.
+            g_bLoadingAbstract = False
 
             With status
                 .tsStatus.Text = My.Resources.StatusLabelAbstractSaved
