@@ -104,9 +104,7 @@ Friend Class AbstractPlusMain
             If g_MessagePopup.Visible Then g_MessagePopup.Hide()
             g_bRecvHemeWarning = False
             ' The SaveAbstract dialog reports a cancel by leaving g_bClosing False. In that case
-            ' the close is cancelled and the changed flag restored. The jump skips the settings
-            ' save and the form switching, but the flags are still reset and the abstract still
-            ' unlocked.
+            ' the close is cancelled and the abstract stays open, changed and locked.
             If g_bAbstractChanged Then
                 g_bClosing = True
                 Dim OpenSave As SaveAbstract = SaveAbstract
@@ -115,7 +113,7 @@ Friend Class AbstractPlusMain
                 If Not g_bClosing Then
                     g_bAbstractChanged = True
                     e.Cancel = True
-                    GoTo ResetAndUnlock
+                    Exit Sub
                 End If
             End If
 
@@ -147,9 +145,6 @@ Friend Class AbstractPlusMain
                 oOpenFind.Dispose()
             End If
 
-' Reached both after a normal close and after a cancelled save, so everything below runs in both
-' cases.
-ResetAndUnlock:
             ResetFlags_Counters()
             Call RefreshMDI()
             bSetup = False
