@@ -269,9 +269,8 @@ Public Class OpenFind
                 If sAnd Then sCriteria = sCriteria + " AND"
                 sAnd = True
                 sCriteria = String.Format("{0} MedRecNum = ? ", sCriteria)
-                ' Matched as 15 characters right-justified with spaces, e.g. 4567 gets 11 leading
-                ' spaces.
-                queryParams.Add(New OleDbParameter("@MedRecNum", txtMedRec.Text.Trim().PadLeft(15)))
+                ' Matched as typed, as the entry screen and the import store it (e.g. MR10002).
+                queryParams.Add(New OleDbParameter("@MedRecNum", txtMedRec.Text.Trim()))
             End If
             ' Status codes: 0 and 2 are the Incomplete states and 1 and 3 the Complete ones, the
             ' same as the labels in the SELECT.

@@ -401,9 +401,8 @@ Public Class SelectedCasesReport
         If txtMedRec.Text.Length > 0 Then
             If bNeedAnd Then SQLWhere &= " AND "
             bNeedAnd = True
-            ' Record numbers are right-aligned in a fifteen-character field with leading spaces.
-            ' For example, "4567" becomes eleven spaces followed by "4567".
-            SQLWhere = String.Format("{0}MedRecNum = '{1}'", SQLWhere, EscapeSql(txtMedRec.Text.Trim.PadLeft(15), "'"))
+            ' Matched as typed, as the entry screen and the import store it (e.g. MR10002).
+            SQLWhere = String.Format("{0}MedRecNum = '{1}'", SQLWhere, EscapeSql(txtMedRec.Text.Trim, "'"))
         End If
 
         If Me.rbIncomplete.Checked = True Then
