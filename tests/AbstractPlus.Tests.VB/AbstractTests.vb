@@ -5,8 +5,8 @@ Imports AbstractPlus.Entities
 
 ''' <summary>
 ''' Part 001's abstracts on databases made from the shipped scripts, through the program's own
-''' classes as its start-up joins them: a new abstract's entry screen and its save, the lookups the
-''' layout names, and the M-type record change rule.
+''' classes as its start-up joins them: a new abstract's entry screen, its save and close, Open
+''' Abstract, the lookups the layout names, and the M-type record change rule.
 ''' </summary>
 Public Class AbstractTests
     Implements IDisposable
@@ -73,6 +73,21 @@ Public Class AbstractTests
         Return GlobalVariables.g_pnlMain.Controls.Find(CStr(item), True)(0)
     End Function
 
+    ''' <summary>A text field of the entry screen's text pane.</summary>
+    Private Shared Function TextField(ByVal item As Integer) As Control
+        Return GlobalVariables.g_pnlAlternate.Controls.Find(CStr(item), True)(0)
+    End Function
+
+    ''' <summary>The program's entry screen (My.Forms); its MDI window holds the menus.</summary>
+    Private Shared Function EntryScreen() As Form
+        Dim forms As Object = GetType(Splash).Assembly.GetType("AbstractPlus.My.MyProject").GetProperty("Forms", Flags).GetValue(Nothing)
+        Return CType(forms.GetType().GetProperty("AbstractPlusMain", Flags).GetValue(forms), Form)
+    End Function
+
+    Private Shared Sub ClickMenu(ByVal mdi As Form, ByVal item As String)
+        CType(mdi.GetType().GetProperty(item, Flags).GetValue(mdi), ToolStripMenuItem).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub NewAbstractShowsTheDisplaySectionsAndSavesWithItsSiteRecode()
         NewAbstract()
@@ -91,16 +106,19 @@ Public Class AbstractTests
         Field(390).Text = "20240310"
         Field(400).Text = "C504"
         Field(522).Text = "8500"
+        ' The remarks are typed in the text pane.
+        TextField(2680).Text = "Left breast mass found on screening"
         Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
 
         Dim id As Integer = GlobalVariables.g_iSelectedAbstract
         Assert.True(id > 0)
         ' Read back as the program reads it, through its data manager's connection.
-        Using cmd As New OleDbCommand("SELECT LastName, PSite, HistTypeICDO3, grpSite1 FROM Abstracts WHERE AbsRefID = ?", GlobalVariables.objDBManager.conAbsPlus)
+        Using cmd As New OleDbCommand("SELECT LastName, PSite, HistTypeICDO3, grpSite1, TxRemarks FROM Abstracts, Abstracts_5 WHERE Abstracts.AbsRefID = Abstracts_5.AbsRefID AND Abstracts.AbsRefID = ?", GlobalVariables.objDBManager.conAbsPlus)
             cmd.Parameters.AddWithValue("@AbsRefID", id)
             Using r As OleDbDataReader = cmd.ExecuteReader()
                 Assert.True(r.Read())
                 Assert.Equal("SMITH", r("LastName").ToString.Trim)
+                Assert.Equal("Left breast mass found on screening", r("TxRemarks").ToString)
                 Assert.Equal("C504", r("PSite").ToString.Trim)
                 Assert.Equal("8500", r("HistTypeICDO3").ToString.Trim)
                 ' The SEER site recode of a breast site is computed on save.
@@ -110,6 +128,61 @@ Public Class AbstractTests
         ' No message but the start's EDITS version check (the test runs beside the runner, not the program).
         Dim versionCheck As String = New Resources.ResourceManager("AbstractPlus.Resources", GetType(Splash).Assembly).GetString("VerCheckVersionDLLTitle")
         Assert.All(captions, Sub(c) Assert.Equal(versionCheck, c))
+    End Sub
+
+    <Fact>
+    Public Sub AChangeAfterASaveOrACancelledCloseIsAskedAboutOnClose()
+        NewAbstract()
+        Dim main As Form = EntryScreen()
+        Dim mdi As Form = main.MdiParent
+        Field(2230).Text = "SMITH"
+        ClickMenu(mdi, "MnuSaveAbstracts")
+        Field(2240).Text = "ANN"
+
+        ' The save question is answered Cancel, then No.
+        Dim asked As New List(Of String)
+        Dim answers As New Queue(Of String)({"btnCancel", "btnNo"})
+        Dim answer As New Timer With {.Interval = 100}
+        AddHandler answer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "SaveAbstract" AndAlso o.Visible).ToList()
+                                        asked.Add(f.Controls(0).Text)
+                                        CType(f.GetType().GetProperty(answers.Dequeue(), Flags).GetValue(f), Button).PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        ClickMenu(mdi, "MnuCloseAbstract")
+        ' Cancelled: the abstract stays open with the typed value, and the next Close asks again.
+        Assert.Equal(1, asked.Count)
+        Assert.False(main.IsDisposed)
+        Assert.Equal("ANN", Field(2240).Text)
+        ClickMenu(mdi, "MnuCloseAbstract")
+        answer.Stop()
+        Assert.Equal({"The abstract has changed. Save the changes?", "The abstract has changed. Save the changes?"}, asked)
+        Assert.True(main.IsDisposed)
+    End Sub
+
+    <Fact>
+    Public Sub OpenAbstractFindsAnAbstractByItsMedicalRecordNumber()
+        NewAbstract()
+        Dim mdi As Form = EntryScreen().MdiParent
+        Field(2230).Text = "SMITH"
+        Field(2300).Text = "MR10002"
+        TextField(2680).Text = "Seen at the breast clinic"
+        ClickMenu(mdi, "MnuSaveAbstracts")
+        Dim id As Integer = GlobalVariables.g_iSelectedAbstract
+        ClickMenu(mdi, "MnuCloseAbstract")
+
+        ' File > Open Abstract: the number as typed finds the abstract, which opens with its text.
+        ClickMenu(mdi, "MnuOpenAbstract")
+        Dim find As Form = Application.OpenForms.Cast(Of Form)().First(Function(o) o.GetType().Name = "OpenFind" AndAlso o.Visible)
+        find.Controls.Find("txtMedRec", True)(0).Text = "MR10002"
+        CType(find.Controls.Find("btnQuery", True)(0), Button).PerformClick()
+        Dim results As DataGridView = CType(find.Controls.Find("tblResults", True)(0), DataGridView)
+        Assert.Equal(1, results.RowCount)
+        Assert.Equal(CStr(id), CStr(results.Rows(0).Cells("fldAbstractID").Value))
+        CType(find.Controls.Find("btnSelect", True)(0), Button).PerformClick()
+        Assert.Equal("MR10002", Field(2300).Text.Trim())
+        Assert.Equal("Seen at the breast clinic", TextField(2680).Text)
     End Sub
 
     <Fact>
