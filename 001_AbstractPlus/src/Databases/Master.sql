@@ -298,6 +298,25 @@ CREATE TABLE [Derived_Field] (
 
 INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3650', 'NPCR');
 INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3655', 'NPCR');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2940', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2950', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2960', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2970', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2980', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('2990', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3000', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3010', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3020', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3030', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3040', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3050', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3400', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3402', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3410', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3412', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3420', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3422', 'CS');
+INSERT INTO [Derived_Field] ([Derived_Fields], [Derived_Type]) VALUES ('3430', 'CS');
 
 CREATE TABLE [DataItemCopyMap] (
   [ID] INTEGER PRIMARY KEY AUTOINCREMENT,
