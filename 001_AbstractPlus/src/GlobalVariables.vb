@@ -185,7 +185,7 @@ Public Module GlobalVariables
     Public g_bClosing As Boolean
     Public g_bShowEDITErrors As Boolean
     Public g_bShowFieldMsg As Boolean
-    Public g_bShowMsgs As Boolean
+    Public g_bShowMsgs As Boolean = True
     Public g_bMSGLoaded As Boolean
     Public g_bSwitchedDB As Boolean
     Public g_ExportExtractID As Integer
