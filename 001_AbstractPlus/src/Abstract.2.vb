@@ -195,7 +195,13 @@ Partial Module Abstract
                                     .Font = myFont
                                     .Anchor = AnchorStyles.Left Or AnchorStyles.Top
                                     .TabStop = False
-                                    AddHandler .Click, AddressOf csCalculateValues
+                                    If String.Format("{0}", drwsectionField("naaccr_item_no")) = "3650" Then
+                                        AddHandler .Click, AddressOf TNM7_Method.CalculateCliTNMStaging
+                                    ElseIf String.Format("{0}", drwsectionField("naaccr_item_no")) = "3655" Then
+                                        AddHandler .Click, AddressOf TNM7_Method.CalculatePathTNMStaging
+                                    Else
+                                        AddHandler .Click, AddressOf csCalculateValues
+                                    End If
 
                                 End With
 
