@@ -13,10 +13,20 @@ Public Class StagingEditsAppTests
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.Static Or BindingFlags.Public Or BindingFlags.NonPublic
     Private ReadOnly captions As New List(Of String)
     Private ReadOnly dismiss As Timer
+    Private ReadOnly results As New Timer With {.Interval = 100}
+    ''' <summary>The CS results window's AJCC, AJCC 7, SS1977 and SS2000 boxes, read as the user reads them before closing it.</summary>
+    Private resultsShown As String
 
     ''' <summary>Starts the program on new databases, as its splash and Main do, with a user signed in.</summary>
     Public Sub New()
         dismiss = DismissMessageBoxes(captions)
+        AddHandler results.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "CSResults" AndAlso o.Visible).ToList()
+                                         resultsShown = String.Join("|", {"txtAJCC", "txtAJCC7", "txtSEER1997", "txtSEER2000"}.Select(Function(n) f.Controls.Find(n, True)(0).Text.Trim()))
+                                         CType(f.Controls.Find("btnClose", True)(0), Button).PerformClick()
+                                     Next
+                                 End Sub
+        results.Start()
         folder = TestDatabases.Create()
         Start()
     End Sub
@@ -47,6 +57,7 @@ Public Class StagingEditsAppTests
             f.Close()
         Next
         dismiss.Stop()
+        results.Stop()
         GlobalVariables.dbConnection = Nothing
     End Sub
 
@@ -179,32 +190,73 @@ Public Class StagingEditsAppTests
         Start()
     End Sub
 
+    ''' <summary>
+    ''' Clicks the button the entry screen built for the item. The tests start no MDI window, and
+    ''' a hidden window's buttons ignore PerformClick, so the click is raised through the button's
+    ''' own OnClick, as PerformClick raises it on a shown window.
+    ''' </summary>
+    Private Shared Sub Click(ByVal item As Integer)
+        GetType(Button).GetMethod("OnClick", Flags).Invoke(GlobalVariables.g_pnlMain.Controls.Find("btn" & item, True)(0), {EventArgs.Empty})
+    End Sub
+
+    ''' <summary>Clicks the field's button and takes code from the dialog it opens (a CS lookup or a TNM 7 picklist).</summary>
+    Private Shared Sub FromButton(ByVal item As Integer, ByVal code As String)
+        Dim pick As New Timer With {.Interval = 100}
+        AddHandler pick.Tick, Sub()
+                                  For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) (o.GetType().Name = "CSLookup" OrElse o.GetType().Name = "PicklistForm") AndAlso o.Visible).ToList()
+                                      Dim lookup As Boolean = f.GetType().Name = "CSLookup"
+                                      Dim grid As DataGridView = If(lookup, CType(f.Controls.Find("tblCSLookup", True)(0), DataGridView), f.Controls.OfType(Of DataGridView)().First())
+                                      grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = code).Cells(0)
+                                      If lookup Then
+                                          f.GetType().GetMethod("ReturnSelection", Flags).Invoke(f, Nothing)
+                                      Else
+                                          f.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                                      End If
+                                  Next
+                              End Sub
+        pick.Start()
+        Click(item)
+        pick.Stop()
+    End Sub
+
+    ''' <summary>Columns of the saved abstract's staging table, read back through the program's connection.</summary>
+    Private Shared Function Stored(ByVal columns As String) As String()
+        Using cmd As New OleDbCommand("SELECT " & columns & " FROM Abstracts_4 WHERE AbsRefID = ?", GlobalVariables.objDBManager.conAbsPlus)
+            cmd.Parameters.AddWithValue("@AbsRefID", GlobalVariables.g_iSelectedAbstract)
+            Using r As OleDbDataReader = cmd.ExecuteReader()
+                Assert.True(r.Read())
+                Return Enumerable.Range(0, r.FieldCount).Select(Function(i) r(i).ToString.Trim()).ToArray()
+            End Using
+        End Using
+    End Function
+
+    ''' <summary>Clicks an item of the MDI window's menus (File > Save Abstract ...).</summary>
+    Private Shared Sub ClickMenu(ByVal item As String)
+        Dim mdi As Form = GlobalVariables.g_pnlMain.FindForm().MdiParent
+        CType(mdi.GetType().GetProperty(item, Flags).GetValue(mdi), ToolStripMenuItem).PerformClick()
+    End Sub
+
     <Fact>
     Public Sub CsCalculateDerivesTheStageOfA2010CaseFromItsCsFields()
         CsFieldsOnTheDisplay()
-        NewAbstract("390", "20100315", "400", "C504", "522", "8500", "230", "055", "2800", "025", "2810", "100", "2820", "3",
-                    "2830", "000", "2840", "3", "2850", "00", "2860", "0")
+        NewAbstract("390", "20100315", "400", "C504", "522", "8500", "230", "055")
         Pick(220, "2")
         Pick(523, "3")
+        ' The CS fields are taken from their lookups.
+        For Each pair In {Tuple.Create(2800, "999"), Tuple.Create(2810, "100"), Tuple.Create(2820, "3"), Tuple.Create(2830, "000"),
+                          Tuple.Create(2840, "3"), Tuple.Create(2850, "00"), Tuple.Create(2860, "0")}
+            FromButton(pair.Item1, pair.Item2)
+        Next
 
-        ' The results window the calculation shows, read and closed as the user reads and closes it.
-        Dim shown As String = Nothing
-        Dim results As New Timer With {.Interval = 100}
-        AddHandler results.Tick, Sub()
-                                     For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "CSResults").ToList()
-                                         shown = String.Join("|", {"txtAJCC", "txtAJCC7", "txtSEER1997", "txtSEER2000"}.Select(Function(n) f.Controls.Find(n, True)(0).Text.Trim()))
-                                         f.Close()
-                                     Next
-                                 End Sub
-        results.Start()
-        GlobalVariables.g_bShowMsgs = True
-        Run("General", "csCalculateValues")
-        results.Stop()
+        ' The calculator button of Derived SS2000 shows the results window.
+        Click(3020)
         ' The display's CS preference (2) takes summary stage 2000 only: shown as Localized and
-        ' stored as its code; the AJCC parts stay blank.
+        ' stored as its code with its flag; the AJCC parts stay blank.
         Assert.Equal(2, GlobalVariables.g_iCSCalculation)
-        Assert.Equal("|||L", shown)
-        Assert.Equal("1", GlobalVariables.g_pnlMain.Controls.Find("3020", True)(0).Text.Trim())
+        Assert.Equal("|||L", resultsShown)
+        ClickMenu("MnuSaveAbstracts")
+        Assert.Equal({"999", "100", "3", "000", "3", "00", "0", "1", "1", ""},
+                     Stored("CSTumSize, CSExtension, CSTumSizeExtEval, CSLymphNodes, CSRegNodesEval, CSMetsDx, CSMetsEval, DerSS2000, DerSS2000Flag, DerAJCC6T"))
         Assert.Empty(captions)
     End Sub
 
@@ -234,14 +286,25 @@ Public Class StagingEditsAppTests
     <Fact>
     Public Sub Tnm7ClinicalStagingDerivesTheStageGroupOfA2016Case()
         FieldsOnTheDisplay(940, 950, 960, 980, 3650)
-        NewAbstract("390", "20160310", "400", "C504", "522", "8500", "440", "2", "230", "055", "940", "2", "950", "0", "960", "0", "980", "0")
+        NewAbstract("390", "20160310", "400", "C504", "522", "8500", "440", "2", "230", "055", "980", "0")
         Pick(220, "2")
         Pick(523, "3")
-        Dim derived As Control = GlobalVariables.g_pnlMain.Controls.Find("3650", True)(0)
-        Run("TNM7_Method", "CalculateCliTNMStaging", derived, EventArgs.Empty)
-        ' cT2 cN0 cM0 of a breast case: stage group IIA.
-        Assert.Equal("2A", derived.Text.Trim())
+        FromButton(950, "0")
+        FromButton(960, "0")
+        ' Without a T the calculator button names the missing item and derives nothing.
+        Click(3650)
+        Assert.Equal("TNM Fields", captions.FirstOrDefault())
+        Assert.Empty(GlobalVariables.g_pnlMain.Controls.Find("3650", True)(0).Text.Trim())
+        captions.Clear()
+
+        ' cT2 cN0 cM0 of a breast case: stage group IIA, stored with the T, N and M picked.
+        FromButton(940, "2")
+        Click(3650)
+        ClickMenu("MnuSaveAbstracts")
+        Assert.Equal({"2", "0", "0", "2A"}, Stored("TNMClinT, TNMClinN, TNMClinM, NPCRDerClinStg"))
         Assert.Empty(captions)
+        ' The button runs TNM 7 staging, not the CS calculation.
+        Assert.Null(resultsShown)
     End Sub
 
     <Fact>
