@@ -23,10 +23,11 @@ End Enum
 
 ''' <summary>
 ''' What General.DoErrorAction does after a TNM staging error (the code TNM_7_GetErrorMessage
-''' sets).
+''' sets: 1, a system exception, has no action; 2 is no disease site, 3 no schema discriminator,
+''' 4 to 7 no default clinical T, N, M and stage group).
 ''' </summary>
 Public Enum ErrorAction
-    setTNMToDefaultValue = 1
+    setTNMToDefaultValue = 2
     setSchemaDesctriptorToDefaultValue
     clinical_T_factor_error
     clinical_N_factor_error
