@@ -8,8 +8,10 @@ namespace AbstractPlus.Logger
   /// <summary>
   /// The program-wide log. Every part writes through it; the program names the file once
   /// (LogFilePath) and Reset starts it anew. A message is written when it is an error or when
-  /// MyConfig.cfg has IsDebugMode on.
+  /// MyConfig.cfg has IsDebugMode on. To Visual Basic it is a module: a file that imports
+  /// AbstractPlus.Logger calls Write unqualified.
   /// </summary>
+  [Microsoft.VisualBasic.CompilerServices.StandardModule]
   public static class Log
   {
     private static string defaultLogFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Logs", "System", "AbstractPlus_System_Log.txt");
