@@ -286,7 +286,7 @@ Public Class LoginForm
                 ' exit path.
                 g_ConfirmExit = False
                 g_ConfirmBackup = False
-                AutoConversion()
+                If AutoConversion() Then Exit Sub
             End If
 
             txtUsername.Text = String.Empty
@@ -376,9 +376,13 @@ Public Class LoginForm
             ' program's own folder.
             objProcessStartInfo.FileName = IO.Path.Combine(Environment.CurrentDirectory, "AbstractPlus.Conversion.exe")
             objProcessStartInfo.WindowStyle = ProcessWindowStyle.Normal
-            ' This waits until the converter's message loop is idle before the application exits.
+            ' This waits until the converter's message loop is idle before the login closes. The
+            ' close is queued: closing (and disposing) the form inside its own Load leaves the
+            ' ShowDialog that loads it on a disposed form. LoadLogin then ends the program, as
+            ' after a cancelled login.
             Process.Start(objProcessStartInfo).WaitForInputIdle()
-            Application.Exit()
+            BeginInvoke(New MethodInvoker(AddressOf Close))
+            Return True
         Catch ex As Exception
             Log.Write("Problem occurred in Auto-upgrade ", ex.Message, True)
             MessageBox.Show(ex.Message, "Applying Auto-upgrade", MessageBoxButtons.OK)

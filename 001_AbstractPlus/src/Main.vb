@@ -59,8 +59,11 @@ Module Main
                 .Close()
 
                 ' End stops the process at once, so the MDI is never shown after a failed login.
+                ' The MDI is disposed first: Mono finalizes its undisposed controls as the
+                ' process ends, after the X display has gone, and fails in them.
                 If g_bLogOnSuccessful = False Then
                     Log.Write("Application ended with unsuccessful Login", True, False)
+                    AbstractPlusMDI.Dispose()
                     End
                 End If
             End With
