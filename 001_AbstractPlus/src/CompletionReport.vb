@@ -241,10 +241,10 @@ Public Class CompletionReport
                     ' different years.
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
 
-                    .Append(" WHERE incomplete.year1 >= '" & Mid(strFrom, 1, 4) & "'")
-                    .Append(" AND incomplete.year1 <= '" & Mid(strTo, 1, 4) & "'")
-                    .Append("AND incomplete.month1 >= '" & Mid(strFrom, 5, 2) & "'")
-                    .Append(" AND incomplete.month1 <= '" & Mid(strTo, 5, 2) & "'")
+                    ' Year and month are bounded together, as yyyyMM text, so a range over
+                    ' two years keeps the months of each year that fall inside it.
+                    .Append(" WHERE incomplete.year1 & incomplete.month1 >= '" & Mid(strFrom, 1, 6) & "'")
+                    .Append(" AND incomplete.year1 & incomplete.month1 <= '" & Mid(strTo, 1, 6) & "'")
 
                     ' UNION rather than UNION ALL is needed here. A month with both completed and
                     ' incomplete abstracts comes out identical from both halves, and UNION
@@ -290,10 +290,8 @@ Public Class CompletionReport
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
 
-                    .Append(" WHERE complete.year1 >= '" & Mid(strFrom, 1, 4) & "'")
-                    .Append(" AND complete.year1 <= '" & Mid(strTo, 1, 4) & "'")
-                    .Append("AND complete.month1 >= '" & Mid(strFrom, 5, 2) & "'")
-                    .Append(" AND complete.month1 <= '" & Mid(strTo, 5, 2) & "'")
+                    .Append(" WHERE complete.year1 & complete.month1 >= '" & Mid(strFrom, 1, 6) & "'")
+                    .Append(" AND complete.year1 & complete.month1 <= '" & Mid(strTo, 1, 6) & "'")
 
                     ' This ORDER BY applies to the whole UNION result. monthno is the zero-padded
                     ' month text, so '01' to '12' sort in calendar order even as strings.

@@ -157,15 +157,17 @@ Public Class ReportTests
 
     <Fact>
     Public Sub CompletionStatusCountsEachMonthAndStatusCountSplitsExported()
+        Run(TestDatabases.ConnectionString(folder, "AbsPlus"), "INSERT INTO Abstracts (AbsRefID, Date1stCont, Completed) VALUES (5, '20231120', '0')")
         Dim screen As New CompletionReport With {.Tag = Resource("MonthlyStatusReportLabel")}
-        Ctl(screen, "dtpStart").Text = "2024/01/01"
-        Ctl(screen, "dtpEnd").Text = "2024/12/31"
+        Ctl(screen, "dtpStart").Text = "2023/06/01"
+        Ctl(screen, "dtpEnd").Text = "2024/03/31"
         CType(Ctl(screen, "chkSelectAll"), CheckBox).Checked = False
         Invoke(screen, "btnOk_Click")
-        ' Months with a first-contact date: January (complete), February (incomplete), October
-        ' (one complete); the abstract without a first contact date is counted nowhere.
-        Dim months As String() = Shown().Where(Function(l) l.StartsWith("2024")).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray()
-        Assert.Equal({"2024 01 January 1 0 1", "2024 02 February 0 1 1", "2024 10 October 1 0 1"}, months)
+        ' The months of the range in both years: November 2023 (incomplete), January 2024
+        ' (complete), February 2024 (incomplete); October 2024 is past the range, and the abstract
+        ' without a first contact date is counted nowhere.
+        Dim months As String() = Shown().Where(Function(l) l.StartsWith("202")).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray()
+        Assert.Equal({"2024 01 January 1 0 1", "2024 02 February 0 1 1", "2023 11 November 0 1 1"}, months)
 
         Dim status As New CompletionReport With {.Tag = Resource("SummaryStatusReportLabel")}
         Ctl(status, "dtpStart").Text = "2024/01/01"
@@ -173,7 +175,7 @@ Public Class ReportTests
         CType(Ctl(status, "chkSelectAll"), CheckBox).Checked = True
         Invoke(status, "btnOk_Click")
         Dim counts As String() = Rows(Shown(), "Number Complete", "Number Incomplete").Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray()
-        Assert.Equal({"Number Complete 1 1 2", "Number Incomplete 0 2 2"}, counts)
+        Assert.Equal({"Number Complete 1 1 2", "Number Incomplete 0 3 3"}, counts)
         Assert.Empty(captions)
     End Sub
 
