@@ -299,6 +299,81 @@ Partial Public Class AbstractPlusMDI
         End Try
     End Sub
 
+    ''' <summary>
+    ''' Writes the hospital codes to the file the user picks, one record a line in the layout that
+    ''' Import Hospital Codes reads (with the NPI code: 113 columns and CR LF).
+    ''' </summary>
+    Private Sub ExportHospitalCodes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportHospitalCodes.Click
+        Dim objHosp As New Entities.Hospitals
+        Try
+            Call CheckForOpenAbstractWindow()
+            Using dlgSave As New SaveFileDialog With {.InitialDirectory = objAppConfig.ExportPath, .Filter = My.Resources.TextFilter}
+                If dlgSave.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+                Using writer As New StreamWriter(dlgSave.FileName)
+                    ' ReadHospitalRecords: code, name, contact, phone, NPI code.
+                    For Each dr As DataRow In objDBManager.ReadHospitalRecords().Rows
+                        With objHosp
+                            writer.Write(FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
+                                                    {dr(0), .EE_CodeColStart, .EE_CodeColLength}, {dr(1), .EE_NameColStart, .EE_NameColLength},
+                                                    {dr(2), .EE_ContactColStart, .EE_ContactColLength}, {dr(3), .EE_PhoneColStart, .EE_PhoneColLength},
+                                                    {dr(4), .EE_NPICodeColStart, .EE_NPICodeColLength}) & vbCrLf)
+                        End With
+                    Next
+                End Using
+            End Using
+        Catch ex As Exception
+            Call Log.Write("Problem occurred in AbstractPlusMDI.ExportHospitalCodes_Click", ex.Message, True)
+            MessageBox.Show(ex.Message, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Writes the doctor codes (the DoctorQuery table Edit Doctor Codes shows) to the file the
+    ''' user picks, one record a line in the layout that Import Doctor Codes reads (with the NPI
+    ''' code: 294 columns and CR LF); the suppress-letter flag as Y or N.
+    ''' </summary>
+    Private Sub ExportDoctorCodes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportDoctorCodes.Click
+        Dim objDoc As New Entities.Doctors
+        Try
+            Call CheckForOpenAbstractWindow()
+            Using dlgSave As New SaveFileDialog With {.InitialDirectory = objAppConfig.ExportPath, .Filter = My.Resources.TextFilter}
+                If dlgSave.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
+                Using writer As New StreamWriter(dlgSave.FileName)
+                    For Each dr As DataRow In objDBManager.ReadDoctorsRecords().Rows
+                        With objDoc
+                            writer.Write(FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
+                                                    {dr("DOCID"), .EE_DocIDColStart, .EE_DocIDColLength}, {dr("ADDRESS1"), .EE_Addr1ColStart, .EE_Addr1ColLength},
+                                                    {dr("ADDRESS2"), .EE_Addr2ColStart, .EE_Addr2ColLength}, {dr("CITY"), .EE_CityColStart, .EE_CityColLength},
+                                                    {dr("STATE"), .EE_StateColStart, .EE_StateColLength}, {dr("ZIPCODE"), .EE_ZipColStart, .EE_ZipColLength},
+                                                    {dr("PHONE"), .EE_PhoneColStart, .EE_PhoneColLength}, {dr("LASTNAME"), .EE_LastNameColStart, .EE_LastNameColLength},
+                                                    {dr("FIRSTNAME"), .EE_FirstNameColStart, .EE_FirstNameColLength}, {dr("ADDRESSNAME"), .EE_AddrNameColStart, .EE_AddrNameColLength},
+                                                    {dr("SPECIALTY"), .EE_SpecialtyColStart, .EE_SpecialtyColLength}, {dr("PRACTICE"), .EE_PracticeColStart, .EE_PracticeColLength},
+                                                    {dr("PATHLOC"), .EE_PathLocColStart, .EE_PathLocColLength}, {If(CBool(dr("SUPRESSLET")), "Y", "N"), .EE_SurpressLetColStart, .EE_SurpressLetColLength},
+                                                    {dr("NPICode"), .EE_NPICodeColStart, .EE_NPICodeColLength}) & vbCrLf)
+                        End With
+                    Next
+                End Using
+            End Using
+        Catch ex As Exception
+            Call Log.Write("Problem occurred in AbstractPlusMDI.ExportDoctorCodes_Click", ex.Message, True)
+            MessageBox.Show(ex.Message, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A fixed-width record of the given length: each field is {value, start, length}, the value
+    ''' cut to the length and the rest of the record blank.
+    ''' </summary>
+    Private Shared Function FixedWidth(ByVal iLength As Integer, ParamArray fields()() As Object) As String
+        Dim record() As Char = Space(iLength)
+        For Each field As Object() In fields
+            Dim sValue As String = String.Format("{0}", field(0))
+            sValue = sValue.Substring(0, Math.Min(sValue.Length, CInt(field(2))))
+            sValue.CopyTo(0, record, CInt(field(1)), sValue.Length)
+        Next
+        Return New String(record)
+    End Function
+
     Private Sub MnuExportReAbstract_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MnuExportReAbstract.Click
         Try
             Call CheckForOpenAbstractWindow()
