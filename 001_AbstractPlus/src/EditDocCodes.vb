@@ -38,7 +38,15 @@ Public Class EditDocCodes
             ' This lets the wait cursor and status text paint before the blocking read.
             My.Application.DoEvents()
             objData = objDBManager
-            tblDoctors.DataSource = objData.ReadDoctorsRecords()
+            ' Row by row, each column from its DataPropertyName: a grid bound to the table fails
+            ' in Mono's DataGridView once the user adds a row in it (OnUserAddedRow). The code
+            ' cells keep the codes the row was loaded with (Tag) for the save.
+            tblDoctors.Rows.Clear()
+            For Each dr As DataRow In objData.ReadDoctorsRecords().Rows
+                Dim row As DataGridViewRow = tblDoctors.Rows(tblDoctors.Rows.Add(tblDoctors.Columns.Cast(Of DataGridViewColumn).Select(Function(c) If(c.DataPropertyName = String.Empty, 0, dr(c.DataPropertyName))).ToArray()))
+                row.Cells("colDocID").Tag = dr("DOCID")
+                row.Cells("colNPIDocCode").Tag = dr("NPICode")
+            Next
             tblDoctors.Focus()
         Finally
             AbstractPlusMDI.Cursor = Cursors.Default
@@ -101,11 +109,18 @@ Public Class EditDocCodes
                             doc.SurpressLet = String.Format("{0}", row.Cells("colsurpress").Value)
                             doc.ZipCode = String.Format("{0}", row.Cells("colzip").Value)
                             objData = objDBManager
-                            ' A False result is reported as a duplicate identifier. Each failure
-                            ' adds a line of the form "<DocID label><id> - Last, First" to the
-                            ' warning.
-                            If Not objData.SaveDQSRecord(doc, True) Then
+                            ' The stored doctor of the code is replaced only from the row it was
+                            ' loaded into; a new row, or a code changed to one another doctor
+                            ' holds, gets False. A False result is reported as a duplicate
+                            ' identifier. Each failure adds a line of the form "<DocID label><id> -
+                            ' Last, First" to the warning.
+                            Dim bSameCode As Boolean = String.Format("{0}", row.Cells("colDocID").Tag) = doc.DocID AndAlso
+                                (bDocID OrElse String.Format("{0}", row.Cells("colNPIDocCode").Tag) = doc.NPICode)
+                            If Not objData.SaveDQSRecord(doc, bSameCode) Then
                                 sDupID = String.Format("{0}{1}{2} - {3}, {4}{5}", sDupID, My.Resources.DocIDLabel, doc.DocID, doc.LastName, doc.FirstName, vbCrLf)
+                            Else
+                                row.Cells("colDocID").Tag = doc.DocID
+                                row.Cells("colNPIDocCode").Tag = doc.NPICode
                             End If
                         End If
                     End If

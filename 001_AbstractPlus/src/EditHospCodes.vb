@@ -63,7 +63,12 @@ Public Class EditHospCodes
             My.Application.DoEvents()
 
             'Get the hospital records
-            tblHospitals.DataSource = objDBManager.ReadHospitalRecords()
+            ' Row by row, each column from its DataPropertyName: a grid bound to the table fails
+            ' in Mono's DataGridView once the user adds a row in it (OnUserAddedRow).
+            tblHospitals.Rows.Clear()
+            For Each dr As DataRow In objDBManager.ReadHospitalRecords().Rows
+                tblHospitals.Rows.Add(tblHospitals.Columns.Cast(Of DataGridViewColumn).Select(Function(c) If(c.DataPropertyName = String.Empty, 0, dr(c.DataPropertyName))).ToArray())
+            Next
 
             tblHospitals.Focus()
 
