@@ -154,7 +154,7 @@ Public Class ExportNAACCRFile
         Else
             File.WriteAllText(sFile, String.Concat(records.Select(Function(r) r & vbCrLf)))
         End If
-        LogExport(sFile, dtAbsID, sOrderBy, If(bXML, "12", "1"))
+        LogExport(sFile, dtAbsID, sOrderBy, If(bXML, "9", "1"))
         Return dtAbsID.Rows.Count
     End Function
 
