@@ -403,7 +403,8 @@ Partial Module General
                                ByRef lblTotalImported As Label,
                                ByRef lblTotal As Label,
                                Optional ByRef iStat As Integer = 0,
-                               Optional ByRef bOffLoad As Boolean = False)
+                               Optional ByRef bOffLoad As Boolean = False,
+                               Optional ByVal sLogFileName As String = Nothing)
 
 
         Dim fsInput As FileStream
@@ -525,7 +526,9 @@ Partial Module General
                 ' lblTotal, not the number of blocks read.
                 If Not bAuditImport Then
                     'update the import log table with output messages
-                    objDBManager.AddImportLog(CType(lblTotal.Text, Integer), lTotalImported, g_UserInfo.Initials, txtFilename)
+                    ' The file the user chose is logged (sLogFileName where the records were
+                    ' read from a file converted out of it).
+                    objDBManager.AddImportLog(CType(lblTotal.Text, Integer), lTotalImported, g_UserInfo.Initials, If(sLogFileName, txtFilename))
                 End If
 
             End With

@@ -41,6 +41,8 @@ Public Class ImportNAACCRFile
         btnBrowse.SetBounds(417, 10, 75, 25)
         chkAudit.Text = "Import into the audit database"
         chkAudit.SetBounds(90, 38, 300, 20)
+        ' Offered only in an audit (the flags that choose the audit connection).
+        chkAudit.Enabled = g_bAudit Or g_bCaseFind
         Dim y As Integer = 66
         For Each pair As Label() In {New Label() {lblVersionCaption, lblVersion}, New Label() {lblNAACCRCaption, lblNAACCR},
                                     New Label() {lblCrLfCaption, lblCrLf}, New Label() {lblTotalCaption, lblTotal},
@@ -99,7 +101,7 @@ Public Class ImportNAACCRFile
             If bPreVersion Then
                 General.ImportPreviousNAACCRVersionRecords(sFile, bAudit, sFile, lblAbstractNo, lblTotalImported, lblTotal)
             Else
-                General.ImportAbstracts(bAudit, sFile, lblAbstractNo, lblTotalImported, lblTotal)
+                General.ImportAbstracts(bAudit, sFile, lblAbstractNo, lblTotalImported, lblTotal, , , txtImportFile.Text.Trim)
             End If
         Catch ex As Exception
             Logger.Log.Write("AbstractPlus\ImportNAACCRFile.btnImport_Click", ex.Message, True)
