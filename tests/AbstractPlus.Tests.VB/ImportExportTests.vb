@@ -58,9 +58,12 @@ Public Class ImportExportTests
         Return dt
     End Function
 
-    ''' <summary>Calls a member of the program's General module (a Friend module) with the arguments given; ByRef ones come back in args.</summary>
+    ''' <summary>Calls a member of the program's General module (a Friend module) with the arguments given (optional ones left out take their defaults); ByRef ones come back in args.</summary>
     Private Shared Function General(ByVal name As String, ByVal args As Object()) As Object
-        Return GetType(Splash).Assembly.GetType("AbstractPlus.General").GetMethod(name, Flags).Invoke(Nothing, args)
+        Dim method As MethodInfo = GetType(Splash).Assembly.GetType("AbstractPlus.General").GetMethod(name, Flags)
+        Dim all As Object() = args.Concat(Enumerable.Repeat(Type.Missing, method.GetParameters().Length - args.Length)).ToArray()
+        General = method.Invoke(Nothing, all)
+        Array.Copy(all, args, args.Length)
     End Function
 
     ''' <summary>A control of a form (its WithEvents fields are Friend).</summary>
@@ -70,6 +73,53 @@ Public Class ImportExportTests
 
     Private Shared Function Names(ByVal dt As DataTable) As String()
         Return dt.Rows.Cast(Of DataRow).Select(Function(r) r("NameX").ToString).ToArray()
+    End Function
+
+    ''' <summary>Calls a click handler of a form (or of the MDI).</summary>
+    Private Shared Sub Click(ByVal form As Form, ByVal handler As String)
+        form.GetType().GetMethod(handler, Flags).Invoke(form, {form, EventArgs.Empty})
+    End Sub
+
+    ''' <summary>
+    ''' Answers the file dialog (Mono's) that opens while the timer runs with the file (its name
+    ''' box, then Open or Save); one that stays open after that is cancelled.
+    ''' </summary>
+    Private Shared Function AnswerFileDialog(ByVal file As String) As Timer
+        Dim t As New Timer With {.Interval = 100}
+        Dim bAnswered As Boolean
+        AddHandler t.Tick, Sub()
+                               Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.GetType().Name = "DialogForm")
+                               If dlg Is Nothing Then Return
+                               Dim all As New List(Of Control) From {dlg}
+                               For i As Integer = 0 To Integer.MaxValue
+                                   If i = all.Count Then Exit For
+                                   all.AddRange(all(i).Controls.Cast(Of Control))
+                               Next
+                               If bAnswered Then
+                                   all.OfType(Of Button)().First(Function(b) b.Text = "Cancel").PerformClick()
+                                   Return
+                               End If
+                               bAnswered = True
+                               all.OfType(Of ComboBox)()(1).Text = file
+                               all.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
+                           End Sub
+        t.Start()
+        Return t
+    End Function
+
+    ''' <summary>A code file imported through its Import screen, replacing the codes there.</summary>
+    Private Sub ImportCodes(ByVal screen As Form, ByVal file As String)
+        screen.Show()
+        CType(Ctl(screen, "rbReplace"), RadioButton).Checked = True
+        Using AnswerFileDialog(file)
+            Click(screen, "btnSelect_Click")
+        End Using
+        Click(screen, "btnImport_Click")
+        screen.Close()
+    End Sub
+
+    Private Shared Function Rows(ByVal dt As DataTable) As String()
+        Return dt.Rows.Cast(Of DataRow).Select(Function(r) String.Join("|", r.ItemArray)).ToArray()
     End Function
 
     <Fact>
@@ -132,7 +182,51 @@ Public Class ImportExportTests
         Dim items As DataTable = v210.ImportAbstract(outFile)
         Dim sites As String() = items.Select("NAACCRItemNumber = 400", "RecordID").Select(Function(r) r("FieldValue").ToString).ToArray()
         Assert.Equal({"C619", "C504"}, sites)
-        Assert.Equal("12", GlobalVariables.objDBManager.GetExportLog().Rows(0)("Type").ToString)
+        ' The import log names the XML file chosen; the Export Log shows the export as XML Abstracts.
+        Assert.Equal(DataFile("naaccr21.xml"), GlobalVariables.objDBManager.GetImportLog().Rows(0)("FileName").ToString)
+        Dim log As New ExportLog()
+        log.Show()
+        Click(log, "btnShowAll_Click")
+        Dim types As DataGridView = CType(Ctl(log, "tblExportType"), DataGridView)
+        Assert.Equal({"XML Abstracts"}, types.Rows.Cast(Of DataGridViewRow).Where(Function(r) CBool(r.Cells(0).Value)).Select(Function(r) r.Cells(1).Value.ToString).ToArray())
+        log.Close()
+    End Sub
+
+    <Fact>
+    Public Sub HospitalAndDoctorCodesExportedImportBackAsTheyWere()
+        Dim dm As DAL.DataManager = GlobalVariables.objDBManager
+        ImportCodes(New ImportHospCode(), DataFile("hospcodes.txt"))
+        ImportCodes(New ImportDQSCodes(), DataFile("doccodes.txt"))
+        Dim hospitals As String() = Rows(dm.ReadHospitalRecords()), doctors As String() = Rows(dm.ReadDoctorsRecords())
+        Assert.Equal({2, 2}, {hospitals.Length, doctors.Length})
+
+        Dim mdi As New AbstractPlusMDI()
+        ' Utilities > Hospital Codes > Export... and Doctor Codes > Export...
+        For Each item As String In {"ExportHospitalCodes", "ExportDoctorCodes"}
+            Using AnswerFileDialog(Path.Combine(folder, item & ".txt"))
+                CType(mdi.GetType().GetProperty(item, Flags).GetValue(mdi), ToolStripMenuItem).PerformClick()
+            End Using
+        Next
+        ImportCodes(New ImportHospCode(), Path.Combine(folder, "ExportHospitalCodes.txt"))
+        ImportCodes(New ImportDQSCodes(), Path.Combine(folder, "ExportDoctorCodes.txt"))
+        Assert.Equal(hospitals, Rows(dm.ReadHospitalRecords()))
+        Assert.Equal(doctors, Rows(dm.ReadDoctorsRecords()))
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
+    Public Sub DoctorIDChangedToAnotherDoctorsIsRefusedAndBothStay()
+        ImportCodes(New ImportDQSCodes(), DataFile("doccodes.txt"))
+        Dim mdi As New AbstractPlusMDI()
+        Click(mdi, "MnuEditDoctorCodes_Click")
+        Dim screen As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) TypeOf f Is EditDocCodes)
+        Dim grid As DataGridView = CType(Ctl(screen, "tblDoctors"), DataGridView)
+        ' WELBY (00001234) takes KILDARE's ID: refused as a duplicate, and both stay as they were.
+        grid.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("colLastName").Value) = "WELBY").Cells("colDocID").Value = "00005678"
+        Click(screen, "btnSave_Click")
+        Assert.Equal({"Save Doctor Codes"}, captions.ToArray())
+        Assert.Equal({"00005678|KILDARE", "00001234|WELBY"}, GlobalVariables.objDBManager.ReadDoctorsRecords().Rows.Cast(Of DataRow).Select(Function(r) r("DOCID").ToString & "|" & r("LASTNAME").ToString).ToArray())
+        screen.Close()
     End Sub
 
     <Fact>
