@@ -147,7 +147,7 @@ CREATE TABLE [Abstracts] (
   [DateOffLoaded] DATETIME,
   [AuditAbsRefID] LONG,
   [AuditErrorCount] LONG,
-  [CaseFound] LONG,
+  [CaseFound] LONG NOT NULL ON CONFLICT REPLACE DEFAULT 0,
   [CaseSource] TEXT(50) COLLATE NOCASE,
   [AuditorComment] MEMO COLLATE NOCASE,
   [ReconcileComment] MEMO COLLATE NOCASE,
