@@ -438,8 +438,9 @@ Public Class OpenCaseFinding
                         iFound = .CurrentRow.Cells.Item("fldFound").Value
 
                         ' Unchecking found clears the case source. Writing the cell raises this
-                        ' event again, which saves the same values a second time.
-                        If iFound = 0 Then
+                        ' event again, which saves the same values a second time. A source
+                        ' written while the box is being checked (not yet committed) is kept.
+                        If iFound = 0 AndAlso .Columns(e.ColumnIndex).Name = "fldFound" Then
                             strCaseSource = String.Empty
                             .CurrentRow.Cells.Item("fldCaseSource").Value = String.Empty
                         Else
