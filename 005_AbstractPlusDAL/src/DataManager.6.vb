@@ -696,7 +696,7 @@ Partial Public Class DataManager
             oreaAbs6 = ocmdAbs6.ExecuteReader()
 
             If oreaAbs.Read Then
-                If oreaAbs2.Read AndAlso oreaAbs3.Read AndAlso oreaAbs4.Read AndAlso oreaAbs5.Read Then
+                If oreaAbs2.Read AndAlso oreaAbs3.Read AndAlso oreaAbs4.Read AndAlso oreaAbs5.Read AndAlso oreaAbs6.Read Then
                     For lCount = 0 To objRCommbuffer.Rows.Count - 1
                         sFieldName = objRCommbuffer.Rows.Item(lCount).Item("FieldName")
                         iTable = objRCommbuffer.Rows.Item(lCount).Item("FieldAbstractTable")

@@ -276,6 +276,14 @@ Partial Public Class DataManager
          If Not SaveRecords(objTrans, objErrBuffer, UserID, sNAACCRVer, "AuditErrors", AbsRefID) Then
             Throw New Exception("An exception has occurred Saving New Audit Abstract, in Error Fields.")
          End If
+         ' LoadAuditAbstract reads each group from its six tables; the sixth holds no item this
+         ' save writes, so its row carries the key alone.
+         For Each sTable As String In {"Audit", "AuditorComments", "Classifications", "Discrepancys", "Reconcile_Comments", "Types", "AuditErrors"}
+            Using cmd6 As New OleDbCommand(String.Format("INSERT INTO {0}_6 (AbsRefID) VALUES (?)", sTable), _conAbsPlus, objTrans)
+               cmd6.Parameters.AddWithValue("@AbsRefID", AbsRefID)
+               cmd6.ExecuteNonQuery()
+            End Using
+         Next
          objTrans.Commit()
          Return AbsRefID
       Catch ex As Exception
