@@ -232,12 +232,13 @@ Module PrintAuditReports
 
         'GET AUDIT FIELDS
         iDisplayID = GlobalVariables.objDisplayHandler.GetAuditDisplayID(2)
-        objDT = GlobalVariables.objDBManager.GetTumorPrintDictionary(iDisplayID)
-        objAbstracts = GlobalVariables.objDisplayHandler.GetTumorPrintDataTable(iDisplayID, False)
+        objDT = GlobalVariables.objDisplayHandler.GetTumorPrintDataTable(iDisplayID, False)
+        objAbstracts = GlobalVariables.objDBManager.GetTumorPrintDictionary(iDisplayID)
         strIDs = String.Empty
-        ' Here strIDs is a comma-separated list of field names from the tumor print dictionary,
-        ' not record IDs.
+        ' Here strIDs is a comma-separated list of the display's field names, not record IDs; the
+        ' key is selected by GetTumorsForPrinting itself.
         For Each objRow In objDT.Rows
+            If objRow.Item("FieldName").ToString.ToUpper = "ABSREFID" Then Continue For
             If String.IsNullOrEmpty(strIDs) Then
                 strIDs = CStr(objRow.Item("FieldName"))
             Else
@@ -321,7 +322,7 @@ Module PrintAuditReports
         For Each objRow In objDT.Rows
             ' Substring(0, 2) needs a FieldName of at least two characters. This routine has no
             ' error handler, so a shorter name throws ArgumentOutOfRangeException.
-            If (objRow.Item("FieldName").ToString.ToUpper <> "AbsRefID") And
+            If (objRow.Item("FieldName").ToString.ToUpper <> "ABSREFID") And
                 (objRow.Item("FieldName").ToString.ToUpper.Substring(0, 2) <> "TX") And
                 (objRow.Item("FieldName").ToString.ToUpper <> "LOCALTEXT") Then
                 If String.IsNullOrEmpty(strIDs) Then

@@ -263,7 +263,7 @@ Partial Public Class DataManager
 
                     ' An unqualified AbsRefID would match a column in each joined table, so this
                     ' field is read through the AbsRefID1 alias instead.
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRAbstract("AbsRefID1")) = True, String.Empty, objDRAbstract("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRAbstract(sFieldName)) = True, String.Empty, objDRAbstract(sFieldName))
@@ -289,7 +289,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDT.Rows.Count - 1
                     sFieldName = CStr(objEDT.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRAudit("AbsRefID1")) = True, String.Empty, objDRAudit("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRAudit(sFieldName)) = True, String.Empty, objDRAudit(sFieldName))
@@ -311,7 +311,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRAuditComment("AbsRefID1")) = True, String.Empty, objDRAuditComment("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRAuditComment(sFieldName)) = True, String.Empty, objDRAuditComment(sFieldName))
@@ -327,7 +327,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRClassification("AbsRefID1")) = True, String.Empty, objDRClassification("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRClassification(sFieldName)) = True, String.Empty, objDRClassification(sFieldName))
@@ -343,7 +343,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRDiscrepancy("AbsRefID1")) = True, String.Empty, objDRDiscrepancy("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRDiscrepancy(sFieldName)) = True, String.Empty, objDRDiscrepancy(sFieldName))
@@ -359,7 +359,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRReconComment("AbsRefID1")) = True, String.Empty, objDRReconComment("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRReconComment(sFieldName)) = True, String.Empty, objDRReconComment(sFieldName))
@@ -375,7 +375,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRTYpe("AbsRefID1")) = True, String.Empty, objDRTYpe("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRTYpe(sFieldName)) = True, String.Empty, objDRTYpe(sFieldName))
@@ -391,7 +391,7 @@ Partial Public Class DataManager
                 For iRowIndex = 0 To objEDTC.Rows.Count - 1
                     sFieldName = CStr(objEDTC.Rows(iRowIndex).Item("FieldName"))
 
-                    If sFieldName = "AbsRefID" Then
+                    If String.Compare(sFieldName, "AbsRefID", True) = 0 Then
                         sValue = IIf(IsDBNull(objDRAuditError("AbsRefID1")) = True, String.Empty, objDRAuditError("AbsRefID1"))
                     Else
                         sValue = IIf(IsDBNull(objDRAuditError(sFieldName)) = True, String.Empty, objDRAuditError(sFieldName))
