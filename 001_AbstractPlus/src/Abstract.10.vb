@@ -77,9 +77,9 @@ Partial Module Abstract
                     sDefault = IIf(IsDBNull(drRow.Item("FieldDefault")), String.Empty, drRow.Item("FieldDefault"))
 
                     ' In case finding, controls are named by the bare field number and are
-                    ' searched directly in the main panel, then in the alternate panel.
-                    If g_pnlMain.Controls.Find(drRow.Item("FieldNumber"), False).Length > 0 Then
-                        myCtl = g_pnlMain.Controls.Find(drRow.Item("FieldNumber"), False)(0)
+                    ' searched in the main panel's sections, then in the alternate panel.
+                    If g_pnlMain.Controls.Find(drRow.Item("FieldNumber"), True).Length > 0 Then
+                        myCtl = g_pnlMain.Controls.Find(drRow.Item("FieldNumber"), True)(0)
                     ElseIf g_pnlAlternate.Controls.Find(drRow.Item("FieldNumber"), False).Length > 0 Then
                         myCtl = g_pnlAlternate.Controls.Find(drRow.Item("FieldNumber"), False)(0)
                     Else

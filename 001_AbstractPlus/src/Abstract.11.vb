@@ -231,7 +231,7 @@ Partial Module Abstract
 
                     ' The stored completion date is read here so the date rule below can keep it
                     ' when no new date is due.
-                    strDateCaseCompleted = objDBManager.GetDtCaseCompAudit(g_iSelectedAbstract)
+                    strDateCaseCompleted = objDBManager.GetDtCaseCompAbstract(g_iSelectedAbstract)
 
                     'Update display
                     UpdateDisplay()
