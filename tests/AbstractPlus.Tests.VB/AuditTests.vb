@@ -25,8 +25,9 @@ Public Class AuditTests
         MyConfig.Initialize(Path.Combine(folder, "MyConfig.cfg"))
         GetType(NAACCRDictionary).GetField("dbConnection", Flags).SetValue(Nothing, New DBConnection())
         AppConfiguration.LoadAppConfig()
-        Sql("AbsPlus", "INSERT INTO Abstracts (AbsRefID, LastName, FirstName, NameX, Sex, PSite, RepHosp, CaseFound) VALUES " &
-            "(1, 'SMITH', 'ANNA', 'SMITH, ANNA', '2', 'C509', '0000012345', 0), (2, 'JONES', 'BOB', 'JONES, BOB', '1', 'C619', '0000012345', 0)")
+        Sql("AbsPlus", "INSERT INTO Abstracts (AbsRefID, LastName, FirstName, NameX, Sex, PSite, RepHosp, SocSec) VALUES " &
+            "(1, 'SMITH', 'ANNA', 'SMITH, ANNA', '2', 'C509', '0000012345', '123456789'), (2, 'JONES', 'BOB', 'JONES, BOB', '1', 'C619', '0000012345', '987654321')")
+        Sql("AbsPlus", "UPDATE AbsBaseID SET BaseID = 2")
         For Each t As String In {"Abstracts_2", "Abstracts_3", "Abstracts_4", "Abstracts_5", "Abstracts_6"}
             Sql("AbsPlus", "INSERT INTO " & t & " (AbsRefID) VALUES (1), (2)")
         Next
@@ -71,6 +72,11 @@ Public Class AuditTests
         Return target.GetType().GetProperty(name, Flags).GetValue(target)
     End Function
 
+    ''' <summary>The text of the report preview last opened.</summary>
+    Private Shared Function Preview() As String
+        Return Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = "StiPreviewForm").Controls.OfType(Of TextBox)().First().Text
+    End Function
+
     Private Shared Sub Click(ByVal target As Object, ByVal handler As String)
         target.GetType().GetMethod(handler, Flags).Invoke(target, New Object() {target, EventArgs.Empty})
     End Sub
@@ -81,25 +87,49 @@ Public Class AuditTests
 
     <Fact>
     Public Sub CaseFindingListsTheRegistryAbstractsAndRatesCompletenessByWhatWasFound()
-        ' A case the auditor found missing, added as a new case-finding abstract and counted.
-        Sql("AbsPlus", "INSERT INTO Abstracts (AbsRefID, NameX, CaseFound, CountAsNotReported) VALUES (3, 'BROWN, CAL', 2, 1)")
-        Sql("AbsPlus", "INSERT INTO Abstracts_4 (AbsRefID) VALUES (3)")
+        ' An abstract the program saved is listed beside the others; a case the auditor found
+        ' missing is added as a new case-finding abstract and counted.
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_iSelectedAbstract = 0
+        GlobalVariables.g_bNew = True
+        Run("Abstract", "LoadAbstractPlusMain")
+        GlobalVariables.g_pnlMain.Controls.Find("2230", True)(0).Text = "GREEN"
+        GlobalVariables.g_pnlMain.Controls.Find("2240", True)(0).Text = "HELEN"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Sql("AbsPlus", "INSERT INTO Abstracts (AbsRefID, NameX, CaseFound, CountAsNotReported) VALUES (9, 'BROWN, CAL', 2, 1)")
+        Sql("AbsPlus", "INSERT INTO Abstracts_4 (AbsRefID) VALUES (9)")
 
         Dim finding As New OpenCaseFinding()
         finding.Show()
         Click(finding, "btnQuery_Click")
         Dim found As DataGridView = CType(Member(finding, "tblResults"), DataGridView)
         Dim added As DataGridView = CType(Member(finding, "tblResultsNew"), DataGridView)
-        Assert.Equal({"JONES, BOB", "SMITH, ANNA"}, found.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("fldName").Value)).ToArray())
+        Assert.Equal({"GREEN, HELEN", "JONES, BOB", "SMITH, ANNA"}, found.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("fldName").Value)).OrderBy(Function(n) n).ToArray())
         Assert.Equal(1, added.RowCount)
 
+        ' Ticking a Found box: the grid raises the content click before it commits the box (the
+        ' picker opens, the source picked goes into the row), then commits the box.
+        Dim picker As New Timer With {.Interval = 100}
+        AddHandler picker.Tick, Sub()
+                                    Dim sources As SelectCaseSources = Application.OpenForms.OfType(Of SelectCaseSources)().FirstOrDefault(Function(f) f.Visible)
+                                    If sources Is Nothing Then Exit Sub
+                                    Dim list As ListBox = CType(Member(sources, "lstCaseSources"), ListBox)
+                                    list.SelectedIndex = list.Items.Cast(Of ListItem).ToList().FindIndex(Function(i) i.Text = "Pathology reports")
+                                    Click(sources, "btnOK_Click")
+                                End Sub
+        picker.Start()
+        Dim row As DataGridViewRow = found.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells("fldName").Value) = "SMITH, ANNA")
+        found.CurrentCell = row.Cells("fldFound")
+        found.GetType().GetMethod("OnCellContentClick", Flags).Invoke(found, {New DataGridViewCellEventArgs(row.Cells("fldFound").ColumnIndex, row.Index)})
+        row.Cells("fldFound").Value = "1"
+        picker.Stop()
+        Assert.Equal(1, CInt(Sql("AbsPlus", "SELECT CaseFound FROM Abstracts WHERE AbsRefID = 1")))
+        Assert.Equal("Pathology reports", CStr(Sql("AbsPlus", "SELECT CaseSource FROM Abstracts WHERE AbsRefID = 1")))
         ' One registry abstract found in a source: 1 reported of the 2 cases counted.
-        GlobalVariables.objDBManager.SaveCaseFinding(1, 1, "Pathology reports", String.Empty, String.Empty, 0)
         Assert.Equal(0.5, CDbl(GlobalVariables.objDBManager.GetCaseFindingRate().Rows(0)("Percentage")), 6)
         ' A new case not counted as unreported leaves the registry complete.
-        GlobalVariables.objDBManager.SaveCaseFinding(3, 2, "Disease index", String.Empty, String.Empty, 0)
+        GlobalVariables.objDBManager.SaveCaseFinding(9, 2, "Disease index", String.Empty, String.Empty, 0)
         Assert.Equal(1.0, CDbl(GlobalVariables.objDBManager.GetCaseFindingRate().Rows(0)("Percentage")), 6)
-        Assert.Equal("Pathology reports", CStr(Sql("AbsPlus", "SELECT CaseSource FROM Abstracts WHERE AbsRefID = 1")))
 
         ' Reported tumors lists the abstracts found reported.
         Dim reported As New ReportedTumors()
@@ -160,18 +190,72 @@ Public Class AuditTests
         Assert.Contains("Coding", Items("typ400"))
         Assert.NotEmpty(GlobalVariables.g_pnlMain.Controls.Find("chk400", True))
 
-        ' The reabstracted value is saved as the abstract's audit record.
-        GlobalVariables.g_pnlMain.Controls.Find("txt2230", True)(0).Text = "SMYTH"
-        Run("Abstract", "SaveAbstracts", False)
+        ' The reabstracted value is saved as the abstract's audit record, counted as an error.
+        Dim Audited = Function(name As String) GlobalVariables.g_pnlMain.Controls.Find(name, True)(0)
+        Audited("txt2230").Text = "SMYTH"
+        CType(Audited("chk2230"), CheckBox).Checked = True
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
         Assert.Equal("SMYTH", CStr(Sql("AbsPlus", "SELECT LastName FROM Audit WHERE AbsRefID = 1")))
+
+        ' Saved again with the items its edits need, the audit is complete; opened again, it
+        ' shows what was saved.
+        For Each item As String() In {({"txt390", "20240310"}), ({"txt400", "C509"}), ({"txt522", "8500"}), ({"txt540", "0000012345"}), ({"txt570", "AUD"})}
+            Audited(item(0)).Text = item(1)
+        Next
+        For Each item As String() In {({"cbo220", "2 "}), ({"cbo410", "1 "}), ({"cbo523", "3 "})}
+            Dim list As ComboBox = CType(Audited(item(0)), ComboBox)
+            list.SelectedIndex = Enumerable.Range(0, list.Items.Count).First(Function(i) list.GetItemText(list.Items(i)).StartsWith(item(1)))
+        Next
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Assert.Equal(0, CInt(Run("Abstract", "RunEdit", False)))
+        Assert.Equal("1", CStr(Sql("AbsPlus", "SELECT Completed FROM Audit WHERE AbsRefID = 1")))
+        Run("Abstract", "LoadAbstractPlusMain")
+        Assert.Equal("SMYTH", Audited("txt2230").Text)
+        Assert.Equal("C509", Audited("txt400").Text)
+
+        ' The reports and the export of completed audits list the audited items.
+        Run("PrintAuditReports", "CreateAuditByPatientReport", "By Patient", String.Empty, False)
+        Assert.Contains("SMYTH", Preview())
+        Run("PrintAuditReports", "CreateAuditDataQualityReport", "Results", String.Empty, False)
+        Assert.Contains("HistTypeICDO3", Preview())
+        Dim audits As String = Path.Combine(folder, "Audit")
+        Directory.CreateDirectory(audits)
+        IO.File.Copy(Path.Combine(folder, "Audit.mdb"), Path.Combine(audits, "TEST_REABSTRACT.mdb"))
+        GlobalVariables.objAppConfig.AuditDatabasePath = audits
+        GlobalVariables.g_sAuditType = "REABSTRACT"
+        Dim export As New ExportAudit()
+        export.Show()
+        CType(Member(export, "cboDBName"), ComboBox).SelectedIndex = 0
+        Click(export, "btnSelect_Click")
+        Assert.True(CType(Member(export, "btnExport"), Button).Enabled)
+        Assert.Equal("SMYTH", CStr(CType(GetType(ExportAudit).GetField("objAudits", Flags).GetValue(export), DataTable).Rows(0)("LastName")))
+    End Sub
+
+    <Fact>
+    Public Sub ACaseTheAuditorFindsKeepsItsTypedValuesAndIsDetailedInTheTumorReport()
+        GlobalVariables.g_iSelectedAbstract = 0
+        Dim finding As New OpenCaseFinding()
+        finding.Show()
+        Click(finding, "btnNewAbs_Click")
+        Dim Typed = Function(item As String) GlobalVariables.g_pnlMain.Controls.Find(item, True)(0)
+        Typed("2230").Text = "WHITE"
+        Typed("400").Text = "C341"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Run("Abstract", "RunEdit", False)
+        Assert.Equal("WHITE", CStr(Sql("AbsPlus", "SELECT LastName FROM Abstracts WHERE CaseFound = 2")))
+        Assert.Equal("C341", CStr(Sql("AbsPlus", "SELECT PSite FROM Abstracts WHERE CaseFound = 2")))
+
+        ' Back in case finding the new case gets its source; the tumor detail lists its items.
+        GlobalVariables.objDBManager.SaveCaseFinding(GlobalVariables.g_iSelectedAbstract, 2, "Disease index", String.Empty, String.Empty, 1)
+        Run("PrintAuditReports", "CreateTumorsByPatientReport", "Tumors by Patient (before reconciliation)")
+        Assert.Contains("C341", Preview())
     End Sub
 
     <Fact>
     Public Sub CaseFindingReportCountsTheCasesFoundBySource()
         GlobalVariables.objDBManager.SaveCaseFinding(1, 1, "Pathology reports", String.Empty, String.Empty, 0)
         Run("PrintAuditReports", "CreateCasefindingReport", "Case Finding", String.Empty, False)
-        Dim preview As Form = Application.OpenForms.Cast(Of Form)().Last(Function(f) f.GetType().Name = "StiPreviewForm")
-        Assert.Contains("Pathology reports", preview.Controls.OfType(Of TextBox)().First().Text)
+        Assert.Contains("Pathology reports", Preview())
     End Sub
 
     <Fact>

@@ -259,8 +259,20 @@ Public Class ImportExportTests
             cmd.Parameters.AddWithValue("@CountAsNotReported", 1)
             cmd.ExecuteNonQuery()
         End Using
-        Dim cases As DataTable = GlobalVariables.objDBManager.ReadAbstractsForExport("CaseFound = 2 AND CountAsNotReported = 1", "")
-        Assert.Equal(1, cases.Rows.Count)
+        ' Export Cases selects them from the audit database picked, a second time too (closing the
+        ' first window resets the audit connection to the audit folder).
+        Dim audits As String = Path.Combine(folder, "Audit")
+        Directory.CreateDirectory(audits)
+        IO.File.Copy(Path.Combine(folder, "Audit.mdb"), Path.Combine(audits, "TEST_CASEFIND.mdb"))
+        GlobalVariables.objAppConfig.AuditDatabasePath = audits
+        For Each run As Integer In {1, 2}
+            Dim export As New ExportCases()
+            export.Show()
+            CType(Ctl(export, "cboDBName"), ComboBox).SelectedIndex = 0
+            GetType(ExportCases).GetMethod("btnSelect_Click", Flags).Invoke(export, {export, EventArgs.Empty})
+            Assert.True(Ctl(export, "btnExport").Enabled)
+            export.Close()
+        Next
     End Sub
 
     <Fact>

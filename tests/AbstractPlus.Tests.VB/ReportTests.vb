@@ -223,8 +223,8 @@ Public Class ReportTests
     Public Sub CustomAuditReportReadsTheAuditDatabasePicked()
         Dim audits As String = Path.Combine(folder, "Audit")
         Directory.CreateDirectory(audits)
-        IO.File.Copy(Path.Combine(folder, "AbsPlus.mdb"), Path.Combine(audits, "TEST_REABSTRACT.mdb"))
-        Run(TestDatabases.ConnectionString(audits, "TEST_REABSTRACT"), "UPDATE Abstracts SET AuditErrorCount = AbsRefID * 2")
+        IO.File.Copy(Path.Combine(folder, "Audit.mdb"), Path.Combine(audits, "TEST_REABSTRACT.mdb"))
+        Run(TestDatabases.ConnectionString(audits, "TEST_REABSTRACT"), "UPDATE DisplayFields SET AuditField = 0 WHERE NAACCR_Item_No <> 400")
         GlobalVariables.objAppConfig.AuditDatabasePath = audits
         GlobalVariables.g_AuditConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & audits
         Dim screen As New RunCustomAuditReport()
@@ -235,8 +235,9 @@ Public Class ReportTests
         Assert.Equal({"TEST_REABSTRACT"}, names.Items.Cast(Of String).ToArray())
         names.SelectedIndex = 0
         Invoke(screen, "btnSelect_Click")
-        Dim errors As String() = viewed.Single().Split({vbCrLf}, StringSplitOptions.None).Where(Function(l) l.Contains("202400")).Select(Function(l) l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).Select(Function(c) c(0) & ":" & c(c.Length - 1)).ToArray()
-        Assert.Equal({"1:2", "2:4", "3:6", "4:8"}, errors)
+        ' The template lists the audited items of the audit display the database holds.
+        Dim items As String() = viewed.Single().Split({vbCrLf}, StringSplitOptions.None).Where(Function(l) l.StartsWith("Standard Audit")).Select(Function(l) String.Join(" ", l.Split({" "c}, StringSplitOptions.RemoveEmptyEntries))).ToArray()
+        Assert.Equal({"Standard Audit Cancer Identification 400 True True"}, items)
         screen.Close()
     End Sub
 
