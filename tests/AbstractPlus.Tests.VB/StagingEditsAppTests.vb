@@ -199,14 +199,19 @@ Public Class StagingEditsAppTests
         GetType(Button).GetMethod("OnClick", Flags).Invoke(GlobalVariables.g_pnlMain.Controls.Find("btn" & item, True)(0), {EventArgs.Empty})
     End Sub
 
-    ''' <summary>Clicks the field's button and takes code from the dialog it opens (a CS lookup or a TNM 7 picklist).</summary>
-    Private Shared Sub FromButton(ByVal item As Integer, ByVal code As String)
+    ''' <summary>
+    ''' Clicks the field's button and takes code from the dialog it opens (a CS lookup or a TNM 7
+    ''' picklist); returns the codes the dialog listed.
+    ''' </summary>
+    Private Shared Function FromButton(ByVal item As Integer, ByVal code As String) As String()
+        Dim listed As String() = Nothing
         Dim pick As New Timer With {.Interval = 100}
         AddHandler pick.Tick, Sub()
                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) (o.GetType().Name = "CSLookup" OrElse o.GetType().Name = "PicklistForm") AndAlso o.Visible).ToList()
                                       Dim lookup As Boolean = f.GetType().Name = "CSLookup"
                                       Dim grid As DataGridView = If(lookup, CType(f.Controls.Find("tblCSLookup", True)(0), DataGridView), f.Controls.OfType(Of DataGridView)().First())
-                                      grid.CurrentCell = grid.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = code).Cells(0)
+                                      listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
+                                      grid.CurrentCell = grid.Rows(Array.IndexOf(listed, code)).Cells(0)
                                       If lookup Then
                                           f.GetType().GetMethod("ReturnSelection", Flags).Invoke(f, Nothing)
                                       Else
@@ -217,7 +222,8 @@ Public Class StagingEditsAppTests
         pick.Start()
         Click(item)
         pick.Stop()
-    End Sub
+        Return listed
+    End Function
 
     ''' <summary>Columns of the saved abstract's staging table, read back through the program's connection.</summary>
     Private Shared Function Stored(ByVal columns As String) As String()
@@ -314,19 +320,7 @@ Public Class StagingEditsAppTests
         Pick(220, "2")
         Pick(523, "3")
         ' The picklist the Clinical T button opens: the breast clinical T table; the user takes T2.
-        Dim listed As String() = Nothing
-        Dim picklist As New Timer With {.Interval = 100}
-        AddHandler picklist.Tick, Sub()
-                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "PicklistForm").ToList()
-                                          Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
-                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
-                                          grid.CurrentCell = grid.Rows(Array.IndexOf(listed, "2")).Cells(0)
-                                          f.GetType().GetMethod("btnOK_Click", Flags).Invoke(f, New Object() {f, EventArgs.Empty})
-                                      Next
-                                  End Sub
-        picklist.Start()
-        Run("TNM7_Method", "TNM7_btnClick", GlobalVariables.g_pnlMain.Controls.Find("btn940", True)(0), EventArgs.Empty)
-        picklist.Stop()
+        Dim listed As String() = FromButton(940, "2")
         Assert.Equal({"X", "0", "IS", "1MI", "1A", "1B", "1C", "2", "3", "4A", "4B", "4D", "88"}, listed)
         Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("940", True)(0).Text.Trim())
         Assert.Empty(captions)
@@ -339,19 +333,7 @@ Public Class StagingEditsAppTests
         Pick(220, "1")
         Pick(523, "3")
         ' The stomach schema, told apart by SSF25: its Clinical T picklist, the user takes T2.
-        Dim listed As String() = Nothing
-        Dim picklist As New Timer With {.Interval = 100}
-        AddHandler picklist.Tick, Sub()
-                                      For Each f As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.GetType().Name = "PicklistForm").ToList()
-                                          Dim grid As DataGridView = f.Controls.OfType(Of DataGridView)().First()
-                                          listed = grid.Rows.Cast(Of DataGridViewRow)().Select(Function(r) CStr(r.Cells(0).Value)).ToArray()
-                                          grid.CurrentCell = grid.Rows(Array.IndexOf(listed, "2")).Cells(0)
-                                          f.GetType().GetMethod("btnOK_Click", Flags).Invoke(f, New Object() {f, EventArgs.Empty})
-                                      Next
-                                  End Sub
-        picklist.Start()
-        Run("TNM7_Method", "TNM7_btnClick", GlobalVariables.g_pnlMain.Controls.Find("btn940", True)(0), EventArgs.Empty)
-        picklist.Stop()
+        Dim listed As String() = FromButton(940, "2")
         Assert.Equal({"X", "IS", "1A", "1B", "2", "3", "4A", "4B", "88"}, listed)
         Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("940", True)(0).Text.Trim())
         Assert.Empty(captions)
