@@ -277,9 +277,9 @@ Public Class LoginForm
             '*** Check if Conversation is required...
 
             If ExitApp = True Then
-                ' Application.Exit does not end this method, so Exit Sub is needed to keep the
-                ' rest of Load from running.
-                Application.Exit()
+                ' The close is queued, as after starting the converter (AutoConversion), and
+                ' LoadLogin then ends the program; Exit Sub keeps the rest of Load from running.
+                BeginInvoke(New MethodInvoker(AddressOf Close))
                 Exit Sub
             ElseIf UpgradeData = True And ExitApp = False Then
                 ' Both flags are cleared before the converter starts, as on the version-mismatch
@@ -316,7 +316,7 @@ Public Class LoginForm
         Catch ex As Exception
             Log.Write("Error in LoginForm_Load " + ex.Message, True, False)
             MessageBox.Show("Problem found in LoginForm_Load", ex.Message)
-            Application.Exit()
+            BeginInvoke(New MethodInvoker(AddressOf Close))
         End Try
     End Sub
     ''' <summary>
