@@ -430,8 +430,9 @@ Partial Module Abstract
 
             If Not (ctl Is Nothing) Then
                 ' Set before the control's text changes, so change handlers can tell this write
-                ' from user input.
-                IsProgrammaticUpdate = True
+                ' from user input: the date case completed the edit run writes. The other callers
+                ' write what the user picked or asked for (lookups, copies, calculations).
+                IsProgrammaticUpdate = (CDbl(strFieldNum) = 2090)
 
 
                 'Process date case completed
@@ -461,6 +462,7 @@ Partial Module Abstract
                         ctl.Text = strNew
                     End If
                 End If
+                IsProgrammaticUpdate = False
 
                 If bSetFocus Then
                     ctl.Focus()

@@ -34,9 +34,10 @@ Partial Module Abstract
             If Not IsTNMSkipFiledForSetDirty(CType(sender.tag.ToString().Trim(), Integer)) Then
 
                 ' g_IsChanged is set even while loading; marking the abstract changed and
-                ' disabling the display-type list happen only after load.
+                ' disabling the display-type list happen only after load, and not for the
+                ' program's own writes (IsProgrammaticUpdate).
                 g_IsChanged = True
-                If Not g_bLoadingAbstract Then
+                If Not g_bLoadingAbstract AndAlso Not IsProgrammaticUpdate Then
                     g_bAbstractChanged = True
                     AbstractPlusMain.cboDisplayTypes.Enabled = False
                 End If

@@ -132,13 +132,6 @@ Public Class AbstractTests
 
     <Fact>
     Public Sub AChangeAfterASaveOrACancelledCloseIsAskedAboutOnClose()
-        NewAbstract()
-        Dim main As Form = EntryScreen()
-        Dim mdi As Form = main.MdiParent
-        Field(2230).Text = "SMITH"
-        ClickMenu(mdi, "MnuSaveAbstracts")
-        Field(2240).Text = "ANN"
-
         ' The save question is answered Cancel, then No.
         Dim asked As New List(Of String)
         Dim answers As New Queue(Of String)({"btnCancel", "btnNo"})
@@ -150,6 +143,32 @@ Public Class AbstractTests
                                     Next
                                 End Sub
         answer.Start()
+        ' Typed in full, a new abstract passes its edits, so its save completes it.
+        Dim main As Form = Nothing
+        Dim mdi As Form = Nothing
+        Dim SaveInFull = Sub()
+                             NewAbstract()
+                             main = EntryScreen()
+                             mdi = main.MdiParent
+                             For Each item In {Tuple.Create(2230, "SMITH"), Tuple.Create(390, "20240310"), Tuple.Create(400, "C509"), Tuple.Create(522, "8500"), Tuple.Create(540, "0000012345"), Tuple.Create(570, "AUD")}
+                                 Field(item.Item1).Text = item.Item2
+                             Next
+                             For Each item In {Tuple.Create(220, "2 "), Tuple.Create(410, "1 "), Tuple.Create(523, "3 ")}
+                                 Dim list As ComboBox = CType(Field(item.Item1), ComboBox)
+                                 list.SelectedIndex = Enumerable.Range(0, list.Items.Count).First(Function(i) list.GetItemText(list.Items(i)).StartsWith(item.Item2))
+                             Next
+                             ClickMenu(mdi, "MnuSaveAbstracts")
+                         End Sub
+
+        ' The Date Case Completed the save's edit run writes is no change: Close asks nothing.
+        SaveInFull()
+        Assert.NotEmpty(Field(2090).Text.Trim())
+        ClickMenu(mdi, "MnuCloseAbstract")
+        Assert.Empty(asked)
+        Assert.True(main.IsDisposed)
+
+        SaveInFull()
+        Field(2240).Text = "ANN"
         ClickMenu(mdi, "MnuCloseAbstract")
         ' Cancelled: the abstract stays open with the typed value, and the next Close asks again.
         Assert.Equal(1, asked.Count)
