@@ -321,15 +321,16 @@ namespace AbstractPlus.Common
                                               ? string.Empty
                                               : rw["sectionname"];
                     // If the control table marks the item protected, that value wins. Otherwise
-                    // the per-display Protected1 is used, which is DBNull when the item has no
-                    // display row. Convert.ToBoolean throws if Protected itself is DBNull.
+                    // the per-display Protected1 is used; an item with no display row (Protected1
+                    // DBNull) is not protected (0). Convert.ToBoolean throws if Protected itself
+                    // is DBNull.
                     if (Convert.ToBoolean(rw["Protected"]))
                     {
                         row["FieldProtected"] = rw["Protected"];
                     }
                     else
                     {
-                        row["FieldProtected"] = rw["Protected1"];
+                        row["FieldProtected"] = rw["Protected1"] is DBNull ? 0 : rw["Protected1"];
                     }
 
                     row["FieldProtectedSSF"] = false;
