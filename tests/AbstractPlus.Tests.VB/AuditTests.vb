@@ -212,6 +212,12 @@ Public Class AuditTests
         Run("Abstract", "LoadAbstractPlusMain")
         Assert.Equal("SMYTH", Audited("txt2230").Text)
         Assert.Equal("C509", Audited("txt400").Text)
+        ' Its error boxes come back ticked, so reconciled (a comment typed, saved) it keeps its
+        ' count: the six items the completing edit run found differing from the abstract.
+        Assert.True(CType(Audited("chk2230"), CheckBox).Checked)
+        Audited("rec2230").Text = "Name checked"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Assert.Equal(6, CInt(Sql("AbsPlus", "SELECT AuditErrorCount FROM Audit WHERE AbsRefID = 1")))
 
         ' The reports and the export of completed audits list the audited items.
         Run("PrintAuditReports", "CreateAuditByPatientReport", "By Patient", String.Empty, False)
