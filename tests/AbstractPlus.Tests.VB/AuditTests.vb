@@ -251,8 +251,7 @@ Public Class AuditTests
         Assert.Equal("WHITE", CStr(Sql("AbsPlus", "SELECT LastName FROM Abstracts WHERE CaseFound = 2")))
         Assert.Equal("C341", CStr(Sql("AbsPlus", "SELECT PSite FROM Abstracts WHERE CaseFound = 2")))
 
-        ' Back in case finding the new case gets its source; the tumor detail lists its items.
-        GlobalVariables.objDBManager.SaveCaseFinding(GlobalVariables.g_iSelectedAbstract, 2, "Disease index", String.Empty, String.Empty, 1)
+        ' With no source or comment given yet, the tumor detail lists its items.
         Run("PrintAuditReports", "CreateTumorsByPatientReport", "Tumors by Patient (before reconciliation)")
         Assert.Contains("C341", Preview())
     End Sub
