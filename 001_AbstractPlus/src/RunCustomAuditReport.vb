@@ -25,7 +25,7 @@ Public Class RunCustomAuditReport
 
             g_strAuditDBName = CStr(cboDBName.SelectedItem)
             g_strAuditDBNameFull = g_strAuditDBName + ".mdb"
-            oConn = String.Format("{0}\{1};Jet OLEDB:Database Password=""{2}"";Mode=Share Deny None;OLE DB Services = -4;Jet OLEDB:Database Password={3};", g_AuditConnString, g_strAuditDBNameFull, g_strPassword, g_AccessDatabasePath)
+            oConn = g_Provider & "; Data Source=" & objAppConfig.AuditDatabasePath & "\" & g_strAuditDBNameFull & "; Jet OLEDB:Database Password=" & g_DatabasePassword & ";"
 
             report.Load(sFilename)
 

@@ -226,7 +226,6 @@ Public Class ReportTests
         IO.File.Copy(Path.Combine(folder, "Audit.mdb"), Path.Combine(audits, "TEST_REABSTRACT.mdb"))
         Run(TestDatabases.ConnectionString(audits, "TEST_REABSTRACT"), "UPDATE DisplayFields SET AuditField = 0 WHERE NAACCR_Item_No <> 400")
         GlobalVariables.objAppConfig.AuditDatabasePath = audits
-        GlobalVariables.g_AuditConnString = "Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & audits
         Dim screen As New RunCustomAuditReport()
         GetType(RunCustomAuditReport).GetField("sFilename", Flags).SetValue(screen, Path.Combine(TestDatabases.ScriptFolder, "..", "Reports", "Custom", "AuditedAbstracts_Audit.mrt"))
         GetType(RunCustomAuditReport).GetField("sFilename2", Flags).SetValue(screen, "AuditedAbstracts_Audit.mrt")
