@@ -535,10 +535,11 @@ Done:
             End With
 
             ' This puts the caret back in the text box that was being edited. The control
-            ' named by g_TBChangedName must be a TextBox, or the cast throws.
+            ' named by g_TBChangedName must be a TextBox, or the cast throws. Equals, as before
+            ' any text box has changed (Nothing) '=' would match the unnamed labels.
             For Each ctl As Control In AbstractPlusMain.pnlText.Controls
                 Debug.WriteLine(vbNewLine + CStr(DateTime.Now) + " SaveAbstracts: myCtlName " + ctl.Name)
-                If ctl.Name = g_TBChangedName Then
+                If ctl.Name.Equals(g_TBChangedName) Then
                     Dim TBChanged As TextBox = CType(ctl, TextBox)
                     TBChanged.SelectionStart = g_TBSelectionStart
                 End If

@@ -862,9 +862,9 @@ Module PrintAuditReports
                                 objAudits.Rows(iCnt).Item("BPCODE"), strTemp)
                         Case "SEX"
                             strTemp = GlobalVariables.objLookupHandler.GetSex(
-                                objAbstract.Item("SEX").ToString.ToUpper)
+                                objAbstracts.Rows(iCnt).Item("SEX").ToString.ToUpper)
                             objNewRow.Item("Value") = String.Format("{0} - {1}",
-                                objAbstract.Item("SEX"), strTemp)
+                                objAbstracts.Rows(iCnt).Item("SEX"), strTemp)
                             strTemp = GlobalVariables.objLookupHandler.GetSex(
                                 objAudits.Rows(iCnt).Item("SEX").ToString.ToUpper)
                             objNewRow.Item("Audit") = String.Format("{0} - {1}",
@@ -905,10 +905,10 @@ Module PrintAuditReports
                                 ' in upper case, without a description.
                                 If (objAudit.Item("PromptingValue") & String.Empty = "49") Then
                                     If (objAudit.Item("FieldNumber") = 3030) Or (objAudit.Item("FieldNumber") = 3040) Or (objAudit.Item("FieldNumber") = 3050) Then
-                                        objNewRow.Item("Value") = objAbstract.Item(strField).ToString.ToUpper
+                                        objNewRow.Item("Value") = objAbstracts.Rows(iCnt).Item(strField).ToString.ToUpper
                                     Else
-                                        strTemp = GlobalVariables.objCStage.GetCSDescription(CInt(objAudit.Item("FieldNumber")), CStr(objAbstract.Item(strField)))
-                                        objNewRow.Item("Value") = String.Format("{0} - {1}", objAbstract.Item(strField).ToString.ToUpper, strTemp)
+                                        strTemp = GlobalVariables.objCStage.GetCSDescription(CInt(objAudit.Item("FieldNumber")), CStr(objAbstracts.Rows(iCnt).Item(strField)))
+                                        objNewRow.Item("Value") = String.Format("{0} - {1}", objAbstracts.Rows(iCnt).Item(strField).ToString.ToUpper, strTemp)
                                     End If
                                 Else
                                     If objAudit.Item("FieldPrompting") = "T" Then

@@ -215,6 +215,9 @@ Public Class AuditTests
         ' Its error boxes come back ticked, so reconciled (a comment typed, saved) it keeps its
         ' count: the six items the completing edit run found differing from the abstract.
         Assert.True(CType(Audited("chk2230"), CheckBox).Checked)
+        ' Saved with no text box changed since the start, it is saved without a message.
+        GlobalVariables.g_TBChangedName = Nothing
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
         Audited("rec2230").Text = "Name checked"
         Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
         Assert.Equal(6, CInt(Sql("AbsPlus", "SELECT AuditErrorCount FROM Audit WHERE AbsRefID = 1")))
@@ -222,6 +225,8 @@ Public Class AuditTests
         ' The reports and the export of completed audits list the audited items.
         Run("PrintAuditReports", "CreateAuditByPatientReport", "By Patient", String.Empty, False)
         Assert.Contains("SMYTH", Preview())
+        ' The sex row shows the abstract's sex beside the audited one.
+        Assert.Matches("Sex .*\(Female\).*\(Female\)", Preview())
         Run("PrintAuditReports", "CreateAuditDataQualityReport", "Results", String.Empty, False)
         Assert.Contains("HistTypeICDO3", Preview())
         Dim audits As String = Path.Combine(folder, "Audit")
