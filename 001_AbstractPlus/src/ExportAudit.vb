@@ -66,7 +66,7 @@ Public Class ExportAudit
         g_strAuditDBName = CStr(cboDBName.SelectedItem)
         g_strAuditDBNameFull = g_strAuditDBName & ".mdb"
 
-        objDatamanager.OpenDatabaseConnection(g_Provider & "; Data Source=" & objAppConfig.AuditDatabasePath & "\" & g_strAuditDBNameFull & "; Jet OLEDB:Database Password=" & g_DatabasePassword & ";")
+        objDatamanager.OpenDatabaseConnection(PickedAuditConnString())
 
         iPCStartDisplay = objDisplayHandler.GetAuditDisplayID(2)
 

@@ -51,7 +51,7 @@ Public Class ExportCases
             ' The list holds names without the extension, so ".mdb" is added back here.
             g_strAuditDBName = cboDBName.SelectedItem 'This is to display the audit db name, without having to open it. Once the user clicks on an abstract, we will actually open the audit db and change the caption.
             g_strAuditDBNameFull = g_strAuditDBName & ".mdb"
-            objDatamanager.OpenDatabaseConnection(g_Provider & "; Data Source=" & objAppConfig.AuditDatabasePath & "\" & g_strAuditDBNameFull & "; Jet OLEDB:Database Password=" & g_DatabasePassword & ";")
+            objDatamanager.OpenDatabaseConnection(PickedAuditConnString())
 
             With objDBManager
                 'CaseFound = 2 indicates not a match - never matched, unmatched, double-unmatched, 3 indicates unaudited

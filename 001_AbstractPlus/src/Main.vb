@@ -516,6 +516,13 @@ Module Main
 
     End Sub
 
+    ''' <summary>
+    ''' The connection string of the picked audit database (g_strAuditDBNameFull) in the audit folder.
+    ''' </summary>
+    Public Function PickedAuditConnString() As String
+        Return g_Provider & "; Data Source=" & objAppConfig.AuditDatabasePath & "\" & g_strAuditDBNameFull & "; Jet OLEDB:Database Password=" & g_DatabasePassword & ";"
+    End Function
+
     Public Sub UpdateUserConfig(ByVal strAppPath As String)
 
         Try

@@ -25,7 +25,7 @@ Public Class RunCustomAuditReport
 
             g_strAuditDBName = CStr(cboDBName.SelectedItem)
             g_strAuditDBNameFull = g_strAuditDBName + ".mdb"
-            oConn = g_Provider & "; Data Source=" & objAppConfig.AuditDatabasePath & "\" & g_strAuditDBNameFull & "; Jet OLEDB:Database Password=" & g_DatabasePassword & ";"
+            oConn = PickedAuditConnString()
 
             report.Load(sFilename)
 
