@@ -107,7 +107,7 @@ Public Class FieldProperties
             End If
             If bValChg Then
                 If txtDefaultVal.GetType().FullName = GetType(ComboBox).FullName Then
-                    SetListItemValues(ManageDisplayTypes.lstSelectedDF, "v=", True, CStr(CType(txtDefaultVal, ComboBox).SelectedValue.Trim))
+                    SetListItemValues(ManageDisplayTypes.lstSelectedDF, "v=", True, Trim(CStr(CType(txtDefaultVal, ComboBox).SelectedValue)))
                 Else
                     SetListItemValues(ManageDisplayTypes.lstSelectedDF, "v=", True, txtDefaultVal.Text.Trim)
                 End If
@@ -128,11 +128,11 @@ Public Class FieldProperties
         Me.Close()
     End Sub
 
-    Private Sub chkProtect_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkProtect.CheckStateChanged
+    Private Sub chkProtect_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkProtect.CheckedChanged
         bProChg = True
     End Sub
 
-    Private Sub chkInvisible_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkInvisible.CheckStateChanged
+    Private Sub chkInvisible_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkInvisible.CheckedChanged
         bInvChg = True
     End Sub
     Private Sub FieldProperties_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
@@ -274,7 +274,7 @@ Public Class FieldProperties
 
 
         ' Fields protected in the layout are forced protected, and the user cannot clear it.
-        ' Setting Checked can fire CheckStateChanged and set bProChg.
+        ' Setting Checked can fire CheckedChanged and set bProChg.
         If objNAACCRLayout.Rows(objNAACCRDict.GetIndexByNAACCRNumber(iNAACCRNum)).Item("FieldProtected") = True Then
             chkProtect.Checked = True
             chkProtect.Enabled = False

@@ -126,16 +126,31 @@ Public Class AdminTests
 
     <Fact>
     Public Sub DisplayTypeSavesAFieldLabelWithItsEditOptions()
-        Dim f As New ManageDisplayTypes()
+        ' The screen Admin > Display Types shows (My.Forms), which Field Properties' OK writes to.
+        Dim forms As Object = GetType(Splash).Assembly.GetType("AbstractPlus.My.MyProject").GetProperty("Forms", Flags).GetValue(Nothing)
+        Dim f As ManageDisplayTypes = CType(forms.GetType().GetProperty("ManageDisplayTypes", Flags).GetValue(forms), ManageDisplayTypes)
         f.Show()
         Dim fields As ListBox = Ctl(Of ListBox)(f, "lstSelectedDF")
-        ' Item 1 is the first field under the first section heading; Field Properties sets its label.
-        fields.SelectedIndex = 1
-        Dim item As String = CStr(CType(fields.SelectedItem, ListItem).Value)
-        Dim number As String = item.Substring(3, item.IndexOf("%", 1) - 3)
-        GetType(Splash).Assembly.GetType("AbstractPlus.Abstract").GetMethod("SetListItemValues", Flags).Invoke(Nothing, {fields, "l=", True, "Surname"})
-        ' Field Properties' OK marks the display types changed for the program.
-        GlobalVariables.g_bUpdateDBMwAbs = True
+        ' Field Properties on Sex, a picklist item with no default: its label changed and Protected ticked, then OK.
+        fields.SelectedIndex = fields.Items.Cast(Of ListItem)().ToList().FindIndex(Function(li) CStr(li.Value).StartsWith("%n=220%"))
+        Dim properties As New Timer With {.Interval = 100}
+        AddHandler properties.Tick, Sub()
+                                        Dim shown As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) TypeOf o Is FieldProperties AndAlso o.Visible)
+                                        If shown Is Nothing Then Return
+                                        properties.Stop()
+                                        Ctl(Of TextBox)(shown, "txtDefaultLbl").Text = "Gender"
+                                        Ctl(Of CheckBox)(shown, "chkProtect").Checked = True
+                                        Try
+                                            Click(shown, "btnOK_Click")
+                                        Catch ex As TargetInvocationException
+                                            captions.Add(ex.InnerException.Message)
+                                            shown.Close()
+                                        End Try
+                                    End Sub
+        properties.Start()
+        Click(f, "btnProperties_Click")
+        Assert.Empty(captions)
+        Assert.Contains("%l=Gender", CStr(CType(fields.SelectedItem, ListItem).Value))
         ' Individual EDITS: Laterality skips its edit when its field is empty and suppresses its warnings.
         Dim edits As DataGridView = Ctl(Of DataGridView)(f, "tblIndividualEDITS")
         Dim laterality = Function() edits.Rows.Cast(Of DataGridViewRow)().First(Function(r) CStr(r.Cells(0).Value) = "Laterality (NAACCR)")
@@ -163,7 +178,8 @@ Public Class AdminTests
         Assert.NotEmpty(errors)
         Assert.DoesNotContain("Laterality (NAACCR)", errors.Select(Function(e) e.EditName))
         Assert.Empty(captions)
-        Assert.Equal("Surname", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = ?", number)))
+        Assert.Equal("Gender", CStr(Scalar("Custom", "SELECT DisplayLabel FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = 220")))
+        Assert.True(CBool(Scalar("Custom", "SELECT Protected FROM DisplayFields WHERE DisplayID = 1 AND NAACCR_Item_No = 220")))
     End Sub
 
     <Fact>
