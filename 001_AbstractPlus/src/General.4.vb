@@ -300,7 +300,7 @@ Partial Module General
                 ' An unprotected field is always overwritten with the library default. A
                 ' FieldProtected field gets the default only while its current value is empty. In
                 ' both cases the field and its button are locked and flagged FieldProtectedSSF.
-                If Not objbuffer.Rows(iRow)("FieldProtected") Then
+                If Not CBool(objbuffer.Rows(iRow)("FieldProtected")) Then
                     UpdateAbstractFieldData(strDefault25, strField)
                     objbuffer.Rows(iRow)("FieldProtectedSSF") = True
                     SetAbstractFieldsStatus(strField, False)
@@ -317,7 +317,7 @@ Partial Module General
 
                     Call GetAbstractValues(strField, blnPresent)
                     If Not blnPresent Then
-                        If Not objbuffer.Rows(objNAACCRDict.GetIndexByNAACCRNumber(CStr(CInt(strField)), objbuffer)).Item("FieldProtected") Then
+                        If Not CBool(objbuffer.Rows(objNAACCRDict.GetIndexByNAACCRNumber(CStr(CInt(strField)), objbuffer)).Item("FieldProtected")) Then
                             UpdateAbstractFieldData(String.Empty, strField)
                             objbuffer.Rows(objNAACCRDict.GetIndexByNAACCRNumber(CStr(CInt(strField)), objbuffer)).Item("FieldProtectedSSF") = False
                             SetAbstractFieldsStatus(strField, True)
@@ -396,7 +396,7 @@ Partial Module General
                 Dim iRow As Integer
                 iRow = objNAACCRDict.GetIndexByNAACCRNumber(CStr(i), objbuffer)
                 If iRow <> -1 Then
-                    If Not objbuffer.Rows(iRow).Item("FieldProtected") Then
+                    If Not CBool(objbuffer.Rows(iRow).Item("FieldProtected")) Then
                         UpdateAbstractFieldData(String.Empty, (CStr(i)))
                         objbuffer.Rows(iRow).Item("FieldProtectedSSF") = False
                         SetAbstractFieldsStatus(i, True)

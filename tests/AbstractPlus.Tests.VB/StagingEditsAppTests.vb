@@ -268,8 +268,8 @@ Public Class StagingEditsAppTests
 
     <Fact>
     Public Sub CsLookupListsTheSchemaTableOfTheFieldAndReturnsTheChosenCode()
-        ' The CS inputs with SSF1, SSF2 and SSF25 on the display; SSF3-SSF24 have no display row.
-        FieldsOnTheDisplay(2800, 2810, 2820, 2830, 2840, 2850, 2860, 2879, 2880, 2890)
+        ' The CS inputs with SSF1, SSF2, SSF3 and SSF25 on the display; SSF4-SSF24 have no display row.
+        FieldsOnTheDisplay(2800, 2810, 2820, 2830, 2840, 2850, 2860, 2879, 2880, 2890, 2900)
         NewAbstract("390", "20100315", "400", "C504", "522", "8500")
         Pick(523, "3")
         ' The lookup window the field's button opens: the breast extension table; the user takes code 400.
@@ -288,8 +288,9 @@ Public Class StagingEditsAppTests
         lookup.Stop()
         Assert.Contains("100", listed)
         Assert.Equal("400", GlobalVariables.g_pnlMain.Controls.Find("2810", True)(0).Text.Trim())
-        ' The first lookup filled the factors' defaults the schema gives, SSF3 (not on the display) in the buffer.
-        Assert.Equal("988", CStr(GlobalVariables.objbuffer.Select("FieldNumber = 2900")(0)("FieldValue")))
+        ' The first lookup filled the factors' defaults the schema gives: SSF3 on the display, SSF4 (not on it) in the buffer.
+        Assert.Equal("988", GlobalVariables.g_pnlMain.Controls.Find("2900", True)(0).Text)
+        Assert.Equal("988", CStr(GlobalVariables.objbuffer.Select("FieldNumber = 2910")(0)("FieldValue")))
     End Sub
 
     <Fact>

@@ -40,6 +40,14 @@ Public Class StagingTests
         Assert.Equal("L", Text(card.ss2000))
         Assert.Equal("1", Text(card.stor_ss2000))
         Assert.Equal("", cs.SummarizeErrorCode(cs.GetError(), 7, ""))
+        ' A prostate case with unilateral extraprostatic extension: AJCC 6 T3a, stored as 31.
+        card = BreastCard(cs, "410")
+        card.site = "C619 ".ToCharArray()
+        card.hist = "8140".ToCharArray()
+        cs.DataCard = card
+        cs.ComputeCollaborativeStaging()
+        Assert.Equal("T3a", Text(cs.DataCard.t))
+        Assert.Equal("31", Text(cs.DataCard.stor_t))
     End Sub
 
     <Fact>
