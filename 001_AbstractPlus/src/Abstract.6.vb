@@ -856,7 +856,7 @@ Partial Module Abstract
                             .TabStop = True
                             .TabIndex = TabIndex
                             TabIndex += 1
-                            AddHandler .CheckStateChanged, AddressOf EventHandler_OnSelectedValueChanged
+                            AddHandler .CheckedChanged, AddressOf EventHandler_OnSelectedValueChanged
                             AddHandler .Enter, AddressOf EventHandler_OnEnter
                             AddHandler .HelpRequested, AddressOf EventHandler_HelpRequested
                             AddHandler .KeyDown, AddressOf EventHandler_OnKeyDown

@@ -603,7 +603,7 @@ Loop1:
     ''' <summary>
     ''' Previous-export and only-unexported filters exclude each other, and both clear All.
     ''' </summary>
-    Private Sub chkPrevious_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkPrevious.CheckStateChanged
+    Private Sub chkPrevious_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkPrevious.CheckedChanged
         If chkPrevious.Checked Then
             chkExportonlyunexported.Checked = False
             chkAllAbstracts.Checked = False
@@ -611,7 +611,7 @@ Loop1:
         End If
     End Sub
 
-    Private Sub chkExportonlyunexported_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkExportonlyunexported.CheckStateChanged
+    Private Sub chkExportonlyunexported_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkExportonlyunexported.CheckedChanged
         If chkExportonlyunexported.Checked Then
             chkPrevious.Checked = False
             chkAllAbstracts.Checked = False
@@ -622,7 +622,7 @@ Loop1:
     ''' Clearing the text boxes also unchecks their filters through the TextChanged handlers.
     ''' cboProjects is not reset, but btnSelect_Click ignores it while All is checked.
     ''' </summary>
-    Private Sub chkAllAbstracts_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAllAbstracts.CheckStateChanged
+    Private Sub chkAllAbstracts_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAllAbstracts.CheckedChanged
         If chkAllAbstracts.Checked Then
             chkbyAbstractID.Checked = False
             chkbyAbstractor.Checked = False
@@ -636,25 +636,25 @@ Loop1:
         End If
     End Sub
 
-    Private Sub chkbyAbstractID_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkbyAbstractID.CheckStateChanged
+    Private Sub chkbyAbstractID_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkbyAbstractID.CheckedChanged
         If chkbyAbstractID.Checked Then
             chkAllAbstracts.Checked = False
         End If
     End Sub
 
-    Private Sub chkbyAbstractor_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkbyAbstractor.CheckStateChanged
+    Private Sub chkbyAbstractor_CheckStateChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkbyAbstractor.CheckedChanged
         If chkbyAbstractor.Checked Then
             chkAllAbstracts.Checked = False
         End If
     End Sub
 
-    Private Sub chkbyDateCreated_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkbyDateCreated.CheckStateChanged
+    Private Sub chkbyDateCreated_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkbyDateCreated.CheckedChanged
         If chkbyDateCreated.Checked Then
             chkAllAbstracts.Checked = False
         End If
     End Sub
 
-    Private Sub chkbyHosp_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkbyHosp.CheckStateChanged
+    Private Sub chkbyHosp_CheckStateChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles chkbyHosp.CheckedChanged
         If chkbyHosp.Checked Then
             chkAllAbstracts.Checked = False
         End If

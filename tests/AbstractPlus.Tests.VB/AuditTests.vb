@@ -215,6 +215,10 @@ Public Class AuditTests
         ' Its error boxes come back ticked, so reconciled (a comment typed, saved) it keeps its
         ' count: the six items the completing edit run found differing from the abstract.
         Assert.True(CType(Audited("chk2230"), CheckBox).Checked)
+        ' An error box cleared and ticked again marks the audit changed.
+        CType(Audited("chk2230"), CheckBox).Checked = False
+        CType(Audited("chk2230"), CheckBox).Checked = True
+        Assert.True(GlobalVariables.g_bAbstractChanged)
         ' Saved with no text box changed since the start, it is saved without a message.
         GlobalVariables.g_TBChangedName = Nothing
         Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))

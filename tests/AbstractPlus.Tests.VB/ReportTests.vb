@@ -195,6 +195,23 @@ Public Class ReportTests
     End Sub
 
     <Fact>
+    Public Sub PrintAbstractsAllAndTheLimitsExcludeEachOther()
+        Dim print As New PrintAbstracts()
+        print.Show()
+        Dim Box = Function(name As String) CType(Ctl(print, name), CheckBox)
+        Box("chkAllAbstracts").Checked = True
+        Assert.False(Box("chkExportonlyunexported").Checked)
+        ' An abstract ID typed limits the print to it, so All is cleared.
+        Ctl(print, "txtAbstractID").Text = "3"
+        Assert.True(Box("chkbyAbstractID").Checked)
+        Assert.False(Box("chkAllAbstracts").Checked)
+        Box("chkExportonlyunexported").Checked = True
+        Box("chkPrevious").Checked = True
+        Assert.False(Box("chkExportonlyunexported").Checked)
+        print.Close()
+    End Sub
+
+    <Fact>
     Public Sub CustomReportsAreConnectedToTheProgramsDatabases()
         Dim custom As String = Path.Combine(TestDatabases.ScriptFolder, "..", "Reports", "Custom")
         Dim report As New Stimulsoft.Report.StiReport()
