@@ -305,26 +305,16 @@ Partial Public Class AbstractPlusMDI
     ''' </summary>
     Private Sub ExportHospitalCodes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportHospitalCodes.Click
         Dim objHosp As New Entities.Hospitals
-        Try
-            Call CheckForOpenAbstractWindow()
-            Using dlgSave As New SaveFileDialog With {.InitialDirectory = objAppConfig.ExportPath, .Filter = My.Resources.TextFilter}
-                If dlgSave.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
-                Using writer As New StreamWriter(dlgSave.FileName)
-                    ' ReadHospitalRecords: code, name, contact, phone, NPI code.
-                    For Each dr As DataRow In objDBManager.ReadHospitalRecords().Rows
+        ' ReadHospitalRecords: code, name, contact, phone, NPI code.
+        ExportCodes("ExportHospitalCodes_Click", AddressOf objDBManager.ReadHospitalRecords,
+                    Function(dr As DataRow)
                         With objHosp
-                            writer.Write(FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
-                                                    {dr(0), .EE_CodeColStart, .EE_CodeColLength}, {dr(1), .EE_NameColStart, .EE_NameColLength},
-                                                    {dr(2), .EE_ContactColStart, .EE_ContactColLength}, {dr(3), .EE_PhoneColStart, .EE_PhoneColLength},
-                                                    {dr(4), .EE_NPICodeColStart, .EE_NPICodeColLength}) & vbCrLf)
+                            Return FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
+                                              {dr(0), .EE_CodeColStart, .EE_CodeColLength}, {dr(1), .EE_NameColStart, .EE_NameColLength},
+                                              {dr(2), .EE_ContactColStart, .EE_ContactColLength}, {dr(3), .EE_PhoneColStart, .EE_PhoneColLength},
+                                              {dr(4), .EE_NPICodeColStart, .EE_NPICodeColLength})
                         End With
-                    Next
-                End Using
-            End Using
-        Catch ex As Exception
-            Call Log.Write("Problem occurred in AbstractPlusMDI.ExportHospitalCodes_Click", ex.Message, True)
-            MessageBox.Show(ex.Message, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
-        End Try
+                    End Function)
     End Sub
 
     ''' <summary>
@@ -334,28 +324,39 @@ Partial Public Class AbstractPlusMDI
     ''' </summary>
     Private Sub ExportDoctorCodes_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ExportDoctorCodes.Click
         Dim objDoc As New Entities.Doctors
+        ExportCodes("ExportDoctorCodes_Click", AddressOf objDBManager.ReadDoctorsRecords,
+                    Function(dr As DataRow)
+                        With objDoc
+                            Return FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
+                                              {dr("DOCID"), .EE_DocIDColStart, .EE_DocIDColLength}, {dr("ADDRESS1"), .EE_Addr1ColStart, .EE_Addr1ColLength},
+                                              {dr("ADDRESS2"), .EE_Addr2ColStart, .EE_Addr2ColLength}, {dr("CITY"), .EE_CityColStart, .EE_CityColLength},
+                                              {dr("STATE"), .EE_StateColStart, .EE_StateColLength}, {dr("ZIPCODE"), .EE_ZipColStart, .EE_ZipColLength},
+                                              {dr("PHONE"), .EE_PhoneColStart, .EE_PhoneColLength}, {dr("LASTNAME"), .EE_LastNameColStart, .EE_LastNameColLength},
+                                              {dr("FIRSTNAME"), .EE_FirstNameColStart, .EE_FirstNameColLength}, {dr("ADDRESSNAME"), .EE_AddrNameColStart, .EE_AddrNameColLength},
+                                              {dr("SPECIALTY"), .EE_SpecialtyColStart, .EE_SpecialtyColLength}, {dr("PRACTICE"), .EE_PracticeColStart, .EE_PracticeColLength},
+                                              {dr("PATHLOC"), .EE_PathLocColStart, .EE_PathLocColLength}, {If(CBool(dr("SUPRESSLET")), "Y", "N"), .EE_SurpressLetColStart, .EE_SurpressLetColLength},
+                                              {dr("NPICode"), .EE_NPICodeColStart, .EE_NPICodeColLength})
+                        End With
+                    End Function)
+    End Sub
+
+    ''' <summary>
+    ''' The code exports' common part: the file the user picks gets one record a line (CR LF),
+    ''' read after the pick; an error is logged under the menu handler's name and shown.
+    ''' </summary>
+    Private Sub ExportCodes(ByVal sHandler As String, ByVal ReadRecords As Func(Of DataTable), ByVal Record As Func(Of DataRow, String))
         Try
             Call CheckForOpenAbstractWindow()
             Using dlgSave As New SaveFileDialog With {.InitialDirectory = objAppConfig.ExportPath, .Filter = My.Resources.TextFilter}
                 If dlgSave.ShowDialog(Me) <> Windows.Forms.DialogResult.OK Then Exit Sub
                 Using writer As New StreamWriter(dlgSave.FileName)
-                    For Each dr As DataRow In objDBManager.ReadDoctorsRecords().Rows
-                        With objDoc
-                            writer.Write(FixedWidth(.EE_NPICodeColStart + .EE_NPICodeColLength,
-                                                    {dr("DOCID"), .EE_DocIDColStart, .EE_DocIDColLength}, {dr("ADDRESS1"), .EE_Addr1ColStart, .EE_Addr1ColLength},
-                                                    {dr("ADDRESS2"), .EE_Addr2ColStart, .EE_Addr2ColLength}, {dr("CITY"), .EE_CityColStart, .EE_CityColLength},
-                                                    {dr("STATE"), .EE_StateColStart, .EE_StateColLength}, {dr("ZIPCODE"), .EE_ZipColStart, .EE_ZipColLength},
-                                                    {dr("PHONE"), .EE_PhoneColStart, .EE_PhoneColLength}, {dr("LASTNAME"), .EE_LastNameColStart, .EE_LastNameColLength},
-                                                    {dr("FIRSTNAME"), .EE_FirstNameColStart, .EE_FirstNameColLength}, {dr("ADDRESSNAME"), .EE_AddrNameColStart, .EE_AddrNameColLength},
-                                                    {dr("SPECIALTY"), .EE_SpecialtyColStart, .EE_SpecialtyColLength}, {dr("PRACTICE"), .EE_PracticeColStart, .EE_PracticeColLength},
-                                                    {dr("PATHLOC"), .EE_PathLocColStart, .EE_PathLocColLength}, {If(CBool(dr("SUPRESSLET")), "Y", "N"), .EE_SurpressLetColStart, .EE_SurpressLetColLength},
-                                                    {dr("NPICode"), .EE_NPICodeColStart, .EE_NPICodeColLength}) & vbCrLf)
-                        End With
+                    For Each dr As DataRow In ReadRecords().Rows
+                        writer.Write(Record(dr) & vbCrLf)
                     Next
                 End Using
             End Using
         Catch ex As Exception
-            Call Log.Write("Problem occurred in AbstractPlusMDI.ExportDoctorCodes_Click", ex.Message, True)
+            Call Log.Write("Problem occurred in AbstractPlusMDI." & sHandler, ex.Message, True)
             MessageBox.Show(ex.Message, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
