@@ -74,9 +74,9 @@ namespace AbstractPlus.Autoupdate
                 }
                 dtblModified.Columns.Add("DatabaseName");
                 dtblModified.Columns.Add("TableName");
-                // The restriction row filters on TABLE_TYPE "Table", so views and system tables
+                // The restriction row filters on TABLE_TYPE "TABLE", so views and system tables
                 // are left out of the list.
-                dtblOriginal = conn.GetSchema("Tables", new string[] { null, null, null, "Table" });
+                dtblOriginal = conn.GetSchema("Tables", new string[] { null, null, null, "TABLE" });
 
                 for (int intRow = 0; intRow < dtblOriginal.Rows.Count; intRow++)
                 {
@@ -307,7 +307,10 @@ namespace AbstractPlus.Autoupdate
                 {
                     if (i.PrimaryKey)
                     {
-                        dtblPrimaryKeys.Rows.Add(new string[2] { i.Columns[0].Name, i.Name });
+                        foreach (Column keyCol in i.Columns)
+                        {
+                            dtblPrimaryKeys.Rows.Add(new string[2] { keyCol.Name, i.Name });
+                        }
                     }
                 }
 
@@ -332,15 +335,22 @@ namespace AbstractPlus.Autoupdate
                     // A column name containing a quote would break this Select filter expression.
                     if (dtblPrimaryKeys.Select("FieldName ='" + curCol.Name + "'").Length != 0)
                     {
-                        idx = new Index();
-                        // Each key column gets its own primary index named "idx_" plus the column
-                        // name.
-                        idx.Name = "idx_" + curCol.Name;
-                        idx.PrimaryKey = true;
+                        // All key columns share one primary index named "idx_" plus the first key
+                        // column name.
+                        if (idx == null)
+                        {
+                            idx = new Index();
+                            idx.Name = "idx_" + curCol.Name;
+                            idx.PrimaryKey = true;
+                        }
                         idx.Columns.Append(curCol.Name, DataTypeEnum.adVarWChar, 0);
-                        tblTarget.Indexes.Append(idx, System.Type.Missing);
                     }
 
+                }
+
+                if (idx != null)
+                {
+                    tblTarget.Indexes.Append(idx, System.Type.Missing);
                 }
 
                 //Append table to catalog (database)
