@@ -129,7 +129,7 @@ namespace AbstractPlus.Autoupdate
                 SetText("Initiating Auto-update...");
                 OnLoadPrep.Initialize(ref msg);
 
-                lblCustomUpdateInfo.Text = msg;
+                this.Invoke((MethodInvoker)delegate { lblCustomUpdateInfo.Text = msg; });
 
                 SetText("Loading all application configuration");
                 OnLoadPrep.LoadAppConfiguration();
@@ -145,13 +145,13 @@ namespace AbstractPlus.Autoupdate
                     MessageBox.Show("Could not load current application information", "Loading current application information", MessageBoxButtons.OK);
                     return;
                 }
-                txtCurrAppInfo.Text = msg;
+                this.Invoke((MethodInvoker)delegate { txtCurrAppInfo.Text = msg; });
                 SetText("Setting Logger object parameters");
                 Common.objLogger.IsEnableDebugMode = Common.objMyConfig.IsDebugMode;
                 // Reset again after IsEnableDebugMode takes its value from the loaded config.
                 Common.objLogger.Reset();
                 ShowHideScreenObject(Common.objAppConfig.AutoupdateMethod);
-                txtOfflineUpdatePackageSourcePath.Text = Common.objAppConfig.OfflineUpdatePackageLocation;
+                this.Invoke((MethodInvoker)delegate { txtOfflineUpdatePackageSourcePath.Text = Common.objAppConfig.OfflineUpdatePackageLocation; });
 
                 // msg is reused here. Its earlier value, the app info, has already been copied
                 // into txtCurrAppInfo.
@@ -169,7 +169,7 @@ namespace AbstractPlus.Autoupdate
                 {
                     // The box is cleared so the length check in ApplyUpdateOffline stays failing
                     // until a folder is picked with Browse.
-                    txtOfflineUpdatePackageSourcePath.Text = string.Empty;
+                    this.Invoke((MethodInvoker)delegate { txtOfflineUpdatePackageSourcePath.Text = string.Empty; });
                     isOfflineUpdate = true;
                     return; //   don't do anything until the update package source directory is chosen
                 }
@@ -268,7 +268,7 @@ namespace AbstractPlus.Autoupdate
 
         /// <summary>
         /// A failure in any of the three checks returns false, which sends ApplyGenericUpdate to
-        /// the credential prompt. The return value itself comes from the database folder check.
+        /// the credential prompt. The return value combines all three checks.
         /// </summary>
         private bool HasWritableAccess()
         {
@@ -280,9 +280,9 @@ namespace AbstractPlus.Autoupdate
 
                 // Order: the log folder under My Documents, then the install folder, then the
                 // database folder. userTempFolder is shared by all three calls.
-                Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(defaultLogFullName), ref userTempFolder);
-                Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref userTempFolder);       //App install folder
-                return Common.objFileFolder.IsWritableFolder(Common.objMyConfig.DatabasePath, ref userTempFolder);      //Network Shared Directory windows user  
+                bool isLogWritable = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(defaultLogFullName), ref userTempFolder);
+                bool isAppWritable = Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref userTempFolder);       //App install folder
+                return Common.objFileFolder.IsWritableFolder(Common.objMyConfig.DatabasePath, ref userTempFolder) && isLogWritable && isAppWritable;      //Network Shared Directory windows user  
             }
             catch (Exception ex)
             {
@@ -325,6 +325,8 @@ namespace AbstractPlus.Autoupdate
                 // and packages that build on each other go in one after another.
                 while (isUpdateAvailable)
                 {
+                    isGenUpdateAvailable = false;
+                    isCustUpdateAvailable = false;
 
                     SetText("Retrieving current application info");
                     Common.objCurrentApplicationGenericInfo = up.GetCurrentGenericPackageVersionInfo();
@@ -360,11 +362,13 @@ namespace AbstractPlus.Autoupdate
                     if (isGenUpdateAvailable && ApplyGenericUpdate( updGen, isOfflineUpdate, ref msg))
                     {
                         up.UpdateAutoupdateLog(updGen);
+                        isGenUpdateAvailable = false;
                     }
 
                     if (isCustUpdateAvailable && ApplyCustomUpdate(isOfflineUpdate, updCust, ref msg))
                     {
                         up.UpdateAutoupdateLog(updCust);
+                        isCustUpdateAvailable = false;
                     }
                     SetText(msg);
 
@@ -373,14 +377,16 @@ namespace AbstractPlus.Autoupdate
                     dbPath = Path.Combine( Common.objMyConfig.DatabasePath, "AbsPlus.mdb");
                     appConfig.SaveAppConfiguration(DBConn.GetConnectionOLEDB(dbPath), "LastUpdateChecked", System.DateTime.Now.ToString(), "date");
 
-                    // Forces another pass after every apply. The loop stops only at the break
-                    // above, and exceptions leave through the catch below.
-                    isUpdateAvailable = true;   //check for next update
+                    // Another pass follows only when every package found in this one was applied;
+                    // one left unapplied (the credential prompt cancelled) would be found again.
+                    // Exceptions leave through the catch below.
+                    isUpdateAvailable = !isGenUpdateAvailable && !isCustUpdateAvailable;   //check for next update
                 }
             }
             catch (Exception ex)
             {
                 Common.objLogger.Write("Problem found in Autoupdate.StartAutoUpdate " + Environment.NewLine + ex.Message, true);
+                throw;
             }
         }
 
@@ -427,7 +433,7 @@ namespace AbstractPlus.Autoupdate
                         {
                             if (imp.Enter())
                             {
-                                isSuccess = genUpd.ApplyUpdate(newGenericUpdatePkg, isOfflineAutoupdate, ref msg, "");
+                                isSuccess = genUpd.ApplyUpdate(newGenericUpdatePkg, isOfflineAutoupdate, ref msg, avalableNewUpdate);
                                 if (isSuccess)
                                 {
                                     IsSucess = isSuccess;
@@ -443,7 +449,7 @@ namespace AbstractPlus.Autoupdate
                         }
                     }
                 }
-                return true;
+                return isSuccess;
             }
             catch (Exception ex)
             {
@@ -461,9 +467,7 @@ namespace AbstractPlus.Autoupdate
             CustomUpdate custUpd = new CustomUpdate();
             try
             {
-                custUpd.ApplyUpdate(newCustomUpdatePkg,  isOfflineUpdate, newUpdatePkgDir, ref msg);
-                
-                return true;
+                return custUpd.ApplyUpdate(newCustomUpdatePkg,  isOfflineUpdate, newUpdatePkgDir, ref msg);
             }
             catch (Exception ex)
             {
