@@ -126,7 +126,7 @@ namespace AbstractPlus.Autoupdate
                 reqPrereqPkgVersion = newCustomPkgUpdateInfo.PrereqPackageVersion;
                 reqNACCRVersion = newCustomPkgUpdateInfo.RequiredNAACCRVersion.Replace(".", string.Empty);
                 curNACCRVersion = appliedCustomPkgInfo.RequiredNAACCRVersion.Replace(".", string.Empty);
-                reqAppVersion = appliedCustomPkgInfo.RequiredAppVersion ;
+                reqAppVersion = newCustomPkgUpdateInfo.RequiredAppVersion ;
                 curAppVersion = AssemblyName.GetAssemblyName("AbstractPlus.exe").Version.ToString();
 
                 Common.objLogger.Write("Custom Auto-update package" + Environment.NewLine +
@@ -165,6 +165,7 @@ namespace AbstractPlus.Autoupdate
                 else
                 {
                     msg = "Current NAACCR version and required version do not match. Cannot apply update";
+                    return false;
                 }               
 
                 // if its not an App upgrade need to verify the database package version
@@ -249,6 +250,7 @@ namespace AbstractPlus.Autoupdate
                     else
                     {
                         msg = "Failed to apply custom application update";
+                        downloadSuccess = false;
                         Common.objLogger.Write(msg, false);
                     }
                     if (ffu.IsFileOrFolderExists(updateSourceDBFullFilename))
@@ -261,11 +263,12 @@ namespace AbstractPlus.Autoupdate
                         else
                         {
                             msg = "failed to apply custom database update";
+                            downloadSuccess = false;
                             Common.objLogger.Write(msg, false);
                         }
                     }
                 }
-                return true;
+                return downloadSuccess;
             }
             catch (Exception errRtn)
             {
