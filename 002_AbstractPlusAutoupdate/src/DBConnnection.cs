@@ -59,11 +59,11 @@ namespace AbstractPlus.Autoupdate
             }
             catch(Exception ex)
             {
+                if (conn.State == (int)ADODB.ObjectStateEnum.adStateOpen)
+                {
+                    conn.Close();
+                }
                 throw ex;
-            }
-            finally
-            {
-                conn.Close();
             }
         }
     }

@@ -15,6 +15,9 @@ namespace ADODB
     /// <summary>The members of ADO's _ADO the classes share (none are called).</summary>
     public interface _ADO { }
 
+    /// <summary>The states of an ADO object that the parts test (Connection.State).</summary>
+    public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
+
     /// <summary>An ADO connection to a Jet database: an OleDbConnection underneath.</summary>
     public class Connection : _Connection
     {
