@@ -180,6 +180,8 @@ namespace AbstractPlus.Autoupdate
                 permSetAllow.AddPermission(writeAllow);
                 if (permSetAllow.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet) == true)
                 {
+                    string testFile = Path.Combine(folderPath, Path.GetRandomFileName());
+                    using (FileStream fs = File.Create(testFile, 1, FileOptions.DeleteOnClose)) { }
                     return true;
                 }
                 else
@@ -191,6 +193,11 @@ namespace AbstractPlus.Autoupdate
             {
                 message = uex.Message;
                 Common.objLogger.Write("Error occurred in FileFolder.RenameFile" + System.Environment.NewLine + uex.Message, true);
+                return false;
+            }
+            catch (IOException ioex)
+            {
+                message = ioex.Message;
                 return false;
             }
             catch (Exception ex)
@@ -385,13 +392,15 @@ namespace AbstractPlus.Autoupdate
                     fName = Path.GetFileName(f);
                     if (fileToExclude != null && fileToExclude.Rows.Count > 0)
                         arrResult = fileToExclude.Select("FileName ='" + fName.Trim().Replace("'", "''") + "'");
-                    if (arrResult != null && arrResult.Length == 0)
+                    if (arrResult == null || arrResult.Length == 0)
                     {
                         filename = Path.Combine(destinationDir, fName);
-                        if (File.Exists(filename))
-                            File.Delete(filename);
                         if (fName.IndexOf(".zip") == -1)
+                        {
+                            if (File.Exists(filename) && overwrite)
+                                File.Delete(filename);
                             File.Move(f, filename);
+                        }
                     }
                 }
                 return true;
@@ -413,7 +422,7 @@ namespace AbstractPlus.Autoupdate
             try
             {
                 DataTable dtFiletoExclude = new DataTable();
-                return Directory.GetFiles(Path.GetDirectoryName(sourceDir), "*." + fileExtension);
+                return Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
             }
             catch (Exception ex)
             {
