@@ -221,7 +221,7 @@ namespace AbstractPlus.Autoupdate
                 {
                     message = "Prerequisite version verified";
                 }
-                else if (prerequisiteGenericVersion < currentGerneidVersion)
+                else if (prerequisiteGenericVersion != currentGerneidVersion)
                 {
                     message = "New Generic Package Version  " + newGenericVersion + " requires " + prerequisiteGenericVersion + ". Failed to apply update";
                     return false;
@@ -383,7 +383,7 @@ namespace AbstractPlus.Autoupdate
                             msg = "Prerequisite version verified";
                             Common.objLogger.Write(msg, false);
                         }
-                        else if (nPrereqAppGenericpackageVersion < cAppGenericPackageVersion)
+                        else if (nPrereqAppGenericpackageVersion != cAppGenericPackageVersion)
                         {
                             msg = "New Generic Package Version  " + nAppGenericpackageVersion + " requires " + nPrereqAppGenericpackageVersion + ". Failed to apply update";
                             Common.objLogger.Write(msg, false);
@@ -413,7 +413,7 @@ namespace AbstractPlus.Autoupdate
                 }
 
 
-                isAppUpgrade = true;
+                isAppUpgrade = Common.ObjNewUpdateGenericPackageInfo.IsAppUpgrade;
                 return isValid;
                 
                 
@@ -509,6 +509,7 @@ namespace AbstractPlus.Autoupdate
                     {
                         msg = "Failed to appy generic application update";
                         Common.objLogger.Write(msg, false);
+                        success = false;
                     }
 
                   
@@ -528,6 +529,7 @@ namespace AbstractPlus.Autoupdate
                         {
                             msg = "Failed to apply generic database update";
                             Common.objLogger.Write(msg, false);
+                            success = false;
                         }
                     }
 
