@@ -103,7 +103,7 @@ namespace AbstractPlus.Autoupdate
             this.txtPassword.PasswordChar = '*';
             this.txtPassword.Size = new System.Drawing.Size(212, 20);
             this.txtPassword.TabIndex = 37;
-            this.ToolTips.SetToolTip(this.txtPassword, "Password is case sensitive.\r\nInitial or reset password is Welcome1\r\n" +
+            this.ToolTips.SetToolTip(this.txtPassword, "Password is case sensitive.\r\n" +
         "Click OK to continue.");
             //
             // lblUsername
