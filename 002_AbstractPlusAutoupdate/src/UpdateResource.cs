@@ -62,6 +62,8 @@ namespace AbstractPlus.Autoupdate
             finally
             {
                 req = null;
+                if (res != null)
+                    res.Close();
                 res = null;
             }
         }
