@@ -19,11 +19,13 @@ namespace AbstractPlus.Autoupdate
             OleDbDataAdapter objda = new OleDbDataAdapter();
             OleDbCommand objcomm = new OleDbCommand();
             DataTable dt = new DataTable();
+            bool opened = false;
             try
             {
                 if (conn.State != ConnectionState.Open)
                 {
                     conn.Open();
+                    opened = true;
                 }
                 objcomm.Connection = conn;
                 objcomm.CommandText = "SELECT * FROM SQLSyntax Order By Sequence";
@@ -38,9 +40,9 @@ namespace AbstractPlus.Autoupdate
             }
             finally
             {
-                if (conn.State  == ConnectionState.Open)
+                if (opened && conn.State  == ConnectionState.Open)
                 {
-                    conn.Dispose();
+                    conn.Close();
                 }
                 objcomm.Dispose();
                 objda.Dispose();
@@ -52,6 +54,7 @@ namespace AbstractPlus.Autoupdate
         {
             OleDbCommand comm = new OleDbCommand();
             DataTable dtSQL = new DataTable();
+            bool opened = false;
 
             try
             {
@@ -62,6 +65,7 @@ namespace AbstractPlus.Autoupdate
                     if (dbConn.State != ConnectionState.Open)
                     {
                         dbConn.Open();
+                        opened = true;
                     }
                     comm.Connection = dbConn;
                     comm.CommandText = sqlString;
@@ -103,14 +107,11 @@ namespace AbstractPlus.Autoupdate
             }
             finally
             {
-                if (comm.Transaction != null)
+                if (opened && dbConn.State == ConnectionState.Open)
                 {
-                    comm.Transaction.Commit();
+                    dbConn.Close();
                 }
-                if (dbConn.State == ConnectionState.Open)
-                {
-                    dbConn.Dispose();
-                }
+                comm.Dispose();
             }
         }
 
