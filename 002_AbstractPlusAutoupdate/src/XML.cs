@@ -307,11 +307,11 @@ namespace AbstractPlus.Autoupdate
                 if (isGeneric)
                 {
                     packageXMLSegment = GetGenericUpdateInfoByApplicationName("ABSTRACTPLUS", xPathDoc);
-                    dtPackageInfo = GetGenericUpdateInfo(@"<PackageInfo>" + packageXMLSegment + @"</PackageInfo>");
+                    dtPackageInfo = GetGenericUpdateInfo(xmlSourceFilelocation);
                 }
                 else
                 {
-                    GetCustomUpdatePackageInfo(xmlSourceFilelocation, Common.objCustomInfo.PackageGroupName);
+                    dtPackageInfo = GetCustomUpdatePackageInfo(xmlSourceFilelocation, Common.objCustomInfo.PackageGroupName);
                 }
                 return dtPackageInfo;
             }
