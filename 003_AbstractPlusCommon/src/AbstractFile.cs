@@ -61,14 +61,13 @@ namespace AbstractPlus.Common
                     while (aNav.NextPatient())
                     {
                         tmpltcnt = 0;
-                        // Only the list from the last tumor of a patient survives the inner loop,
-                        // so errors found on earlier tumors of the same patient are not logged.
+                        // The list collects the errors of every tumor of the patient.
                         lstVE = new List<ValidationError>();
                         pcount++;
                         while (aNav.NextTumor())
                         {
                             tmpltcnt++;
-                            lstVE = aNav.Validate();
+                            lstVE.AddRange(aNav.Validate());
                         }
                         // The running tumor total is kept apart from the per-patient count, which
                         // is reset for each patient.
@@ -133,11 +132,13 @@ namespace AbstractPlus.Common
                 int fltktotalcnt, RecordLength;
 
                 FileInfo f = new FileInfo(fileName);
-                StreamReader s = File.OpenText(fileName);
-                // A file over int.MaxValue bytes overflows this cast.
-                FileSize = (int)f.Length;
-                s.ReadBlock(buffer, 0, 50);
-                string HeaderInformation = Convert.ToString(buffer);
+                using (StreamReader s = File.OpenText(fileName))
+                {
+                    // A file over int.MaxValue bytes overflows this cast.
+                    FileSize = (int)f.Length;
+                    s.ReadBlock(buffer, 0, 50);
+                    string HeaderInformation = Convert.ToString(buffer);
+                }
 
                 if (version == "210")
                 {
