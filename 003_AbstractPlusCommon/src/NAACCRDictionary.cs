@@ -487,8 +487,8 @@ namespace AbstractPlus.Common
 
                     row["FieldInvisible"] = "";
                     row["FieldSection"] =  "";
-                    // Assigning null to a DataRow field stores DBNull.
-                    row["FieldProtected"] = null;
+                    // Assigning DBNull.Value to a DataRow field stores a database null.
+                    row["FieldProtected"] = DBNull.Value;
 
                     row["FieldProtectedSSF"] = false;
                     row["FieldLabel"] = rw["Description"] == null
@@ -519,7 +519,7 @@ namespace AbstractPlus.Common
                     }
 
                     // FieldCritical is left empty because no display is selected here.
-                    row["FieldCritical"] = null;
+                    row["FieldCritical"] = DBNull.Value;
                                                
                     dataentry.Rows.Add(row);
                 }
