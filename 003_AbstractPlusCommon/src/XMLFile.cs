@@ -64,13 +64,13 @@ namespace AbstractPlus.Common
                     {
                         countPatients++;
                         countTumors = 0;
+                        errorList.Clear();
                         while (regNav.NextTumor())
                         {
                             countTumors++;
-                            // Each call replaces the list, so only the last tumor's errors for a
-                            // patient are written. A patient with no tumors reuses the previous
-                            // patient's list.
-                            errorList = regNav.Validate();
+                            // Each call adds to the list, so the errors of every tumor of the
+                            // patient are collected. The list starts empty for each patient.
+                            errorList.AddRange(regNav.Validate());
                         }
 
                         writer.WriteLine("Patient Index: " + countPatients.ToString());
