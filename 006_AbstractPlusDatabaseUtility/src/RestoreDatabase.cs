@@ -35,7 +35,7 @@ namespace AbstractPlus.DatabaseUtility
         string auditConnString = "";
         string instance, backUpFileName;
         string tempFolderPath;
-        string myDocDatabasePath;
+        string myDocDatabasePath = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "AbstractPlus", "MDBS");
         string logFilePath;
 
         //Controls
@@ -244,6 +244,7 @@ namespace AbstractPlus.DatabaseUtility
             // before they are set.
             string absPlusZIPFile = "";
             string absPlusBackupName = "";
+            bool isRenamed = false;
             try
             {
                 Log.Write("AbstractPlus.DatabaseUtility\\RestoreDatabase", "Access Database Path " + AppConfiguration.DatabasePath, true);
@@ -275,6 +276,7 @@ namespace AbstractPlus.DatabaseUtility
 
                 //Rename existing AbsPlus
                 File.Move(absPlusZIPFile, absPlusBackupName);
+                isRenamed = true;
                 String absPlusFromZIP = String.Format("{0}\\{1}.mdb",
                                       AppConfiguration.DatabasePath, dbName);
                 //Restore zip file
@@ -292,6 +294,10 @@ namespace AbstractPlus.DatabaseUtility
                     // that name.
                     zip.ExtractAll(AppConfiguration.DatabasePath, ExtractExistingFileAction.OverwriteSilently);
                 }
+                if (!File.Exists(absPlusZIPFile))
+                {
+                    throw new FileNotFoundException("AbsPlus.mdb was not found in the selected backup file.", absPlusZIPFile);
+                }
 
                 MessageBox.Show("Database restored successfully." + Environment.NewLine + Environment.NewLine +
                                 "Existing Database is named to " + Path.GetFileName(absPlusBackupName), "Database Restore", MessageBoxButtons.OK);
@@ -300,9 +306,9 @@ namespace AbstractPlus.DatabaseUtility
             {
                 // Rollback after any failure past the rename. It copies rather than moves, so the
                 // timestamped file stays as a second copy.
-                if (File.Exists(absPlusBackupName))
+                if (isRenamed && File.Exists(absPlusBackupName))
                 {
-                    File.Copy(absPlusBackupName, absPlusZIPFile);
+                    File.Copy(absPlusBackupName, absPlusZIPFile, true);
                 }
                 string strMessage = "Restoring Abstract Plus Database";
                 // This matches the runtime's default text for an exception of that type that
