@@ -216,7 +216,7 @@ namespace AbstractPlus.Neoadjuvant
              (StringFunctions.ExistsInList(Histology, "8000-8803,8810-8905,8912,8921,8932-8934,8940-8990,9000-9016,9030-9043,9045-9110,9121-9138,9141-9230,9240-9580,9582,9700-9701")))
             ||
             ((StringFunctions.ExistsInList(Site, "C722,C724-C725,C751-C753")) &&
-             (StringFunctions.ExistsInList(Histology, "8710-8714,8800-8803,8810-8898,8901-8905,8912,8921,8932-8934,8940-8990,9000-9016,9030-904-9063," +
+             (StringFunctions.ExistsInList(Histology, "8710-8714,8800-8803,8810-8898,8901-8905,8912,8921,8932-8934,8940-8990,9000-9016,9030-9043,9045-9063," +
                                            "9065,9072-9073,9081-9083,9086-9091,9101-9110,9121-9138,9141-9213,9221-9230,9240-9361,9363-9373,9540-9580,9582")))
             ||
             ((StringFunctions.ExistsInList(Site, "C000-C148,C150,C153,C158,C300-C329,C470,C490,C739,C750,C754-C759")) &&
@@ -266,7 +266,7 @@ namespace AbstractPlus.Neoadjuvant
              (StringFunctions.ExistsInList(Histology, "8804-8806,8910,8920,8930-8931,8991-8992,9020,9044,9231,9581")))
             ||
             ((StringFunctions.ExistsInList(Site, "C723")) &&
-             (StringFunctions.ExistsInList(Histology, "8930-8931,8991-8992,902-9231")))
+             (StringFunctions.ExistsInList(Histology, "8930-8931,8991-8992,9020,9231")))
             ||
             ((StringFunctions.ExistsInList(Site, "C740-C749,C761-C765,C767-C768,C770-C775,C778-C779,C809")) &&
              (StringFunctions.ExistsInList(Histology, "8710-8714,8800-8934,8940-9138,9141-9582")))
