@@ -1,4 +1,5 @@
 using System;
+using System.Globalization;
 using System.Linq;
 using System.Text;
 using System.Text.RegularExpressions;
@@ -56,9 +57,9 @@ namespace AbstractPlus.Neoadjuvant
 							}
 							else
 							{
-								// Numeric mode inserts the bounds unquoted and unescaped, exactly
-								// as they appear in the expression.
-								rangeExpression = "(" + DtaFieldName + ">=" + part.Split('-')[0] + " AND " + DtaFieldName + "<=" + part.Split('-')[1] + ")";
+								// Numeric mode inserts the bounds unquoted, exactly as they appear
+								// in the expression, once they are confirmed to be numbers.
+								rangeExpression = "(" + DtaFieldName + ">=" + NumericValue(part.Split('-')[0]) + " AND " + DtaFieldName + "<=" + NumericValue(part.Split('-')[1]) + ")";
 							}
 						}
 						else
@@ -69,7 +70,7 @@ namespace AbstractPlus.Neoadjuvant
 							}
 							else
 							{
-								rangeExpression = rangeExpression + " OR (" + DtaFieldName + ">=" + part.Split('-')[0] + " AND " + DtaFieldName + "<=" + part.Split('-')[1] + ")";
+								rangeExpression = rangeExpression + " OR (" + DtaFieldName + ">=" + NumericValue(part.Split('-')[0]) + " AND " + DtaFieldName + "<=" + NumericValue(part.Split('-')[1]) + ")";
 							}
 						}
 					}
@@ -83,7 +84,7 @@ namespace AbstractPlus.Neoadjuvant
 							}
 							else
 							{
-								listString = part.Trim();
+								listString = NumericValue(part.Trim());
 							}
 						}
 						else
@@ -94,7 +95,7 @@ namespace AbstractPlus.Neoadjuvant
 							}
 							else
 							{
-								listString = listString + "," + part.Trim();
+								listString = listString + "," + NumericValue(part.Trim());
 							}
 						}
 					}
@@ -259,8 +260,18 @@ namespace AbstractPlus.Neoadjuvant
 
 		public static Boolean IsWord(String str)
 		{
-			String str1 = "\u0008" + str.Substring(1, str.Length - 2) + "\u0008";
+			String str1 = "\\b" + str.Substring(1, str.Length - 2) + "\\b";
 			return Regex.IsMatch(str, str1);
+		}
+
+		private static string NumericValue(string value)
+		{
+			decimal parsed;
+			if (value.Trim() != "" && !decimal.TryParse(value, NumberStyles.Number, CultureInfo.InvariantCulture, out parsed))
+			{
+				throw new ArgumentException("Value is not numeric: " + value);
+			}
+			return value;
 		}
 	}
 }
