@@ -75,7 +75,7 @@ namespace AbstractPlus.Updater
                dt.Columns.Add("DatabaseName");
                dt.Columns.Add("TableName");
 
-               dtList = conn.GetSchema("Tables", new string[4] { null, null, null, "Table" });
+               dtList = conn.GetSchema("Tables", new string[4] { null, null, null, "TABLE" });
 
                for (int i = 0; i < dtList.Rows.Count; i++)
                {
@@ -248,7 +248,7 @@ namespace AbstractPlus.Updater
        /// <returns>True if done correctly</returns>
        public bool CopyTableSchema(string tableName, string fullSourceDatabaseFilename, string fullTargetDatabaseFilename)
        {
-           Index index;
+           Index index = null;
 
            ADODB.Connection sourceConn = new ADODB.Connection();
            ADODB.Connection targetConn = new ADODB.Connection();
@@ -307,7 +307,10 @@ namespace AbstractPlus.Updater
                {
                         if (currentIndex.PrimaryKey)
                         {
-                            dtIndex.Rows.Add(new object[] { currentIndex.Columns[0].Name, currentIndex.Name });
+                            foreach (ADOX.Column keyColumn in currentIndex.Columns)
+                            {
+                                dtIndex.Rows.Add(new object[] { keyColumn.Name, currentIndex.Name });
+                            }
                         }
                }
 
@@ -327,13 +330,18 @@ namespace AbstractPlus.Updater
                   
                    if (drFixed.Length != 0)
                     {
+                    if (index == null)
+                    {
                     index = new Index();
                     index.Name = "idx_"+ column.Name;
                     index.PrimaryKey = true;
+                    }
                     index.Columns.Append(column.Name, ADOX.DataTypeEnum.adVarWChar, 0);
-                    newTable.Indexes.Append(index, System.Reflection.Missing.Value);
                     }
                }
+
+               if (index != null)
+                   newTable.Indexes.Append(index, System.Reflection.Missing.Value);
 
                targetCatalog.Tables.Append(newTable);
                return true;
