@@ -40,6 +40,7 @@ namespace AbstractPlus.Updater
 
             ADODB.Connection cn = new ADODB.Connection();
             string fileName = fullDatabaseName.Trim();
+            bool opened = false;
 
            
             try
@@ -49,6 +50,7 @@ namespace AbstractPlus.Updater
                 //Open Source Technical Database Connection
                 cn.ConnectionString = strConnection;
                 cn.Open("", "", "", -1);
+                opened = true;
                 return cn;
             }
             catch (Exception ex)
@@ -58,7 +60,8 @@ namespace AbstractPlus.Updater
             finally
             {
 
-                cn.Close();
+                if (!opened && cn.State != (int)ADODB.ObjectStateEnum.adStateClosed)
+                    cn.Close();
 
 
             }
