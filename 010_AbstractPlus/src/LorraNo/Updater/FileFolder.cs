@@ -183,11 +183,15 @@ namespace LorraNo.Updater
                 System.Security.PermissionSet fs = 
                     new System.Security.PermissionSet(System.Security.Permissions.PermissionState.None);
                 fs.AddPermission(f);
-                // This checks code-access permission granted to the AppDomain, not the folder's
-                // access control list. A fully trusted application gets true even for a folder it
-                // cannot write to.
+                // This checks code-access permission granted to the AppDomain. For an existing
+                // folder a temporary file is also created and removed, so the folder's access
+                // control list is honoured too.
                 if (fs.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet))
                 {
+                    if (Directory.Exists(folderPath))
+                    {
+                        using (FileStream probe = File.Create(Path.Combine(folderPath, Path.GetRandomFileName()), 1, FileOptions.DeleteOnClose)) { }
+                    }
                     return true;
                 }
                 return false;
@@ -322,7 +326,7 @@ namespace LorraNo.Updater
 
                                 // absplus.mdb is never deleted and never copied, so the existing
                                 // main database at the destination is kept.
-                                if (fi.Name.ToLower() != "absplus.mdb")
+                                if (fi.Name.ToLower() != "absplus.mdb" && fi.Name.ToLower() != "updatelog.mdb")
                                 {
                                     File.Delete(FullName);
                                 }
@@ -416,7 +420,6 @@ namespace LorraNo.Updater
             try
             {
                 string sfile;
-                // The default filter "*.*" becomes the pattern "*.*.*" in GetFileinfoFromFolder.
                 string[] mfileInfo = GetFileinfoFromFolder(sourceDir, fileFilter);
         
                 foreach (string fileInfo in mfileInfo)
@@ -472,20 +475,18 @@ namespace LorraNo.Updater
                         }
                     }
                     // dr is only set when fileToExclude has rows. With a null or empty table
-                    // nothing is moved, which is the opposite of XCopy. dr also carries over from
+                    // every file is moved, as in XCopy. dr also carries over from
                     // one file to the next.
-                    if (dr != null)
+                    if (dr == null || dr.Length <= 0)
                     {
-                        if (dr.Length <= 0)
+                        if (dr == null || dr.Length <= 0)
                         {
                             destFullpath = Path.Combine(destinationDir, sfile);
-                            if (File.Exists(destFullpath))
+                            if (File.Exists(destFullpath) && sfile.IndexOf(".zip") == -1)
                             {
                                 File.Delete(destFullpath);
                             }
                             // The test is case-sensitive, so a name with ".ZIP" is still moved.
-                            // The destination file has already been deleted before this check,
-                            // even for a .zip that is then not moved.
                             if (sfile.IndexOf(".zip") == -1)
                             {
                                 File.Move(fileInfo, destFullpath);
@@ -513,10 +514,9 @@ namespace LorraNo.Updater
             try
             {
                 string[] files;
-                // Only the folder part of sourceDir is used. A value like C:\Upd\ lists C:\Upd,
-                // but C:\Upd without a trailing slash lists C:\. The pattern is built as "*." plus
-                // the filter, so the default "*" becomes "*.*", and "mdb" becomes "*.mdb".
-                files = Directory.GetFiles(Path.GetDirectoryName(sourceDir), "*." + fileExtension);
+                // sourceDir itself is listed. A filter starting with "*" is used as it is; any
+                // other is an extension, so "mdb" becomes "*.mdb".
+                files = Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
                 return files;
             }
             catch (Exception ex)
