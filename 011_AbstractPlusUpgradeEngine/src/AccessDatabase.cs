@@ -107,7 +107,7 @@ namespace AbstractPlus.UpgradeEngine
                 String[] restrictions = new String[4];
                 // The fourth restriction filters on table type so system tables and queries are
                 // left out of the list.
-                restrictions[3] = "Table";
+                restrictions[3] = "TABLE";
                 dtTables = conn.GetSchema("Tables", restrictions);
 
                 // put the table names in the datatable
@@ -338,7 +338,7 @@ namespace AbstractPlus.UpgradeEngine
 
             ADOX.Column col;
             ADOX.Column newCol;
-            ADOX.Index idx;
+            ADOX.Index idx = null;
 
             try
             {
@@ -379,17 +379,20 @@ namespace AbstractPlus.UpgradeEngine
                 dtPK.Columns.Add("FieldName");
                 dtPK.Columns.Add("Type");
 
-                // Only the first column of each primary-key index is recorded, so a composite key
-                // is rebuilt as a key on its leading column alone.
+                // Every column of each primary-key index is recorded, so a composite key is
+                // rebuilt whole.
                 foreach (ADOX.Index adoxIdx in adoxSrcCatalog.Tables[tableName].Indexes)
                 {
                     if (adoxIdx.PrimaryKey == true)
                     {
-                        dtPK.Rows.Add(new Object[]
-                           {
-                            adoxIdx.Columns[0].Name,
-                            adoxIdx.Name
-                           });
+                        foreach (ADOX.Column keyCol in adoxIdx.Columns)
+                        {
+                            dtPK.Rows.Add(new Object[]
+                               {
+                                keyCol.Name,
+                                adoxIdx.Name
+                               });
+                        }
                     }
                 }
 
@@ -418,15 +421,21 @@ namespace AbstractPlus.UpgradeEngine
                     // and throw.
                     if (dtPK.Select("FieldName ='" + adoxCol.Name + "'").Length > 0)
                     {
-                        idx = new ADOX.Index();
-                        // Each key column gets its own primary index named idx_ plus the column
-                        // name; two such columns would try to add two primary keys.
-                        idx.Name = "idx_" + adoxCol.Name;
-                        idx.PrimaryKey = true;
+                        // All key columns share one primary index named idx_ plus the first key
+                        // column name.
+                        if (idx == null)
+                        {
+                            idx = new ADOX.Index();
+                            idx.Name = "idx_" + adoxCol.Name;
+                            idx.PrimaryKey = true;
+                        }
                         idx.Columns.Append(adoxCol.Name, ADOX.DataTypeEnum.adVarWChar, 0);
-
-                        newTable.Indexes.Append(idx);
                     }
+                }
+
+                if (idx != null)
+                {
+                    newTable.Indexes.Append(idx);
                 }
 
                 // save the target table
