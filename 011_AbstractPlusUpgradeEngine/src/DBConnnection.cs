@@ -68,13 +68,12 @@ namespace AbstractPlus.UpgradeEngine
             }
             catch (Exception ex)
             {
+                // The connection is closed only on failure; on success the caller receives it open.
+                if ((conn.State & (int)ObjectStateEnum.adStateOpen) != 0)
+                {
+                    conn.Close();
+                }
                 throw ex;
-            }
-            finally
-            {
-                // The finally block closes the connection before the caller receives it, so the
-                // returned connection is always closed.
-                conn.Close();
             }
         }
     }
