@@ -196,8 +196,8 @@ namespace AbstractPlus.Utility
         }
 
         /// <summary>
-        /// Checks the AppDomain's code-access permission set, not the folder's NTFS rights, so true
-        /// does not prove a write will succeed.
+        /// Checks the AppDomain's code-access permission set, then creates and removes a temporary
+        /// file in the folder, so the folder's own rights count too.
         /// </summary>
         public Boolean IsWritableFolder(string folderPath, ref string message)
         {
@@ -208,6 +208,7 @@ namespace AbstractPlus.Utility
                 fs.AddPermission(f);
                 if (fs.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet))
                 {
+                    using (FileStream probe = File.Create(Path.Combine(folderPath, Path.GetRandomFileName()), 1, FileOptions.DeleteOnClose)) { }
                     return true;
                 }
                 else
@@ -465,14 +466,14 @@ namespace AbstractPlus.Utility
                     }
 
                     //Move file for the matched criteria only
-                    if (drFileToExclude != null && drFileToExclude.Length == 0)
+                    if (drFileToExclude == null || drFileToExclude.Length == 0)
                     {
                         string fName = Path.GetFileName(fullPathFilename);
 
                         targetFullPath = Path.Combine(destinationDir, fName);
 
                         // Delete file if  it already exists in the folder
-                        if (File.Exists(targetFullPath))
+                        if (File.Exists(targetFullPath) && fName.IndexOf(".zip", StringComparison.CurrentCultureIgnoreCase) == -1)
                         {
                             File.Delete(targetFullPath);
                         }
@@ -507,9 +508,10 @@ namespace AbstractPlus.Utility
             {
                 DataTable dt = new DataTable();
 
-                // Only the folder part of sourceDir is searched, not subfolders. Extension "*"
-                // gives the pattern "*.*". The DataTable above is unused.
-                return Directory.GetFiles(Path.GetDirectoryName(sourceDir), "*." + fileExtension);
+                // sourceDir is searched if it is a folder, otherwise its folder part; subfolders are
+                // not searched. A filter starting with "*" is used as it is. The DataTable above is
+                // unused.
+                return Directory.GetFiles(Directory.Exists(sourceDir) ? sourceDir : Path.GetDirectoryName(sourceDir), fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
             }
 
             catch (Exception ex)
