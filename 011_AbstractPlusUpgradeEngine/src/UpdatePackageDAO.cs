@@ -223,11 +223,14 @@ namespace AbstractPlus.UpgradeEngine
                 comm.Connection = conn;
 
                 // ExecuteScalar returns null when AppConfiguration has no rows, and ToString then
-                // throws. Rows[0] throws when AutoupdateLog has no matching row.
+                // throws. When AutoupdateLog has no matching row, the empty table is returned.
                 releaseMode = comm.ExecuteScalar().ToString();
                 // ReleaseMode from AppConfiguration overrides the value stored with the package
                 // row, trimmed of padding.
-                dtbl.Rows[0]["ReleaseMode"] = releaseMode.Trim();
+                if (dtbl.Rows.Count > 0)
+                {
+                    dtbl.Rows[0]["ReleaseMode"] = releaseMode.Trim();
+                }
 
                 return dtbl;
             }
