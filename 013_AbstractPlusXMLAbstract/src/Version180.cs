@@ -100,14 +100,15 @@ namespace AbstractPlus.XMLAbstract
                         foreach (KeyValuePair<int, NAACCRItem> naaccrItem in naaccrValueItemsForConversion)
                         {
                             NAACCRItem currentNaaccrItem = naaccrItem.Value;
-                            // Each row fills the first six columns in order, so the Padding value
-                            // lands in FieldAbstractTable, and Padding and FieldJustify stay null.
+                            // Each row fills the columns in order, leaving FieldAbstractTable and
+                            // FieldJustify null.
                             dataTable.Rows.Add(new object[] {
                             counter,
                             currentNaaccrItem.ItemNumber,
                             currentNaaccrItem.NaaccrId,
                             currentNaaccrItem.DataValue,
                             currentNaaccrItem.Length,
+                            null,
                             currentNaaccrItem.Padding
                             });
                         }
