@@ -125,7 +125,7 @@ namespace AbstractPlus.EditHelper
                         dictionary.Add(namesOfEdit, edit);
                     }
                     editset.Edits = dictionary;
-                    editset.NumEdits = num + 1;
+                    editset.NumEdits = num;
                     list.Add(editset);
                 }
                 eng.Editsets = list;
