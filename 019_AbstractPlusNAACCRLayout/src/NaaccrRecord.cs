@@ -91,8 +91,8 @@ namespace AbstractPlus.NAACCRLayout
             foreach (NAACCRDictionaryItem item in NAACCRItems.Values) 
             {
                 // A field that ends exactly at the last column gives start + length = RecordLength
-                // + 1, so that field is skipped.
-                if (item.ItemStart + item.ItemLength <= RecordLength)
+                // + 1, so that field is still written.
+                if (item.ItemStart + item.ItemLength - 1 <= RecordLength)
                 {
                     sb.Remove(item.ItemStart - 1, item.ItemLength);
                     sb.Insert(item.ItemStart - 1, item.ItemValue.PadRight(item.ItemLength));
@@ -187,11 +187,15 @@ namespace AbstractPlus.NAACCRLayout
                 }
                 else if (kvp.Value.ItemJustification == "B")
                 {
-                    // This tests the item object's ToString, not its value. If the branch is
-                    // skipped, the removed columns are not put back and later columns shift left.
-                    if (kvp.Value.ToString().Trim().Length > 0)
+                    // This tests the item's value. An empty value puts the removed columns back
+                    // as blanks.
+                    if (kvp.Value.ItemValue.Trim().Length > 0)
                     {
                         builder.Insert(kvp.Value.ItemStart - 1, kvp.Value.ItemValue.PadLeft(kvp.Value.ItemLength, '0'));
+                    }
+                    else
+                    {
+                        builder.Insert(kvp.Value.ItemStart - 1, new string(' ', kvp.Value.ItemLength));
                     }
                 }
                 else if (kvp.Value.ItemJustification == "R")
