@@ -59,7 +59,7 @@ namespace LorraNo.PriviNor
         {
             try
             {
-                IntPtr ptr = nconv180_Convert_buffer_to_180(v160Input, 65);
+                IntPtr ptr = nconv180_Convert_buffer_to_180(v160Input, rec_type);
                 // Reads ANSI characters up to the first null. A zero pointer yields null, not an
                 // empty string.
                 string v180Answer = Marshal.PtrToStringAnsi(ptr);
