@@ -197,8 +197,8 @@ namespace AbstractPlus.Autoupdate
             try
             {
                 result = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(Common.objLogger.FileNameWithPath.Trim()), ref newFileName);
-                result = Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref newFileName);
-                result = Common.objFileFolder.IsWritableFolder(Common.gAccessDatabasePath, ref newFileName);
+                result &= Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref newFileName);
+                result &= Common.objFileFolder.IsWritableFolder(Common.gAccessDatabasePath, ref newFileName);
                 return result;
             }
             catch (Exception exp)
@@ -415,7 +415,7 @@ namespace AbstractPlus.Autoupdate
                             impersonation = new Impersonation(frm.txtDomain.Text.Trim(), frm.txtUserID.Text.Trim(), frm.txtPassword.Text.Trim());
                             if (impersonation.Enter() == true)
                             {
-                                result = genericPackageUpdateObj.ApplyUpdate(isOfflineAutoupdate, "");
+                                result = genericPackageUpdateObj.ApplyUpdate(isOfflineAutoupdate, genericFolderFullPath);
 
 
                                 if (result == true)
