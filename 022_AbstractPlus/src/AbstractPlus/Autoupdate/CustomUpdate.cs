@@ -179,6 +179,10 @@ namespace AbstractPlus.Autoupdate
 
                     String AbsoluteFilePath=Path.Combine(offlinePackageSourcePath,@"CustomUpdate",Common.objCustomInfo.PackageGroupName,Path.GetFileName(customURI.LocalPath));
                     returnValue=fileFolder.CopyFile(AbsoluteFilePath, Common.gCustomUpdatePackageDir, true);
+                    if (returnValue)
+                    {
+                        returnValue = PreparieUpdateSouceFile(dumpPackgeDirectoryPath, Path.GetFileName(AbsoluteFilePath));
+                    }
                 }
                 else
                 {
@@ -214,6 +218,7 @@ namespace AbstractPlus.Autoupdate
                     else
                     {
                         Common.gMessage = "Failed to appy custom application update";
+                        returnValue = false;
                     }
 
                     //-----------------------------
@@ -228,10 +233,11 @@ namespace AbstractPlus.Autoupdate
                         else
                         {
                             Common.gMessage = "failed to apply custom database update";
+                            returnValue = false;
                         }
                     }
                 }
-                return true;
+                return returnValue;
             }
             catch (Exception ex)
             {
