@@ -126,8 +126,14 @@ namespace AbstractPlus.Autoupdate
             }
             finally
             {
-                sreader.Dispose();
-                responses.Close();
+                if (sreader != null)
+                {
+                    sreader.Dispose();
+                }
+                if (responses != null)
+                {
+                    responses.Close();
+                }
                 dataRow.Clear();
             }
         }
@@ -244,6 +250,7 @@ namespace AbstractPlus.Autoupdate
                 ftpRequest.ContentLength = fileContents.Length;
                 requestStream = ftpRequest.GetRequestStream();
                 requestStream.Write(fileContents, 0, fileContents.Length);
+                requestStream.Close();
 
                 ftpResponses = (FtpWebResponse)ftpRequest.GetResponse();
                 ftpResponse = ftpResponses.StatusDescription;
@@ -256,8 +263,14 @@ namespace AbstractPlus.Autoupdate
             }
             finally
             {
-                requestStream.Close();
-                ftpResponses.Close();
+                if (requestStream != null)
+                {
+                    requestStream.Close();
+                }
+                if (ftpResponses != null)
+                {
+                    ftpResponses.Close();
+                }
             }
         }
 
