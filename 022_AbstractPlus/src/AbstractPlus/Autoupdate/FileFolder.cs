@@ -216,6 +216,7 @@ namespace AbstractPlus.Autoupdate
                 fs.AddPermission(f);
                 if (fs.IsSubsetOf(AppDomain.CurrentDomain.PermissionSet))
                 {
+                    using (File.Create(Path.Combine(folderPath, Path.GetRandomFileName()), 1, FileOptions.DeleteOnClose)) { }
                     return true;
                 }
                 return false;
@@ -422,7 +423,7 @@ namespace AbstractPlus.Autoupdate
         public bool MoveAllFilesFromFolder(string sourceDir, string destinationDir, string fileFilter, DataTable fileToExclude, bool overwrite = false)
         {
             string fname, targetFile;
-            DataRow[] dr = null;
+            DataRow[] dr = new DataRow[0];
 
             try
             {
@@ -448,7 +449,7 @@ namespace AbstractPlus.Autoupdate
                         if (dr.Length == 0)
                         {
                             targetFile = Path.Combine(destinationDir, fname);
-                            if (File.Exists(targetFile))
+                            if (File.Exists(targetFile) && fname.IndexOf(".zip") == -1)
                             {
                                 File.Delete(targetFile);
                             }
@@ -479,7 +480,7 @@ namespace AbstractPlus.Autoupdate
             try
             {
                 DataTable dt = new DataTable();
-                string[] files = Directory.GetFiles(Path.GetDirectoryName(sourceDir), "*." + fileExtension);
+                string[] files = Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
                 return files;
             }
             catch (Exception ex)
