@@ -344,11 +344,11 @@ namespace AbstractPlus.Autoupdate
                 if (isGeneric)
                 {
                     chileprodXMLInfo = GetGenericUpdateInfoByApplicationName("ABSTRACTPLUS", xPathDoc);
-                    originalretdt = GetGenericUpdateInfo("<PackageInfo>" + chileprodXMLInfo + "</PackageInfo>");
+                    originalretdt = GetGenericUpdateInfo(xmlSouceFilelocation);
                 }
                 else
                 {
-                    GetCustomUpdatePackageInfo(Common.objCustomInfo.PackageGroupName, xmlSouceFilelocation);
+                    originalretdt = GetCustomUpdatePackageInfo(Common.objCustomInfo.PackageGroupName, xmlSouceFilelocation);
                 }
                 
 
