@@ -82,7 +82,7 @@ namespace LorraNo.Autoupdate
 
                 restrictions = new string[4];
                 // Index 3 restricts TABLE_TYPE, which leaves out views and system tables.
-                restrictions[3] = "Table";
+                restrictions[3] = "TABLE";
 
                 dtTables = conn.GetSchema("Tables", restrictions);
 
@@ -184,6 +184,10 @@ namespace LorraNo.Autoupdate
             {
                 Common.objLogger.Write("Problem occurred in AccessDatabase. " + System.Environment.NewLine + ex.Message, true);
                 throw ex;
+            }
+            finally
+            {
+                conn.Dispose();
             }
         }
 
@@ -299,12 +303,16 @@ namespace LorraNo.Autoupdate
                 {
                     if (index.PrimaryKey)
                     {
-                        dtTempIndex.Rows.Add(index.Name);
+                        foreach (Column keyColumn in index.Columns)
+                        {
+                            dtTempIndex.Rows.Add(keyColumn.Name);
+                        }
                     }
                 }
 
                 // Columns are appended in source order, which the positional INSERT in CopyData
                 // relies on.
+                Index ind = null;
                 foreach (Column column in sourceTable.Columns)
                 {
                     sourceColumn = new Column();
@@ -322,12 +330,18 @@ namespace LorraNo.Autoupdate
                     DataRow[] tempRow = dtTempIndex.Select("FieldNames ='" + column.Name + "'");
                     if (tempRow.Length > 0)
                     {
-                        Index ind = new Index();
-                        ind.Name = "idx_" +  column.Name;
-                        ind.PrimaryKey = true;
+                        if (ind == null)
+                        {
+                            ind = new Index();
+                            ind.Name = "idx_" +  column.Name;
+                            ind.PrimaryKey = true;
+                        }
                         ind.Columns.Append(column.Name, ADOX.DataTypeEnum.adVarWChar, 0);
-                        destTable.Indexes.Append(ind, Missing.Value);
                     }
+                }
+                if (ind != null)
+                {
+                    destTable.Indexes.Append(ind, Missing.Value);
                 }
 
                 // The table is created in the target file only here, so anything that fails
