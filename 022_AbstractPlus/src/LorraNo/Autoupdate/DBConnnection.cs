@@ -64,11 +64,11 @@ namespace LorraNo.Autoupdate
             }
             catch (Exception ex)
             {
+                if (conn.State != 0)
+                {
+                    conn.Close();
+                }
                 throw ex;
-            }
-            finally
-            {
-                conn.Close();
             }
 
         }
