@@ -125,7 +125,7 @@ namespace AbstractPlus.Autoupdate
                             Common.gMessage = "Prerequisite version verified";
                             Common.objLogger.Write(Common.gMessage);
                         }
-                        else if (genericUpdatePackagePrereqVer < genericPackageVersion)
+                        else if (genericUpdatePackagePrereqVer != genericPackageVersion)
                         {
                             Common.gMessage = "New Generic Package Version  " + updatePackageVersion + " requires "
                                 + genericUpdatePackagePrereqVer + ". Failed to apply update";
@@ -216,6 +216,7 @@ namespace AbstractPlus.Autoupdate
                     else
                     {
                         Common.gMessage = "Failed to appy generic application update";
+                        status = false;
                     }
 
 
@@ -230,6 +231,7 @@ namespace AbstractPlus.Autoupdate
                         else
                         {
                             Common.gMessage = "failed to apply generic database update";
+                            status = false;
                         }
                     }
                 }
