@@ -222,6 +222,7 @@ namespace AbstractPlus.Autoupdate
 
                 requestStream = request.GetRequestStream();
                 requestStream.Write(bytes, 0, bytes.Length);
+                requestStream.Close();
 
                 response = (FtpWebResponse)request.GetResponse();
                 ftpResponse = response.StatusDescription;
