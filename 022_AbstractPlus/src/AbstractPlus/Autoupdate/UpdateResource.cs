@@ -71,6 +71,10 @@ namespace AbstractPlus.Autoupdate
             finally
             {
                 request = null;
+                if (response != null)
+                {
+                    response.Close();
+                }
                 response = null;
             }
         }
