@@ -114,8 +114,7 @@ Partial Class LoginAS
       Me.txtPassword.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
       Me.txtPassword.Size = New System.Drawing.Size(212, 20)
       Me.txtPassword.TabIndex = 28
-      Me.ToolTips.SetToolTip(Me.txtPassword, "Password is case sensitive." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Initial or" &
-    " reset password is Welcome1" & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Click OK to continue.")
+      Me.ToolTips.SetToolTip(Me.txtPassword, "Password is case sensitive." & Global.Microsoft.VisualBasic.ChrW(13) & Global.Microsoft.VisualBasic.ChrW(10) & "Click OK to continue.")
       '
       'btnCancel
       '
