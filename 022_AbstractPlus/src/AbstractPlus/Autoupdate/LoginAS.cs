@@ -117,7 +117,7 @@ namespace AbstractPlus.Autoupdate
             this.txtPassword.PasswordChar = '*';
             this.txtPassword.Size = new System.Drawing.Size(212, 20);
             this.txtPassword.TabIndex = 37;
-            this.ToolTips.SetToolTip(this.txtPassword, "Password is case sensitive.\r\nInitial or reset password is Welcome1\r\nClick OK to con" +
+            this.ToolTips.SetToolTip(this.txtPassword, "Password is case sensitive.\r\nClick OK to con" +
             "tinue.");
             //
             //lblUsername
