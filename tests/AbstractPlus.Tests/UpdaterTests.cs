@@ -129,6 +129,27 @@ namespace AbstractPlus.Tests
 
             package.ReleaseMode = "";
             Assert.Throws<Exception>(() => gen.IsValidUpdatePackage(package, installed, ref msg));
+
+            package.ReleaseMode = "Production";
+            package.PrereqPackageVersion = 2;           // built on a version not installed yet
+            Assert.False(gen.IsValidUpdatePackage(package, installed, ref msg));
+        }
+
+        [Fact]
+        public void ACustomPackageForThisProgramIsTakenAndOneForAnotherNaaccrVersionIsNot()
+        {
+            bool found;
+            UpdatePackage package = FindGenericPackage(out found);   // its fields serve for a custom package
+            package.IsCustomPackage = true;
+            new Update().UpdateAutoupdateLog(package);                // custom package 2 installed
+            UpdatePackage installed = new Update().GetCurrentCusotmPackageVersionInfo();
+            var cust = new CustomUpdate();
+            string msg = string.Empty;
+
+            package.PackageVersion = 3;
+            Assert.True(cust.IsValidUpdatePackage(package, installed, ref msg));   // requires the installed program, 21.0.0.0
+            package.RequiredNAACCRVersion = "18.0";
+            Assert.False(cust.IsValidUpdatePackage(package, installed, ref msg));
         }
 
         [Fact]
