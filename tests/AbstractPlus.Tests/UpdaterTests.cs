@@ -264,6 +264,17 @@ namespace AbstractPlus.Tests
             TestDatabases.Make(script, update);
             Exception e = Assert.Throws<Exception>(() => new Update().ApplyDatabaseUpdate(update));
             Assert.Contains("Nowhere.mdb not found", e.Message);
+
+            // A table whose primary key spans two columns keeps that key: rows sharing the first
+            // key column are all copied.
+            File.WriteAllText(script,
+                "CREATE TABLE [Master_SiteCodes] ([Site] TEXT(4), [Code] TEXT(4), [Note] TEXT(20), PRIMARY KEY ([Site], [Code]));\n" +
+                "INSERT INTO [Master_SiteCodes] VALUES ('C50', '1', 'first');\n" +
+                "INSERT INTO [Master_SiteCodes] VALUES ('C50', '2', 'second');\n");
+            File.Delete(update);
+            TestDatabases.Make(script, update);
+            Assert.True(new Update().ApplyDatabaseUpdate(update));
+            Assert.Equal(new[] { "C50|1|first", "C50|2|second" }, Query("Master", "SELECT Site, Code, Note FROM SiteCodes ORDER BY Code"));
         }
 
         /// <summary>Presses the restore button of the utility; closes the message boxes it shows
