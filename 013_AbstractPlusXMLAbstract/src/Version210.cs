@@ -91,14 +91,15 @@ namespace AbstractPlus.XMLAbstract
                         foreach (KeyValuePair<int, NAACCRItem> naaccrItem in naaccrValueItemsForConversion)
                         {
                             NAACCRItem currentNaaccrItem = naaccrItem.Value;
-                            // As in the fixed-width import, the six values fill the first six
-                            // columns, so Padding lands in FieldAbstractTable.
+                            // As in the fixed-width import, each row fills the columns in
+                            // order, leaving FieldAbstractTable and FieldJustify null.
                             dataTable.Rows.Add(new object[] {
                             recordId,
                             currentNaaccrItem.ItemNumber,
                             currentNaaccrItem.NaaccrId,
                             currentNaaccrItem.DataValue,
                             currentNaaccrItem.Length,
+                            null,
                             currentNaaccrItem.Padding
                             });
                         }
