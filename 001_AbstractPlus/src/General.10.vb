@@ -99,7 +99,7 @@ Partial Module General
                         ' total. For example, after a first patient with 2 tumours, a second with
                         ' 3 logs 5.
                         iTumors += 1
-                        errors = regXmlNav.Validate()
+                        errors.AddRange(regXmlNav.Validate())
                     End While
 
                     xx.Write($"Patient Index: {iPatient}\t Tumor Index: {iTumors}")
