@@ -190,6 +190,12 @@ Public Class ImportExportTests
         Dim types As DataGridView = CType(Ctl(log, "tblExportType"), DataGridView)
         Assert.Equal({"XML Abstracts"}, types.Rows.Cast(Of DataGridViewRow).Where(Function(r) CBool(r.Cells(0).Value)).Select(Function(r) r.Cells(1).Value.ToString).ToArray())
         log.Close()
+
+        ' A bad value on a patient's first tumor is found, though the patient's last tumor is clean.
+        Dim bad As String = Path.Combine(folder, "firsttumor.xml")
+        IO.File.WriteAllText(bad, "<?xml version=""1.0""?><NaaccrData baseDictionaryUri=""http://naaccr.org/naaccrxml/naaccr-dictionary-210.xml"" recordType=""A"" xmlns=""http://naaccr.org/naaccrxml""><Patient>" &
+                             "<Tumor><Item naaccrId=""primarySite"">C50499</Item></Tumor><Tumor><Item naaccrId=""primarySite"">C619</Item></Tumor></Patient></NaaccrData>")
+        Assert.False(CBool(General("IsValidXMLAbstract", {bad, New AbstractPlus.Common.AbstractFile()})))
     End Sub
 
     <Fact>

@@ -59,13 +59,13 @@ namespace AbstractPlus.Tests
             return new string(record);
         }
 
-        private string NaaccrXml(string dateOfDiagnosis)
+        private string NaaccrXml(string dateOfDiagnosis, string firstSite = "C619")
         {
             string file = Path.Combine(folder, "abstracts.xml");
             File.WriteAllText(file,
                 "<?xml version=\"1.0\"?>\n<NaaccrData baseDictionaryUri=\"http://naaccr.org/naaccrxml/naaccr-dictionary-210.xml\" recordType=\"A\" xmlns=\"http://naaccr.org/naaccrxml\">\n" +
                 " <Patient><Item naaccrId=\"patientIdNumber\">00000042</Item>\n" +
-                "  <Tumor><Item naaccrId=\"primarySite\">C619</Item></Tumor>\n" +
+                "  <Tumor><Item naaccrId=\"primarySite\">" + firstSite + "</Item></Tumor>\n" +
                 "  <Tumor><Item naaccrId=\"primarySite\">C509</Item><Item naaccrId=\"dateOfDiagnosis\">" + dateOfDiagnosis + "</Item></Tumor>\n" +
                 " </Patient>\n</NaaccrData>\n");
             return file;
@@ -97,6 +97,10 @@ namespace AbstractPlus.Tests
             Assert.False(XMLFile.IsValidXMLAbstract(NaaccrXml("20211340"), "", ref message));
             Assert.StartsWith("dateOfDiagnosis | Error", message);
             Assert.Throws<Exception>(() => AbstractFile.GetXMLAbstractInfo(NaaccrXml("20211340")));
+
+            // The bad value is on the patient's first tumor, the last one is clean.
+            Assert.False(XMLFile.IsValidXMLAbstract(NaaccrXml("20210315", "C61999"), "", ref message));
+            Assert.Throws<Exception>(() => AbstractFile.GetXMLAbstractInfo(NaaccrXml("20210315", "C61999")));
 
             message = "";
             Assert.True(XMLFile.IsValidXMLAbstract(NaaccrXml("20210315"), "", ref message));
