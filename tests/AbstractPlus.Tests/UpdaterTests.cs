@@ -337,5 +337,20 @@ namespace AbstractPlus.Tests
 
             Assert.Equal(new[] { "" }, Query("AbsPlus", "SELECT ExportPath FROM AppConfiguration"));
         }
+
+        [Fact]
+        public void ARestoreFromAZipWithoutAbsPlusLeavesAbsPlusAsItWas()
+        {
+            string zipFile = Path.Combine(folder, "MDBS_custom.zip");
+            using (var zip = new Ionic.Zip.ZipFile())
+            {
+                zip.AddFile(Path.Combine(folder, "Custom.mdb"), "");
+                zip.Save(zipFile);
+            }
+
+            Assert.Equal(new[] { "Restoring Abstract Plus Database" }, Restore(zipFile));
+
+            Assert.Equal(new[] { "" }, Query("AbsPlus", "SELECT ExportPath FROM AppConfiguration"));
+        }
     }
 }
