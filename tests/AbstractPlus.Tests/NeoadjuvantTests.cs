@@ -15,5 +15,15 @@ namespace AbstractPlus.Tests
             Assert.Equal("neoadjuvTherapyRxEffect_Breast", lookup.getLookupTable("C501", "8720", 2021));
             Assert.NotEqual("neoadjuvTherapyRxEffect_Breast", lookup.getLookupTable("C500", "8720", 2021));
         }
+
+        [Fact]
+        public void SoftTissueTakesTheHistologiesOfItsNerveAndSpinalCordLists()
+        {
+            var lookup = new NeoadjuvantLookup();
+            // A cranial nerve takes 9045-9063; the spinal cord takes 9020 and 9231, not the codes
+            // between them.
+            Assert.Equal("neoadjuvTherapyRxEffect_Thymus_Soft_Tissue", lookup.getLookupTable("C722", "9050", 2021));
+            Assert.NotEqual("neoadjuvTherapyRxEffect_Thymus_Soft_Tissue", lookup.getLookupTable("C723", "9120", 2021));
+        }
     }
 }
