@@ -59,7 +59,7 @@ End Enum
 
 ''' <summary>
 ''' An audit abstract's Completed status when it is final: 1 without and 3 with held status
-''' (Abstract.11: 0 and 2 become 1 and 3 when no edit fails).
+''' (Abstract.RunEditAndDisplayUpdates.vb: 0 and 2 become 1 and 3 when no edit fails).
 ''' </summary>
 Public Enum AbstractStatus
     F = 1
