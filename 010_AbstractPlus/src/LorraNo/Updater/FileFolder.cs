@@ -457,7 +457,7 @@ namespace LorraNo.Updater
             DataTable fileToExclude, bool overwrite = false)
         {
             string sfile, destFullpath;
-            DataRow[] dr = null;
+            DataRow[] dr = new DataRow[0];
             try
             {
                 string[] mfileInfo = GetFileinfoFromFolder(sourceDir, fileFilter);
@@ -477,9 +477,9 @@ namespace LorraNo.Updater
                     // dr is only set when fileToExclude has rows. With a null or empty table
                     // every file is moved, as in XCopy. dr also carries over from
                     // one file to the next.
-                    if (dr == null || dr.Length <= 0)
+                    if (dr != null)
                     {
-                        if (dr == null || dr.Length <= 0)
+                        if (dr.Length <= 0)
                         {
                             destFullpath = Path.Combine(destinationDir, sfile);
                             if (File.Exists(destFullpath) && sfile.IndexOf(".zip") == -1)
