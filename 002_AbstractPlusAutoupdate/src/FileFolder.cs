@@ -5,7 +5,7 @@ using System.IO;
 using System.Windows.Forms;
 using System.Security;
 using System.Security.Permissions;
-using SlnForm = Ionic.Zip;
+using Ionic.Zip;
 using System.Data;
 
 namespace AbstractPlus.Autoupdate
@@ -444,9 +444,9 @@ namespace AbstractPlus.Autoupdate
                 string baseFullPath = Path.GetFullPath(string.IsNullOrEmpty(folderToDumpUnzippedFile) ? "." : folderToDumpUnzippedFile);
                 if (!baseFullPath.EndsWith(Path.DirectorySeparatorChar.ToString()))
                     baseFullPath += Path.DirectorySeparatorChar;
-                using (SlnForm.ZipFile zip = SlnForm.ZipFile.Read(fileToUnzip))
+                using (ZipFile zip = ZipFile.Read(fileToUnzip))
                 {
-                    foreach (SlnForm.ZipEntry zipEntry in zip)
+                    foreach (ZipEntry zipEntry in zip)
                     {
                         Common.objLogger.Write("Source " + zipEntry.Source + "FIle Name " + zipEntry.FileName, true);
                         string entryFullPath = Path.GetFullPath(Path.Combine(baseFullPath, zipEntry.FileName));
@@ -455,7 +455,7 @@ namespace AbstractPlus.Autoupdate
                             Common.objLogger.Write("Skipping zip entry outside target folder: " + zipEntry.FileName, true);
                             continue;
                         }
-                        zipEntry.Extract(folderToDumpUnzippedFile, SlnForm.ExtractExistingFileAction.OverwriteSilently);
+                        zipEntry.Extract(folderToDumpUnzippedFile, ExtractExistingFileAction.OverwriteSilently);
                     }
                 }
             }
