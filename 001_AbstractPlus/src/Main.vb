@@ -1,6 +1,6 @@
 Imports AbstractPlus.Common
 Imports AbstractPlus.DAL
-Imports WindowsWrapper = AbstractPlus.EDITS50Wrapper
+Imports EDITSWrapper = AbstractPlus.EDITS50Wrapper
 Imports AbstractPlus.Entities
 Imports AbstractPlus.Logger
 Imports System.Windows.Forms
@@ -127,7 +127,7 @@ Module Main
             ' runs, because both read objNAACCRLayout.
             objNAACCRLayout = objNAACCRDict.GetDictionary(objApp.DictionaryTable, g_lDisplayID, dbConnection.Custom, g_UserInfo.Initials, True)
 
-            objEdset = New WindowsWrapper.Editset
+            objEdset = New EDITSWrapper.Editset
 
             'Populate the edit field record layout entries with the same values from the dictionary metafile
             objEditHelper.UpdateColumnPositionsFromMetafileLayout(objEditHelper.EditRecordlayout, objNAACCRLayout)
@@ -201,7 +201,7 @@ Module Main
                     ' in objNAACCRLayout.
                     objNAACCRLayout.Rows(CType(DTLayout.Rows(iIndx).Item("FieldIndex"), Integer)).Item("FieldGridRow") = iIndx + 1
                 Next
-                Dim editsetPreference As WindowsWrapper.EditsetPreference = objEditHelper.GetEditsetPreference(DisplayID)
+                Dim editsetPreference As EDITSWrapper.EditsetPreference = objEditHelper.GetEditsetPreference(DisplayID)
                 g_iCSCalculation = objDisplayHandler.GetCSPreference(DisplayID)
                 ' If the edit set configuration fails to load, the app keeps running in a reduced
                 ' state. Only Exit, Display Types and Admin are re-enabled, and Audit Display is
