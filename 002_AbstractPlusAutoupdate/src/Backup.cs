@@ -67,8 +67,8 @@ namespace AbstractPlus.Autoupdate
                         msg = "Backing up entire application folder and database";
                         zip.AddDirectory(newAppFolder, "");
                         zip.Save(Path.Combine(selectedPath, appFilenameWithoutExt));
-                        // The staging folder is removed inside the using block, after Save
-                        // finishes writing the zip.
+                        // The staging folder is emptied inside the using block, after Save
+                        // finishes writing the zip; the folder itself stays.
                         ff.DeleteTree(newAppFolder);
                     }
                     DirectoryInfo dbSrcDir = new DirectoryInfo(Common.objMyConfig.DatabasePath);
@@ -96,8 +96,7 @@ namespace AbstractPlus.Autoupdate
                     }
 
 
-                    // The app staging folder was already deleted above, so this call relies on it
-                    // having been recreated or it throws.
+                    // The app staging folder was emptied above; this removes the folder itself.
                     Directory.Delete(newAppFolder, true);
                     Directory.Delete(newDbFolder, true);
 
