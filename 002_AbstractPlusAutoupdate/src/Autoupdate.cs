@@ -325,8 +325,6 @@ namespace AbstractPlus.Autoupdate
                 // and packages that build on each other go in one after another.
                 while (isUpdateAvailable)
                 {
-                    isGenUpdateAvailable = false;
-                    isCustUpdateAvailable = false;
 
                     SetText("Retrieving current application info");
                     Common.objCurrentApplicationGenericInfo = up.GetCurrentGenericPackageVersionInfo();
