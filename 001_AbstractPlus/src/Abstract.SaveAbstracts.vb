@@ -42,7 +42,7 @@ Partial Module Abstract
                 UpdateAbstractFieldData(objCStage.getVersion.Substring(0, 6), "2937", False, False, strOldPath)
             End If
 
-            ' The busy cursor and marquee are reset in the Done block.
+            ' The busy cursor and marquee are reset in the Done block, or before an early return.
             Dim status As AbstractPlusMDI = My.Forms.AbstractPlusMDI
             status.Cursor = Cursors.WaitCursor
             status.tsStatus.Text = My.Resources.SavingAbstract
@@ -139,6 +139,7 @@ Partial Module Abstract
                         End If
                     Else
                         MessageBox.Show("Change cannot be saved " & vbCrLf & "Abstract " & g_iSelectedAbstract & " is locked by " & absLock.GetAbstractLockedBy())
+                        ResetSaveStatus(status)
                         Return isErrorCheck
                     End If
                 End With
@@ -285,6 +286,7 @@ Partial Module Abstract
 
                         '5) AUDIT Classification buffer
                         For Each drRow In objClsbuffer.Rows
+                            value = String.Empty
                             If .Controls.Find(String.Format("cls{0}", drRow.Item("FieldNumber")), False).Length > 0 Then
                                 myCtl = .Controls.Find(String.Format("cls{0}", drRow.Item("FieldNumber")), False)(0)
                             Else
@@ -303,9 +305,9 @@ Partial Module Abstract
 
                                     drRow.Item("FieldValue") = value
 
-                                ElseIf String.Compare(drRow.Item("FieldName"), "AbsRefID", True) = 0 Then
-                                    drRow.Item("FieldValue") = g_iSelectedAbstract
                                 End If
+                            ElseIf String.Compare(drRow.Item("FieldName"), "AbsRefID", True) = 0 Then
+                                drRow.Item("FieldValue") = g_iSelectedAbstract
                             End If
 
                             ' A classification with no value blocks the save only when the chk
@@ -350,10 +352,10 @@ Partial Module Abstract
 
                                     drRow.Item("FieldValue") = value
 
-                                ElseIf String.Compare(drRow.Item("FieldName"), "AbsRefID", True) = 0 Then
-
-                                    drRow.Item("FieldValue") = g_iSelectedAbstract
                                 End If
+                            ElseIf String.Compare(drRow.Item("FieldName"), "AbsRefID", True) = 0 Then
+
+                                drRow.Item("FieldValue") = g_iSelectedAbstract
                             End If
 
                         Next
@@ -402,10 +404,10 @@ Partial Module Abstract
                         If missingclass Then
                             MessageBox.Show(My.Resources.MissingClassificationValues, My.Resources.SaveAuditAbstractTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             isErrorCheck = False
-                            ' Nothing is written to the database on this path, yet Done still
-                            ' clears the change flags and sets the saved status text. The
-                            ' function returns False here.
-                            GoTo Done
+                            ' Nothing is written to the database on this path, so the change
+                            ' flags stay set. The function returns False here.
+                            ResetSaveStatus(status)
+                            Return isErrorCheck
                         End If
                     End If
 
@@ -425,6 +427,7 @@ Partial Module Abstract
 
                         Else
                             MessageBox.Show("Change cannot be saved " & vbCrLf & "Abstract " & g_iSelectedAbstract & " is locked by " & absLock.GetAbstractLockedBy())
+                            ResetSaveStatus(status)
                             Return isErrorCheck
                         End If
 
@@ -476,6 +479,12 @@ Partial Module Abstract
                     'Check with most current records, which is gotten from the main panel recently (objbuffer), to compare to the current records in database
                     bIsMTypeRecord = IsMTypeRecord(g_iSelectedAbstract, objABuffer, objbuffer, objMTypeRecord)
 
+                    If absLock.IsAbstractLocked() Then
+                        MessageBox.Show("Change cannot be saved " & vbCrLf & "Abstract " & g_iSelectedAbstract & " is locked by " & absLock.GetAbstractLockedBy())
+                        ResetSaveStatus(status)
+                        Return isErrorCheck
+                    End If
+
                     'Add it to the MTypeRecord List
                     If bIsMTypeRecord Then
 
@@ -508,6 +517,7 @@ Partial Module Abstract
                         If Not LogMTypeRecordValue(objMTypeRecord) Then
                             MessageBox.Show("Could not save Abstracts due to having problem while recording 'M-Type Record Value' Change", "Saving Abstracts", MessageBoxButtons.OK, MessageBoxIcon.Error)
                             isErrorCheck = False
+                            ResetSaveStatus(status)
                             Return isErrorCheck
                         End If
                     End If
@@ -553,6 +563,14 @@ Done:
             Throw ex
         End Try
     End Function
+
+    Private Sub ResetSaveStatus(status As AbstractPlusMDI)
+        With status
+            .ProgressBar.Style = ProgressBarStyle.Continuous
+            .ProgressBar.Visible = False
+            .Cursor = Cursors.Default
+        End With
+    End Sub
 
 #End Region
 
