@@ -30,6 +30,7 @@ Partial Module Abstract
         Dim bNewComplete As Boolean
         Dim strField2 As String = String.Empty
         Dim bSupressInit As Boolean
+        Dim strOldStatus As String = String.Empty
 
         Try
             g_iEDITSErrorCount = 0
@@ -37,6 +38,7 @@ Partial Module Abstract
             'Put wait cursor on screen.
             With AbstractPlusMDI
                 .Cursor = Cursors.WaitCursor
+                strOldStatus = .tsStatus.Text
                 .tsStatus.Text = My.Resources.StatusLabelRunningEdits 'Running Edits
                 ' Lets the wait cursor and status text repaint before the long edit run blocks the
                 ' UI thread.
@@ -70,7 +72,6 @@ Partial Module Abstract
                                 strAbstractField = _
                                     StrDup(CInt(dr("FieldLength") - strAbstractField.Trim.Length), " ") & strAbstractField.Trim
                             End If
-                            Exit For   'No blank fields after data found.
                         End If
                     End If
 
@@ -163,6 +164,10 @@ Partial Module Abstract
             ' status, completion date and display are left as they were.
             If Not String.IsNullOrEmpty(strField) Then
                 MessageBox.Show(strField, My.Resources.ErrorTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                With AbstractPlusMDI
+                    .tsStatus.Text = strOldStatus
+                    .Cursor = Cursors.Default
+                End With
                 RunEdit = 0
                 Return 0
             End If
@@ -247,7 +252,7 @@ Partial Module Abstract
                 End If
             End With
 
-            Dim dtCase = Date.Parse(Date.Now, System.Globalization.CultureInfo.InvariantCulture)
+            Dim dtCase = Date.Now
 
             ' A new date is written only when the status just changed and either the option allows
             ' overwriting or no date is stored. If the status dropped to 0 or 2,
@@ -440,7 +445,7 @@ Partial Module Abstract
                     'Don't update date case completed unless all fields are entered correctly data are correct or edit checks run.
                     If g_iEDITSErrorCount = 0 Then
                         'Hold on to the start time of the abstract
-                        Dim dtCase = Date.Parse(Date.Now, System.Globalization.CultureInfo.InvariantCulture)
+                        Dim dtCase = Date.Now
 
                         ' Today's date is filled in only when there are no errors and the incoming
                         ' value is blank or only nulls. A supplied date is never replaced here.
