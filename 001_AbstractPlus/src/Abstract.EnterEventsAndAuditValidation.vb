@@ -224,11 +224,11 @@ Partial Module Abstract
 
                     sCommentEnter = objRichTextBox.Text
 
-                    g_MyComment = New CommentPopUp()
-
-                    If (g_MyComment.Visible = True) Then
+                    If (g_MyComment IsNot Nothing AndAlso g_MyComment.Visible = True) Then
                         g_MyComment.Close()
                     End If
+
+                    g_MyComment = New CommentPopUp()
 
                     With g_MyComment
                         .sField = sender.tag
