@@ -15,7 +15,7 @@ Partial Module Abstract
         Dim objSSDI As New TNM9_SchemaAJCC
 
         Dim NeoAdjNamespace As String = String.Empty
-        Dim Field As String
+        Dim Field As String = String.Empty
         Dim DoDtext As String = String.Empty
         Dim histtext As String = String.Empty
         Dim ctl As New Control
@@ -408,7 +408,7 @@ Partial Module Abstract
 
 
                 If histtext.Trim <> "" Then
-                    If Not Integer.TryParse(histtext.Trim.Substring(0, 4), intDODYear) Then
+                    If histtext.Trim.Length < 4 OrElse Not Integer.TryParse(histtext.Trim.Substring(0, 4), intDODYear) Then
                         intDODYear = -1
                     End If
                 Else
