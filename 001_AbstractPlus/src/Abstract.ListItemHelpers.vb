@@ -181,12 +181,12 @@ Partial Module Abstract
             If lst.SelectedItems.Count = 0 Then Exit Sub
             If My.Computer.Keyboard.ShiftKeyDown Then       '  -- Key is pressed (20)
                 ' The step is 20 or the room below the selection, whichever is smaller. For
-                ' example, 30 items with selection starting at 10 and 3 selected leaves 30 - 10 -
-                ' 3 = 17.
-                If 20 < lst.Items.Count - lst.SelectedIndex - lst.SelectedItems.Count Then
+                ' example, 30 items with the last selected item at 12 leaves 30 - 1 -
+                ' 12 = 17.
+                If 20 < lst.Items.Count - 1 - lst.SelectedIndices(lst.SelectedIndices.Count - 1) Then
                     iTemp = 20
                 Else
-                    iTemp = lst.Items.Count - lst.SelectedIndex - lst.SelectedItems.Count
+                    iTemp = lst.Items.Count - 1 - lst.SelectedIndices(lst.SelectedIndices.Count - 1)
                 End If
             End If
             Dim o As Object
