@@ -266,6 +266,7 @@ Partial Module Abstract
                 If intIndex > 0 Then
                     item = lst.Items(intIndex)
                     sNewItemValue = String.Empty
+                    bItemKeySet = False
                     strArr = item.Value.Split("%") 'Change no 13  'get array of comment
 
 
