@@ -57,6 +57,7 @@ Partial Module Abstract
                             sTip = String.Format("{0}Error: {1}{2}", sTip, colErrors(ErrorLoop - 1).Message.Trim(), vbCrLf)
                         End If
 
+                        g_ErrorProvider.SetError(err, sTip)
                         sTip = String.Empty
                         ' Clearing this means a field whose label is not found in either panel
                         ' stays unmatched, instead of reusing the label from the previous
@@ -86,6 +87,7 @@ Partial Module Abstract
                     End If
 
                     sTip = String.Format("{0}{1}{2}", sTip, My.Resources.MissingCriticalFieldTitle, vbCrLf)
+                    g_ErrorProvider.SetError(err, sTip)
                     sTip = String.Empty
                     ' Clearing this means a missing field with no label does not reuse the
                     ' previous field's label.
