@@ -882,7 +882,7 @@ Partial Module Abstract
 
                                     Else
 
-                                        If fieldCapitalizationInfo.Select("NAACCR_ITEM_NO= " + drwsectionField("naaccr_item_no") + "AND Capitalization ='Upper'").Count >= 1 Then ' check DB for the field should be upper case
+                                        If fieldCapitalizationInfo.Select("NAACCR_ITEM_NO= " + drwsectionField("naaccr_item_no") + " AND Capitalization ='Upper'").Count >= 1 Then ' check DB for the field should be upper case
                                             .CharacterCasing = CharacterCasing.Upper
                                         Else
                                             .CharacterCasing = CharacterCasing.Normal
