@@ -9,6 +9,10 @@ Imports AbstractPlus.SVDWrapper
 
 Partial Module Abstract
 
+    ' One handler for the panel's Scroll event, so that RemoveHandler takes off the one added
+    ' before (AddressOf RefreshPanel makes a new delegate each time, which RemoveHandler ignores).
+    Private ReadOnly RefreshPanelOnScroll As ScrollEventHandler = Sub(sender, e) RefreshPanel()
+
     ''' <summary>
     ''' Rebuilds both panels from the rows of the chosen display. Visible fields that are not
     ''' X-prompted get a label, an optional button and an input in the main panel, placed down
@@ -36,12 +40,16 @@ Partial Module Abstract
 
             g_strFirstTxtField = String.Empty
 
-            AddHandler g_pnlMain.Scroll, AddressOf RefreshPanel
+            RemoveHandler g_pnlMain.Scroll, RefreshPanelOnScroll
+            AddHandler g_pnlMain.Scroll, RefreshPanelOnScroll
 
             With g_pnlMain
                 ' Both panels stay hidden while controls are added. This method does not make them
                 ' visible again.
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.Panel1.Width - 15
@@ -58,6 +66,9 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.Panel2.Width - 15
@@ -89,6 +100,7 @@ Partial Module Abstract
             Dim lngBtnX As Int32 = 185
 
             Dim strSection As String = String.Empty
+            Dim strPrevSection As String = String.Empty
             Dim cnFont As New Font(FontName, 9, FontStyle.Regular, GraphicsUnit.Point)
             Dim cnBoldFont As New Font(FontName, 9, FontStyle.Bold, GraphicsUnit.Point)
 
@@ -114,21 +126,20 @@ Partial Module Abstract
 
                 With g_cboSections
                     'If the section is new and not the first section, 
-                    If strSection <> iRow("sectionname") Then
+                    If strPrevSection <> CStr(iRow("sectionname")) Then
                         ' Zero here means no row of the previous section reached the label block,
                         ' because every row was invisible or X-prompted. X fields live in the text
                         ' panel and do not keep a section in the dropdown.
-                        If intFieldCount = 0 And String.IsNullOrEmpty(strSection) = False Then
+                        If intFieldCount = 0 And String.IsNullOrEmpty(strPrevSection) = False Then
                             'remove section from dropdown because it has no fields
-                            sectionIndex = .FindString(CStr(iRow("sectionname"))) 'find by description
-                            strSection = CStr(iRow("sectionname"))
+                            sectionIndex = .FindString(strPrevSection) 'find by description
                             If Not sectionIndex = -1 Then
                                 .Items.RemoveAt(sectionIndex)
                                 .Refresh()
                             End If
-                        Else
-                            intFieldCount = 0 'start over for next section
                         End If
+                        intFieldCount = 0 'start over for next section
+                        strPrevSection = CStr(iRow("sectionname"))
                     End If
                 End With
 
