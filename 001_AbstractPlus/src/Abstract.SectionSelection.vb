@@ -37,9 +37,9 @@ Partial Module Abstract
                             ' of the panel, then to the section. 
                             .AutoScrollPosition = New Point(0, 0)
                             My.Application.DoEvents()
-                            ' Once scrolled to the top, Top is the section's distance from the
-                            ' panel's origin; for example, Top 800 scrolls to 800.
-                            .AutoScrollPosition = New Point(0, objSectionToFocus.Top)
+                            ' Once scrolled to the top, the section's location mapped into the panel's
+                            ' client area is its distance from the panel's origin; for example, 800 scrolls to 800.
+                            .AutoScrollPosition = New Point(0, .PointToClient(objSectionToFocus.Parent.PointToScreen(objSectionToFocus.Location)).Y)
 
 
                             objSectionToFocus.Focus()
