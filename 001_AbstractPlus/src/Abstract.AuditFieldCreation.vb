@@ -116,27 +116,26 @@ Partial Module Abstract
                     If strSectionName <> dr("sectionname") Then
 
                         ' When the section changes and the previous section showed no visible
-                        ' coded rows, the g_cboSections entry that FindString finds for the
-                        ' incoming section name is removed. strSectionName is then advanced, so
-                        ' the divider test below sees no change for this row. FindString matches
+                        ' coded rows, the g_cboSections entry that FindString finds for that
+                        ' previous section name is removed. strSectionName is then advanced in
+                        ' either case, and the divider below is drawn for the first visible row
+                        ' of the new section. FindString matches
                         ' the first item starting with the given text, ignoring case, and returns
                         ' -1 when none does.
                         If intDisplayCounter = 0 And Not String.IsNullOrEmpty(strSectionName) Then
 
-                            Dim intIndex As Integer = .FindString(CType(dr("sectionname"), String))
+                            Dim intIndex As Integer = .FindString(strSectionName)
 
-                            strSectionName = CType(dr("sectionname"), String)
                             If Not intIndex = -1 Then
                                 .Items.RemoveAt(intIndex)
                                 .Refresh()
                             End If
                         Else
-                            ' Otherwise the counter restarts for the new section. strSectionName
-                            ' is left alone here, so the divider below is still drawn for the
-                            ' first visible row.
+                            ' Otherwise the counter restarts for the new section.
                             intDisplayCounter = 0
 
                         End If
+                        strSectionName = CType(dr("sectionname"), String)
 
                     End If
 
@@ -148,7 +147,7 @@ Partial Module Abstract
                 ' X rows are built even when invisible, but only in the text panel.
                 If Not CType(dr("invisible"), Boolean) And Not String.Format("{0}", dr("prompting")) = "X" Then
 
-                    If strSectionName <> dr("sectionname") Then
+                    If intDisplayCounter = 0 Then
                         intDisplayCounter = 0
 
                         'add section divider
@@ -364,9 +363,9 @@ Partial Module Abstract
                                     log.Write("AbstractPlus\Abstract.CreateAuditAbstractFields ", ex.Message, True)
                                 End Try
 
-                                ' Preselects the first lookup entry as the starting value of both
-                                ' copies.
-                                .SelectedIndex = 0
+                                ' Preselects the first lookup entry, when there is one, as the
+                                ' starting value of both copies.
+                                If .Items.Count > 0 Then .SelectedIndex = 0
                                 .Sorted = False
                                 .Width = 150
                                 .DropDownWidth = 450
@@ -823,7 +822,7 @@ Partial Module Abstract
                                     txt.Visible = False
                                 End If
 
-                                If i = 1 Then
+                                If i = 1 Or (CType(dr("Protected"), Boolean) And Not String.Format("{0}", dr("PromptingValue")) = "49") Then
                                     txt.Enabled = False
                                 End If
 
@@ -974,7 +973,7 @@ Partial Module Abstract
                             End Try
 
 
-                            .SelectedIndex = 0
+                            If .Items.Count > 0 Then .SelectedIndex = 0
                             .Sorted = False
                             .DropDownWidth = 450
                             .Width = 150
@@ -1051,7 +1050,7 @@ Partial Module Abstract
                             End Try
 
 
-                            .SelectedIndex = 0
+                            If .Items.Count > 0 Then .SelectedIndex = 0
                             .Sorted = False
                             .DropDownWidth = 450
                             .Width = 150
@@ -1114,7 +1113,7 @@ Partial Module Abstract
                             End Try
 
 
-                            .SelectedIndex = 0
+                            If .Items.Count > 0 Then .SelectedIndex = 0
                             .Sorted = False
                             .DropDownWidth = 450
                             .Width = 150
