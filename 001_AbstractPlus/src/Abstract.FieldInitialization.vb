@@ -152,7 +152,7 @@ Partial Module Abstract
                                 fieldDefault = CStr(IIf(IsDBNull(currentRow.Item("FieldDefault")), String.Empty, currentRow.Item("FieldDefault")))
                                 ' The audit notes receive the stored value before any default,
                                 ' padding or formatting is applied.
-                                RecordInitialValue(CStr(currentRow.Item("FieldNumber")), CStr(currentRow.Item("FieldValue")))
+                                RecordInitialValue(CStr(currentRow.Item("FieldNumber")), currentRow.Item("FieldValue").ToString())
                                 Dim value As String = ctl.Text
                                 ' Version items start from the control text, replaced as
                                 ' GetVersionInfo decides. That result is only shown when the row
@@ -162,14 +162,14 @@ Partial Module Abstract
                                 If Not String.IsNullOrEmpty(CStr(IIf(IsDBNull(currentRow.Item("FieldValue")), String.Empty, currentRow.Item("FieldValue")))) Or Not String.IsNullOrEmpty(fieldDefault) Then
                                     ' Defaults apply only to a new abstract (g_iSelectedAbstract =
                                     ' 0) or a copy. An existing abstract keeps its empty value.
-                                    If String.IsNullOrEmpty(CStr(currentRow.Item("FieldValue"))) And (g_iSelectedAbstract = 0 Or g_bAbstractCopy = True) Then
+                                    If String.IsNullOrEmpty(currentRow.Item("FieldValue").ToString()) And (g_iSelectedAbstract = 0 Or g_bAbstractCopy = True) Then
                                         If String.IsNullOrEmpty(fieldDefault) Then
                                             value = String.Empty
                                         Else
                                             value = fieldDefault
                                         End If
                                     Else
-                                        value = CStr(currentRow.Item("FieldValue"))
+                                        value = currentRow.Item("FieldValue").ToString()
                                         ' A value of only whitespace is cleared unless
                                         ' FieldPrompting is "T".
                                         If value.Trim = "" And currentRow.Item("FieldPrompting").ToString <> "T" Then
