@@ -45,8 +45,8 @@ Partial Friend Module Abstract
         pan = g_pnlMain
         Try
             ' Change handlers check this flag so that filling the controls below is not saved back
-            ' as an edit. It is cleared only at the end of the Try, so when an exception is
-            ' rethrown it stays True.
+            ' as an edit. It is cleared at the end of the Try, and also before an exception is
+            ' rethrown.
             g_bLoadingAbstract = True 'so that we don't resave the controls again
             ' Cleared first, so a failed load or a record with no first name never shows an
             ' earlier patient's name.
@@ -569,6 +569,7 @@ Partial Friend Module Abstract
 
             g_bLoadingAbstract = False
         Catch ex As Exception
+            g_bLoadingAbstract = False
             ' The caller still receives the exception after it is logged.
             Log.Write("AbstractPlus\Abstract.InitAuditAbstractFields", ex.Message, True)
             Throw ex
