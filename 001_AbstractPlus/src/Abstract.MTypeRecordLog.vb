@@ -73,6 +73,7 @@ Partial Module Abstract
                     ' True once any tracked field is present, even if no value differs; actual
                     ' changes are the rows of MTypeFieldValues.
                     IsMTypeRecordVal = True
+                    PreviousValue = DBNull.Value
                     For Each pvrow As DataRow In PreviousValues.Select("FieldName ='" & Newrow("FieldName").ToString & "'")
                         ' When several previous rows share the field name, the last one wins.
                         PreviousValue = pvrow("FieldValue")
