@@ -201,7 +201,7 @@ Partial Module Abstract
 
                 pnl = New Panel()
 
-                If dr("sectionname").ToString.Trim = shortNameSSDI2018Forward Or dr("sectionname").ToString.Trim = shortNameSSDI2018Forward Then
+                If dr("sectionname").ToString.Trim = shortNameSSDI2018Forward Or dr("sectionname").ToString.Trim = abbrNameSSDI2018Forward Then
                     ' The SSDI section loads no fields here and is sized as one row, so its height
                     ' is 1 * 28 + 40 = 68.
                     iFieldCount = 1
