@@ -144,7 +144,7 @@ Partial Public Class AbstractPlusMDI
                 ' Any DuplicateAbstracts window already open is closed, so only the newest list is
                 ' shown. The new frm is not shown until after this loop, so the loop does not
                 ' close it.
-                For Each objForm As Form In Application.OpenForms()
+                For Each objForm As Form In Application.OpenForms().Cast(Of Form)().ToList()
                     If (objForm.Name.ToString() = "DuplicateAbstracts") Then
                         objForm.Close()
                     End If
@@ -387,8 +387,8 @@ Partial Public Class AbstractPlusMDI
     Private Sub AbstractPlusMDI_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         Dim objLoad As New BLL.DBProxy(dbConnection.AbsPlus, dbConnection.Custom, dbConnection.Master)
         Try
-            ' With g_ConfirmExit off, nothing below runs. The window closes with no exit, save or
-            ' backup prompt.
+            ' With g_ConfirmExit off, only the exit cleanup runs. The window closes with no exit,
+            ' save or backup prompt.
             If g_ConfirmExit Then
 
                 If MessageBox.Show(My.Resources.ExitProgram, My.Resources.ExitProgramLabel, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
@@ -439,7 +439,7 @@ Partial Public Class AbstractPlusMDI
                 End If
 
                 Cursor = Cursors.Default
-            ElseIf g_ConfirmExit Then
+            Else
                 UponExit()
             End If
         Catch ex As Exception
@@ -455,7 +455,7 @@ Partial Public Class AbstractPlusMDI
         Try
             tsStatus.Text = My.Resources.StatusLabelExiting
             dbConnection.Custom.Close()
-            dbConnection.Custom.Close()
+            dbConnection.Local.Close()
             dbConnection.Master.Close()
             dbConnection.AbsPlus.Close()
             ' Pending window messages are processed after the connections are closed and before
