@@ -213,6 +213,13 @@ Partial Public Class AbstractPlusMDI
             ' Unlike most handlers here, this one also shows the error to the user, besides
             ' logging it.
             MessageBox.Show(ex.Message, "Audit", MessageBoxButtons.OK)
+        Finally
+            If tsStatus.Text = My.Resources.StatusLabelClosingAudit Then
+                tsStatus.Text = String.Empty
+            End If
+            ProgressBar.Style = ProgressBarStyle.Continuous
+            ProgressBar.Visible = False
+            Me.Cursor = Cursors.Default
         End Try
     End Sub
 
