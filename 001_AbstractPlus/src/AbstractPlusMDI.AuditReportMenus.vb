@@ -141,6 +141,7 @@ Partial Public Class AbstractPlusMDI
                 PrintAuditReports.CreateAuditDataQualityReport(ReportDataQualityReabPreTitle, ReportDataQualityReabPreHeader, True)
             End If
         Catch ex As Exception
+            Logger.Log.Write("Problem occurred in AbstractPlusMDI.mnuReabsGraphPre_Click", ex.Message, True)
         End Try
 
     End Sub
@@ -169,7 +170,7 @@ Partial Public Class AbstractPlusMDI
     Private Sub mnuReabsGraphPost_Click(sender As Object, e As EventArgs) Handles mnuReabsGraphPost.Click
         Try
             If PrepAuditReport(sender, e, AuditTypeReabstract) Then
-                PrintAuditReports.CreateAuditDataQualityReport(ReportDataQualityReabPostTitle, ReportDataQualityReabPostTitle, True)
+                PrintAuditReports.CreateAuditDataQualityReport(ReportDataQualityReabPostTitle, ReportDataQualityReabPostHeader, True)
             End If
         Catch ex As Exception
             Logger.Log.Write("Problem occurred in AbstractPlusMDI.mnuReabsGraphPost_Click", ex.Message, True)
