@@ -11,7 +11,7 @@ Public Class AdminLogIn
     Private Sub OK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles OK.Click
 
         If (NewPassword.Visible = True) Then
-            If (String.Compare(txtNewPassword.Text, txtConfirmPassword.Text) = 0) Then
+            If (txtNewPassword.Text.Length > 0 AndAlso String.Compare(txtNewPassword.Text, txtConfirmPassword.Text) = 0) Then
                 Dim dr As DataRow = objDBManager.LogInAdmin.Rows(0)
                 If (String.Compare(txtPassword.Text, CStr(dr("AdminPassword"))) = 0) Then
                     objDBManager.UpdateAdmin(txtNewPassword.Text)
