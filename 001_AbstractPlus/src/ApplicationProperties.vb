@@ -159,7 +159,15 @@ Public Class ApplicationProperties
 
         ' An invalid pattern makes the Regex constructor throw ArgumentException. Without anchors,
         ' IsMatch passes if any part of the test text matches.
-        objRegEx = New Regex(txtRegularExpression.Text)
+        Try
+            objRegEx = New Regex(txtRegularExpression.Text)
+        Catch ex As ArgumentException
+            MessageBox.Show(My.Resources.TestRegExpressionError, _
+                          My.Resources.TestRegExpressionErrorTitle, _
+                          MessageBoxButtons.OK, _
+                          MessageBoxIcon.Information)
+            Exit Sub
+        End Try
         If Not objRegEx.IsMatch(txtTest.Text) Then
             MessageBox.Show(My.Resources.TestRegExpressionError, _
                           My.Resources.TestRegExpressionErrorTitle, _
@@ -215,7 +223,7 @@ Public Class ApplicationProperties
                       MessageBoxIcon.Information)
             Exit Sub
         End If
-        If Not objDatamanager.RemoveChallengeQuestion(CType(lstChallengeQuestions.SelectedItem, Int32), False) Then
+        If Not objDatamanager.RemoveChallengeQuestion(CType(lstChallengeQuestions.SelectedItem.Value, Int32), False) Then
             MessageBox.Show(My.Resources.QuestionWarning1,
                             My.Resources.QuestionWarningTitle,
                                  MessageBoxButtons.OK,
@@ -258,6 +266,8 @@ Public Class ApplicationProperties
             With objApp
                 If chkStrongPasswords.Checked Then
                     objApp.EnforceStgPswd = True
+                Else
+                    objApp.EnforceStgPswd = False
                 End If
                 Dim myAutoCorrect As Boolean
                 If rbEnableCS2016_Yes.Checked = True Then
@@ -424,6 +434,10 @@ Public Class ApplicationProperties
                     objDatamanager.AddChallengeQuestion(li.Text)
                 End If
             Next
+            lstChallengeQuestions.Items.Clear()
+            For Each dr As DataRow In objDatamanager.GetChallengeQuestions().Rows
+                lstChallengeQuestions.Items.Add(New ListItem With {.Text = CStr(dr("Question")), .Value = CStr(dr("ID"))})
+            Next
             ' UpdateDBOptions stores every objApp field set above. bchanges is cleared only after
             ' it returns, so a failure keeps the close prompt.
             objDBManager.App = objApp
@@ -440,7 +454,8 @@ Public Class ApplicationProperties
                             "Application Properties", MessageBoxButtons.OK)
         Catch ex As Exception
             Log.Write("Problem occurred in ApplicationProperties.Click", True, False)
-            Throw ex
+            AbstractPlusMDI.Cursor = Cursors.Default
+            Throw
         End Try
     End Sub
 #End Region
@@ -713,7 +728,7 @@ Public Class ApplicationProperties
     Private Sub txtAnswerQuestions_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAnswerQuestions.KeyUp
         If bsetup Then Exit Sub
         If nonNumberEntered = True Then
-            txtAnswerQuestions.Text = String.Empty
+            If Not IsNumeric(txtAnswerQuestions.Text) Then txtAnswerQuestions.Text = String.Empty
             e.Handled = True
         Else : bchanges = True
         End If
@@ -732,7 +747,7 @@ Public Class ApplicationProperties
         End If
         ' Rule: the answer count must not exceed the setup count, and neither may exceed
         ' iQuestions.
-        If CType(txtAnswerQuestions.Text, Integer) > CType(txtSetupQuestions.Text, Integer) Then
+        If txtSetupQuestions.Text.Length > 0 AndAlso CType(txtAnswerQuestions.Text, Integer) > CType(txtSetupQuestions.Text, Integer) Then
             txtAnswerQuestions.Text = String.Empty
             MessageBox.Show(My.Resources.QuestionsMissCount,
                             My.Resources.QuestionsCountTitle,
