@@ -90,6 +90,7 @@ Public Class AuditTableManagement
                 End If
                 bSetup = False
             Finally
+                bSetup = False
                 My.Forms.AbstractPlusMDI.Cursor = Cursors.Default
             End Try
         End If
@@ -159,6 +160,7 @@ Public Class AuditTableManagement
         Catch ex As Exception
             MessageBox.Show(My.Resources.ContactSupportMsg, My.Resources.ContactSupportTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Logger.Log.Write("Error in AuditTableManagement:btnSave_Click " & ex.Message, True, False)
+            GoTo ResetStatus
         End Try
 
         ' Also clears the flag raised by the reload above, which ran with bSetup False.
@@ -214,9 +216,11 @@ ResetStatus:
         End If
 
         ' Adds the extension when ".mdb" is missing or at the start, e.g. AuditA becomes
-        ' AuditA.mdb; otherwise g_strAuditDBNameFull is left unchanged.
+        ' AuditA.mdb; otherwise the name is used as given.
         If sDBFileName.IndexOf(".mdb", 0) < 1 Then
             GlobalVariables.g_strAuditDBNameFull = sDBFileName & ".mdb"
+        Else
+            GlobalVariables.g_strAuditDBNameFull = sDBFileName
         End If
 
         'open the abstract database
