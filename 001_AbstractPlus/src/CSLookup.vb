@@ -189,7 +189,7 @@ Public Class CSLookup
                             bReturn = True
                             iReturnCode = 1
                             Me.Close()
-                            Exit Function
+                            Return iReturnCode
                         Else
                             ' Shown only when focus is not already on the 2879 field.
                             If GlobalVariables.g_Control.Tag <> "2879" Then
