@@ -22,6 +22,15 @@ Public Class ChangePassword
             Exit Sub
         End If
 
+        If txtNewPassword.Text.Length = 0 Then
+            MessageBox.Show(My.Resources.MissingPassword,
+                            My.Resources.PasswordChangeTitle,
+                            MessageBoxButtons.OK,
+                            MessageBoxIcon.Warning)
+            txtNewPassword.Focus()
+            Exit Sub
+        End If
+
         '---Check new password and confirmation.
         If String.Compare(txtNewPassword.Text, txtConfirmPassword.Text) = 0 Then
             If objApp.EnforceStgPswd Then
@@ -40,16 +49,17 @@ Public Class ChangePassword
                 End If
             End If
             '---Retrieve the user salt and password information
-            g_UserInfo = objDBManager.LogInUser(txtUsername.Text)
+            Dim objUserInfo = objDBManager.LogInUser(txtUsername.Text)
 
             '---Check if old password is the same as stored one.
-            Dim strPassword = Encryption.GenerateHashDigest(g_UserInfo.Salt, txtPassword.Text)
+            Dim strPassword As String = Nothing
+            If objUserInfo IsNot Nothing Then strPassword = Encryption.GenerateHashDigest(objUserInfo.Salt, txtPassword.Text)
             ' The old password is hashed with the stored salt. The new hash reuses that salt, so
             ' the salt is never renewed here.
-            If String.Compare(strPassword, g_UserInfo.Password) = 0 Then
-                ' The new hash and expiry are written into g_UserInfo before the history check,
+            If objUserInfo IsNot Nothing AndAlso String.Compare(strPassword, objUserInfo.Password) = 0 Then
+                ' The new hash and expiry are written into the user record before the history check,
                 ' because that check reads them.
-                With g_UserInfo
+                With objUserInfo
                     '---Populate the user password.
                     .Password = Encryption.GenerateHashDigest(.Salt, txtConfirmPassword.Text)
 
@@ -57,10 +67,10 @@ Public Class ChangePassword
                     .PasswordExpires = Now.AddDays(objApp.PswdExpires).Date
 
                     '---check if password exists in userpswdhistory
-                    If objDBManager.GetUsersPasswordHistory(g_UserInfo) Then
+                    If objDBManager.GetUsersPasswordHistory(objUserInfo) Then
                         '---The password has not existed in database.
                         '---Update user information - password and Expire date.
-                        objDBManager.UpdatePassword(g_UserInfo)
+                        objDBManager.UpdatePassword(objUserInfo)
 
                         '---UpdatePasswordHistory.
                         objDBManager.UpdateUserPasswordHistory(.UserID, .Password, objApp.PasswordHistory)
@@ -73,9 +83,10 @@ Public Class ChangePassword
                         txtNewPassword.Focus()
                         Exit Sub
                     End If
+                    g_UserInfo = objUserInfo
                     g_bLogOnSuccessful = True
 
-                    ' The status text below reads g_UserInfo, not this form's controls, so it
+                    ' The status text below reads the user record, not this form's controls, so it
                     ' still works after FormClosed disposes the form.
                     Me.Close()
 
