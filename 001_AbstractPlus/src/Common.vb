@@ -79,7 +79,7 @@ Partial Module Abstract
                 g_HistologyICDO3LookupForm.ShowDialog(AbstractPlusMDI)
 
             ElseIf strFunction.ToUpper = "Histology2".ToUpper Then
-                g_HistologyICDO3LookupForm.HistologyType = "ICDO2"
+                g_HistologyICDO2LookupForm.HistologyType = "ICDO2"
                 g_HistologyICDO2LookupForm.txtSearch.Text = ""
 
                 g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO2Keys("")
@@ -146,7 +146,7 @@ Partial Module Abstract
     End Sub
     Private Iterator Function StringToIntList(ByVal str As String) As IEnumerable(Of Integer)
         If String.IsNullOrEmpty(str) Then
-            Yield CInt(str)
+            Return
         End If
         ' Parts that are not integers are skipped, so "1, 2,x" yields 1 and 2.
         For Each sPart As String In str.Split(","c)
