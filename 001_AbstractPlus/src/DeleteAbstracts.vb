@@ -87,7 +87,7 @@ Public Class DeleteAbstracts
                 If .Text.Length > 0 Then
                     iLen = .Text.Length
                     If .Text.IndexOf("*") >= 0 Then
-                        .Text = .Text.Substring(iLen)
+                        .Text = .Text.Substring(0, .Text.IndexOf("*"))
                     End If
 
                     bSomethingSpecified = True
@@ -102,7 +102,7 @@ Public Class DeleteAbstracts
                 If .Text.Length > 0 Then
                     iLen = .Text.Length
                     If .Text.IndexOf("*") >= 0 Then
-                        .Text = .Text.Substring(iLen)
+                        .Text = .Text.Substring(0, .Text.IndexOf("*"))
                     End If
 
                     If bSomethingSpecified Then
@@ -146,7 +146,7 @@ Public Class DeleteAbstracts
                         If objApp.DBType = My.Resources.DBTypeAccess Then
                             sWhere = String.Format("{0} DATEOFFLOADED >= #{1} 00:00:00# AND DATEOFFLOADED <= #{1} 23:59:58#", sWhere, sTmpDateOffLoaded)
                         Else
-                            sWhere = String.Format("{0} IIf(ISNULL(DATEOFFLOADED), #12/31/2030# , DATEOFFLOADED >= CONVERT(DATETIME,'{1} 00:00:00', 102) AND DATEOFFLOADED <= CONVERT(DATETIME,'{1} 23:59:58', 102))", sWhere, sTmpDateOffLoaded)
+                            sWhere = String.Format("{0} DATEOFFLOADED >= CONVERT(DATETIME,'{1} 00:00:00', 101) AND DATEOFFLOADED <= CONVERT(DATETIME,'{1} 23:59:58', 101)", sWhere, sTmpDateOffLoaded)
                         End If
                     Else
                         MsgBox("Please enter complete date in the YYYY/MM/DD format.", MsgBoxStyle.Critical, "Abstract Plus")
@@ -350,15 +350,16 @@ Public Class DeleteAbstracts
             End If
 
 EndLabel:
+
+        Catch ex As Exception
+            Log.Write("Problem occurred in DeleteAbstract.btnDelete_Click " & ex.Message, True)
+            MessageBox.Show(ex.Message, "Delete Abstract", MessageBoxButtons.OK)
+        Finally
             With AbstractPlusMDI
                 .ProgressBar.Visible = False
                 .ProgressBar.Style = ProgressBarStyle.Continuous
                 .Cursor = Cursors.Default
             End With
-
-        Catch ex As Exception
-            Log.Write("Problem occurred in DeleteAbstract.btnDelete_Click " & ex.Message, True)
-            MessageBox.Show(ex.Message, "Delete Abstract", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -372,12 +373,10 @@ EndLabel:
     End Sub
 
     ''' <summary>
-    ''' Runs on every activation, not just the first, so the status filter goes back to All whenever
+    ''' Runs on every activation, not just the first, so focus returns to the last name box whenever
     ''' the form regains focus.
     ''' </summary>
     Private Sub DeleteAbstracts_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Activated
-        rbAll.Checked = True
-
         txtLastName.Focus()
     End Sub
 
@@ -400,6 +399,7 @@ EndLabel:
         Main.DisableMDIMenu()
         Main.DisableMDIToolbar()
         Me.KeyPreview = True
+        rbAll.Checked = True
         Me.lblResultCount.Text = My.Resources.StatusLabelReady
     End Sub
 
@@ -454,6 +454,8 @@ EndLabel:
         sDBPath = Path.Combine(g_AccessDatabasePath, sMAIN_DB_NAME)
         sTmpBackupDB = Path.Combine(objAppConfig.DataBaseBackupPath, sMAIN_DB_NAME)
         sZipFilePath = Path.Combine(objAppConfig.DataBaseBackupPath, "AbsPlus_Deletion_" & sDateStamp & ".zip")
+        Dim zipOut As ZipOutputStream = Nothing
+        Dim MyDB As FileStream = Nothing
 
         Try
             ' File.Copy without overwrite throws if the target exists, so a leftover temporary
@@ -468,13 +470,13 @@ EndLabel:
 
             Application.DoEvents()
 
-            Dim zipOut As New ZipOutputStream(File.Create(sZipFilePath))
+            zipOut = New ZipOutputStream(File.Create(sZipFilePath))
             zipOut.SetLevel(9)
 
             Dim entry As New ZipEntry(Path.GetFileName(sDBPath))
 
             File.Copy(sDBPath, sTmpBackupDB)
-            Dim MyDB As FileStream = File.OpenRead(sTmpBackupDB)
+            MyDB = File.OpenRead(sTmpBackupDB)
 
             ' VB arrays are declared by upper bound, so a 1000-byte file gives buffer(999), which
             ' is 1000 elements. CInt limits the file to Integer range.
@@ -498,14 +500,16 @@ EndLabel:
             ' Only the zip stays in the backup folder. The unzipped copy is removed.
             File.Delete(sTmpBackupDB)
 
-
-            ' Reopened only if still closed, leaving the connection as it was before the backup.
-            If dbConnection.Custom.State = Data.ConnectionState.Closed Then dbConnection.Custom.Open()
-
         Catch ex As Exception
             Log.Write("AbstractPlus\DeleteAbstracts.DeleteAbstract.ZipDB ", ex.Message, True)
             ' Rethrown so the caller stops before deleting.
             Throw ex
+        Finally
+            If MyDB IsNot Nothing Then MyDB.Close()
+            If zipOut IsNot Nothing Then zipOut.Close()
+
+            ' Reopened only if still closed, leaving the connection as it was before the backup.
+            If dbConnection.Custom.State = Data.ConnectionState.Closed Then dbConnection.Custom.Open()
         End Try
 
 
