@@ -85,16 +85,15 @@ Public Class EditUsers
 
         ' The input fields end up empty either way, because SetUserList clears them on success.
         If objDBManager.AddUser(mUserInfo) = True Then
+            With mUserInfo
+                objDBManager.UpdateUserPasswordHistory(.UserID, .Password, objApp.PasswordHistory)
+            End With
             SetUserList()
         Else
             txtInitals.Text = String.Empty
             txtUser.Text = String.Empty
             txtUserID.Text = String.Empty
         End If
-
-        With mUserInfo
-            objDBManager.UpdateUserPasswordHistory(.UserID, .Password, objApp.PasswordHistory)
-        End With
 
 
         If String.IsNullOrEmpty(txtCurrentUser.Text) = False Then
