@@ -42,6 +42,12 @@ Public Class ExportAudit
         Dim sAuditItems As String = String.Empty
         Dim iPCStartDisplay As Integer
 
+        ' With nothing selected, the global database names are left untouched.
+        If cboDBName.SelectedIndex = -1 Then
+            MessageBox.Show(My.Resources.OpenAuditDBMsg, My.Resources.OpenAuditDBTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            Exit Sub
+        End If
+
         With AbstractPlusMDI
             .Cursor = Cursors.WaitCursor
             .tsStatus.Text = My.Resources.StatusLabelExportAudit2
@@ -56,12 +62,6 @@ Public Class ExportAudit
                 .lblAuditDBName.Visible = False
             End If
         End With
-
-        ' With nothing selected, the global database names are left untouched.
-        If cboDBName.SelectedIndex = -1 Then
-            MessageBox.Show(My.Resources.OpenAuditDBMsg, My.Resources.OpenAuditDBTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
-            Exit Sub
-        End If
 
         g_strAuditDBName = CStr(cboDBName.SelectedItem)
         g_strAuditDBNameFull = g_strAuditDBName & ".mdb"
@@ -100,7 +100,8 @@ Public Class ExportAudit
         For idx As Integer = 0 To UBound(strFields) - 1
             sItems = String.Format("{0}{1}, ", sItems, strFields(idx))
         Next
-        sItems.Remove(sItems.Length - 2, 2)
+        ' Both lists keep their trailing ", ": GetAuditForDelimitedExport puts its own AbsRefID
+        ' column after them.
 
         'Determine the audit fields to be exported
         For idx As Integer = 0 To UBound(strAuditFields) - 1
@@ -110,7 +111,6 @@ Public Class ExportAudit
                 sAuditItems = String.Format("{0}{1}, ", sAuditItems, strAuditFields(idx))
             End If
         Next
-        sAuditItems.Remove(sAuditItems.Length - 2, 2)
 
         'Loop through the abstracts and build the datatables
         iIndex = 0
@@ -209,12 +209,6 @@ Public Class ExportAudit
             End If
         End With
 
-        With AbstractPlusMDI
-            .Cursor = Cursors.WaitCursor
-            .tsStatus.Text = My.Resources.StatusLabelExportAudit
-            My.Application.DoEvents()
-        End With
-
         SaveFD.InitialDirectory = objAppConfig.ExportPath
         SaveFD.Filter = My.Resources.DelimitedFilter
         SaveFD.FilterIndex = 2
@@ -223,6 +217,12 @@ Public Class ExportAudit
         If SaveFD.ShowDialog() <> DialogResult.OK Then
             Exit Sub
         End If
+
+        With AbstractPlusMDI
+            .Cursor = Cursors.WaitCursor
+            .tsStatus.Text = My.Resources.StatusLabelExportAudit
+            My.Application.DoEvents()
+        End With
 
         ' The file is created or overwritten at the chosen path.
         TW = New StreamWriter(SaveFD.FileName)
@@ -335,8 +335,8 @@ Public Class ExportAudit
 
         'Load names of files into select list
         For Each fi In aryFi
-            ' The name is cut at the first ".mdb", which is case-sensitive.
-            iIndex = fi.Name.IndexOf(".mdb")
+            ' The name is cut at the first ".mdb", ignoring case.
+            iIndex = fi.Name.IndexOf(".mdb", StringComparison.OrdinalIgnoreCase)
             If iIndex >= 0 Then
                 sDB = fi.Name.Substring(0, iIndex)
             Else
