@@ -157,6 +157,7 @@ Public Class ExportCases
 
             If objSFD.ShowDialog() = DialogResult.OK Then
                 objWriter = New IO.StreamWriter(objSFD.FileName)
+                Try
                 If objWriter IsNot Nothing Then 'Proceed only if File Writer was created.
                     'This is the code for writing the output data for extract file.
                     For i = 0 To (objAbstract.Rows.Count - 1)
@@ -216,9 +217,10 @@ Public Class ExportCases
                         My.Application.DoEvents()
                     Next i
 
-                    objWriter.Close()
-
                 End If
+                Finally
+                    objWriter.Close()
+                End Try
 
                 With AbstractPlusMDI
                     .ProgressBar.Value = 0
