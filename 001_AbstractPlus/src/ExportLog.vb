@@ -33,6 +33,7 @@ Public Class ExportLog
         ' With no matching entries, the exit comes before LoadData, so the detail grids keep their
         ' previous contents.
         If dT.Rows.Count = 0 Then
+          bSetup = False
           Exit Sub
         End If
       ElseIf chkDate.Checked And txtAbsRefID.Text.Length < 1 Then
@@ -40,6 +41,7 @@ Public Class ExportLog
         .DataSource = dT
         .Focus()
         If dT.Rows.Count = 0 Then
+          bSetup = False
           Exit Sub
         End If
       ElseIf chkDate.CheckState = CheckState.Unchecked And txtAbsRefID.Text.Length > 0 Then
@@ -47,10 +49,12 @@ Public Class ExportLog
         .DataSource = dT
         .Focus()
         If dT.Rows.Count = 0 Then
+          bSetup = False
           Exit Sub
         End If
       Else
         MessageBox.Show(My.Resources.ExportOptions, My.Resources.ExportOptionsTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        bSetup = False
         Exit Sub
       End If
     End With
@@ -137,7 +141,7 @@ Public Class ExportLog
       strSQL2 &= FormatDatesWithinSQLforReports("DtCaseComp", "SubString", "") & " "
     End If
 
-    If d_strWhere.IndexOf("Abstracts_2") >= 0 Then
+    If d_strWhere.IndexOf("Abstracts_2") >= 0 And iExtractFields <= 0 Then
       strSQL2 &= "FROM Abstracts, Abstracts_2"
     Else
       strSQL2 &= "FROM Abstracts"
@@ -161,6 +165,8 @@ Public Class ExportLog
     ElseIf Not String.IsNullOrEmpty(d_strWhere.ToString) And String.IsNullOrEmpty(d_strOrder.ToString) Then
       strSQL2 &= " WHERE " & d_strWhere.ToString & " AND Abstracts.AbsRefID in (" & sBufFieldsForSQL.ToString & ") "
       strSQL1 &= " WHERE " & d_strWhere.ToString
+    Else
+      strSQL2 &= " WHERE Abstracts.AbsRefID in (" & sBufFieldsForSQL.ToString & ") "
     End If
 
     With GlobalVariables.g_ReportsGenerator
@@ -189,7 +195,7 @@ Public Class ExportLog
 
   Private Sub ExportLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     ' The range defaults to 1 January of the current year through today.
-    Dim strTmp As Date = CDate(DateString)
+    Dim strTmp As Date = Date.Today
 
     dtFrom.Value = CDate("01/01/" & CStr(Year(strTmp)))
     dtTo.Value = strTmp
