@@ -21,7 +21,7 @@ Module FieldNavigation
             Dim iIdx = objNAACCRDict.GetIndexByNAACCRNumber(CStr(iNewTag))
             Dim iNextGridRow As Integer = CInt(objNAACCRLayout.Rows(iIdx)("FieldGridRow"))
 
-            If iNextGridRow + 1 = g_iNAACCRLayoutMaxIndex Then
+            If iNextGridRow + 1 > g_iNAACCRLayoutMaxIndex Then
                 iNextGridRow = 1
             Else
                 iNextGridRow = iNextGridRow + 1
