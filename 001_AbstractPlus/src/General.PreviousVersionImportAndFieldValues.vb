@@ -97,6 +97,10 @@ Partial Module General
             MessageBox.Show(String.Format("{0} {1}", My.Resources.ImportFileOpenError, ex.Message), My.Resources.ImportTitle,
                                        MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
+        Finally
+            If objStream IsNot Nothing Then
+                objStream.Close()
+            End If
         End Try
 
     End Function
@@ -351,6 +355,13 @@ Partial Module General
             Log.Write("Error in General.ImportPreviousNAACCRVersionRecords" & vbNewLine & "Trace = " & i, ex.Message, True)
             MessageBox.Show(My.Resources.ContactSupportMsg, My.Resources.ContactSupportTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Return False
+        Finally
+            If tWriter IsNot Nothing Then
+                tWriter.Close()
+            End If
+            If objStream IsNot Nothing Then
+                objStream.Close()
+            End If
         End Try
 
     End Function
@@ -364,11 +375,13 @@ Partial Module General
 
         Try
             '--defect #2921
-            If Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("" & "\Excel.Application\CurVer", False) Is Nothing Then
-                Process.Start("Notepad.exe", fileName)
-            Else
-                Process.Start("Excel.exe", fileName)
-            End If
+            Using curVerKey As Microsoft.Win32.RegistryKey = Microsoft.Win32.Registry.ClassesRoot.OpenSubKey("" & "\Excel.Application\CurVer", False)
+                If curVerKey Is Nothing Then
+                    Process.Start("Notepad.exe", fileName)
+                Else
+                    Process.Start("Excel.exe", fileName)
+                End If
+            End Using
         Catch ex As Exception
             Log.Write("Error in General.OpenFile" & vbNewLine, ex.Message, True)
             ' The error is logged, then rethrown so the caller decides how to report it.
@@ -513,11 +526,10 @@ Partial Module General
                     End If
                 Else
                     If stDX.Trim <> "" Then
-                        ' The same year rule applies to the remaining controls, which are treated
-                        ' as text boxes. CDbl throws if the four characters are not numeric, and
-                        ' the error is rethrown.
+                        ' The same year rule applies to the remaining controls. CDbl throws if the
+                        ' four characters are not numeric, and the error is rethrown.
                         If CDbl(stDX) >= 2004 And CDbl(stDX) <= 2015 Then
-                            Dim tbox As TextBox = CType(ctr, TextBox)
+                            Dim tbox As Control = ctr
                             tbox.Enabled = bEnabled
                             tbox.Refresh()
                         End If
