@@ -98,7 +98,7 @@ Partial Friend Module General
 
             'get the birth date
             sBirthDate = GetAbstractValues("240", True, False)
-            If sBirthDate.Trim <> "" Then
+            If sBirthDate.Trim.Length >= 4 Then
                 'what kind of date is it
                 With sBirthDate
                     'first 4
@@ -272,7 +272,7 @@ Partial Friend Module General
             End If
 
             If numOfcharacters <= 0 Then
-                Return 0
+                Return source
             End If
             Return source.Remove(startIndex, numOfcharacters).Insert(startIndex, replaceWith)
         Catch ex As Exception
