@@ -653,14 +653,14 @@ Partial Module General
                     MessageBox.Show("Combination of T, N, and M values produces an error" + ControlChars.NewLine + "Please change the T, N, and/or M values", "Stage Group", MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Case ErrorAction.unknownStageGroup
                     MessageBox.Show("Combination of T, N, and M values is an unknown stage group" + ControlChars.NewLine + TNMType + " Stage Group fields will be set to default for Unknown", "Stage Group", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                    ' These comparisons are case-sensitive, unlike the ToLower checks elsewhere.
+                    ' These comparisons ignore case, like the ToLower checks elsewhere.
                     ' Only "clinical" or "pathological", with surrounding spaces allowed, sets the
                     ' stage group to "99". The message above is shown in every case and repeats
                     ' TNMType as given.
-                    If TNMType.Trim = "clinical" Then
+                    If TNMType.Trim.ToLower = "clinical" Then
                         SetDefaultValue(970, "99")
                     End If
-                    If TNMType.Trim = "pathological" Then
+                    If TNMType.Trim.ToLower = "pathological" Then
                         SetDefaultValue(910, "99")
                     End If
                 Case ErrorAction.requiredValueIsMissing
@@ -719,12 +719,12 @@ Partial Module General
                         If MessageBox.Show("Data item needed to derive stage group(s) is blank" + ControlChars.NewLine + missingValueList + ControlChars.NewLine + ControlChars.NewLine + "Would you like to calculate staging?", "Stage Group", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.Yes Then
 
                             ' Answering Yes writes "99" to item 3650 or 3655 instead of moving the
-                            ' cursor. This comparison uses Trim only and no ToLower, so "Clinical"
-                            ' passes the ToLower checks above but changes nothing here.
-                            If TNMType.Trim = "clinical" Then
+                            ' cursor. This comparison uses Trim and ToLower, so "Clinical"
+                            ' matches here as it does in the ToLower checks above.
+                            If TNMType.Trim.ToLower = "clinical" Then
                                 SetDefaultValue(3650, "99")
                             End If
-                            If TNMType.Trim = "pathological" Then
+                            If TNMType.Trim.ToLower = "pathological" Then
                                 SetDefaultValue(3655, "99")
                             End If
 
@@ -781,11 +781,11 @@ Partial Module General
                 If g_pnlMain.Controls.Find("3655", True).Length > 0 Then
                     g_pnlMain.Controls.Find("3655", True)(0).Text = ""
                 End If
-                ' In the pathological branch the screen T, N and M get "99", but
-                ' TNM7_DataCard.path_T, path_N and path_M are set to empty strings.
-                SetDefaultValue("880", "99") : TNM7_DataCard.path_T = ""
-                SetDefaultValue("890", "99") : TNM7_DataCard.path_N = ""
-                SetDefaultValue("900", "99") : TNM7_DataCard.path_M = ""
+                ' In the pathological branch the screen T, N and M get "99", and
+                ' TNM7_DataCard.path_T, path_N and path_M get the same code.
+                SetDefaultValue("880", "99") : TNM7_DataCard.path_T = "99"
+                SetDefaultValue("890", "99") : TNM7_DataCard.path_N = "99"
+                SetDefaultValue("900", "99") : TNM7_DataCard.path_M = "99"
                 SetDefaultValue("910", "") : TNM7_DataCard.path_stage = ""
 
             End If
