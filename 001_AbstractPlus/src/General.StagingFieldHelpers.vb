@@ -58,7 +58,7 @@ Partial Module General
                 End If
                 ' A ComboBox with nothing selected is left untouched.
                 If ctrl.GetType().FullName = GetType(ComboBox).FullName AndAlso CType(ctrl, ComboBox).SelectedIndex >= 0 Then
-                    CType(ctrl, ComboBox).SelectedItem = ""
+                    CType(ctrl, ComboBox).SelectedIndex = -1
                 End If
                 If ctrl.GetType().FullName = "AbstractPlus.RPCombobox.RPCombobox" Then
                     Dim tmpCombo As New AbstractPlus.RPCombobox.RPCombobox()
