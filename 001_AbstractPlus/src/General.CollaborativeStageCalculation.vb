@@ -109,7 +109,7 @@ Partial Module General
 
             ' Site and histology are required. Without them, no staging runs and the outputs are
             ' cleared.
-            If Not String.IsNullOrEmpty(New String(objDataCard.site)) And Not String.IsNullOrEmpty(New String(objDataCard.hist)) Then
+            If Not String.IsNullOrEmpty(New String(objDataCard.site).Trim()) And Not String.IsNullOrEmpty(New String(objDataCard.hist).Trim()) Then
                 ' The card is assigned back before computing and read again afterwards, so
                 ' objDataCard holds the derived outputs from here on.
                 objCStage.DataCard = objDataCard
@@ -132,6 +132,7 @@ Partial Module General
                 .txtAJCC7.Text = ""
                 .txtSEER1997.Text = ""
                 .txtSEER2000.Text = ""
+                .txtMessage.Text = ""
 
                 ' Field 2935 is filled only when it is empty, so a value already there is kept.
                 If String.IsNullOrEmpty(GetAbstractValues("2935", True, False)) Then
