@@ -443,7 +443,11 @@ Partial Module General
                     'Get record length from app table.
 
                     'read in N characters
-                    infile.ReadBlock(cBuffer, 0, lRecLen)
+                    ' A tail shorter than a record (such as a last line break) ends the read; a
+                    ' last record without its line break is still read.
+                    If infile.ReadBlock(cBuffer, 0, lRecLen) < objApp.RecordLength Then
+                        Exit While
+                    End If
                     sAbstract = New String(cBuffer)
 
                     'Pick up the data from the file and put in the dict table
@@ -633,9 +637,6 @@ Partial Module General
             lblNAACCR.text = sNAACCR
             lblTotalImported.text = 0
 
-            If bValidateXML = False Then
-                iTotalTumorAbstract = lTotal / lRecLen
-            End If
             lblTotal.text = iTotalTumorAbstract
 
             If Not infile Is Nothing Then
@@ -667,7 +668,7 @@ Partial Module General
     Public Function LoadDictionary(ByRef dictionaryV210 As XMLExchangePlus.NAACCRDictionary) As Boolean
 
         Try
-            Dim dictionaryBase As XMLExchangePlus.NAACCRDictionary = New XMLExchangePlus.NAACCRDictionary
+            Dim dictionaryBase As XMLExchangePlus.NAACCRDictionary = dictionaryV210
             Dim dictionaryFiles(1) As String
 
             dictionaryFiles(0) = NAACCRDictionary.UserDictCurrentFilename
