@@ -115,9 +115,9 @@ Public Class HistoLookup
         Dim strChildValue As String = String.Empty
 
         Try
-            ' With one row or fewer, both values stay empty and an empty string is written to the
+            ' With no rows, both values stay empty and an empty string is written to the
             ' field.
-            If dgLookup.RowCount > 1 Then
+            If dgLookup.RowCount > 0 Then
 
                 strValue = String.Format("{0}", IIf((IsDBNull(dgLookup.CurrentRow.Cells(0).Value)), "", dgLookup.CurrentRow.Cells(0).Value))
                 strChildValue = String.Format("{0}", IIf((IsDBNull(dgLookup.CurrentRow.Cells(1).Value)), "", dgLookup.CurrentRow.Cells(1).Value))
