@@ -3,6 +3,7 @@ Public Class ImportDQSCodes
     Dim lRecLen As Integer
     Dim objDoc As New Entities.Doctors
     Dim bIncludeNPI As Boolean
+    Dim bImporting As Boolean
 
     Private Sub ImportDQSCodes_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
 
@@ -11,6 +12,11 @@ Public Class ImportDQSCodes
     End Sub
 
     Private Sub ImportDQSCodes_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+
+        If bImporting Then
+            e.Cancel = True
+            Exit Sub
+        End If
 
         ' Re-enables the menu and toolbar that Load disabled.
         Main.EnableMDIToolbar()
@@ -75,6 +81,7 @@ Public Class ImportDQSCodes
                 bIncludeNPI = False
             Else
                 MessageBox.Show(txtFileName.Text & " " & My.Resources.DocFileSizeWrong, My.Resources.ImportDocMsgTitle, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
+                txtFileName.Text = ""
                 ' Exit Sub still runs the Finally block, so the reader is closed.
                 Exit Sub
             End If
@@ -120,6 +127,10 @@ SelectFileExit:
         Dim sBuff As String
 
 
+        If bImporting Then
+            Exit Sub
+        End If
+
         If txtFileName.Text.Length = 0 Then
             MessageBox.Show(My.Resources.ImportFileSelect, My.Resources.ImportDocMsgTitle, System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Error)
             Exit Sub
@@ -130,6 +141,9 @@ SelectFileExit:
         If rbReplace.Checked Then
             GlobalVariables.objDBManager.DeleteDoctorRecords()
         End If
+
+        bImporting = True
+        objDoc = New Entities.Doctors
 
         'Open text file for reading.
         Try
@@ -172,8 +186,8 @@ SelectFileExit:
                     .PathLoc = sBuff.Substring(.EE_PathLocColStart, .EE_PathLocColLength).Trim
                     .SurpressLet = sBuff.Substring(.EE_SurpressLetColStart, .EE_SurpressLetColLength).Trim
 
-                    ' NPICode is only assigned for NPI layouts. Otherwise the shared objDoc keeps
-                    ' whatever NPICode it already held.
+                    ' NPICode is only assigned for NPI layouts. Otherwise objDoc, created anew for
+                    ' each import, keeps its initial NPICode.
                     If (bIncludeNPI) Then
                         .NPICode = sBuff.Substring(.EE_NPICodeColStart, .EE_NPICodeColLength).Trim
                     End If
@@ -210,6 +224,7 @@ SelectFileExit:
             .tsStatus.Text = My.Resources.StatusLabelImportDone
             .Cursor = Cursors.Default
         End With
+        bImporting = False
 
     End Sub
 
