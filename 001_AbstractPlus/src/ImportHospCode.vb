@@ -70,6 +70,7 @@ Public Class ImportHospCode
                 Case Else
                     MessageBox.Show(txtFileName.Text & " " & My.Resources.HospFileSizeWrong, _
                                     My.Resources.ImportFacMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    txtFileName.Text = ""
                     Exit Sub
             End Select
             cBuffer = Space(lRecLen)
@@ -108,13 +109,6 @@ exitSub:
             Exit Sub
         End If
 
-        ' delete old reords if first time import in done with replace 
-        If rbReplace.Checked Then
-            ' The delete runs before the file is opened, so a failed read leaves the replaced
-            ' table partly filled.
-            objDBManager.DeleteHospitalRecords()
-        End If
-
         Try
             With AbstractPlusMDI
                 .Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -128,6 +122,13 @@ exitSub:
             My.Application.DoEvents()
 
             inFile = IO.File.OpenText(txtFileName.Text)
+
+            ' delete old reords if first time import in done with replace 
+            If rbReplace.Checked Then
+                ' The delete runs after the file is opened, so a failure partway through the
+                ' import leaves the replaced table partly filled.
+                objDBManager.DeleteHospitalRecords()
+            End If
 
             Dim sBuffer As String
 
@@ -146,6 +147,8 @@ exitSub:
 
                     If bIncludeNPI Then
                         .NPICode = sBuffer.Substring(.EE_NPICodeColStart, .EE_NPICodeColLength)
+                    Else
+                        .NPICode = Nothing
                     End If
 
                     objDBManager.SaveFacilityRecord(objHosp)
