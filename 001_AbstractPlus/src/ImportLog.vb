@@ -66,7 +66,7 @@ Partial Public Class ImportLog
     Private Sub ImportLog_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
 
         'Set the Date field for the year for first Jan 1st of the current year. 
-        Dim dteCurrDate As Date = CDate(DateString)
+        Dim dteCurrDate As Date = Date.Today
         ' Day and month are both 01, so this string gives 1 January whichever order the current
         ' culture uses.
         dtFrom.Value = CDate("01/01/" & CStr(Year(dteCurrDate)))
