@@ -31,10 +31,10 @@ Public Class MTypeRecordChangeLog
         Dim SelRecordID As Int32
         Try
             ' Each pass reads SelectedCells(0), so the ID always comes from column 0 of the first
-            ' selected cell's row. An ID above 32767 overflows ToInt16.
+            ' selected cell's row. The ID is read as a 32-bit integer.
             For i As Integer = 0 To dgvRecordChangeLog.SelectedCells.Count - 1
                 SelRowNumber = dgvRecordChangeLog.SelectedCells(0).RowIndex
-                SelRecordID = Convert.ToInt16(dgvRecordChangeLog.Rows(SelRowNumber).Cells(0).Value)
+                SelRecordID = Convert.ToInt32(dgvRecordChangeLog.Rows(SelRowNumber).Cells(0).Value)
             Next i
             ' AbsRefID must be set before Show, because the detail form's Load reads it.
             objViewDetailLog.AbsRefID = SelRecordID
