@@ -248,7 +248,7 @@ Partial Public Class ManageAuditDisplayTypes
             iEDITSOptions += 4
         End If
 
-        objEditPref = New EditsetPreference
+        objEditPref = GlobalVariables.objEditsetPref
         objEditPref.RunOnOpen = ((CType(chkRunEditsOpen.CheckState, System.Windows.Forms.CheckState)))
         objEditPref.RunOnSave = ((CType(chkRunEditsSave.CheckState, System.Windows.Forms.CheckState)))
         objEditPref.SuppressInit = ((CType(chkSuppressInit.CheckState, System.Windows.Forms.CheckState)))
@@ -266,7 +266,7 @@ Partial Public Class ManageAuditDisplayTypes
         End If
 
         objEditPref.SkipEmpty = chkEmpty.Checked
-        objEditPref.SkipFail = chkSkipFail.Checked
+        objEditPref.SkipFail = chkFailed.Checked
         objEditPref.SuppressWarning = chkWarnings.Checked
 
         objEditPref.ConfigurationName = cboEDITSet.Items(cboEDITSet.SelectedIndex).Text
@@ -349,7 +349,7 @@ Partial Public Class ManageAuditDisplayTypes
         If cboDisplay.SelectedIndex > -1 Then
             ' The options are written only when a display type is selected, and they are saved
             ' against iCurrentDisplay.
-            GlobalVariables.objDisplayHandler.SaveEditsetOptions(iEDITSOptions, iCurrentDisplay, GlobalVariables.objEditsetPref, True, False, False)
+            GlobalVariables.objDisplayHandler.SaveEditsetOptions(iEDITSOptions, iCurrentDisplay, objEditPref, True, False, False)
         End If
 
         AbstractPlusMDI.Cursor = Cursors.Default
@@ -530,6 +530,8 @@ Partial Public Class ManageAuditDisplayTypes
         ' (0). Example: "Audit" becomes "Audit.mdb".
         If sDBFileName.IndexOf(".mdb", 0) < 1 Then
             GlobalVariables.g_strAuditDBNameFull = sDBFileName & ".mdb"
+        Else
+            GlobalVariables.g_strAuditDBNameFull = sDBFileName
         End If
 
         GlobalVariables.objDatamanager.OpenDatabaseConnection(GlobalVariables.g_AuditConnString)
