@@ -37,7 +37,11 @@ Partial Public Class ManageDisplayTypes
 
         ' A save that failed or was refused leaves bchanges True, so closing is cancelled rather
         ' than losing the edits.
-        If bchanges = True Then e.Cancel = True
+        If bchanges = True Then
+            e.Cancel = True
+            Me.Cursor = Cursors.Default
+            Exit Sub
+        End If
 
         ' The edit set is cleared only when a save happened during this session: a new, unnamed
         ' one, as the one held is the edit helper's own, which its name must find again.
@@ -127,7 +131,7 @@ Partial Public Class ManageDisplayTypes
                 objbuffer = objDisplayHandler.GetDataEntryTable(cboDisplay.Items(cboDisplay.SelectedIndex).value, g_UserInfo.Initials)
             End If
 
-            iCurrentDisplay = cboDisplay.Items(cboDisplay.SelectedIndex).value
+            If cboDisplay.SelectedIndex > -1 Then iCurrentDisplay = cboDisplay.Items(cboDisplay.SelectedIndex).value
 
             LoadAllFields()
             LoadSelectedCriticalFields()
@@ -143,7 +147,7 @@ Partial Public Class ManageDisplayTypes
             chkAutoCalculateUponSave.Checked = My.Settings.CSAutoCalculateUponSavingAbstracts
 
             'Dynamic No AJCC
-            If cboDisplay.SelectedValue = "Dynamic v18 No AJCC" Then
+            If cboDisplay.Text = "Dynamic v18 No AJCC" Then
                 'disable
                 Call LockFormObject()
             Else
@@ -327,9 +331,9 @@ Partial Public Class ManageDisplayTypes
             Next
 
         Catch ex As Exception
-            ' Unlike the other loaders, this logs and does not rethrow, so a failure leaves the
-            ' critical-field lists partly filled.
+            ' Like the other loaders, this logs and rethrows.
             Write("AbstractPlus\ManageDisplayTypes.LoadSelectedCriticalFields", ex.Message, True)
+            Throw ex
         End Try
 
     End Sub
