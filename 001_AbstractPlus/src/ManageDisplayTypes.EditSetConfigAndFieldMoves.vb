@@ -303,13 +303,6 @@ Partial Public Class ManageDisplayTypes
 
             If lstAvailableDF.SelectedItems.Count > 0 Then
                 Dim iItem As Integer
-                For Each litem As ListItem In lstAvailableDF.SelectedItems
-                    Dim NewListItem As New ListItem
-                    NewListItem.Text = litem.Text
-                    NewListItem.Value = GetListItemsText(litem.Value, "n")
-                    lstAvailableCF.Items.Insert(0, NewListItem)
-                    Exit For
-                Next
 
                 'Need to check the item that was selected for a project
                 'Validate project name
@@ -349,6 +342,14 @@ Partial Public Class ManageDisplayTypes
 
                 End If
 
+                For Each litem As ListItem In lstAvailableDF.SelectedItems
+                    Dim NewListItem As New ListItem
+                    NewListItem.Text = litem.Text
+                    NewListItem.Value = GetListItemsText(litem.Value, "n")
+                    lstAvailableCF.Items.Insert(0, NewListItem)
+                    Exit For
+                Next
+
                 AddRemoveListItems(lstAvailableDF, lstSelectedDF, True, False, False)
             ElseIf lstSectionDF.SelectedItems.Count > 0 Then
                 AddRemoveListItems(lstSectionDF, lstSelectedDF, False, True, False)
@@ -368,7 +369,7 @@ Partial Public Class ManageDisplayTypes
     ''' </summary>
     Private Sub btnLeftDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLeftDF.Click
         Try
-            If lstSelectedDF.SelectedItems.Count = 0 And lstSectionDF.SelectedItems.Count = 0 Then Exit Sub
+            If lstSelectedDF.SelectedItems.Count = 0 Then Exit Sub
 
             If lstSelectedDF.SelectedItem.ToString.Substring(0, 1) = vbTab Then
                 AddRemoveListItems(lstSelectedDF, lstSectionDF, False, False, False)
@@ -542,6 +543,7 @@ Partial Public Class ManageDisplayTypes
                 lstCurrentTypes.SelectedIndex = lstCurrentTypes.FindString(objDisplayHandler.GetDisplayName(dblDisplayID))
 
                 txtDisplayTypeName.Text = ""
+                AbstractPlusMDI.tsStatus.Text = My.Resources.StatusLabelDisplayCopied
             End If
 
             ' The reload also runs when the copy is declined, refreshing the display already
@@ -551,12 +553,16 @@ Partial Public Class ManageDisplayTypes
             LoadEditsetConfig()
 
             With AbstractPlusMDI
-                .tsStatus.Text = My.Resources.StatusLabelDisplayCopied
                 .ProgressBar.Style = ProgressBarStyle.Continuous
                 .ProgressBar.Visible = False
                 .Cursor = Cursors.Default
             End With
         Catch ex As Exception
+            With AbstractPlusMDI
+                .ProgressBar.Style = ProgressBarStyle.Continuous
+                .ProgressBar.Visible = False
+                .Cursor = Cursors.Default
+            End With
             Logger.Log.Write("AbstractPlus\ManageDisplayTypes.btnCopyDT_Click", ex.Message, True)
             MessageBox.Show(ex.Message)
         End Try 'Try
