@@ -20,9 +20,9 @@ Partial Public Class ManageDisplayTypes
                 Return
             End If
             If MessageBox.Show(String.Format("{0} {1}", My.Resources.DeleteDisplayTypeQues, lstCurrentTypes.Text), My.Resources.DeleteDisplayTypeQuesTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.Yes Then
-                ' When the combo shows the current display, pending changes are dropped so they
-                ' aren't saved later.
-                If iCurrentDisplay = cboDisplay.Items(cboDisplay.SelectedIndex).value Then
+                ' When the display being deleted is the current display, pending changes are dropped
+                ' so they aren't saved later.
+                If iCurrentDisplay = lstCurrentTypes.Items(lstCurrentTypes.SelectedIndex).value Then
                     bchanges = False
                 End If
                 With AbstractPlusMDI
