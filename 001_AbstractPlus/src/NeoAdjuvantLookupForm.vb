@@ -187,7 +187,7 @@ Public Class NeoAdjuvantLookupForm
                     ' The grid takes the space left in the MDI less a margin, but never less than
                     ' 450. For example, MDI height 900 and offset 200 leave 665, so the height is
                     ' 610.
-                    If AbstractPlusMDI.Height - 35 - iHistCode > 450 Then
+                    If AbstractPlusMDI.Height - 90 - iHistCode > 450 Then
                         .Height = AbstractPlusMDI.Height - 90 - iHistCode
                     Else
                         .Height = 450
@@ -260,8 +260,8 @@ Public Class NeoAdjuvantLookupForm
             ' closes.
             Me.CSPanel.AutoScrollPosition = New Point(1, 1)
 
+            Me.bReturn = False
             Me.ShowDialog(AbstractPlusMDI)
-            Me.bReturn = True
 
 
         End If
