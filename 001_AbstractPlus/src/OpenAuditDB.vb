@@ -145,9 +145,12 @@ Public Class OpenAuditDB
             Me.Close()
 
         Catch ex As Exception
-            ' Every failure in this block is reported with the not-found message.
-            MessageBox.Show(My.Resources.AuditDBNotFound, My.Resources.OpenDBExceptionTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            ' Every failure in this block is reported with the exception's own message.
+            MessageBox.Show(ex.Message, My.Resources.OpenDBExceptionTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Logger.Log.Write("Error in OpenAuditDB.btnOpen " & g_strAuditDBName & ex.Message, True, False)
+            AbstractPlusMDI.tsStatus.Text = String.Empty
+            AbstractPlusMDI.ProgressBar.Visible = False
+            AbstractPlusMDI.ProgressBar.Style = ProgressBarStyle.Continuous
             AbstractPlusMDI.Cursor = Cursors.Default
         End Try
     End Sub
