@@ -69,7 +69,7 @@ Public Class OpenCaseFinding
                     If .Text.Length > 0 Then
                         iStart = .Text.Length
                         If .Text.IndexOf("*") >= 0 Then
-                            .Text = .Text.Substring(iStart)
+                            .Text = .Text.Substring(0, .Text.IndexOf("*"))
                         End If
                         strWhere = String.Format("{0} AND LastName LIKE ?", strWhere)
                         ' The trailing % makes this a prefix match; the boxes force upper case.
@@ -81,7 +81,7 @@ Public Class OpenCaseFinding
                     If .Text.Length > 0 Then
                         iStart = .Text.Length
                         If .Text.IndexOf("*") >= 0 Then
-                            .Text = .Text.Substring(iStart)
+                            .Text = .Text.Substring(0, .Text.IndexOf("*"))
                         End If
                         strWhere = String.Format("{0} AND FirstName LIKE ?", strWhere)
                         lstParameters.Add(New OleDbParameter("@FirstName", .Text.Trim & "%"))
