@@ -189,11 +189,11 @@ Public Class OpenFind
             End If
 
             If txtLastName.Text.Length > 0 Then
-                iPos = txtLastName.Text.Length
+                iPos = txtLastName.Text.IndexOf("*")
                 If txtLastName.Text.IndexOf("*") >= 0 Then
-                    ' Substring at the text's own length returns an empty string, so a name
-                    ' containing * clears the box and the filter becomes just '%'.
-                    txtLastName.Text = txtLastName.Text.Substring(iPos)
+                    ' The text is cut at the first *, so the filter becomes the typed prefix
+                    ' followed by '%'.
+                    txtLastName.Text = txtLastName.Text.Substring(0, iPos)
                 End If
                 If sAnd Then sCriteria = sCriteria + " AND"
                 sAnd = True
@@ -203,9 +203,9 @@ Public Class OpenFind
                 queryParams.Add(New OleDbParameter("@LastName", txtLastName.Text.Trim & "%"))
             End If
             If txtFirstName.Text.Length > 0 Then
-                iPos = txtFirstName.Text.Length
+                iPos = txtFirstName.Text.IndexOf("*")
                 If txtFirstName.Text.IndexOf("*") >= 0 Then
-                    txtFirstName.Text = txtFirstName.Text.Substring(iPos)
+                    txtFirstName.Text = txtFirstName.Text.Substring(0, iPos)
                 End If
                 If sAnd Then sCriteria = sCriteria + " AND"
                 sAnd = True
