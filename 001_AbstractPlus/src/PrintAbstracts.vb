@@ -91,7 +91,7 @@ Public Class PrintAbstracts
                     If GlobalVariables.objApp.DBType = My.Resources.DBTypeAccess Then
                         strWhere = String.Format("{0} DATEOFFLOADED >= #{1} 00:00:00# AND DATEOFFLOADED <= #{2} 23:59:58#", strWhere, dtFrom, dtTo)
                     Else
-                        strWhere = String.Format("{0} DATEOFFLOADED >= CONVERT(DATETIME,'{1} 00:00:00', 102) AND DATEOFFLOADED <= CONVERT(DATETIME,'{2} 23:59:58', 102)", strWhere, dtFromOffLoad.Value.Date, dtToOffload.Value.Date)
+                        strWhere = String.Format("{0} DATEOFFLOADED >= CONVERT(DATETIME,'{1} 00:00:00', 102) AND DATEOFFLOADED <= CONVERT(DATETIME,'{2} 23:59:58', 102)", strWhere, Format(dtFromOffLoad.Value, "yyyy.MM.dd"), Format(dtToOffload.Value, "yyyy.MM.dd"))
                     End If
                     bFirst = True
                 End If
@@ -104,7 +104,7 @@ Public Class PrintAbstracts
                     If GlobalVariables.objApp.DBType = My.Resources.DBTypeAccess Then
                         strWhere = String.Format("{0} DATECREATED >= #{1} 00:00:00# AND DATECREATED <= #{2} 23:59:58#", strWhere, dtFrom, dtTo)
                     Else
-                        strWhere = String.Format("{0} DATECREATED >= CONVERT(DATETIME,'{1} 00:00:00', 102) AND DATECREATED <= CONVERT(DATETIME,'{2} 23:59:58', 102)", strWhere, dtFromCreate.Value.Date, dtToCreate.Value.Date)
+                        strWhere = String.Format("{0} DATECREATED >= CONVERT(DATETIME,'{1} 00:00:00', 102) AND DATECREATED <= CONVERT(DATETIME,'{2} 23:59:58', 102)", strWhere, Format(dtFromCreate.Value, "yyyy.MM.dd"), Format(dtToCreate.Value, "yyyy.MM.dd"))
                     End If
                     bFirst = True
                 End If
