@@ -41,6 +41,7 @@ Public Class Projects
             ' The list text is built in Projects_Load as "name - id", so the part before the first
             ' hyphen is the current name; e.g. "ALPHA - 12" gives index 6 and, after Trim,
             ' "ALPHA".
+            If .SelectedItem Is Nothing Then Exit Sub
             intIndex = .SelectedItem.Text.IndexOf("-")
             strProjectName = .SelectedItem.Text.Substring(0, intIndex)
             GlobalVariables.objDisplayHandler.UpdateProject(txtProject.Text, strProjectName.Trim, CInt(.SelectedItem.Value()))
@@ -101,7 +102,7 @@ Public Class Projects
     Private Sub lstProjects_Click(sender As System.Object, e As System.EventArgs) Handles lstProjects.Click
         ' Delete is offered only while more than one project is listed, so the last project cannot
         ' be removed from this dialog.
-        If (Me.lstProjects.Items.Count > 1) Then
+        If (Me.lstProjects.Items.Count > 1 AndAlso Me.lstProjects.SelectedItem IsNot Nothing) Then
             Me.btnDelete.Enabled = True
         Else
             Me.btnDelete.Enabled = False
