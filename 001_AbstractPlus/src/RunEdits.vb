@@ -3,8 +3,8 @@ Public Class RunEdits
     'Member Variables
     Private strMsg As String
     ''' <summary>
-    ''' These counts are fields and are never reset, so they keep adding up if the method runs again
-    ''' on the same form.
+    ''' These counts are fields and are reset at the start of each run of the method on the same
+    ''' form.
     ''' </summary>
     Private iCount As Integer
     Private iComplete As Integer
@@ -117,6 +117,10 @@ Public Class RunEdits
 
         'Get the active dictionary
         dtDict = objNAACCRDict.GetDictionary(objApp.DictionaryTable, g_lDisplayID, dbConnection.Custom, False, True)
+
+        iCount = 0
+        iComplete = 0
+        iIncomplete = 0
 
         For Each drAbs In dtAbstracts.Rows
             iCount += 1
