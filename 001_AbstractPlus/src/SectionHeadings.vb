@@ -92,18 +92,18 @@ Public Class SectionHeadings
 
       Try
 
-         ' Only an empty box is rejected; text made only of spaces passes this check.
-         If txtSection.Text.Length <= 0 Then
+         ' An empty box, or text made only of spaces, is rejected.
+         If txtSection.Text.Trim.Length <= 0 Then
             MessageBox.Show(My.Resources.SectionNameReq, My.Resources.SectionsMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
          End If
 
-         If Not objDisplayHandler.UniqueSectionName(txtSection.Text) Then
+         If Not objDisplayHandler.UniqueSectionName(txtSection.Text.Trim) Then
             MessageBox.Show(My.Resources.UniqueSectionName & " " & txtSection.Text.Trim, My.Resources.SectionsMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
          End If
 
-         objDisplayHandler.AddSection(txtSection.Text)
+         objDisplayHandler.AddSection(txtSection.Text.Trim)
 
          ' Reload form with updated data
          SectionHeadings_Load(sender, e)
@@ -120,6 +120,11 @@ Public Class SectionHeadings
 
          If txtSection.Text.Length <= 0 Then
             MessageBox.Show(My.Resources.MissingNewSectionName, My.Resources.SectionsMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
+         End If
+
+         If lstSections.SelectedIndex < 0 OrElse lstSections.SelectedItem Is Nothing Then
+            MessageBox.Show("Please select a section heading to change.", My.Resources.SectionsMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
          End If
 
@@ -160,7 +165,7 @@ Public Class SectionHeadings
         Try
 
             ' Disable the delete button if only one section is available  
-            If lstSections.Items.Count > 1 Then
+            If lstSections.Items.Count > 1 AndAlso lstSections.SelectedIndex >= 0 AndAlso lstSections.SelectedItem IsNot Nothing Then
                 btnDelete.Enabled = True
             Else
                 btnDelete.Enabled = False
