@@ -53,7 +53,7 @@ Public Class SecurityQuestions
         Next
 
         Static z As Integer
-        z += 1
+        If Not bSucess Then z += 1
         If z = 3 Then
             MessageBox.Show(My.Resources.SecurityQuesAnswersFailed3X, My.Resources.SecurityQuesAnswersFailed3XTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
             Close()
@@ -385,7 +385,7 @@ Public Class SecurityQuestions
                     Me.Text = My.Resources.SecurityQuesResetLabel
                     Dim dtUserChallengeQuestions As DataTable = objDatamanager.GetUsersChallengeQuestions(g_UserInfo.UserID)
                     Dim iUserTotal As Integer = dtUserChallengeQuestions.Rows.Count
-                    If dtUserChallengeQuestions.Rows.Count < 1 Then
+                    If dtUserChallengeQuestions.Rows.Count < 1 OrElse iUserTotal < iChallengeQuestions Then
                         MessageBox.Show(My.Resources.NoSecurityQuesDefined, My.Resources.PasswordChangeTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
                         Close()
                         Exit Sub
@@ -451,6 +451,10 @@ Public Class SecurityQuestions
 
         Try
             If bUpdate Then
+                If Not AnswersComplete() Then
+                    MessageBox.Show(String.Format("{0} {1}", objApp.TotalChallengeQuestions, My.Resources.ReqNumQues), My.Resources.SecurityQuesTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                    Exit Sub
+                End If
                 objDatamanager.RemoveAllUsersChallengeAnswers(g_UserInfo.UserID)
             End If
 
@@ -464,7 +468,7 @@ Public Class SecurityQuestions
                         strQuestion = cmb.Items(cmb.SelectedIndex).value
                         strAnswer = txt.Text
                         If strAnswer.Trim <> String.Empty Then
-                            If CStr(txt.PasswordChar()) <> "*" Then
+                            If CStr(txt.PasswordChar()) <> "*" OrElse txt.Modified Then
                                 'create challenge answer hash
                                 strAnswer = Encryption.GenerateHashDigest(g_UserInfo.Salt, strAnswer.ToUpper)
                             End If
@@ -507,6 +511,21 @@ Public Class SecurityQuestions
         End Try
     End Sub
 
+    Private Function AnswersComplete() As Boolean
+        Dim iValid As Integer
+        For Each ctl As Control In pnlQuestions.Controls
+            If ctl.GetType.Name = "ComboBox" Then
+                Dim found() As Control = pnlQuestions.Controls.Find("txt" & ctl.Name.Substring(3), True)
+                If found.Length > 0 AndAlso found(0).Text.Trim <> String.Empty Then
+                    Dim cmb As ComboBox = CType(ctl, ComboBox)
+                    If CStr(cmb.Items(cmb.SelectedIndex).value).Trim = "0" Then Return False
+                    iValid += 1
+                End If
+            End If
+        Next
+        Return iValid >= objApp.TotalChallengeQuestions
+    End Function
+
     Function RandomNumber(ByVal Upper As Integer, ByVal Lower As Integer) As Integer
         Try
             Randomize() ' Initialize the random-number generator.
@@ -526,7 +545,7 @@ Public Class SecurityQuestions
         Try
             ' Make sure that the amount of numbers requested is not larger
             ' than the possible amount of unique random numbers
-            If HowMany > (Upper + 1 - (Lower - 1)) Then Return 0
+            If HowMany > (Upper - Lower + 1) Then Return 0
             Dim Y As New Collection
             Dim z(0 To (HowMany - 1)) As Object
             ' Inserts all the possible results to collection Y
