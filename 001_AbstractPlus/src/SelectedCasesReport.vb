@@ -4,6 +4,7 @@ Public Class SelectedCasesReport
     Private SQLWhere As String = String.Empty
     Private SQLstr As String = String.Empty
     Private SQLOrder As String = String.Empty
+    Private SQLQueryWhere As String = String.Empty
     Private nonNumberEntered As Boolean
     Private bFreezeRows As Boolean
 
@@ -81,6 +82,7 @@ Public Class SelectedCasesReport
             ' the print query then uses that order.
             SQLOrder = " ORDER BY NAMEX"
             BuildWhereClause()
+            SQLQueryWhere = SQLWhere
 
             If SQLWhere.Length > 0 Then
                 SQLstr = SQLstr & SQLWhere & SQLOrder
@@ -166,9 +168,9 @@ Public Class SelectedCasesReport
             SQLstr &= sSQLstr & " "
             SQLstr &= "FROM ABSTRACTS"
         End If
-        ' The filter is rebuilt from the current field contents, not from the values used by the
-        ' last query.
-        BuildWhereClause()
+        ' The filter is the one used by the last query, not rebuilt from the current field
+        ' contents.
+        SQLWhere = SQLQueryWhere
 
         nSelectedCount = 0
         sAbsRefID = String.Empty
@@ -303,6 +305,13 @@ Public Class SelectedCasesReport
         Return value.Replace(quote, quote & quote)
     End Function
 
+    ' Converts the text to a whole-number literal; text that is not a number becomes 0.
+    Private Function ToIdLiteral(ByVal value As String) As String
+        Dim nId As Int64
+        Int64.TryParse(value.Trim, nId)
+        Return nId.ToString(System.Globalization.CultureInfo.InvariantCulture)
+    End Function
+
     Private Sub BuildWhereClause()
         Dim bNeedAnd As Boolean
         Dim nLen As Integer
@@ -316,7 +325,7 @@ Public Class SelectedCasesReport
             If .Text.Length > 0 Then
                 nLen = .Text.Length 'Get the length of the text before removing the wild card.
                 If .Text.IndexOf("*") > 0 Then
-                    .Text = (.Text.Substring(nLen))
+                    .Text = (.Text.Substring(0, .Text.IndexOf("*")))
                 End If
                 bNeedAnd = True
                 If GlobalVariables.objApp.DBType = My.Resources.DBTypeAccess Then
@@ -334,7 +343,7 @@ Public Class SelectedCasesReport
             If .Text.Length > 0 Then
                 nLen = .Text.Length 'Get the length of the text before removing the wild card.
                 If .Text.IndexOf("*") > 0 Then
-                    .Text = (.Text.Substring(nLen))
+                    .Text = (.Text.Substring(0, .Text.IndexOf("*")))
                 End If
                 If bNeedAnd Then SQLWhere &= " AND "
                 bNeedAnd = True
@@ -374,11 +383,11 @@ Public Class SelectedCasesReport
                     ' The ID values go into the SQL unquoted as numbers. BETWEEN includes both
                     ' ends, so 100 to 200 matches 100 and 200.
                     SQLWhere &= IIf(.Text.Trim.Length > 0, _
-                        String.Format("ABSTRACTS.AbsRefID between {0} AND {1}", .Text.Trim, txtAbsIDTo.Text.Trim), _
+                        String.Format("ABSTRACTS.AbsRefID between {0} AND {1}", ToIdLiteral(.Text), ToIdLiteral(txtAbsIDTo.Text)), _
                         "ABSTRACTS.AbsRefID = 0")
                 Else
                     SQLWhere &= IIf(.Text.Trim.Length > 0, _
-                         "ABSTRACTS.AbsRefID = " & .Text.Trim, _
+                         "ABSTRACTS.AbsRefID = " & ToIdLiteral(.Text), _
                          "ABSTRACTS.AbsRefID = 0")
                 End If
 
