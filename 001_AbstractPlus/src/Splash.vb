@@ -63,14 +63,13 @@ Public NotInheritable Class Splash
 
         Try
             If (MyConfig.GetOption("LogFilePath").Trim.Length = 0) Then
-                Log.LogFilePath = Path.Combine((MyConfig.GetOption("LogFilePath")), "System", "AbstractPlus_System_Log.txt")
+                Log.LogFilePath = strSystemLogFile
             Else
                 Log.LogFilePath = Path.Combine((MyConfig.GetOption("LogFilePath")), "System", "AbstractPlus_System_Log.txt")
             End If
 
-            ' With an empty LogFilePath the combined path is relative, e.g.
-            ' System\AbstractPlus_System_Log.txt, so the folder is created under the current
-            ' directory.
+            ' With an empty LogFilePath the default system log file is used, and its folder is
+            ' created if it does not exist.
             If (Not Directory.Exists(Path.GetDirectoryName(Log.LogFilePath))) Then
                 Directory.CreateDirectory(Path.GetDirectoryName(Log.LogFilePath))
             End If
@@ -80,7 +79,7 @@ Public NotInheritable Class Splash
             Log.Write("Abstract_Plus\Dev\AbstractPlus\Splash", "Loading Splash Screen", True)
 
         Catch ex As Exception
-            MessageBox.Show("AbstractPlus\Splash.PrepareLogFile", "Preparing Log file", MessageBoxButtons.OK)
+            MessageBox.Show("AbstractPlus\Splash.PrepareLogFile" & Environment.NewLine & ex.Message, "Preparing Log file", MessageBoxButtons.OK)
         End Try
     End Sub
 
@@ -215,10 +214,9 @@ Public NotInheritable Class Splash
             'Step last: Check Autoupdate only when everything else has been done which is very highly LIKELY for a successful loading the application
             '           Application must be closed in next step after checking any updates available
             Log.Write("AbstractPlus\Splash.SplashScreen_Load", "Checking for Auto-update", True)
-            ' This check runs whether or not the earlier steps succeeded. IsTimeToAutoupdate reads
-            ' the configuration from AbsPlus again, so after an earlier failure it can throw into
-            ' the catch below before the "Failed to load critical components" message is reached.
-            If (IsTimeToAutoupdate()) Then
+            ' This check runs only when the earlier steps succeeded. IsTimeToAutoupdate reads
+            ' the configuration from AbsPlus again.
+            If (bolRequiredTask AndAlso IsTimeToAutoupdate()) Then
                 Log.Write("AbstractPlus\Splash.SplashScreen_Load", "Starting Auto-update", True)
 
                 ' WaitForInputIdle waits until the updater's window can take input before this
@@ -466,6 +464,7 @@ Public NotInheritable Class Splash
                 MessageBox.Show("Master.mdb not found in the following location. Please specify database path in MyConfig.cfg file " & vbCrLf & vbCrLf & g_AccessDatabasePath, "Database Location", MessageBoxButtons.OK, _
                                 MessageBoxIcon.Error)
                 Application.Exit()
+                Exit Function
             End If
 
             If (Not System.IO.File.Exists(Path.Combine(g_AccessDatabasePath, "Custom.mdb"))) Then
@@ -473,6 +472,7 @@ Public NotInheritable Class Splash
                 MessageBox.Show("Custom.mdb not found in the following location. Please specify database path in MyConfig.cfg file " & vbCrLf & vbCrLf & g_AccessDatabasePath, "Database Location", MessageBoxButtons.OK, _
                                 MessageBoxIcon.Error)
                 Application.Exit()
+                Exit Function
             End If
 
             Log.Write("Access Database Path " & g_AccessDatabasePath, True)
