@@ -14,7 +14,7 @@ Module StringHandlers
             Dim count As Integer, StrAscii As Integer
             count = 0
             While count <= lenStr
-                StrAscii = Asc(strVal.Substring(count, 1))
+                StrAscii = AscW(strVal.Substring(count, 1))
                 If StrAscii < 32 Or StrAscii > 126 Then
                     ' Remove then Insert keeps the length unchanged, so count and lenStr stay in
                     ' step with the text.
@@ -157,10 +157,10 @@ Module StringHandlers
 
         Try
 
-            ' The With target is fixed when the block starts, so the members below read the text
-            ' as passed, not the trimmed copy assigned on the next line.
+            ' The With target is fixed when the block starts, so the text is trimmed before it,
+            ' and the members below read the trimmed copy.
+            DateIn = DateIn.Trim
             With DateIn
-                DateIn = .Trim
                 If .Length = 0 Then
                     ' allow to get into more serious data check
                     CheckDateFormat = True
@@ -200,15 +200,18 @@ Module StringHandlers
                     Dim iPos1 As Integer = .IndexOf("/")
                     If iPos1 < 2 Then
                         CheckDateFormat = False
+                        Exit Function
                     End If
 
                     Dim iPos2 As Integer = .IndexOf("/", iPos1 + 1)
                     If iPos2 = 0 Then
                         CheckDateFormat = False
+                        Exit Function
                     End If
 
                     If iPos2 = iPos1 + 1 Then
                         CheckDateFormat = False
+                        Exit Function
                     End If
 
                     If iPos2 = .Length Then
@@ -272,7 +275,7 @@ Module StringHandlers
 
             ' CDbl throws on a non-numeric year, and the Catch logs and rethrows it. Years after
             ' the current system year are rejected.
-            If CDbl(Scc & Syyyy) > Year(CDate(DateString)) Then
+            If CDbl(Scc & Syyyy) > Year(Today) Then
                 CheckDateFormat = False
                 Exit Function
             End If
@@ -341,8 +344,8 @@ Module StringHandlers
                         CheckDateFormat = False
                         Exit Function
                     End If
-                    ' Leap years are taken as those whose last two year digits divide by 4.
-                    If Lyyyy Mod 4 = 0 Then
+                    ' Leap years are taken from the full four-digit year.
+                    If Date.IsLeapYear(Lcc * 100 + Lyyyy) Then
                         If Ldd > 29 Then
                             CheckDateFormat = False
                             Exit Function
