@@ -536,8 +536,9 @@ Partial Module TNM7_Method
 
 			''32153: Leave data in clinical and pathological stage fields when data is changed to cause a schema descriptor field to become unrecognized()
 			If IsSchemaDescriptorValueMissing("pathological", sMissingFields, focusField) = True Then
-				' Yes here skips staging without moving the cursor.
+				' Yes here moves the cursor and skips staging.
 				If MessageBox.Show(sMissingFields, "TNM Fields", MessageBoxButtons.YesNo) = DialogResult.Yes Then
+					Call Abstract.SetFocusCtl(focusField)
 					Exit Sub
 				Else
 					focusField = 0
