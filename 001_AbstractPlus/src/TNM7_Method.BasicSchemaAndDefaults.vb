@@ -64,9 +64,9 @@ Partial Module TNM7_Method
                 If Not c1 Is Nothing Then
                     If c1.Text.Trim.Length > 0 Then
                         ' The year is the first four characters of the date text, so text starting
-                        ' "2015" gives "2015". Text shorter than four characters throws here and
-                        ' ends in the Catch below.
-                        strDateOfDiagnosis = c1.Text.Substring(0, 4)
+                        ' "2015" gives "2015". Text shorter than four characters is kept whole and
+                        ' is reported as missing below.
+                        strDateOfDiagnosis = c1.Text.Substring(0, Math.Min(4, c1.Text.Length))
                     End If
                 End If
             End If
@@ -87,7 +87,7 @@ Partial Module TNM7_Method
                 End If
             End If
             If strSite.Trim.Length <> 4 OrElse strHistotype.Trim.Length <> 4 OrElse strDateOfDiagnosis.Length <> 4 Then
-                If strSite.Trim.Length < 4 Then
+                If strSite.Trim.Length <> 4 Then
                     sbError.Append(vbCrLf & "Primary Site")
                     ' ctrlIndex keeps only the first missing field, checked in the order site,
                     ' histology, date.
@@ -96,7 +96,7 @@ Partial Module TNM7_Method
                     End If
 
                 End If
-                If strHistotype.Trim.Length < 4 Then
+                If strHistotype.Trim.Length <> 4 Then
                     sbError.Append(vbCrLf & "Histologic Type ICD-O-3")
                     If ctrlIndex = 0 Then
                         ctrlIndex = CInt(NACCRField.histologicTypeIcdO3_Decoded)
