@@ -310,9 +310,8 @@ Partial Module TNM7_Method
         ' digits gives an empty string, and assigning it to the Integer throws.
         iNAACCRItemNumber = Regex.Replace(fieldNumber, "[^\d]", "")
         NewFieldValue = General.GetFieldValue(iNAACCRItemNumber)
-        ' Cases compare fieldNumber itself, converted to a number, not the stripped digits. Text
-        ' that is not numeric throws here, and no other case runs.
-        Select Case fieldNumber
+        ' Cases compare the stripped digits, so "txt390" matches the 390 case.
+        Select Case iNAACCRItemNumber
             Case 220 'Sex
                 ' Sex, age, the side/feature items and the T, N and M values are stored even when
                 ' blank. Clearing one of these fields therefore clears the stored value.
