@@ -214,7 +214,7 @@ Partial Module TNM7_Method
                         End If
                     End If
                 ElseIf strFunction.ToUpper = "Histology2".ToUpper Then
-                    g_HistologyICDO3LookupForm.HistologyType = "ICDO2"
+                    g_HistologyICDO2LookupForm.HistologyType = "ICDO2"
                     g_HistologyICDO2LookupForm.txtSearch.Text = ""
                     g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO2Keys("")
                     g_HistologyICDO2LookupForm.Width = CInt(AbstractPlusMDI.Width / 2.21)
