@@ -20,7 +20,7 @@ Partial Module TNM7_Method
                 Case "980" 'LEGACY REVIEW STAGE
 
                 Case "910"
-                    If TNM7_StageObject.GetTableByDataElement(TNM7_SchemaNumber, TNM_Staging.TNMTableRole.PathologicStage, targetTable) = TNM_Staging.ErrorCode.Success Then
+                    If TNM7_StageObject.GetTableByRole(TNM7_SchemaNumber, TNM_Staging.TNMTableRole.PathologicStage, targetTable) = TNM_Staging.ErrorCode.Success Then
                         Dim frm As PicklistForm = New PicklistForm("TNMLOOKUP")
                         With frm
                             .table = targetTable
@@ -218,6 +218,8 @@ Partial Module TNM7_Method
         Catch ex As Exception
             Logger.Log.Write("AbstractPlus\TNM7_Method.TNMSSFPicklist", ex.Message, True)
             Throw ex
+        Finally
+            frm.Dispose()
         End Try
 
     End Function
