@@ -21,7 +21,11 @@ Public Class TNM9_SchemaAJCC
             '     Get the schema title.
             '
             _Schema = _Stage.GetSchemaByID("eod", _TNMEdition, _SchemaID)
-            _schemaTitle = _Schema.Title
+            If _Schema IsNot Nothing Then
+                _schemaTitle = _Schema.Title
+            Else
+                _schemaTitle = ""
+            End If
 
 
             Return _schemaTitle
@@ -201,9 +205,9 @@ Public Class TNM9_SchemaAJCC
     Public Property AJCCError() As TNM9_Staging.ErrorCode
         Get
 
-            ' Reading this runs the tnm lookup and overwrites _AJCCID, but the error from that
-            ' call is written to _SchemaError.
-            _AJCCID = _Stage.GetSchemaID("tnm", _DxYear, _PrimarySite, _Histology, _Behavior, _Sex, _DxAge, _SchemaDiscriminator1, _SchemaDiscriminator2, _TNMEdition, _SchemaError)
+            ' Reading this runs the tnm lookup and overwrites _AJCCID, and the error from that
+            ' call is written to _AJCCError.
+            _AJCCID = _Stage.GetSchemaID("tnm", _DxYear, _PrimarySite, _Histology, _Behavior, _Sex, _DxAge, _SchemaDiscriminator1, _SchemaDiscriminator2, _TNMEdition, _AJCCError)
 
 
             Return _AJCCError
@@ -299,7 +303,7 @@ Public Class TNM9_SchemaAJCC
 
             ' Schema IDs are only looked up for diagnosis years from 2018 on; earlier years always
             ' give an empty ID.
-            If _DxYear >= 2018 Then
+            If _DxYear <> "" AndAlso _DxYear >= 2018 Then
                 'AJCC_Schema_eod_X_XXX.dll  < Baseversion
                 'TNM_Getversion =  V9stage.dll   < libversion
                 'Baseversion as DLL="AJCC_Schema_eod_X_XXX.dll"
@@ -354,7 +358,7 @@ Public Class TNM9_SchemaAJCC
     Public Property AJCCID() As String
         Get
             ' As with SchemaID, years before 2018 always give an empty tnm ID.
-            If _DxYear >= 2018 Then
+            If _DxYear <> "" AndAlso _DxYear >= 2018 Then
                 _AJCCVersion = _Stage.GetAJCCVersion()
                 _SEERVersion = _Stage.GetSEERVersion()
 
