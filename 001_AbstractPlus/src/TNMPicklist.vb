@@ -72,7 +72,7 @@ Public Class TNMPicklist
         Try
             ' The Code column is checked on TNMTable, but the grid comes from
             ' TNMDataset.Tables(1), so both must keep the same column order.
-            If TNMTable.Columns.Count >= 2 And TNMTable.Columns(1).Title = "Code" Then
+            If TNMTable.Columns.Count >= 2 AndAlso TNMTable.Columns(1).Title = "Code" Then
                 SelectedCode = dgTable(1, e.RowIndex).Value
             Else
                 SelectedCode = dgTable(0, e.RowIndex).Value
