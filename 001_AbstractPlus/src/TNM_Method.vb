@@ -74,7 +74,7 @@ Friend Module TNM_Method
         Try
             ' Only the digits are used for the lookup, e.g. "F390" reads item 390.
             DataValue = General.GetFieldValue(Regex.Replace(fieldNumber, "[^\d]", ""))
-            Select Case fieldNumber
+            Select Case Regex.Replace(fieldNumber, "[^\d]", "")
                 Case 220 : TNM8_oSex = DataValue  'SEX
                 Case 230 : TNM8_oAge = DataValue 'DATE_OF_BIRTH_YEAR, DATE_OF_BIRTH_MONTH, DATE_OF_BIRTH_DAY
                 Case 3926 : TNM8_oSDisc1 = DataValue 'D_SSDI_1
@@ -84,12 +84,12 @@ Friend Module TNM_Method
                 Case 400 : oPSite = DataValue
                 Case 522 : oHisto = DataValue
                 Case 523 : oBehavior = DataValue
-                Case 880 : ocT = DataValue
-                Case 890 : ocN = DataValue
-                Case 900 : ocM = DataValue
-                Case 940 : opT = DataValue
-                Case 950 : opN = DataValue
-                Case 960 : opM = DataValue
+                Case 880 : opT = DataValue
+                Case 890 : opN = DataValue
+                Case 900 : opM = DataValue
+                Case 940 : ocT = DataValue
+                Case 950 : ocN = DataValue
+                Case 960 : ocM = DataValue
                 Case 970 'No pN8 is added for 2014
             End Select
         Catch ex As Exception
@@ -304,7 +304,7 @@ Friend Module TNM_Method
             If g_pnlMain.Controls.Find(390, True).Length > 0 Then
                 ctrlName = g_pnlMain.Controls.Find(390, True)(0)
                 If ctrlName IsNot Nothing Then
-                    If ctrlName.Text.Trim.Length > 0 Then
+                    If ctrlName.Text.Trim.Length >= 4 Then
                         stDxYear = ctrlName.Text.Trim
                         ' The first four characters become the year, converted to Integer under
                         ' Option Strict Off, e.g. 20160301 gives 2016.
@@ -319,7 +319,7 @@ Friend Module TNM_Method
                     If ctrlName.Text.Trim.Length > 0 Then
                         ' Site and histology keep only their first four characters, so the
                         ' comparisons below use 4-character codes.
-                        stPrimarySite = ctrlName.Text.Substring(0, 4)
+                        stPrimarySite = Microsoft.VisualBasic.Left(ctrlName.Text, 4)
                     End If
                 End If
             End If
@@ -329,7 +329,7 @@ Friend Module TNM_Method
                 ctrlName = g_pnlMain.Controls.Find(522, True)(0)
                 If ctrlName IsNot Nothing Then
                     If ctrlName.Text.Trim.Length > 0 Then
-                        stHistology = ctrlName.Text.Substring(0, 4)
+                        stHistology = Microsoft.VisualBasic.Left(ctrlName.Text, 4)
                     End If
                 End If
             End If
@@ -395,7 +395,7 @@ Friend Module TNM_Method
                             'Clear All CS field 
                             TNM_IsResettingTNMValue = True
                             ' TNM_IsResettingTNMValue stays True from here until the new schema
-                            ' number is stored below.
+                            ' number is stored below or the sub exits.
                             General.Clear_InputField_CS()
 
                             'Delete SSF value
@@ -410,8 +410,8 @@ Friend Module TNM_Method
                             GlobalVariables.g_bGetDefaultSSF = True
                             'Set the new schema number
                             Dim iSchemaNumber As Integer
-                            ' If RetrieveSchemaNumber fails, the sub exits before the flag is
-                            ' reset, and g_iSchemaNumber keeps its old value.
+                            ' If RetrieveSchemaNumber fails, the sub exits and g_iSchemaNumber
+                            ' keeps its old value.
                             If Not RetrieveSchemaNumber(iSchemaNumber) Then Exit Sub
                             g_iSchemaNumber = iSchemaNumber
                             TNM_IsResettingTNMValue = False
@@ -423,6 +423,8 @@ Friend Module TNM_Method
         Catch ex As Exception
             Log.Write("AbstractPlus\TNM_Method.Clear_TNM7_CSInputField", ex.Message, True)
             Throw ex
+        Finally
+            TNM_IsResettingTNMValue = False
         End Try
 
     End Sub
