@@ -136,7 +136,7 @@ Module WindowMenus
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_RESTORE, MF_GRAYED)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_NEXTWINDOW, MF_GRAYED)
 
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
 
     End Sub
 
