@@ -40,6 +40,7 @@ Public Class AutoConversion
     Private Sub btnUpgrade_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
     Handles btnUpgrade.Click
         Try
+            If bWorker IsNot Nothing AndAlso bWorker.IsBusy Then Return
             totalRecord = 0
             txtUpgradeProgress.Text = String.Empty
             messageCount = 0
@@ -343,6 +344,7 @@ Public Class AutoConversion
                 Process.Start("Notepad.exe", fileName)
             Else
                 ' open in Excel
+                regKey.Close()
                 Process.Start("Excel.exe", fileName)
             End If
         Catch ex As Exception
@@ -628,7 +630,7 @@ Public Class AutoConversion
             objDictionary_Prev = dal.GetDictionary(PrevControlTableName)
 
             dtPreference = dal.GetPreferences()
-            g_iCSCalculation = CInt(dtPreference(0)("CSCalculation").ToString)
+            g_iCSCalculation = CInt(dtPreference.Rows(0)("CSCalculation").ToString)
             InitializeNAACCRRecordlayout()
             Return True
 
@@ -730,7 +732,7 @@ Public Class AutoConversion
                 Common.NAACCRDictionary.RegistryPlusDictionaryFilename = ""
             Else
                 Common.NAACCRDictionary.RegistryPlusDictionaryFilename =
-                    Path.Combine(DataDictionaryFolder, dtNAACCRPrevParameters.Rows(0)("RegistryPlusDictionary"))
+                    Path.Combine(DataDictionaryFolder, dtNAACCRParameters.Rows(0)("RegistryPlusDictionary"))
             End If
             Dim dtStaticLayout As New DataTable
 
