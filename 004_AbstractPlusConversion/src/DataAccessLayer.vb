@@ -736,253 +736,253 @@ Public Class DataAccessLayer
                                                 Select Case sFieldAttributes.ToUpper
                                                     Case "CSSSF1"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF1Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF1Flag")), False,
                                                                       rdr2("CSSSF1Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF1Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF2"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF2Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF2Flag")), False,
                                                                       rdr2("CSSSF2Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF2Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF3"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF3Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF3Flag")), False,
                                                                       rdr2("CSSSF3Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF3Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF4"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF4Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF4Flag")), False,
                                                                       rdr2("CSSSF4Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF4Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
 
                                                     Case "CSSSF5"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF5Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF5Flag")), False,
                                                                       rdr2("CSSSF5Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF5Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF6"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF6Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF6Flag")), False,
                                                                       rdr2("CSSSF6Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF6Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF7"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF7Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF7Flag")), False,
                                                                       rdr2("CSSSF7Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF7Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
 
                                                     Case "CSSSF8"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF8Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF8Flag")), False,
                                                                       rdr2("CSSSF8Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF8Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF9"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF9Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF9Flag")), False,
                                                                       rdr2("CSSSF9Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF9Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF10"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF10Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF10Flag")), False,
                                                                       rdr2("CSSSF10Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF10Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF11"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF11Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF11Flag")), False,
                                                                       rdr2("CSSSF11Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF11Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF12"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF12Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF12Flag")), False,
                                                                       rdr2("CSSSF12Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF12Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF13"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF13Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF13Flag")), False,
                                                                       rdr2("CSSSF13Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF13Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF14"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF14Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF14Flag")), False,
                                                                       rdr2("CSSSF14Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF14Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF15"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF15Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF15Flag")), False,
                                                                       rdr2("CSSSF15Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF15Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF16"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF16Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF16Flag")), False,
                                                                       rdr2("CSSSF16Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF16Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF17"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF17Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF17Flag")), False,
                                                                       rdr2("CSSSF17Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF17Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF18"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF18Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF18Flag")), False,
                                                                       rdr2("CSSSF18Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF18Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF19"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF19Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF19Flag")), False,
                                                                       rdr2("CSSSF19Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF19Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF20"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF20Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF20Flag")), False,
                                                                       rdr2("CSSSF20Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF20Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF21"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF21Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF21Flag")), False,
                                                                       rdr2("CSSSF21Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF21Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF22"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF22Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF22Flag")), False,
                                                                       rdr2("CSSSF22Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF22Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF23"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF23Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF23Flag")), False,
                                                                       rdr2("CSSSF23Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF23Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF24"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF24Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF24Flag")), False,
                                                                       rdr2("CSSSF24Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF24Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
                                                     Case "CSSSF25"
                                                         sHistTypeICD03 =
-                                                            CType(IIf(IsDBNull(rdr2("CSSSF25Flag")), String.Empty,
+                                                            CType(IIf(IsDBNull(rdr2("CSSSF25Flag")), False,
                                                                       rdr2("CSSSF25Flag")), Boolean)
                                                         Dim tempProtectedValue As Boolean
                                                         Boolean.TryParse(sProtectedValue, tempProtectedValue)
-                                                        If CBool(sHistTypeICD03) = tempProtectedValue Then
+                                                        If CBool(sHistTypeICD03) <> tempProtectedValue Then
                                                             sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF25Flag",
                                                                                   CInt(tempProtectedValue))
                                                         End If
@@ -1616,7 +1616,7 @@ Public Class DataAccessLayer
                             "Saving Abstracts Record",
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
-            Return AbsRefID
+            Throw ex
         Finally
             dtAbstracts1.Dispose()
             dtAbstracts2.Dispose()
@@ -1723,9 +1723,8 @@ Public Class DataAccessLayer
             Return objConn
         Catch ex As Exception
             log.Write("AbstractPlus.DAL\DataAccessLayer.OpenDatabaseConnection", ex.Message, True)
-            Throw ex
-        Finally
             objConn.Close()
+            Throw ex
         End Try
     End Function
 
@@ -1739,11 +1738,11 @@ Public Class DataAccessLayer
 
         Try
             strConBuilder.Append(Config.GetOption("Provider") & ";")
-            'Get the other path
+            'Compact into the temp file
             If sPath.IndexOf("Master.mdb") < 0 Then
-                strConBuilder.Append("Data Source=" & Config.GetOption("DataSourcePath") + "\Master.mdb;")
+                strConBuilder.Append("Data Source=" & stemp & ";")
             ElseIf sPath.IndexOf("Absplus.mdb") < 0 Then
-                strConBuilder.Append("Data Source=" & Config.GetOption("DataSourcePath") + "\Absplus.mdb;")
+                strConBuilder.Append("Data Source=" & stemp & ";")
             End If
             strConBuilder.Append("Jet OLEDB:Database Password=" & "YOUR_DB_PASSWORD" &
                                  ";")
@@ -1753,7 +1752,7 @@ Public Class DataAccessLayer
             jro = New JRO.JetEngine()
 
             If cn.ConnectionString.IndexOf(";Password=") <= 0 Then
-                jro.CompactDatabase(String.Format("{0}Password={1};, sCN, strPassword"), strDestinationConn)
+                jro.CompactDatabase(String.Format("{0}Password={1};", sConn, strPassword), strDestinationConn)
             Else
                 jro.CompactDatabase(sConn, strDestinationConn)
             End If
