@@ -24,6 +24,7 @@ Public Class DataBackup
         Dim copiedPath As String = String.Empty
         Dim entry As ZipEntry = Nothing
         Dim fs As FileStream = Nothing
+        Dim completed As Boolean = False
         Dim zipFolderName As String = "Abs-" & Date.Now().Day & "-" & Date.Now().Month & "-" & Date.Now().Year
 
         Try
@@ -77,7 +78,14 @@ Public Class DataBackup
             Dim buffer As Byte() = New Byte(fs.Length - 1) {}
 
             'grab our file
-            fs.Read(buffer, 0, buffer.Length)
+            Dim offset As Integer = 0
+            While offset < buffer.Length
+                Dim bytesRead As Integer = fs.Read(buffer, offset, buffer.Length - offset)
+                If bytesRead = 0 Then
+                    Throw New EndOfStreamException()
+                End If
+                offset += bytesRead
+            End While
 
             entry.DateTime = DateTime.Now
 
@@ -87,10 +95,11 @@ Public Class DataBackup
             z.Write(buffer, 0, buffer.Length)
 
             ' Failures are logged and rethrown, so this never returns False.
+            completed = True
             Return True
         Catch ex As Exception
             log.Write("AbstractPlus.Conversion\DataBackup.DataBackup" & vbNewLine & ex.ToString, True, False)
-            Throw ex
+            Throw
         Finally
             'close the stream
             If fs IsNot Nothing Then
@@ -100,8 +109,17 @@ Public Class DataBackup
             If z IsNot Nothing Then
                 ' This also runs after a failure, so a partial zip can remain in the target
                 ' folder.
-                z.Finish()
-                z.Close()
+                Try
+                    z.Finish()
+                Catch finishEx As Exception When Not completed
+                    ' An earlier error is already propagating; keep it as the one reported.
+                Finally
+                    Try
+                        z.Close()
+                    Catch closeEx As Exception When Not completed
+                        ' An earlier error is already propagating; keep it as the one reported.
+                    End Try
+                End Try
             End If
             'kill the file we copied above
             If Not String.IsNullOrEmpty(copiedPath) Then
