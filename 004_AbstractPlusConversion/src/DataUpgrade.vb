@@ -130,14 +130,14 @@ Public Class DataUpgrade
                 ' skipped. The remaining rows are still processed.
                 If (dr("FieldStart").ToString().Trim() = "" Or dr("FieldStop").ToString().Trim() = "") Then
                     'Write to log
-                    GlobalVariables.log.Write("AbstractPlus.Conversion\DataUpgrade.ConvertAbstract", "Invalid Column Start and Column Stop for field " + dr("FieldStart").ToString(), True)
+                    GlobalVariables.log.Write("AbstractPlus.Conversion\DataUpgrade.ConvertAbstract", "Invalid Column Start and Column Stop for field " + dr("FieldName").ToString(), True)
 
                     If dr("FieldStart").ToString().Trim() = "" And dr("FieldStop").ToString().Trim() = "" Then
-                        MessageBox.Show("Invalid Column Start and Column Stop for field " + dr("FieldStart").ToString())
+                        MessageBox.Show("Invalid Column Start and Column Stop for field " + dr("FieldName").ToString())
                     ElseIf dr("FieldStart").ToString().Trim() = "" Then
-                        MessageBox.Show("Invalid Column Start for field " + dr("FieldStart").ToString())
+                        MessageBox.Show("Invalid Column Start for field " + dr("FieldName").ToString())
                     ElseIf dr("FieldStop").ToString().Trim() = "" Then
-                        MessageBox.Show("Invalid Column Stop for field " + dr("FieldStart").ToString())
+                        MessageBox.Show("Invalid Column Stop for field " + dr("FieldName").ToString())
                     End If
                     Continue For
                 End If
@@ -598,6 +598,8 @@ Public Class DataUpgrade
                         strItemValue = dsAbstracts(4).Rows(0).Item(oRow("FieldName")).ToString()
                     Case 32
                         strItemValue = dsAbstracts(5).Rows(0).Item(oRow("FieldName")).ToString()
+                    Case Else
+                        strItemValue = String.Empty
                 End Select
 
                 ' Embedded null characters are removed before length checks so they do not count
