@@ -176,7 +176,7 @@ Partial Public Class DisplayHandler
                    End If
                End While
                rdrDisplay.Close()
-               For iIndex = 0 To dtTable.Rows.Count - 2
+               For iIndex = 0 To dtTable.Rows.Count - 1
                    comDisplay.CommandText = String.Format("SELECT COUNT(*) FROM criticalfields WHERE naaccr_item_no = {0} AND displayid = {1}", dtTable.Rows(iIndex).Item("fieldnumber"), DisplayID)
                    If comDisplay.ExecuteScalar > 0 Then
                        dtTable.Rows(iIndex).Item("FieldCritical") = 1
@@ -445,6 +445,7 @@ Partial Public Class DisplayHandler
                Next
                If iCount > 0 Then
                    traDisplay.Commit()
+                   Return True
                Else
                    traDisplay.Rollback()
                    Throw New Exception("AddExtractFields: Unexpected error encountered. No items were found to add to the Extract definition.")
@@ -882,7 +883,7 @@ Partial Public Class DisplayHandler
                GlobalVariables.log.Write("Problem found in DisplayHandler.GetDefaultDisplayID" & vbNewLine & ex.Message, True, False)
                Throw
            Finally
-               rdrSelect.Close()
+               If Not rdrSelect Is Nothing Then rdrSelect.Close()
                comGet.Dispose()
            End Try
        End Function
