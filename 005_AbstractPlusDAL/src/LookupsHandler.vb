@@ -507,7 +507,7 @@ Partial Public Class LookupsHandler
                 strSortBy = "value"
             ElseIf strSort = "DESC" Then
                 strSortBy = My.Resources.LabelField
-            ElseIf iCount > 13 And (strTable.IndexOf("RACE") = 0) Then
+            ElseIf iCount > 13 And (strTable.IndexOf("RACE") < 0) Then
                 strSortBy = My.Resources.LabelField
             Else
                 strSortBy = "value"
