@@ -171,7 +171,7 @@ Module StringHandlers
                 GoTo err_validate
             End If
 
-            strYear = DateIn.Substring(seconddiv, DateIn.Length - seconddiv).Trim
+            strYear = DateIn.Substring(seconddiv + 1, DateIn.Length - seconddiv - 1).Trim
         End If
 
         DateIn = Nothing
@@ -233,9 +233,9 @@ Module StringHandlers
 
                 Case 2
                     If ID_Day = 0 Then GoTo err_validate
-                    ' ID_Year holds only the last two digits, so the test uses those. For example,
-                    ' 1996 gives 96 Mod 4 = 0, which allows day 29.
-                    If ID_Year Mod 4 = 0 Then
+                    ' ID_Year holds only the last two digits, so the test rebuilds the full year
+                    ' with ID_Century. For example, 1996 allows day 29 and 1900 does not.
+                    If (ID_Century * 100 + ID_Year) Mod 4 = 0 And ((ID_Century * 100 + ID_Year) Mod 100 <> 0 Or (ID_Century * 100 + ID_Year) Mod 400 = 0) Then
                         If ID_Day > 29 Then GoTo err_validate
                     Else
                         If ID_Day > 28 Then GoTo err_validate
