@@ -45,6 +45,8 @@ Public Class AutoupdateDAO
         Catch ex As Exception
             Log.Write("Problem occurred in AutoupdateDAO.GetLastUpdatedDate" & vbCrLf & ex.Message, CStr(True), False)
             Throw ex
+        Finally
+            objCmd.Dispose()
         End Try
         Return updateDate
     End Function
