@@ -35,6 +35,7 @@ Partial Public Class DBManager
         Dim sHIST3 As String = String.Empty
         Dim sHIST2 As String = String.Empty
         Dim sPSITE As String = String.Empty
+        Dim lPassedRefID As Long = AbsRefID
 
         ' The base id is read, incremented and written inside this transaction. A rollback
         ' therefore also undoes the increment. The connection must already be open.
@@ -62,13 +63,12 @@ Partial Public Class DBManager
         Dim dtAbsText5 As New DataTable
 
         Try
-            AbsRefID = cmdBaseID.ExecuteScalar
-
             'increment the base id
-            AbsRefID += 1
-
-            cmdBaseID.CommandText = String.Format("UPDATE absbaseid SET baseid = {0}", AbsRefID)
+            cmdBaseID.CommandText = "UPDATE absbaseid SET baseid = baseid + 1"
             cmdBaseID.ExecuteNonQuery()
+
+            cmdBaseID.CommandText = "SELECT baseid FROM AbsBaseID"
+            AbsRefID = cmdBaseID.ExecuteScalar
 
             daAbstracts.SelectCommand.Transaction = trnBaseID
             daAbstracts_2.SelectCommand.Transaction = trnBaseID
@@ -177,12 +177,12 @@ Partial Public Class DBManager
                     Case "FIRSTNAME"
 
                         'Store for building NameX column
-                        sFirstName = objNAACCRLayout.Rows(i).Item("FieldValue")
+                        sFirstName = objNAACCRLayout.Rows(i).Item("FieldValue") & String.Empty
 
                     Case "LASTNAME"
 
                         'Store for building NameX column
-                        sLastName = objNAACCRLayout.Rows(i).Item("FieldValue")
+                        sLastName = objNAACCRLayout.Rows(i).Item("FieldValue") & String.Empty
 
                     ' This runs after padding and for any table. The value must hold at least 8
                     ' characters, or Substring throws and the save rolls back.
@@ -424,7 +424,7 @@ Partial Public Class DBManager
             trnBaseID.Rollback()
             Log.Write("Problem occurred in DBManager.SaveNewAbstract", ex.Message, True)
             MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Return AbsRefID
+            Return lPassedRefID
         Finally
             dtAbsText.Dispose()
             dtAbsText2.Dispose()
