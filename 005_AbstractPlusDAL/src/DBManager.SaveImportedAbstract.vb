@@ -122,10 +122,10 @@ Partial Public Class DBManager
                     Case "FIRSTNAME"
                         ' Names come from the raw FieldValue, not the padded value, and are only
                         ' used to build NameX after the loop.
-                        sPatientFirstname = CStr(objBuffer.Rows(iRowCount)("FieldValue"))
+                        sPatientFirstname = objBuffer.Rows(iRowCount)("FieldValue").ToString
 
                     Case "LASTNAME"
-                        sPatientLastname = CStr(objBuffer.Rows(iRowCount)("FieldValue"))
+                        sPatientLastname = objBuffer.Rows(iRowCount)("FieldValue").ToString
 
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                         If sFieldValue <> String.Empty Then
@@ -157,7 +157,7 @@ Partial Public Class DBManager
                                 odr1(sFieldName) = sFieldValue.TrimEnd(" ")
                                 odr1("Completed") = CStr(iStatus)
                                 If iStatus = 0 Then
-                                    sFieldValue = New String(CChar(String.Empty), 8)
+                                    sFieldValue = New String(" "c, 8)
                                 End If
 
                         End Select
@@ -277,7 +277,7 @@ Partial Public Class DBManager
                                     'for assurance just in case the field value is not blank
                                     'but not datevalue could cause the failure since it somehow
                                     'got into previous condition branch evaluation.
-                                    sFieldValue = New String(CChar(String.Empty), 8)
+                                    sFieldValue = New String(" "c, 8)
                                 End If
                             End If
                         End If
@@ -286,7 +286,7 @@ Partial Public Class DBManager
                             odr3("DateLastChgd") = sFieldValue.TrimEnd(" ")
                         End If
 
-                        If objBuffer.Rows(iRowCount)("FieldLength") < sFieldValue.Length Then
+                        If Debugger.IsAttached AndAlso objBuffer.Rows(iRowCount)("FieldLength") < sFieldValue.Length Then
                             Debugger.Break()
                         End If
                         odr3(sFieldName) = sFieldValue.TrimEnd(" ")
