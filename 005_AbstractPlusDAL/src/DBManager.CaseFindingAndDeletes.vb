@@ -26,7 +26,8 @@ Partial Public Class DBManager
         Dim olecmd As New OleDbCommand("SELECT MAX(AbsRefID) FROM Abstracts", _conAbsPlus, objOleTrans)
         ' The AbsRefID passed in is replaced by the current maximum plus one. For example, a
         ' maximum of 1042 gives 1043.
-        AbsRefID = CLng(olecmd.ExecuteScalar())
+        Dim objMaxID As Object = olecmd.ExecuteScalar()
+        AbsRefID = If(IsDBNull(objMaxID) OrElse objMaxID Is Nothing, 0L, CLng(objMaxID))
         AbsRefID += 1
 
         ' WHERE 1=2 returns no rows but loads each table's schema. NewRow then has the table's
@@ -99,9 +100,9 @@ Partial Public Class DBManager
                     Case "FIRSTNAME"
                         ' The names are read from the raw FieldValue, before date formatting or
                         ' padding.
-                        strPatFirstName = objNAACCRLayout.Rows(iRow).Item("FieldValue")
+                        strPatFirstName = strFieldValue
                     Case "LASTNAME"
-                        strPatLastName = objNAACCRLayout.Rows(iRow).Item("FieldValue")
+                        strPatLastName = strFieldValue
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                         ''Incoming dates have the form of YYYYMMDD, here they need to be mm/dd/yyyy
                         If strFieldValue <> String.Empty Then
@@ -292,7 +293,7 @@ Partial Public Class DBManager
             Logger.Log.Write("Problem occured in DBManager.SaveNewCaseFinding", ex.Message, True)
             MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle,
                             MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Return AbsRefID
+            Return 0
         Finally
             datAbstracts1.Dispose()
             datAbstracts2.Dispose()
