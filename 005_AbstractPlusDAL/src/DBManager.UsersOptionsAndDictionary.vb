@@ -403,6 +403,9 @@ Partial Public Class DBManager
             Log.Write("Problem occurred in GetDictionary", ex.Message, True)
             Throw ex
 
+        Finally
+            dr.Close()
+            cmd.Dispose()
         End Try
 
     End Function
@@ -482,6 +485,9 @@ Partial Public Class DBManager
             Log.Write("Problem occurred in GetDictionary", ex.Message, True)
             Throw ex
 
+        Finally
+            dr.Close()
+            cmd.Dispose()
         End Try
 
     End Function
