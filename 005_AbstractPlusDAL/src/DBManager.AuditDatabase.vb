@@ -66,9 +66,9 @@ Partial Public Class DBManager
                         strValues = String.Format("{0}'{1}', ", strValues, drUser("UserID").ToString.Replace("'", "''"))
                         strValues = String.Format("{0}'{1}', ", strValues, drUser("Initials").ToString.Replace("'", "''"))
                         strValues = String.Format("{0}'{1}', ", strValues, drUser("Salt").ToString.Replace("'", "''"))
-                        ' The # signs make an Access date literal. The date text comes from
-                        ' String.Format, so it follows the current culture.
-                        strValues = String.Format("{0}#{1}#, ", strValues, drUser("PasswordReset"))
+                        ' The # signs make an Access date literal. The date text is written in
+                        ' the invariant yyyy-MM-dd form, so it does not depend on the current culture.
+                        strValues = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}#{1:yyyy-MM-dd HH:mm:ss}#, ", strValues, drUser("PasswordReset"))
                         strValues = String.Format("{0}{1})", strValues, drUser("ForceSetChallenge"))
                         objCmd.CommandText = String.Format("{0}{1}", strSQL, strValues)
                         objCmd.ExecuteNonQuery()
@@ -103,7 +103,9 @@ Partial Public Class DBManager
                 Next pRow
 
                 If tblTo.HasChanges Then
-                    objDA.Update(tblTo.Tables(0))
+                    Using objCB As OleDbCommandBuilder = New OleDbCommandBuilder(objDA)
+                        objDA.Update(tblTo.Tables(0))
+                    End Using
                 End If
             End If
 
