@@ -128,9 +128,9 @@ Partial Public Class DBManager
                     Case "FIRSTNAME"
                         ' Takes the raw FieldValue rather than the justified one, so padding never
                         ' enters the name. The name is trimmed again when NameX is built.
-                        sPatientFirstName = CType(objNAACCRLayout.Rows(i).Item("FieldValue"), String)
+                        sPatientFirstName = objNAACCRLayout.Rows(i).Item("FieldValue").ToString
                     Case "LASTNAME"
-                        sPatientLastName = CType(objNAACCRLayout.Rows(i).Item("FieldValue"), String)
+                        sPatientLastName = objNAACCRLayout.Rows(i).Item("FieldValue").ToString
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                         If sFieldValue <> String.Empty Then
                             ' Turns YYYYMMDD into MM/DD/YYYY. A non-empty value shorter than 8
@@ -271,7 +271,7 @@ Partial Public Class DBManager
 
             ' The user ID is filled in only when no abstractor came from the layout and the
             ' auto-fill setting is on.
-            If String.IsNullOrEmpty(drRec("abstractor")) Then
+            If String.IsNullOrEmpty(drRec("abstractor").ToString) Then
                 If App.AutoFillAbstractor Then drRec("abstractor") = UserID & String.Empty
             End If
 
