@@ -19,13 +19,18 @@ Partial Public Class DBManager
         Dim rstValue As String = String.Empty
         Dim rstCol As String
         Dim rstTable As Integer
-        Dim rstrA As OleDbDataReader = cmdAbstractA.ExecuteReader()
-        Dim rstrB As OleDbDataReader = cmdAbstractB.ExecuteReader()
-        Dim rstrC As OleDbDataReader = cmdAbstractC.ExecuteReader()
-        Dim rstrD As OleDbDataReader = cmdAbstractD.ExecuteReader()
-        Dim rstrE As OleDbDataReader = cmdAbstractE.ExecuteReader()
+        Dim rstrA As OleDbDataReader = Nothing
+        Dim rstrB As OleDbDataReader = Nothing
+        Dim rstrC As OleDbDataReader = Nothing
+        Dim rstrD As OleDbDataReader = Nothing
+        Dim rstrE As OleDbDataReader = Nothing
 
         Try
+            rstrA = cmdAbstractA.ExecuteReader()
+            rstrB = cmdAbstractB.ExecuteReader()
+            rstrC = cmdAbstractC.ExecuteReader()
+            rstrD = cmdAbstractD.ExecuteReader()
+            rstrE = cmdAbstractE.ExecuteReader()
 
             If rstrA.Read() AndAlso rstrB.Read() AndAlso rstrC.Read() AndAlso rstrD.Read() AndAlso rstrE.Read() Then
 
@@ -71,11 +76,11 @@ Partial Public Class DBManager
             Log.Write("Problem occurred in GetAbstractForExport", ex.Message, True)
             Throw ex
         Finally
-            rstrA.Close()
-            rstrB.Close()
-            rstrC.Close()
-            rstrD.Close()
-            rstrE.Close()
+            If rstrA IsNot Nothing Then rstrA.Close()
+            If rstrB IsNot Nothing Then rstrB.Close()
+            If rstrC IsNot Nothing Then rstrC.Close()
+            If rstrD IsNot Nothing Then rstrD.Close()
+            If rstrE IsNot Nothing Then rstrE.Close()
 
             cmdAbstractA.Dispose()
             cmdAbstractB.Dispose()
@@ -262,13 +267,18 @@ Partial Public Class DBManager
         Dim cmdAuditC As OleDbCommand = New OleDbCommand(String.Format("SELECT *  FROM Audit_3 WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
         Dim cmdAuditD As OleDbCommand = New OleDbCommand(String.Format("SELECT *  FROM Audit_4 WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
         Dim cmdAuditE As OleDbCommand = New OleDbCommand(String.Format("SELECT *  FROM Audit_5 WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
-        Dim rstrA As OleDbDataReader = cmdAuditA.ExecuteReader()
-        Dim rstrB As OleDbDataReader = cmdAuditB.ExecuteReader()
-        Dim rstrC As OleDbDataReader = cmdAuditC.ExecuteReader()
-        Dim rstrD As OleDbDataReader = cmdAuditD.ExecuteReader()
-        Dim rstrE As OleDbDataReader = cmdAuditE.ExecuteReader()
+        Dim rstrA As OleDbDataReader = Nothing
+        Dim rstrB As OleDbDataReader = Nothing
+        Dim rstrC As OleDbDataReader = Nothing
+        Dim rstrD As OleDbDataReader = Nothing
+        Dim rstrE As OleDbDataReader = Nothing
 
         Try
+            rstrA = cmdAuditA.ExecuteReader()
+            rstrB = cmdAuditB.ExecuteReader()
+            rstrC = cmdAuditC.ExecuteReader()
+            rstrD = cmdAuditD.ExecuteReader()
+            rstrE = cmdAuditE.ExecuteReader()
 
             If rstrA.Read() AndAlso rstrB.Read() AndAlso rstrC.Read() AndAlso rstrD.Read() AndAlso rstrE.Read() Then
 
@@ -311,11 +321,11 @@ Partial Public Class DBManager
         Catch ex As Exception
             Throw ex
         Finally
-            rstrA.Close()
-            rstrB.Close()
-            rstrC.Close()
-            rstrD.Close()
-            rstrE.Close()
+            If rstrA IsNot Nothing Then rstrA.Close()
+            If rstrB IsNot Nothing Then rstrB.Close()
+            If rstrC IsNot Nothing Then rstrC.Close()
+            If rstrD IsNot Nothing Then rstrD.Close()
+            If rstrE IsNot Nothing Then rstrE.Close()
 
             cmdAuditA.Dispose()
             cmdAuditB.Dispose()
