@@ -28,13 +28,18 @@ Partial Public Class DBManager
         Dim objCMDAudit4 As New OleDbCommand(String.Format("SELECT * FROM Audit_4 WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
         Dim objCMDAudit5 As New OleDbCommand(String.Format("SELECT * FROM Audit_5 WHERE AbsRefID = {0}", lAbsRefID), _conAbsPlus)
 
-        Dim objReaderAudit As OleDbDataReader = objCMDAudit.ExecuteReader
-        Dim objReaderAudit2 As OleDbDataReader = objCMDAudit2.ExecuteReader
-        Dim objReaderAudit3 As OleDbDataReader = objCMDAudit3.ExecuteReader
-        Dim objReaderAudit4 As OleDbDataReader = objCMDAudit4.ExecuteReader
-        Dim objReaderAudit5 As OleDbDataReader = objCMDAudit5.ExecuteReader
+        Dim objReaderAudit As OleDbDataReader = Nothing
+        Dim objReaderAudit2 As OleDbDataReader = Nothing
+        Dim objReaderAudit3 As OleDbDataReader = Nothing
+        Dim objReaderAudit4 As OleDbDataReader = Nothing
+        Dim objReaderAudit5 As OleDbDataReader = Nothing
 
         Try
+            objReaderAudit = objCMDAudit.ExecuteReader
+            objReaderAudit2 = objCMDAudit2.ExecuteReader
+            objReaderAudit3 = objCMDAudit3.ExecuteReader
+            objReaderAudit4 = objCMDAudit4.ExecuteReader
+            objReaderAudit5 = objCMDAudit5.ExecuteReader
             ' Every one of the five tables must have a row for this record. If any is missing, no
             ' row of objAbstract is touched, and FieldValue keeps whatever it held before. Only
             ' the first row of each table is read.
@@ -88,11 +93,11 @@ Partial Public Class DBManager
         Catch ex As Exception
             Throw ex
         Finally
-            objReaderAudit.Close()
-            objReaderAudit2.Close()
-            objReaderAudit3.Close()
-            objReaderAudit4.Close()
-            objReaderAudit5.Close()
+            If objReaderAudit IsNot Nothing Then objReaderAudit.Close()
+            If objReaderAudit2 IsNot Nothing Then objReaderAudit2.Close()
+            If objReaderAudit3 IsNot Nothing Then objReaderAudit3.Close()
+            If objReaderAudit4 IsNot Nothing Then objReaderAudit4.Close()
+            If objReaderAudit5 IsNot Nothing Then objReaderAudit5.Close()
 
             objCMDAudit.Dispose()
             objCMDAudit2.Dispose()
@@ -128,13 +133,18 @@ Partial Public Class DBManager
         Dim objCMDAbsPlus4 As New OleDbCommand("SELECT * FROM Abstracts_4 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
         Dim objCMDAbsPlus5 As New OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
 
-        Dim objReaderAbsPlus As OleDbDataReader = objCMDAbsPlus.ExecuteReader
-        Dim objReaderAbsPlus2 As OleDbDataReader = objCMDAbsPlus2.ExecuteReader
-        Dim objReaderAbsPlus3 As OleDbDataReader = objCMDAbsPlus3.ExecuteReader
-        Dim objReaderAbsPlus4 As OleDbDataReader = objCMDAbsPlus4.ExecuteReader
-        Dim objReaderAbsPlus5 As OleDbDataReader = objCMDAbsPlus5.ExecuteReader
+        Dim objReaderAbsPlus As OleDbDataReader = Nothing
+        Dim objReaderAbsPlus2 As OleDbDataReader = Nothing
+        Dim objReaderAbsPlus3 As OleDbDataReader = Nothing
+        Dim objReaderAbsPlus4 As OleDbDataReader = Nothing
+        Dim objReaderAbsPlus5 As OleDbDataReader = Nothing
 
         Try
+            objReaderAbsPlus = objCMDAbsPlus.ExecuteReader
+            objReaderAbsPlus2 = objCMDAbsPlus2.ExecuteReader
+            objReaderAbsPlus3 = objCMDAbsPlus3.ExecuteReader
+            objReaderAbsPlus4 = objCMDAbsPlus4.ExecuteReader
+            objReaderAbsPlus5 = objCMDAbsPlus5.ExecuteReader
             ' If any of the five tables lacks a row for this record, the export row is left
             ' unchanged, including AbsRefID.
             If objReaderAbsPlus.Read AndAlso objReaderAbsPlus2.Read AndAlso objReaderAbsPlus3.Read AndAlso _
@@ -185,11 +195,11 @@ Partial Public Class DBManager
         Catch ex As Exception
             Throw ex
         Finally
-            objReaderAbsPlus.Close()
-            objReaderAbsPlus2.Close()
-            objReaderAbsPlus3.Close()
-            objReaderAbsPlus4.Close()
-            objReaderAbsPlus5.Close()
+            If objReaderAbsPlus IsNot Nothing Then objReaderAbsPlus.Close()
+            If objReaderAbsPlus2 IsNot Nothing Then objReaderAbsPlus2.Close()
+            If objReaderAbsPlus3 IsNot Nothing Then objReaderAbsPlus3.Close()
+            If objReaderAbsPlus4 IsNot Nothing Then objReaderAbsPlus4.Close()
+            If objReaderAbsPlus5 IsNot Nothing Then objReaderAbsPlus5.Close()
 
             objCMDAbsPlus.Dispose()
             objCMDAbsPlus2.Dispose()
