@@ -111,16 +111,16 @@ Partial Public Class DBManager
 
         ' _conAbsPlus must already be open, because ExecuteReader throws InvalidOperationException
         ' on a closed connection. All eight readers are opened before any of them is read.
-        OleDbDataReader1Abs = OleDbCommand1Abs.ExecuteReader()
-        OleDbDataReader1Audit = OleDbCommand1Audit.ExecuteReader()
-        OleDbDataReader1AuditComment = OleDbCommand1AuditComment.ExecuteReader()
-        OleDbDataReader1Classification = OleDbCommand1Classification.ExecuteReader()
-        OleDbDataReader1Discrepancy = OleDbCommand1Discrepancy.ExecuteReader()
-        OleDbDataReader1ReconcileComment = OleDbCommand1ReconcileComment.ExecuteReader()
-        OleDbDataReader1Type = OleDbCommand1Type.ExecuteReader()
-        OleDbDataReader1AuditError = OleDbCommand1AuditError.ExecuteReader()
-
         Try
+            OleDbDataReader1Abs = OleDbCommand1Abs.ExecuteReader()
+            OleDbDataReader1Audit = OleDbCommand1Audit.ExecuteReader()
+            OleDbDataReader1AuditComment = OleDbCommand1AuditComment.ExecuteReader()
+            OleDbDataReader1Classification = OleDbCommand1Classification.ExecuteReader()
+            OleDbDataReader1Discrepancy = OleDbCommand1Discrepancy.ExecuteReader()
+            OleDbDataReader1ReconcileComment = OleDbCommand1ReconcileComment.ExecuteReader()
+            OleDbDataReader1Type = OleDbCommand1Type.ExecuteReader()
+            OleDbDataReader1AuditError = OleDbCommand1AuditError.ExecuteReader()
+
             With OleDbDataReader1Abs
                 ' Only the first row is read. When nothing matches, no column of the target row is
                 ' written, so it keeps any values it already had.
@@ -301,14 +301,14 @@ Partial Public Class DBManager
         Finally
             ' Readers are closed before their commands are disposed. This runs whether the copy
             ' loops finish or throw.
-            OleDbDataReader1Abs.Close()
-            OleDbDataReader1Audit.Close()
-            OleDbDataReader1AuditComment.Close()
-            OleDbDataReader1Classification.Close()
-            OleDbDataReader1Discrepancy.Close()
-            OleDbDataReader1ReconcileComment.Close()
-            OleDbDataReader1Type.Close()
-            OleDbDataReader1AuditError.Close()
+            If OleDbDataReader1Abs IsNot Nothing Then OleDbDataReader1Abs.Close()
+            If OleDbDataReader1Audit IsNot Nothing Then OleDbDataReader1Audit.Close()
+            If OleDbDataReader1AuditComment IsNot Nothing Then OleDbDataReader1AuditComment.Close()
+            If OleDbDataReader1Classification IsNot Nothing Then OleDbDataReader1Classification.Close()
+            If OleDbDataReader1Discrepancy IsNot Nothing Then OleDbDataReader1Discrepancy.Close()
+            If OleDbDataReader1ReconcileComment IsNot Nothing Then OleDbDataReader1ReconcileComment.Close()
+            If OleDbDataReader1Type IsNot Nothing Then OleDbDataReader1Type.Close()
+            If OleDbDataReader1AuditError IsNot Nothing Then OleDbDataReader1AuditError.Close()
 
             OleDbCommand1Abs.Dispose()
             OleDbCommand1Audit.Dispose()
