@@ -58,17 +58,26 @@ Partial Public Class DBManager
         Dim cmdAuditError As OleDbCommand = New OleDbCommand(sSQL, _conAbsPlus)
 
         ' All eight readers are opened on the one connection and stay open until Finally.
-        Dim drAbstract As OleDbDataReader = cmdAudit.ExecuteReader()
-        Dim drNewAbstract As OleDbDataReader = cmdNewAudit.ExecuteReader()
-        Dim drAuditorComment As OleDbDataReader = cmdAuditorComment.ExecuteReader()
-        Dim drClassifications As OleDbDataReader = cmdClassifications.ExecuteReader()
-        Dim drDescrepancys As OleDbDataReader = cmdDescrepancys.ExecuteReader()
-        Dim drReconcileComments As OleDbDataReader = cmdReconcileComments.ExecuteReader()
-        Dim drTypes As OleDbDataReader = cmdTypes.ExecuteReader()
-        Dim drAuditError As OleDbDataReader = cmdAuditError.ExecuteReader()
+        Dim drAbstract As OleDbDataReader = Nothing
+        Dim drNewAbstract As OleDbDataReader = Nothing
+        Dim drAuditorComment As OleDbDataReader = Nothing
+        Dim drClassifications As OleDbDataReader = Nothing
+        Dim drDescrepancys As OleDbDataReader = Nothing
+        Dim drReconcileComments As OleDbDataReader = Nothing
+        Dim drTypes As OleDbDataReader = Nothing
+        Dim drAuditError As OleDbDataReader = Nothing
 
 
         Try
+            drAbstract = cmdAudit.ExecuteReader()
+            drNewAbstract = cmdNewAudit.ExecuteReader()
+            drAuditorComment = cmdAuditorComment.ExecuteReader()
+            drClassifications = cmdClassifications.ExecuteReader()
+            drDescrepancys = cmdDescrepancys.ExecuteReader()
+            drReconcileComments = cmdReconcileComments.ExecuteReader()
+            drTypes = cmdTypes.ExecuteReader()
+            drAuditError = cmdAuditError.ExecuteReader()
+
             If drAbstract.Read() Then
                 For i = 0 To objDT.Rows.Count - 1
                     sField = objDT.Rows(i)("FieldName")
@@ -174,14 +183,14 @@ Partial Public Class DBManager
             Throw ex
         Finally
             ' Readers are closed before their commands are disposed.
-            drAbstract.Close()
-            drNewAbstract.Close()
-            drAuditorComment.Close()
-            drClassifications.Close()
-            drDescrepancys.Close()
-            drReconcileComments.Close()
-            drTypes.Close()
-            drAuditError.Close()
+            If drAbstract IsNot Nothing Then drAbstract.Close()
+            If drNewAbstract IsNot Nothing Then drNewAbstract.Close()
+            If drAuditorComment IsNot Nothing Then drAuditorComment.Close()
+            If drClassifications IsNot Nothing Then drClassifications.Close()
+            If drDescrepancys IsNot Nothing Then drDescrepancys.Close()
+            If drReconcileComments IsNot Nothing Then drReconcileComments.Close()
+            If drTypes IsNot Nothing Then drTypes.Close()
+            If drAuditError IsNot Nothing Then drAuditError.Close()
 
             cmdAudit.Dispose()
             cmdNewAudit.Dispose()
@@ -208,9 +217,10 @@ Partial Public Class DBManager
         Dim sField As String
         Dim sSQL As String = String.Format("SELECT {0} FROM Abstracts, Abstracts_2, Abstracts_3, Abstracts_4, Abstracts_5 WHERE Abstracts.AbsRefID = Abstracts_2.AbsRefID AND Abstracts.AbsRefID = Abstracts_3.AbsRefID AND Abstracts.AbsRefID = Abstracts_4.AbsRefID AND Abstracts.AbsRefID = Abstracts_5.AbsRefID AND Abstracts.AbsRefID = {1}", sFields, lAbsRefID)
         Dim cmdAudit As OleDbCommand = New OleDbCommand(sSQL, _conAbsPlus)
-        Dim drAbstract As OleDbDataReader = cmdAudit.ExecuteReader()
+        Dim drAbstract As OleDbDataReader = Nothing
 
         Try
+            drAbstract = cmdAudit.ExecuteReader()
             If drAbstract.Read() Then
                 For i = 0 To objDT.Rows.Count - 1
                     sField = objDT.Rows(i)("FieldName")
@@ -234,7 +244,7 @@ Partial Public Class DBManager
         Catch ex As Exception
             Throw ex
         Finally
-            drAbstract.Close()
+            If drAbstract IsNot Nothing Then drAbstract.Close()
             cmdAudit.Dispose()
 
         End Try
@@ -376,15 +386,17 @@ Partial Public Class DBManager
         Try
             ' If no abstract row is found, sHospCode is Nothing. VB compares Nothing as equal to
             ' an empty string, so Nothing is returned and no HospCodes query runs.
-            Dim sHospCode As String = cmd.ExecuteScalar()
+            Dim oHospCode As Object = cmd.ExecuteScalar()
+            Dim sHospCode As String = If(IsDBNull(oHospCode), String.Empty, CStr(oHospCode))
 
             If sHospCode <> String.Empty Then
 
                 ' The label column name comes from My.Resources.LabelField and is inserted as SQL
                 ' text. If no HospCodes row matches, the result is Nothing.
-                Dim cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sHospCode)
-                Return cmd2.ExecuteScalar
+                Using cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sHospCode)
+                    Return cmd2.ExecuteScalar
+                End Using
 
             Else
                 Return sHospCode
@@ -413,9 +425,10 @@ Partial Public Class DBManager
 
             If sHospCode <> String.Empty Then
 
-                Dim cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sHospCode)
-                Return cmd2.ExecuteScalar
+                Using cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sHospCode)
+                    Return cmd2.ExecuteScalar
+                End Using
 
             Else
                 Return sHospCode
@@ -443,9 +456,10 @@ Partial Public Class DBManager
 
             If sHospCode <> String.Empty Then
 
-                Dim cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sHospCode)
-                Return cmd2.ExecuteScalar
+                Using cmd2 As OleDbCommand = New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sHospCode)
+                    Return cmd2.ExecuteScalar
+                End Using
 
             Else
                 Return sHospCode
