@@ -80,7 +80,7 @@ Partial Public Class DBManager
 
                                         ' Table codes 1, 2, 4, 8 and 16 pick Abstracts,
                                         ' Abstracts_2, _3, _4 and _5. Any other code leaves A
-                                        ' holding the previous row's value.
+                                        ' empty.
                                         Case 1
                                             A = IIf(IsDBNull(rdAbs(DBField)), String.Empty, rdAbs(DBField))
                                         Case 2
@@ -104,6 +104,8 @@ Partial Public Class DBManager
                                             A = IIf(IsDBNull(rdAbs3(DBField)), String.Empty, rdAbs3(DBField))
                                             A = IIf(IsDBNull(rdAbs4(DBField)), String.Empty, rdAbs4(DBField))
                                             A = IIf(IsDBNull(rdAbs5(DBField)), String.Empty, rdAbs5(DBField))
+                                        Case Else
+                                            A = String.Empty
                                     End Select
 
                                     ' if the data is a date and it is not BLANK then convert the value of stored date into the proper string format and display in the VALUE column
