@@ -48,7 +48,8 @@ Partial Module Abstract
             g_strFirstTxtField = String.Empty
 
             With g_pnlMain
-                AddHandler .Scroll, Sub(sender, e) AbstractPlus.RefreshPanel()
+                RemoveHandler .Scroll, RefreshPanelOnScroll
+                AddHandler .Scroll, RefreshPanelOnScroll
 
                 ' Hidden while its controls are cleared and rebuilt.
                 .Visible = False
