@@ -86,6 +86,9 @@ Partial Module Abstract
                 ' Both panels are hidden and emptied before rebuilding. Nothing in this method
                 ' makes them visible again.
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
@@ -97,6 +100,9 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15

@@ -53,6 +53,9 @@ Partial Module Abstract
 
                 ' Hidden while its controls are cleared and rebuilt.
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
@@ -62,6 +65,9 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
+                Do While .Controls.Count > 0
+                    .Controls(0).Dispose()
+                Loop
                 .Controls.Clear()
                 .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15
                 .AutoScrollPosition = New Point(1, 1)
