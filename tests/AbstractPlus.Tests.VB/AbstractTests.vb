@@ -205,6 +205,33 @@ Public Class AbstractTests
     End Sub
 
     <Fact>
+    Public Sub AnAbstractLockedByAnotherUserIsNotOverwrittenBySave()
+        NewAbstract()
+        Field(2230).Text = "SMITH"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Dim id As Integer = GlobalVariables.g_iSelectedAbstract
+
+        ' Another registrar opens the abstract and holds its lock.
+        For Each text As String In {"INSERT INTO Users (Name, UserID, Initials, PasswordReset) VALUES ('Other Registrar', 'OTHER', 'ORG', ?)",
+                                    "INSERT INTO AbstractLock (UserID, DateTimeStamp, AbsRefID) VALUES ('OTHER', ?, ?)"}
+            Using cmd As New OleDbCommand(text, GlobalVariables.objDBManager.conAbsPlus)
+                cmd.Parameters.AddWithValue("@Date", Date.Today)
+                If text.Contains("AbstractLock") Then cmd.Parameters.AddWithValue("@AbsRefID", id)
+                cmd.ExecuteNonQuery()
+            End Using
+        Next
+
+        ' The change is refused and kept on screen, unsaved; the stored abstract is the one saved before.
+        Field(2230).Text = "SMYTH"
+        Assert.False(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Assert.True(GlobalVariables.g_bAbstractChanged)
+        Using cmd As New OleDbCommand("SELECT LastName FROM Abstracts WHERE AbsRefID = ?", GlobalVariables.objDBManager.conAbsPlus)
+            cmd.Parameters.AddWithValue("@AbsRefID", id)
+            Assert.Equal("SMITH", cmd.ExecuteScalar().ToString.Trim)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub LookupFieldsNameTheLookupTheProgramHasForThem()
         NewAbstract()
         For Each pair In {Tuple.Create(90, "County", "CountyTab"), Tuple.Create(400, "PrimarySite", "RPSites"),

@@ -247,6 +247,30 @@ Public Class AuditTests
     End Sub
 
     <Fact>
+    Public Sub AnAuditWithAnErrorLackingItsClassificationIsNotSavedAndStaysChanged()
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_sAuditType = "Reabstract"
+        GlobalVariables.g_bAudit = True
+        GlobalVariables.g_iSelectedAbstract = 1
+        GlobalVariables.g_lDisplayType = 2
+        Run("Abstract", "LoadAbstractPlusMain")
+        Dim Audited = Function(name As String) GlobalVariables.g_pnlMain.Controls.Find(name, True)(0)
+        Audited("txt2230").Text = "SMYTH"
+        Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
+        Sql("AbsPlus", "UPDATE Audit SET Completed = 1 WHERE AbsRefID = 1")
+
+        ' On a completed audit, an error ticked with no classification is refused, and the
+        ' change is still marked unsaved.
+        Audited("txt2230").Text = "SMYTHE"
+        CType(Audited("chk2230"), CheckBox).Checked = True
+        CType(Audited("cls2230"), ComboBox).SelectedIndex = -1
+        Assert.True(GlobalVariables.g_bAbstractChanged)
+        Assert.False(CBool(Run("Abstract", "SaveAbstracts", True)))
+        Assert.True(GlobalVariables.g_bAbstractChanged)
+        Assert.Equal("SMYTH", CStr(Sql("AbsPlus", "SELECT LastName FROM Audit WHERE AbsRefID = 1")))
+    End Sub
+
+    <Fact>
     Public Sub ACaseTheAuditorFindsKeepsItsTypedValuesAndIsDetailedInTheTumorReport()
         GlobalVariables.g_iSelectedAbstract = 0
         Dim finding As New OpenCaseFinding()
