@@ -364,7 +364,7 @@ Friend Class AbstractPlusMain
                 g_HistologyICDO3LookupForm.ShowDialog(AbstractPlusMDI)
 
             ElseIf func.ToUpper() = "Histology2".ToUpper() Then
-                g_HistologyICDO3LookupForm.HistologyType = "ICDO2"
+                g_HistologyICDO2LookupForm.HistologyType = "ICDO2"
 
                 g_HistologyICDO2LookupForm.txtSearch.Text = ""
                 g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO2Keys("")
