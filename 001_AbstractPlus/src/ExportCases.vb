@@ -288,7 +288,7 @@ Public Class ExportCases
             .Items.Clear()
 
             For Each file In filesAudit
-                iIndex = file.Name.IndexOf(".mdb")
+                iIndex = file.Name.IndexOf(".mdb", StringComparison.OrdinalIgnoreCase)
                 If iIndex >= 0 Then
                     strDBName = file.Name.Substring(0, iIndex)
                 Else
