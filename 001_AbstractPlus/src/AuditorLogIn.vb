@@ -17,7 +17,7 @@ Public Class AuditorLogIn
             'if we are changing the password, the validity of the "old" password is checked
             'here, before continuing.
 
-            If String.Compare(txtNewPassword.Text, txtConfirmPassword.Text) = 0 Then
+            If txtNewPassword.Text.Length > 0 AndAlso String.Compare(txtNewPassword.Text, txtConfirmPassword.Text) = 0 Then
                 dr = GlobalVariables.objDBManager.LogInAuditor().Rows(0)
                 If String.Compare(txtPassword.Text, CStr(dr.Item("AuditorPassword"))) = 0 Then
                     GlobalVariables.objDBManager.UpdateAuditor(txtNewPassword.Text)
