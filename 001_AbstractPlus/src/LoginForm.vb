@@ -31,7 +31,7 @@ Public Class LoginForm
             ' what selects the change-password path.
             If txtNewPassword.Visible = True Then
                 ' The comparison is case-sensitive, so "Abc1" and "abc1" count as a mismatch.
-                If String.Compare(txtNewPassword.Text, txtConfirmPassword.Text, False) = 0 Then
+                If txtNewPassword.Text.Length > 0 AndAlso String.Compare(txtNewPassword.Text, txtConfirmPassword.Text, False) = 0 Then
                     If objApp.EnforceStgPswd Then
                         Dim RegularExpr As New Regex(objApp.RegExpression)
                         If RegularExpr.IsMatch(txtConfirmPassword.Text) = False Then
