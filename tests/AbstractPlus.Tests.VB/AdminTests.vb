@@ -316,6 +316,15 @@ Public Class AdminTests
         Click(f, "OK_Click")
         Assert.True(GlobalVariables.g_bAdminPass)
         Assert.Equal({Resource("InvalidPassword")}, captions)
+        ' Change with both new password fields left blank keeps the password set.
+        f = New AdminLogIn()
+        f.Show()
+        Click(f, "Change_Click")
+        Ctl(Of TextBox)(f, "txtPassword").Text = "Admin123"
+        Click(f, "OK_Click")
+        Assert.False(GlobalVariables.g_bAdminPass)
+        f.Close()
+        Assert.Equal("Admin123", CStr(GlobalVariables.objDBManager.LogInAdmin().Rows(0)("AdminPassword")))
     End Sub
 
     <Fact>
@@ -362,6 +371,22 @@ Public Class AdminTests
         Dim user As UserInformation = GlobalVariables.objDBManager.LogInUser("ADMIN1")
         Assert.Equal(Hash(user.Salt, "Registrar2030"), user.Password)
         Assert.Equal(2, CInt(Scalar("AbsPlus", "SELECT COUNT(*) FROM PasswordHistory WHERE UserID = 'ADMIN1'")))
+    End Sub
+
+    <Fact>
+    Public Sub SecurityAnswersUpdatedWithOneLeftBlankKeepTheStoredAnswers()
+        Dim user As UserInformation = GlobalVariables.g_UserInfo
+        Dim total As Integer = GlobalVariables.objApp.TotalChallengeQuestions
+        For Each row As DataRow In GlobalVariables.objDatamanager.GetChallengeQuestions().Rows.Cast(Of DataRow)().Take(total)
+            GlobalVariables.objDatamanager.SaveChallengeAnswers(user.UserID, CInt(row("ID")), Hash(user.Salt, "ANSWER" & CStr(row("ID"))))
+        Next
+        Dim f As New SecurityQuestions() With {.bUpdate = True}
+        f.Show()
+        Ctl(Of Panel)(f, "pnlQuestions").Controls.OfType(Of TextBox)().First().Text = String.Empty
+        Click(f, "btnSubmit_Click")
+        f.Close()
+        Assert.Equal(total, GlobalVariables.objDatamanager.GetUsersChallengeQuestions(user.UserID).Rows.Count)
+        Assert.Equal({Resource("SecurityQuesTitle")}, captions)
     End Sub
 
     <Fact>
