@@ -244,6 +244,25 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub DeleteAbstractsFindsTheLastNamesBeforeTheAsterisk()
+        Dim mdi As New AbstractPlusMDI()
+        For Each name As String In {"SMITH", "JONES"}
+            NewAbstract(mdi, "2230", name, "220", "2", "390", "20190315", "400", "C504", "410", "2", "522", "8500", "523", "3", "540", "0000012345")
+            Click(mdi, "MnuSaveAbstracts_Click")
+        Next
+        captions.Clear()
+        Dim f As New DeleteAbstracts()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtLastName").Text = "SMI*"
+        Click(f, "btnQuery_Click")
+        Dim found As DataGridView = Ctl(Of DataGridView)(f, "tblResults")
+        Assert.Equal(1, found.RowCount)
+        Assert.StartsWith("SMITH", CStr(found.Rows(0).Cells("fldName").Value))
+        f.Close()
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
     Public Sub ProjectsAddANewProjectAfterTheHighest()
         Dim f As New Projects()
         f.Show()
