@@ -136,12 +136,6 @@ SelectFileExit:
             Exit Sub
         End If
 
-        ' The delete runs before the file is opened, so in Replace mode a failed read leaves the
-        ' old records already removed.
-        If rbReplace.Checked Then
-            GlobalVariables.objDBManager.DeleteDoctorRecords()
-        End If
-
         bImporting = True
         objDoc = New Entities.Doctors
 
@@ -159,6 +153,12 @@ SelectFileExit:
 
             'Read the data file and load the buffer.
             objStreamReader = IO.File.OpenText(txtFileName.Text)
+
+            ' The delete runs after the file is opened, so in Replace mode a file that fails to
+            ' open leaves the old records in place.
+            If rbReplace.Checked Then
+                GlobalVariables.objDBManager.DeleteDoctorRecords()
+            End If
 
             With objDoc
 
