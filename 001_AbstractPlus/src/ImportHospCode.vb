@@ -7,6 +7,7 @@ Public Class ImportHospCode
 
     ' indicate if record has NPI information as well 
     Dim bIncludeNPI As Boolean
+    Dim bImporting As Boolean
 
     Private Sub ImportHospCode_FormClosed(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         Me.Dispose() ' close child form
@@ -17,6 +18,10 @@ Public Class ImportHospCode
     ''' Re-enables the MDI menu and toolbar disabled in Load.
     ''' </summary>
     Private Sub ImportHospCode_FormClosing(ByVal sender As System.Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If bImporting Then
+            e.Cancel = True
+            Exit Sub
+        End If
         Main.EnableMDIToolbar()
         Main.EnableMDIMenu()
         Main.RefreshMDI()
@@ -102,6 +107,10 @@ exitSub:
         ' The buffer size comes from the length detected when the file was selected.
         Dim cArray() As Char = Space(lRecLen)
 
+        If bImporting Then
+            Exit Sub
+        End If
+
         ' check if file name is not empty
         If txtFileName.Text.Length = 0 Then
             MessageBox.Show(My.Resources.ImportFileSelect, _
@@ -109,6 +118,7 @@ exitSub:
             Exit Sub
         End If
 
+        bImporting = True
         Try
             With AbstractPlusMDI
                 .Cursor = System.Windows.Forms.Cursors.WaitCursor
@@ -174,6 +184,7 @@ exitSub:
             .tsStatus.Text = My.Resources.StatusLabelImportDone
             .Cursor = System.Windows.Forms.Cursors.Default
         End With
+        bImporting = False
     End Sub
 
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
