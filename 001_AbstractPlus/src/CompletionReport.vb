@@ -133,7 +133,7 @@ Public Class CompletionReport
         ' "20241231".
         If String.IsNullOrEmpty(strFrom) Then
             bAll = False
-            IndateTime = CDate(DateString)
+            IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             ' Str puts a leading space before a positive number, hence Trim. The "-" binds tighter
             ' than "&", so "2024" is converted to a number, reduced to 2022, and then joined to
@@ -152,7 +152,7 @@ Public Class CompletionReport
         ' When Select All is checked, btnOk_Click calls this method with no arguments. strFrom is
         ' then already empty, so this repeats the default window set above.
         If chkSelectAll.Checked = True Then
-            IndateTime = CDate(DateString)
+            IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             strFrom = Str(DatePart("YYYY", IndateTime)).Trim - 2 & String.Format("0101")
             strTo = String.Format("{0}1231", Str(DatePart("YYYY", IndateTime)).Trim)
@@ -590,7 +590,7 @@ Public Class CompletionReport
 
         If String.IsNullOrEmpty(strFrom) Then
             bAll = False
-            IndateTime = CDate(DateString)
+            IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             strFrom = Str(DatePart("YYYY", IndateTime)).Trim - 2 & String.Format("0101")
             strTo = String.Format("{0}1231", Str(DatePart("YYYY", IndateTime)).Trim)
@@ -604,7 +604,7 @@ Public Class CompletionReport
         End If
 
         If chkSelectAll.Checked = True Then
-            IndateTime = CDate(DateString)
+            IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             strFrom = Str(DatePart("YYYY", IndateTime)).Trim - 2 & String.Format("0101")
             strTo = String.Format("{0}1231", Str(DatePart("YYYY", IndateTime)).Trim)
@@ -1219,7 +1219,7 @@ Public Class CompletionReport
     ''' the displayed text back at offsets 0, 5 and 8.
     ''' </summary>
     Private Sub CompletionReport_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim indatetime As Date = CDate(DateString)
+        Dim indatetime As Date = Date.Today
         dtpStart.Text = Year(indatetime) & "01/01/"
         dtpEnd.Text = Format(indatetime, "yyyyMMdd")
     End Sub

@@ -570,7 +570,7 @@ Loop1:
         Dim objDTProjects As DataTable = GlobalVariables.objDisplayHandler.GetProjects.Tables(0)
         Dim objID As ListItem
         ' Today's date with no time part. It is the upper bound for both date ranges.
-        Dim xdate As Date = CType(DateAndTime.DateString, Date)
+        Dim xdate As Date = Date.Today
 
         Try
             ' Both ranges default to 1 January of the current year through today.

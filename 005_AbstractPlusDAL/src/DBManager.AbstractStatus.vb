@@ -28,9 +28,8 @@ Partial Public Class DBManager
     Public Sub SaveAbstractStatus(lAbsRefID As Long, iStatus As Integer)
         Dim oleCmd As New OleDbCommand
         oleCmd.Connection = _conAbsPlus
-        ' DateString always gives today in month-day-year form; the CDate/CStr round trip turns it
-        ' into the current culture's short date text before the NAACCR conversion.
-        Dim sDtCaseComp As String = CStr(CDate(DateString))
+        ' Today as the current culture's short date text, before the NAACCR conversion.
+        Dim sDtCaseComp As String = CStr(Date.Today)
         Try
             Dim sDtCaseCompAbs As String = GetDtCaseCompAbstract(lAbsRefID)
             ' The stored date is replaced only when the setting allows overwriting or no date is
@@ -138,7 +137,7 @@ Partial Public Class DBManager
     Public Sub SaveAuditAbstractStatus(lAbsRefID As Long, iStatus As Integer)
         Dim oleCmd As New OleDbCommand
         oleCmd.Connection = _conAbsPlus
-        Dim sDtCaseComp As String = CStr(CDate(DateString))
+        Dim sDtCaseComp As String = CStr(Date.Today)
         Try
             Dim sDtCaseCompAudit As String = GetDtCaseCompAudit(lAbsRefID)
             If App.ChangeDtCaseCompleted = True Or sDtCaseCompAudit.Trim = String.Empty Then

@@ -33,9 +33,8 @@ Partial Public Class DataManager
 
         cmd.Connection = _conAbsPlus
         Try
-            ' DateString is the system date as month-day-year text; CDate then CStr turn it
-            ' into the current culture's short date before conversion to the registry format.
-            _sDtCaseComp = CStr(CDate(DateString))
+            ' Today as the current culture's short date, before conversion to the registry format.
+            _sDtCaseComp = CStr(Date.Today)
             _sdtCaseCompDB = GetDtCaseCompAbstract(lAbsRefID)
 
             ' Today's date is written only when the setting allows replacing the date or none
@@ -154,7 +153,7 @@ Partial Public Class DataManager
     ''' </summary>
     Public Sub SaveAuditAbstractStatus(ByVal lAbsRefID As Long, ByVal iStatus As Integer)
         Dim cmd As New OleDbCommand
-        Dim _sDtCaseComp As String = CStr(CDate(DateString))
+        Dim _sDtCaseComp As String = CStr(Date.Today)
 
         cmd.Connection = _conAbsPlus
         Try
