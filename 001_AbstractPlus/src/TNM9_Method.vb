@@ -1897,7 +1897,7 @@ Public Module TNM9_Method
                 If (ctl.GetType.FullName = GetType(ComboBox).FullName) Then
                     ' A ComboBox with nothing selected is left alone.
                     If CType(ctl, ComboBox).SelectedIndex >= 0 Then
-                        CType(ctl, ComboBox).SelectedItem = ""
+                        CType(ctl, ComboBox).SelectedIndex = -1
                     End If
                 End If
                 If ctl.GetType.FullName = "AbstractPlus.RPCombobox.RPCombobox" Then
