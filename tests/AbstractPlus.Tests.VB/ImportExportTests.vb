@@ -165,6 +165,21 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub FlatFileEndingInABlankLineOrWithoutItsLastLineBreakImportsEachRecordOnce()
+        Dim records As String = IO.File.ReadAllText(DataFile("naaccr21.txt"))
+        Dim expected As New List(Of String)
+        For Each text As String In {records & vbCrLf, records.Substring(0, records.Length - 2)}
+            Dim file As String = Path.Combine(folder, "ending.txt")
+            IO.File.WriteAllText(file, text)
+            Dim lblCrLf As New Label, lblImported As New Label, lblTotal As New Label, lblVersion As New Label, lblType As New Label
+            Assert.True(CBool(General("xValidateImportFile", {file, lblCrLf, lblImported, lblTotal, lblVersion, lblType, False})))
+            General("ImportAbstracts", {False, file, New Label, lblImported, lblTotal, 0, False})
+            expected.AddRange({"SMITH, JANE", "JONES, ROBERT"})
+            Assert.Equal(expected.ToArray(), Names(Table("SELECT NameX FROM Abstracts ORDER BY AbsRefID")))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub XmlFileImportsThroughTheImportScreenAndExtractsBackAsXml()
         Dim screen As New ImportNAACCRFile()
         Assert.True(CBool(GetType(ImportNAACCRFile).GetMethod("CheckFile", Flags).Invoke(screen, {DataFile("naaccr21.xml")})))

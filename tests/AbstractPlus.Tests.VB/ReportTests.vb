@@ -134,6 +134,11 @@ Public Class ReportTests
         Assert.Equal(4, grid.RowCount)
         Invoke(screen, "btnPrint_Click")
         Assert.Equal(4, Rows(Shown(), "SMITH, MARY", "JONES, PETER", "BROWN, ALAN", "WHITE, ANN").Length)
+        ' A name typed after the query changes nothing printed: the report lists the cases shown.
+        Ctl(screen, "txtLastName").Text = "SMITH"
+        Invoke(screen, "btnPrint_Click")
+        Assert.Equal(4, Rows(Shown(), "SMITH, MARY", "JONES, PETER", "BROWN, ALAN", "WHITE, ANN").Length)
+        Ctl(screen, "txtLastName").Text = ""
 
         ' Unchecked rows are left out of the report (an IN list of the checked ones).
         For Each row As DataGridViewRow In grid.Rows
@@ -152,6 +157,11 @@ Public Class ReportTests
         Invoke(screen, "btnPrint_Click")
         Assert.Equal({Resource("SelectCasesReportTitle")}, captions.ToArray())
         Assert.DoesNotContain(Application.OpenForms.Cast(Of Form)(), Function(x) x.GetType().Name = "StiPreviewForm")
+
+        ' A last name with a * lists the names it starts.
+        Ctl(screen, "txtLastName").Text = "SMI*"
+        Invoke(screen, "btnQuery_Click")
+        Assert.Equal({"SMITH, MARY"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("fldName").Value)).ToArray())
         screen.Close()
     End Sub
 
