@@ -12,7 +12,7 @@ Module StringHandlers
         Dim intPos As Integer
 
         For intPos = 0 To strVal.Length - 1
-            intLen = Asc(strVal.Substring(intPos, 1))
+            intLen = AscW(strVal.Substring(intPos, 1))
             If intLen < 32 Or intLen > 126 Then
                 strVal = strVal.Remove(intPos, 1).Insert(intPos, " ")
             End If
@@ -192,7 +192,7 @@ Module StringHandlers
         ' 8888 and 9999 are rejected outright.
         If CDbl(strCentury & strYear) = 9999 Then GoTo err_validate
         If CDbl(strCentury & strYear) = 8888 Then GoTo err_validate
-        If CDbl(strCentury & strYear) > Year(CDate(DateString)) Then GoTo err_validate
+        If CDbl(strCentury & strYear) > Year(Today) Then GoTo err_validate
         If Regex.IsMatch(strCentury & strYear, "^(18|19|20)[0-9][0-9]") Then
             ' Both strings are four digits long, so this text comparison orders them like numbers.
             ' It rejects 1800 to 1879, which the pattern allows.
