@@ -147,7 +147,7 @@ Module WindowMenus
     Public Sub DisableWindowCloseButton(ByVal form As System.Windows.Forms.Form)
 
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_CLOSE, MF_GRAYED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
 
     End Sub
 
@@ -156,7 +156,7 @@ Module WindowMenus
     ''' </summary>
     Public Sub EnableWindowCloseButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_CLOSE, MF_ENABLED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     ''' <summary>
@@ -165,32 +165,32 @@ Module WindowMenus
     ''' </summary>
     Public Sub DisableWindowMinimizeButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_MINIMIZE, MF_GRAYED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     Public Sub EnableWindowMinimizeButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_MINIMIZE, MF_ENABLED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     Public Sub DisableWindowMaximizeButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_MAXIMIZE, MF_GRAYED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     Public Sub EnableWindowMaximizeButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_MAXIMIZE, MF_ENABLED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     Public Sub DisableWindowRestoreButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_RESTORE, MF_GRAYED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
     Public Sub EnableWindowRestoreButton(ByVal form As System.Windows.Forms.Form)
         EnableMenuItem(GetSystemMenu(form.Handle.ToInt32, 0), SC_RESTORE, MF_ENABLED)
-        DrawMenuBar(GetSystemMenu(form.Handle.ToInt32, 0))
+        DrawMenuBar(form.Handle.ToInt32)
     End Sub
 
 End Module
