@@ -835,8 +835,7 @@ Public Module TNM9_Method
             If g_pnlMain.Controls.Find(GlobalVariables.naaccrItem_DxDate, True).Length > 0 Then
                 ctl = g_pnlMain.Controls.Find(GlobalVariables.naaccrItem_DxDate, True)(0)
                 If ctl IsNot Nothing Then
-                    If ctl.Text.Trim.Length > 0 Then
-                        ' Non-blank text shorter than four characters makes Substring throw.
+                    If ctl.Text.Trim.Length >= 4 Then
                         dx = ctl.Text.Substring(0, 4)
                         schemaAJCCObj.DxYear = dx
                     Else
