@@ -199,6 +199,14 @@ Public Class AbstractTests
         Dim results As DataGridView = CType(find.Controls.Find("tblResults", True)(0), DataGridView)
         Assert.Equal(1, results.RowCount)
         Assert.Equal(CStr(id), CStr(results.Rows(0).Cells("fldAbstractID").Value))
+        ' A date of birth is checked as the box is left: 29 February of 2000 is a date, of 1900 not.
+        captions.Clear()
+        For Each dob As String In {"20000229", "19000229"}
+            find.Controls.Find("txtDOB", True)(0).Text = dob
+            find.GetType().GetMethod("txtDOB_Leave", Flags).Invoke(find, {find, EventArgs.Empty})
+        Next
+        Assert.Single(captions)
+        find.Controls.Find("txtDOB", True)(0).Text = ""
         CType(find.Controls.Find("btnSelect", True)(0), Button).PerformClick()
         Assert.Equal("MR10002", Field(2300).Text.Trim())
         Assert.Equal("Seen at the breast clinic", TextField(2680).Text)
