@@ -219,7 +219,16 @@ namespace AbstractPlus.Autoupdate
                 // The whole file is read into memory at once, so the file size is limited by what
                 // the process can allocate.
                 byte[] buffer = new byte[objFileStream.Length];
-                objFileStream.Read(buffer, 0, buffer.Length);
+                int offset = 0;
+                while (offset < buffer.Length)
+                {
+                    int bytesRead = objFileStream.Read(buffer, offset, buffer.Length - offset);
+                    if (bytesRead == 0)
+                    {
+                        throw new EndOfStreamException();
+                    }
+                    offset += bytesRead;
+                }
                 objZipEntry.DateTime = DateTime.Now;
                 objZipEntry.Size = objFileStream.Length;
                 objZipOutputStream.PutNextEntry(objZipEntry);
@@ -229,7 +238,7 @@ namespace AbstractPlus.Autoupdate
             catch (Exception ex)
             {
                 Common.objLogger.Write("Problem occurred in DataBackup.BackupIndividualDatabase" + Environment.NewLine + ex.ToString(), true);
-                throw ex;
+                throw;
             }
             finally
             {
