@@ -62,8 +62,11 @@ Partial Public Class DataManager
 
         Try
             Log.Write("Saving new Abstracts ", True)
-            ' The counter is read and written back inside the transaction, so a rollback also
-            ' undoes the increment.
+            ' The counter is raised and read back inside the transaction, so a rollback also
+            ' undoes the increment, and a second save waits for this one.
+            cmdCount.CommandText = "UPDATE absbaseid SET baseid = baseid + 1"
+            cmdCount.ExecuteNonQuery()
+            cmdCount.CommandText = "SELECT baseid FROM AbsBaseID"
             AbsRefID = cmdCount.ExecuteScalar
 
             Dim colControlPaths As DataColumn
@@ -75,11 +78,6 @@ Partial Public Class DataManager
                 controlTable.Columns.Add(colControlPaths)
             End If
             Log.Write("New AbsRefID " & AbsRefID.ToString, True)
-            AbsRefID = AbsRefID + 1
-
-            cmdCount.CommandText = String.Format("UPDATE absbaseid SET baseid = {0}", AbsRefID)
-            cmdCount.ExecuteNonQuery()
-            Log.Write("Updated AbsRefID " & AbsRefID.ToString & cmdCount.CommandText, True)
 
             ' OLE DB refuses to run a command on a connection with a pending transaction unless
             ' the command is enlisted in it, so both Fill and Update need these assignments.
@@ -163,9 +161,9 @@ Partial Public Class DataManager
                     Select Case FieldName.ToUpper
                         Case "FIRSTNAME"
                             ' The names come from the raw input, not from the padded FieldValue.
-                            FirstNameItem = AbstractsItemsValues.Rows(i).Item("FieldValue")
+                            FirstNameItem = AbstractsItemsValues.Rows(i).Item("FieldValue") & String.Empty
                         Case "LASTNAME"
-                            LastNameItem = AbstractsItemsValues.Rows(i).Item("FieldValue")
+                            LastNameItem = AbstractsItemsValues.Rows(i).Item("FieldValue") & String.Empty
                         Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                             If FieldValue <> String.Empty Then
                                 ' Expects YYYYMMDD and produces MM/DD/YYYY. A non-empty value
@@ -389,11 +387,11 @@ Partial Public Class DataManager
             End Select
 
 
-            ' The logged command text is the baseid UPDATE, not the failing insert.
+            ' The logged command text is the baseid SELECT, not the failing insert.
             Log.Write("AbstractPlus.DAL\DataManager.DBManager.SaveNewAbstract", ex.Message & Chr(13) & Chr(10) & cmdCount.CommandText, True)
             MessageBox.Show(ex.Message & Chr(13) & Chr(10) & "Table Name " & tableName, My.Resources.SaveRecordFailureTitle, _
                                        MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Return AbsRefID
+            Return 0
         Finally
             ' Only the objects created here are disposed. _conAbsPlus stays open for the class.
             dtPart1.Dispose()
