@@ -60,8 +60,7 @@ Partial Public Class DataManager
             For intCounter = 0 To objNAACCRLayout.Rows.Count - 1
                strFieldName = objNAACCRLayout.Rows(intCounter)("FieldName")
                ' FieldAbstractTable picks the table: 1, 2, 4, 8, 16 and 32 map to Abstracts
-               ' through Abstracts_6. Any other code leaves strFieldValue holding the previous
-               ' field's value.
+               ' through Abstracts_6. Any other code leaves strFieldValue empty.
                intAbsTable = objNAACCRLayout.Rows(intCounter)("FieldAbstractTable")
 
                If strFieldName = "DtCaseComp" Then
@@ -151,6 +150,8 @@ Partial Public Class DataManager
                         strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_6 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
+                  Case Else
+                     strFieldValue = String.Empty
                End Select
 
                ' The field name is upper-cased so the layout may use any case. Date conversion
