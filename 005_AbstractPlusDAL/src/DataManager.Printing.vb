@@ -31,15 +31,23 @@ Partial Public Class DataManager
         Dim cmdAudErr As New OleDbCommand(String.Format("SELECT {0}, AuditErrors.AbsRefID FROM AuditErrors, AuditErrors_2, AuditErrors_3, AuditErrors_4, AuditErrors_5 WHERE AuditErrors.AbsRefID = AuditErrors_2.AbsRefID AND AuditErrors.AbsRefID = AuditErrors_3.AbsRefID AND AuditErrors.AbsRefID = AuditErrors_4.AbsRefID AND AuditErrors.AbsRefID = AuditErrors_5.AbsRefID AND AuditErrors.AbsRefID = {1}", sFields, lAbsRefID), _conAbsPlus)
 
         ' All eight readers stay open together on _conAbsPlus until the Finally closes them.
-        Dim rdr As OleDbDataReader = cmd.ExecuteReader()
-        Dim rdr2 As OleDbDataReader = cmd2.ExecuteReader()
-        Dim rdrAudComm As OleDbDataReader = cmd3.ExecuteReader()
-        Dim rdrClass As OleDbDataReader = cmdClass.ExecuteReader()
-        Dim rdrDiscrep As OleDbDataReader = cmdDiscrep.ExecuteReader()
-        Dim rdrReconcileComm As OleDbDataReader = cmdReconcileComment.ExecuteReader()
-        Dim rdrType As OleDbDataReader = cmdType.ExecuteReader()
-        Dim rdrAudErr As OleDbDataReader = cmdAudErr.ExecuteReader()
+        Dim rdr As OleDbDataReader = Nothing
+        Dim rdr2 As OleDbDataReader = Nothing
+        Dim rdrAudComm As OleDbDataReader = Nothing
+        Dim rdrClass As OleDbDataReader = Nothing
+        Dim rdrDiscrep As OleDbDataReader = Nothing
+        Dim rdrReconcileComm As OleDbDataReader = Nothing
+        Dim rdrType As OleDbDataReader = Nothing
+        Dim rdrAudErr As OleDbDataReader = Nothing
         Try
+            rdr = cmd.ExecuteReader()
+            rdr2 = cmd2.ExecuteReader()
+            rdrAudComm = cmd3.ExecuteReader()
+            rdrClass = cmdClass.ExecuteReader()
+            rdrDiscrep = cmdDiscrep.ExecuteReader()
+            rdrReconcileComm = cmdReconcileComment.ExecuteReader()
+            rdrType = cmdType.ExecuteReader()
+            rdrAudErr = cmdAudErr.ExecuteReader()
 
             If rdr.Read Then
                 ' objDT drives the abstract and audit rows. Each FieldName must exist both in the
@@ -144,14 +152,14 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditForPrinting", ex.Message, True)
             Throw ex
         Finally
-            rdr.Close()
-            rdr2.Close()
-            rdrAudComm.Close()
-            rdrClass.Close()
-            rdrDiscrep.Close()
-            rdrReconcileComm.Close()
-            rdrType.Close()
-            rdrAudErr.Close()
+            If rdr IsNot Nothing Then rdr.Close()
+            If rdr2 IsNot Nothing Then rdr2.Close()
+            If rdrAudComm IsNot Nothing Then rdrAudComm.Close()
+            If rdrClass IsNot Nothing Then rdrClass.Close()
+            If rdrDiscrep IsNot Nothing Then rdrDiscrep.Close()
+            If rdrReconcileComm IsNot Nothing Then rdrReconcileComm.Close()
+            If rdrType IsNot Nothing Then rdrType.Close()
+            If rdrAudErr IsNot Nothing Then rdrAudErr.Close()
 
             cmd.Dispose()
             cmd2.Dispose()
@@ -177,9 +185,10 @@ Partial Public Class DataManager
         ' sFields must name every FieldName listed in objDT. When no joined row exists,
         ' objAbstract is left unchanged.
         Dim cmd As New OleDbCommand(String.Format("SELECT {0}, Abstracts.AbsRefID FROM Abstracts, Abstracts_2, Abstracts_3, Abstracts_4, Abstracts_5 WHERE Abstracts.AbsRefID = Abstracts_2.AbsRefID AND Abstracts.AbsRefID = Abstracts_3.AbsRefID AND Abstracts.AbsRefID = Abstracts_4.AbsRefID AND Abstracts.AbsRefID = Abstracts_5.AbsRefID AND Abstracts.AbsRefID = {1}", sFields, lAbsRefID), _conAbsPlus)
-        Dim rdr As OleDbDataReader = cmd.ExecuteReader
+        Dim rdr As OleDbDataReader = Nothing
 
         Try
+            rdr = cmd.ExecuteReader
 
             If rdr.Read Then
                 For x = 0 To objDT.Rows.Count - 1
@@ -201,7 +210,7 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetTumorsForPrinting", ex.Message, True)
             Throw ex
         Finally
-            rdr.Close()
+            If rdr IsNot Nothing Then rdr.Close()
             cmd.Dispose()
         End Try
 
@@ -299,16 +308,18 @@ Partial Public Class DataManager
         Try
             ' ExecuteScalar returns Nothing when no row matches. CStr keeps it Nothing, and VB
             ' compares Nothing equal to String.Empty, so the HospCodes lookup is skipped. A null
-            ' RepHosp throws in CStr.
-            sFac = CStr(cmd.ExecuteScalar())
+            ' RepHosp gives an empty string.
+            Dim oFac As Object = cmd.ExecuteScalar()
+            sFac = If(IsDBNull(oFac), String.Empty, CStr(oFac))
             If sFac <> String.Empty Then
                 ' The label column name comes from the LabelField resource and is spliced into the
                 ' SQL. The result is "code - label". For example, code 0123 gives "0123 - "
                 ' followed by that row's label.
-                Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sFac)
-                If cn2.State = ConnectionState.Closed Then cn2.Open()
-                sFac = CStr(cmd2.ExecuteScalar())
+                Using cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sFac)
+                    If cn2.State = ConnectionState.Closed Then cn2.Open()
+                    sFac = CStr(cmd2.ExecuteScalar())
+                End Using
             End If
             Return sFac
         Catch ex As Exception
@@ -329,10 +340,11 @@ Partial Public Class DataManager
             sFac = CStr(cmd.ExecuteScalar())
             If sFac <> String.Empty Then
                 ' Same lookup as in GetFacilityForTumorReport, but the code is read from Audit.
-                Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sFac)
-                If cn2.State = ConnectionState.Closed Then cn2.Open()
-                sFac = CStr(cmd2.ExecuteScalar())
+                Using cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sFac)
+                    If cn2.State = ConnectionState.Closed Then cn2.Open()
+                    sFac = CStr(cmd2.ExecuteScalar())
+                End Using
             End If
             Return sFac
 
@@ -354,10 +366,11 @@ Partial Public Class DataManager
         Try
             sFac = CStr(cmd.ExecuteScalar())
             If sFac <> String.Empty Then
-                Dim cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
-                cmd2.Parameters.AddWithValue("@Value", sFac)
-                If cn2.State = ConnectionState.Closed Then cn2.Open()
-                sFac = CStr(cmd2.ExecuteScalar())
+                Using cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
+                    cmd2.Parameters.AddWithValue("@Value", sFac)
+                    If cn2.State = ConnectionState.Closed Then cn2.Open()
+                    sFac = CStr(cmd2.ExecuteScalar())
+                End Using
             End If
             Return sFac
 
