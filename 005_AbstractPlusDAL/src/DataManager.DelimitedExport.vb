@@ -34,17 +34,23 @@ Partial Public Class DataManager
         Dim objCmdAbstract_5 As New OleDbCommand("SELECT * FROM Abstracts_5 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
         Dim objCmdAbstract_6 As New OleDbCommand("SELECT * FROM Abstracts_6 WHERE AbsRefID = " & lAbsRefID, _conAbsPlus)
 
-        ' The readers are opened before the Try, so a failure here is not logged by the Catch. All
+        ' The readers are opened inside the Try, so a failure there is logged by the Catch. All
         ' six readers stay open at the same time on the shared connection.
-        Dim objDRAbstract As OleDbDataReader = objCmdAbstract.ExecuteReader()
-        Dim objDRAbstract_2 As OleDbDataReader = objCmdAbstract_2.ExecuteReader()
-        Dim objDRAbstract_3 As OleDbDataReader = objCmdAbstract_3.ExecuteReader()
-        Dim objDRAbstract_4 As OleDbDataReader = objCmdAbstract_4.ExecuteReader()
-        Dim objDRAbstract_5 As OleDbDataReader = objCmdAbstract_5.ExecuteReader()
-        Dim objDRAbstract_6 As OleDbDataReader = objCmdAbstract_6.ExecuteReader()
+        Dim objDRAbstract As OleDbDataReader = Nothing
+        Dim objDRAbstract_2 As OleDbDataReader = Nothing
+        Dim objDRAbstract_3 As OleDbDataReader = Nothing
+        Dim objDRAbstract_4 As OleDbDataReader = Nothing
+        Dim objDRAbstract_5 As OleDbDataReader = Nothing
+        Dim objDRAbstract_6 As OleDbDataReader = Nothing
 
 
         Try
+            objDRAbstract = objCmdAbstract.ExecuteReader()
+            objDRAbstract_2 = objCmdAbstract_2.ExecuteReader()
+            objDRAbstract_3 = objCmdAbstract_3.ExecuteReader()
+            objDRAbstract_4 = objCmdAbstract_4.ExecuteReader()
+            objDRAbstract_5 = objCmdAbstract_5.ExecuteReader()
+            objDRAbstract_6 = objCmdAbstract_6.ExecuteReader()
 
             ' AndAlso stops at the first table that has no row. All six tables need a row for this
             ' AbsRefID; otherwise nothing is copied, objAbstract is left unchanged and no error is
@@ -119,12 +125,12 @@ Partial Public Class DataManager
             ' The Finally runs on both success and failure, so no reader is left open on the
             ' shared connection after return. Readers are closed before their commands are
             ' disposed.
-            objDRAbstract.Close()
-            objDRAbstract_2.Close()
-            objDRAbstract_3.Close()
-            objDRAbstract_4.Close()
-            objDRAbstract_5.Close()
-            objDRAbstract_6.Close()
+            If objDRAbstract IsNot Nothing Then objDRAbstract.Close()
+            If objDRAbstract_2 IsNot Nothing Then objDRAbstract_2.Close()
+            If objDRAbstract_3 IsNot Nothing Then objDRAbstract_3.Close()
+            If objDRAbstract_4 IsNot Nothing Then objDRAbstract_4.Close()
+            If objDRAbstract_5 IsNot Nothing Then objDRAbstract_5.Close()
+            If objDRAbstract_6 IsNot Nothing Then objDRAbstract_6.Close()
             objCmdAbstract.Dispose()
             objCmdAbstract_2.Dispose()
             objCmdAbstract_3.Dispose()
@@ -243,18 +249,26 @@ Partial Public Class DataManager
                                                                "AuditErrors.AbsRefID = {1}", _
                                                                sAuditFields, lAbsRefID), _conAbsPlus)
 
-        ' These readers are also opened before the Try, so a failure while opening one is not
+        ' These readers are also opened inside the Try, so a failure while opening one is
         ' logged by the Catch.
-        Dim objDRAbstract As OleDbDataReader = objCmdAbstract.ExecuteReader()
-        Dim objDRAudit As OleDbDataReader = objCmdAudit.ExecuteReader()
-        Dim objDRAuditComment As OleDbDataReader = objCmdAuditComment.ExecuteReader()
-        Dim objDRClassification As OleDbDataReader = objCmdClassification.ExecuteReader()
-        Dim objDRDiscrepancy As OleDbDataReader = objCmdDiscrepancy.ExecuteReader()
-        Dim objDRReconComment As OleDbDataReader = objCmdReconCommnet.ExecuteReader()
-        Dim objDRTYpe As OleDbDataReader = objCmdType.ExecuteReader()
-        Dim objDRAuditError As OleDbDataReader = objCmdAuditError.ExecuteReader()
+        Dim objDRAbstract As OleDbDataReader = Nothing
+        Dim objDRAudit As OleDbDataReader = Nothing
+        Dim objDRAuditComment As OleDbDataReader = Nothing
+        Dim objDRClassification As OleDbDataReader = Nothing
+        Dim objDRDiscrepancy As OleDbDataReader = Nothing
+        Dim objDRReconComment As OleDbDataReader = Nothing
+        Dim objDRTYpe As OleDbDataReader = Nothing
+        Dim objDRAuditError As OleDbDataReader = Nothing
 
         Try
+            objDRAbstract = objCmdAbstract.ExecuteReader()
+            objDRAudit = objCmdAudit.ExecuteReader()
+            objDRAuditComment = objCmdAuditComment.ExecuteReader()
+            objDRClassification = objCmdClassification.ExecuteReader()
+            objDRDiscrepancy = objCmdDiscrepancy.ExecuteReader()
+            objDRReconComment = objCmdReconCommnet.ExecuteReader()
+            objDRTYpe = objCmdType.ExecuteReader()
+            objDRAuditError = objCmdAuditError.ExecuteReader()
             'Retrieve the abstract record and pass it back in a DataRow class
             If objDRAbstract.Read Then
                 'Loop through EDITS datatable
@@ -407,14 +421,14 @@ Partial Public Class DataManager
         Finally
             ' As above, every reader is closed before any command is disposed, whether or not the
             ' copy succeeded.
-            objDRAbstract.Close()
-            objDRAudit.Close()
-            objDRAuditComment.Close()
-            objDRClassification.Close()
-            objDRDiscrepancy.Close()
-            objDRReconComment.Close()
-            objDRTYpe.Close()
-            objDRAuditError.Close()
+            If objDRAbstract IsNot Nothing Then objDRAbstract.Close()
+            If objDRAudit IsNot Nothing Then objDRAudit.Close()
+            If objDRAuditComment IsNot Nothing Then objDRAuditComment.Close()
+            If objDRClassification IsNot Nothing Then objDRClassification.Close()
+            If objDRDiscrepancy IsNot Nothing Then objDRDiscrepancy.Close()
+            If objDRReconComment IsNot Nothing Then objDRReconComment.Close()
+            If objDRTYpe IsNot Nothing Then objDRTYpe.Close()
+            If objDRAuditError IsNot Nothing Then objDRAuditError.Close()
             objCmdAbstract.Dispose()
             objCmdAudit.Dispose()
             objCmdAuditComment.Dispose()

@@ -180,13 +180,12 @@ Partial Public Class DataManager
         Dim strFieldName As String
         Dim intAbstractTable As Integer
 
-        rdrTSR = cmdTSR.ExecuteReader
-        rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
-        rdrAdminInfo = cmdAdminInfo.ExecuteReader
-        rdrEOR = cmdEOR.ExecuteReader
-        rdrFirstCourse = cmdFirstCourse.ExecuteReader
-
         Try
+            rdrTSR = cmdTSR.ExecuteReader
+            rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
+            rdrAdminInfo = cmdAdminInfo.ExecuteReader
+            rdrEOR = cmdEOR.ExecuteReader
+            rdrFirstCourse = cmdFirstCourse.ExecuteReader
             If rdrTSR.Read AndAlso rdrTestsAndTherapy.Read AndAlso rdrAdminInfo.Read AndAlso rdrEOR.Read AndAlso rdrFirstCourse.Read Then
                 For idx = 0 To objAbstract.Rows.Count - 1
                     strFieldName = CType(objAbstract.Rows(idx)("FieldName"), String)
@@ -224,11 +223,11 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditForExport", exAbstract.Message, True)
             Throw exAbstract
         Finally
-            rdrTSR.Close()
-            rdrTestsAndTherapy.Close()
-            rdrAdminInfo.Close()
-            rdrEOR.Close()
-            rdrFirstCourse.Close()
+            If rdrTSR IsNot Nothing Then rdrTSR.Close()
+            If rdrTestsAndTherapy IsNot Nothing Then rdrTestsAndTherapy.Close()
+            If rdrAdminInfo IsNot Nothing Then rdrAdminInfo.Close()
+            If rdrEOR IsNot Nothing Then rdrEOR.Close()
+            If rdrFirstCourse IsNot Nothing Then rdrFirstCourse.Close()
             'clean up
             cmdTSR.Dispose()
             cmdTestsAndTherapy.Dispose()
@@ -254,13 +253,12 @@ Partial Public Class DataManager
         Dim strFieldName As String
         Dim intAbstractTable As Integer
 
-        rdrTSR = cmdTSR.ExecuteReader
-        rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
-        rdrAdminInfo = cmdAdminInfo.ExecuteReader
-        rdrEOR = cmdEOR.ExecuteReader
-        rdrFirstCourse = cmdFirstCourse.ExecuteReader
-
         Try
+            rdrTSR = cmdTSR.ExecuteReader
+            rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
+            rdrAdminInfo = cmdAdminInfo.ExecuteReader
+            rdrEOR = cmdEOR.ExecuteReader
+            rdrFirstCourse = cmdFirstCourse.ExecuteReader
             If rdrTSR.Read AndAlso rdrTestsAndTherapy.Read AndAlso rdrAdminInfo.Read AndAlso rdrEOR.Read AndAlso rdrFirstCourse.Read Then
                 For idx = 0 To objAbstract.Rows.Count - 1
                     strFieldName = CType(objAbstract.Rows(idx)("FieldName"), String)
@@ -298,11 +296,11 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditForEdits", exAbstract.Message, True)
             Throw exAbstract
         Finally
-            rdrTSR.Close()
-            rdrTestsAndTherapy.Close()
-            rdrAdminInfo.Close()
-            rdrEOR.Close()
-            rdrFirstCourse.Close()
+            If rdrTSR IsNot Nothing Then rdrTSR.Close()
+            If rdrTestsAndTherapy IsNot Nothing Then rdrTestsAndTherapy.Close()
+            If rdrAdminInfo IsNot Nothing Then rdrAdminInfo.Close()
+            If rdrEOR IsNot Nothing Then rdrEOR.Close()
+            If rdrFirstCourse IsNot Nothing Then rdrFirstCourse.Close()
             'clean up
             cmdTSR.Dispose()
             cmdTestsAndTherapy.Dispose()

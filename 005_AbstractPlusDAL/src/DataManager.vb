@@ -293,14 +293,20 @@ Partial Public Class DataManager
         Dim sValue As String = String.Empty
         Dim sFieldName As String
         Dim byTable As Integer
-        Dim drAbsRef As OleDbDataReader = cmdAbsRef.ExecuteReader()
-        Dim drAbs2 As OleDbDataReader = cmdAbs2.ExecuteReader()
-        Dim drAbs3 As OleDbDataReader = cmdAbs3.ExecuteReader()
-        Dim drAbs4 As OleDbDataReader = cmdAbs4.ExecuteReader()
-        Dim drAbs5 As OleDbDataReader = cmdAbs5.ExecuteReader()
-        Dim drAbs6 As OleDbDataReader = cmdAbs6.ExecuteReader()
+        Dim drAbsRef As OleDbDataReader = Nothing
+        Dim drAbs2 As OleDbDataReader = Nothing
+        Dim drAbs3 As OleDbDataReader = Nothing
+        Dim drAbs4 As OleDbDataReader = Nothing
+        Dim drAbs5 As OleDbDataReader = Nothing
+        Dim drAbs6 As OleDbDataReader = Nothing
 
         Try
+            drAbsRef = cmdAbsRef.ExecuteReader()
+            drAbs2 = cmdAbs2.ExecuteReader()
+            drAbs3 = cmdAbs3.ExecuteReader()
+            drAbs4 = cmdAbs4.ExecuteReader()
+            drAbs5 = cmdAbs5.ExecuteReader()
+            drAbs6 = cmdAbs6.ExecuteReader()
 
             If drAbsRef.Read() AndAlso drAbs2.Read() AndAlso drAbs3.Read() AndAlso drAbs4.Read() AndAlso drAbs5.Read() AndAlso drAbs6.Read() Then
                 For I = 0 To objEDT.Rows.Count - 1
@@ -347,12 +353,12 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetAbstractForExport", ex.Message, True)
             Throw ex
         Finally
-            drAbsRef.Close()
-            drAbs2.Close()
-            drAbs3.Close()
-            drAbs4.Close()
-            drAbs5.Close()
-            drAbs6.Close()
+            If drAbsRef IsNot Nothing Then drAbsRef.Close()
+            If drAbs2 IsNot Nothing Then drAbs2.Close()
+            If drAbs3 IsNot Nothing Then drAbs3.Close()
+            If drAbs4 IsNot Nothing Then drAbs4.Close()
+            If drAbs5 IsNot Nothing Then drAbs5.Close()
+            If drAbs6 IsNot Nothing Then drAbs6.Close()
             cmdAbsRef.Dispose()
             cmdAbs2.Dispose()
             cmdAbs3.Dispose()
