@@ -109,9 +109,9 @@ Partial Public Class DataManager
                         Case "FIRSTNAME"
                             ' Names are taken from the raw FieldValue, before justification, and
                             ' are used only to build NameX.
-                            str1stName = CStr(objNAACCRLayout.Rows(iIterator)("FieldValue"))
+                            str1stName = objNAACCRLayout.Rows(iIterator)("FieldValue").ToString
                         Case "LASTNAME"
-                            strLastName = CStr(objNAACCRLayout.Rows(iIterator)("FieldValue"))
+                            strLastName = objNAACCRLayout.Rows(iIterator)("FieldValue").ToString
                         Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                             If strNAACCRValue <> String.Empty Then
                                 ' Turns an eight-character yyyyMMdd value into MM/dd/yyyy by
@@ -317,7 +317,7 @@ Partial Public Class DataManager
                 tr.Rollback()
                 Log.Write("AbstractPlus.DAL\DataManager.DBManager.SaveNewCaseFinding", ex.Message, True)
                 MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                Return AbsRefID
+                Return 0
             Finally
                 dt1.Dispose()
                 dt2.Dispose()
