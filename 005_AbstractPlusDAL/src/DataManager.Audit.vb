@@ -97,9 +97,9 @@ Partial Public Class DataManager
                Case "FIRSTNAME"
                   ' Names are read from the raw FieldValue, not the justified strValue. They
                   ' are only used to build NameX.
-                  strFirstName = CStr(objNAACCRLayout.Rows(intRow)("FieldValue"))
+                  strFirstName = objNAACCRLayout.Rows(intRow)("FieldValue").ToString
                Case "LASTNAME"
-                  strLastName = CStr(objNAACCRLayout.Rows(intRow)("FieldValue"))
+                  strLastName = objNAACCRLayout.Rows(intRow)("FieldValue").ToString
                Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                   If strValue <> String.Empty Then
                      ' Reorders yyyyMMdd into MM/dd/yyyy, so "12345678" becomes "56/78/1234". A
@@ -223,7 +223,7 @@ Partial Public Class DataManager
          drAudit("DateCreated") = DateTime.Now
          drAudit2("VendorName") = "AP " & String.Format("{0}.{1}.{2}.{3}", My.Application.Info.Version.Major, My.Application.Info.Version.Minor, My.Application.Info.Version.Build, My.Application.Info.Version.MinorRevision)
          ' & String.Empty turns a Nothing UserID into an empty string.
-         If String.IsNullOrEmpty(CStr(drAudit("abstractor"))) AndAlso App.AutoFillAbstractor Then
+         If String.IsNullOrEmpty(drAudit("abstractor").ToString) AndAlso App.AutoFillAbstractor Then
             drAudit("abstractor") = UserID & String.Empty
          End If
          ' Recodes use the padded values captured in the loop, not the trimmed column values.
