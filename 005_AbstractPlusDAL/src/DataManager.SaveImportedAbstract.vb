@@ -96,8 +96,8 @@ Partial Public Class DataManager
 
                 Select Case sFldName.ToUpper
                     ' Names are taken from the raw FieldValue, before justification.
-                    Case "FIRSTNAME" : sName = objBuffer.Rows(iCtr).Item("FieldValue")
-                    Case "LASTNAME" : sLName = objBuffer.Rows(iCtr).Item("FieldValue")
+                    Case "FIRSTNAME" : sName = objBuffer.Rows(iCtr).Item("FieldValue").ToString
+                    Case "LASTNAME" : sLName = objBuffer.Rows(iCtr).Item("FieldValue").ToString
                     ' Reorders YYYYMMDD into MM/DD/YYYY. A non-blank value shorter than 8
                     ' characters throws in Substring.
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED" : If sNewVal <> String.Empty Then sNewVal = String.Format("{0}/{1}/{2}", sNewVal.Substring(4, 2), sNewVal.Substring(6, 2), sNewVal.Substring(0, 4))
@@ -111,7 +111,7 @@ Partial Public Class DataManager
                     If sFldName = "HISTTYPEICDO2" Then sICDO2 = sNewVal.Trim
                     If sFldName = "PSITE" Then sPSite = sNewVal
                     ' Completed records the iStatus passed in by the caller.
-                    If sFldName = "DTCASECOMP" Then rowAbstracts.Item(sFldName) = sNewVal.TrimEnd(" ") : rowAbstracts.Item("Completed") = CStr(iStatus) : If iStatus = 0 Then sNewVal = New String("", 8)
+                    If sFldName = "DTCASECOMP" Then rowAbstracts.Item(sFldName) = sNewVal.TrimEnd(" ") : rowAbstracts.Item("Completed") = CStr(iStatus) : If iStatus = 0 Then sNewVal = New String(" "c, 8)
 
                     ' A blank project field stores 0. A non-numeric one throws in CInt and
                     ' rolls back the whole save.
@@ -162,12 +162,12 @@ Partial Public Class DataManager
                             If IsDate(sDateOffLoaded) Then
                                 rowAbstracts.Item("DateOffLoaded") = CDate(sDateOffLoaded)
                             Else
-                                sNewVal = New String("", 8)
+                                sNewVal = New String(" "c, 8)
                             End If
                         End If
                     End If
                     If sFldName = "DATELASTCHGD" Then rowAbstracts_3.Item("DateLastChgd") = sNewVal.TrimEnd(" ")
-                    If objBuffer.Rows(iCtr).Item("FieldLength") < sNewVal.Length Then Stop
+                    If Debugger.IsAttached AndAlso objBuffer.Rows(iCtr).Item("FieldLength") < sNewVal.Length Then Stop
                     rowAbstracts_3.Item(sFldName) = sNewVal.TrimEnd(" ")
                 ElseIf iTbl = 8 Then '8
                     rowAbstracts_4.Item(sFldName) = sNewVal.TrimEnd(" ")
