@@ -73,8 +73,8 @@ Partial Public Class DataManager
                         strValues = String.Format("{0}'{1}', ", strValues, drNew.Item("Initials").ToString.Replace("'", "''"))
                         strValues = String.Format("{0}'{1}', ", strValues, drNew.Item("Salt").ToString.Replace("'", "''"))
                         ' PasswordReset is wrapped in # so Access reads it as a date literal. The
-                        ' text inside comes from the value's default ToString.
-                        strValues = String.Format("{0}#{1}#, ", strValues, drNew.Item("PasswordReset"))
+                        ' text inside is the invariant yyyy-MM-dd form, whatever the culture.
+                        strValues = String.Format(System.Globalization.CultureInfo.InvariantCulture, "{0}#{1:yyyy-MM-dd HH:mm:ss}#, ", strValues, drNew.Item("PasswordReset"))
                         strValues = String.Format("{0}{1})", strValues, drNew.Item("ForceSetChallenge"))
 
                         olecmd.CommandText = String.Format("{0}{1}", strSQL, strValues)
@@ -111,7 +111,9 @@ Partial Public Class DataManager
                 Next
 
                 If dsDest.HasChanges Then
-                    daDest.Update(dsDest.Tables(0))
+                    Using cbDest As New OleDbCommandBuilder(daDest)
+                        daDest.Update(dsDest.Tables(0))
+                    End Using
                 End If
             End If
 
