@@ -241,7 +241,7 @@ Partial Public Class DataManager
     Public Function GetDictionary(strDictionaryTable As String, User As String) As DataTable
         ' This overload builds a smaller table. It has no FieldEditHandle, FieldCritical or
         ' FieldDefault columns, so callers that read those must use another overload.
-        Dim drCol As OleDbDataReader
+        Dim drCol As OleDbDataReader = Nothing
         Dim dssam As New DataSet("NAACCRDataset")
         Dim dtDictionary As DataTable
         Dim dtConfiguration As New DataTable("Dictionary")
@@ -335,6 +335,8 @@ Partial Public Class DataManager
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetDictionary", ex.Message + vbCrLf + strField, True)
             Throw ex
+        Finally
+            If drCol IsNot Nothing Then drCol.Close()
         End Try
     End Function
 
