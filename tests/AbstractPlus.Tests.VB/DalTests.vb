@@ -58,6 +58,49 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub AbstractWithoutANameSavesAndLoadsBack()
+        Dim captions As New List(Of String)
+        Dim dismiss As Timer = DismissMessageBoxes(captions)
+        Try
+            Dim dm As DataManager = NewDataManager()
+            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            For Each row As DataRow In layout.Rows
+                row("FieldValue") = If(row("FieldName").ToString.ToUpper = "PSITE", "C509", String.Empty)
+            Next
+            For Each row As DataRow In layout.Select("FieldName IN ('FirstName', 'LastName')")
+                row("FieldValue") = DBNull.Value
+            Next
+
+            Dim id As Long = dm.SaveNewAbstract(0, layout, "ABC", 0, "210")
+            Assert.Empty(captions)
+            Assert.True(id > 0)
+            Assert.True(dm.LoadAbstract(id, layout))
+            Assert.Equal("C509", layout.Select("FieldName = 'PSITE'")(0)("FieldValue").ToString.Trim)
+        Finally
+            dismiss.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub GridLookupOfALongTableSortsByLabel()
+        Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
+                                                .conMaster = Connect("Master"), .conLocal = Connect("Local")}
+        ' Place_BirthTab has no sort setting; ten more places make it longer than 13 rows.
+        Using cmd As New OleDbCommand("INSERT INTO Place_BirthTab ([value], [Label]) VALUES (?, ?)", lookups.conMaster)
+            For i As Integer = 1 To 10
+                cmd.Parameters.Clear()
+                cmd.Parameters.AddWithValue("@value", "A" & i.ToString("00"))
+                cmd.Parameters.AddWithValue("@Label", "Zone " & i.ToString("00"))
+                cmd.ExecuteNonQuery()
+            Next
+        End Using
+
+        Dim codes As String() = lookups.GetGridLookup("Place_BirthTab", "", False).Tables(0).Rows.Cast(Of DataRow).Select(Function(r) r("CODE").ToString).ToArray()
+        Assert.Equal(14, codes.Length)
+        Assert.Equal({"CAN", "MEX", "USA", "ZZU", "A01"}, codes.Take(5).ToArray())
+    End Sub
+
+    <Fact>
     Public Sub LookupLabelsACodeWithoutAConnection()
         Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
                                                 .conMaster = Connect("Master"), .conLocal = Connect("Local")}
