@@ -359,12 +359,11 @@ Public Class OpenFind
 
     ''' <summary>
     ''' Runs each time the form regains focus, including after it is shown again following Hide. The
-    ''' status filter resets to All every time.
+    ''' status filter is set to All once, at Load, so a rerun keeps the one the user chose.
     ''' </summary>
     Private Sub OpenFind_Activated(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Activated
         DisableMDIMenu()
         DisableMDIToolbar()
-        rbAll.Checked = True
         txtLastName.Focus()
         ' Reruns the search once after an abstract has been opened from an audit search, so the
         ' list reflects its new state.

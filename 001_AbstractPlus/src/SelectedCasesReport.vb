@@ -252,8 +252,7 @@ Public Class SelectedCasesReport
 
     Private Sub SelectedCasesReport_Activated(sender As Object, e As System.EventArgs) Handles Me.Activated
         ' This runs on every activation, including when focus returns from a message box or the
-        ' report, so the status filter goes back to All each time.
-        Me.rbAll.Checked = True
+        ' report, so the status filter is set to All once, at Load.
         txtLastName.Focus()
     End Sub
 
@@ -268,6 +267,7 @@ Public Class SelectedCasesReport
 
     Private Sub SelectedCasesReport_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         Me.KeyPreview = True
+        Me.rbAll.Checked = True
 
     End Sub
 
