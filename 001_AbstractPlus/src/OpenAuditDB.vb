@@ -50,10 +50,10 @@ Public Class OpenAuditDB
         Dim iPosition As Integer
 
         For Each fi In diar1
-            ' The name shown is the text before the first ".mdb", e.g. "Site_RECODE2.mdb" lists as
+            ' The name shown is the text before the first ".mdb" in any case, e.g. "Site_RECODE2.mdb" lists as
             ' "Site_RECODE2". A name starting with ".mdb" gives 0 and is skipped. Names containing
             ' "Temp" (case-sensitive) are never listed.
-            iPosition = fi.Name.IndexOf(".mdb", 0)
+            iPosition = fi.Name.IndexOf(".mdb", 0, StringComparison.OrdinalIgnoreCase)
             If iPosition > 0 Then
                 strFileName = fi.Name.Substring(0, iPosition)
                 If strFileName.IndexOf("Temp") < 0 Then cboFileName.Items.Add(strFileName)
