@@ -304,11 +304,6 @@ Public NotInheritable Class Splash
 
             NAACCRDictionary.BaseDictPreviousFilename = Path.Combine(BaseDictPath, dtNAACCRParameters_Previous.Rows(0)("BaseDictionary").ToString)
             NAACCRDictionary.UserDictPreviousFilename = Path.Combine(BaseDictPath, dtNAACCRParameters_Previous.Rows(0)("UserDictionary").ToString)
-            If Not IsDBNull(dtNAACCRParameters_Previous.Rows(0)("RegistryPlusDictionary")) Then
-                NAACCRDictionary.RegistryPlusDictionaryFilename = Path.Combine(BaseDictPath, CStr(dtNAACCRParameters_Previous.Rows(0)("RegistryPlusDictionary")))
-            Else
-                NAACCRDictionary.RegistryPlusDictionaryFilename = ""
-            End If
 
 
 
