@@ -482,7 +482,13 @@ EndLabel:
             ' is 1000 elements. CInt limits the file to Integer range.
             Dim buffer(CInt(MyDB.Length - 1)) As Byte
 
-            MyDB.Read(buffer, 0, buffer.Length)
+            ' One Read may return fewer bytes than asked, so it is repeated until the buffer is full.
+            Dim iRead As Integer = 0
+            Do While iRead < buffer.Length
+                Dim iCount As Integer = MyDB.Read(buffer, iRead, buffer.Length - iRead)
+                If iCount = 0 Then Throw New EndOfStreamException()
+                iRead += iCount
+            Loop
 
             entry.DateTime = DateTime.Now
             ' The entry size is set before PutNextEntry writes the entry header.
