@@ -86,9 +86,7 @@ Partial Module Abstract
                 ' Both panels are hidden and emptied before rebuilding. Nothing in this method
                 ' makes them visible again.
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlMain)
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
@@ -100,9 +98,7 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlAlternate)
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15
@@ -154,8 +150,6 @@ Partial Module Abstract
                 If Not CType(dr("invisible"), Boolean) And Not String.Format("{0}", dr("prompting")) = "X" Then
 
                     If intDisplayCounter = 0 Then
-                        intDisplayCounter = 0
-
                         'add section divider
                         txt = New TextBox
                         txt.Text = CType(dr("sectionname"), String)

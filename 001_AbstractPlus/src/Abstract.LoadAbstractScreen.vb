@@ -159,9 +159,7 @@ Partial Module Abstract
                 ' The split container stays hidden while fields are built and is shown again
                 ' once menus are set.
                 .SplitContainer1.Visible = False
-                Do While .pnlText.Controls.Count > 0
-                    .pnlText.Controls(0).Dispose()
-                Loop
+                DisposeChildControls(AbstractPlusMain.pnlText)
                 .pnlText.Controls.Clear()
                 .cboDisplayTypes.Visible = True
                 .cboDisplayTypes.Enabled = True

@@ -47,9 +47,7 @@ Partial Module Abstract
                 ' Both panels stay hidden while controls are added. This method does not make them
                 ' visible again.
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlMain)
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.Panel1.Width - 15
@@ -66,9 +64,7 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlAlternate)
                 .Controls.Clear()
                 .AutoScroll = True
                 .Width = AbstractPlusMain.SplitContainer1.Panel2.Width - 15

@@ -53,9 +53,7 @@ Partial Module Abstract
 
                 ' Hidden while its controls are cleared and rebuilt.
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlMain)
                 .Controls.Clear()
                 .Width = AbstractPlusMain.SplitContainer1.SplitterDistance - 15
                 .Anchor = AnchorStyles.Top Or AnchorStyles.Bottom Or AnchorStyles.Left Or AnchorStyles.Right
@@ -65,9 +63,7 @@ Partial Module Abstract
 
             With g_pnlAlternate
                 .Visible = False
-                Do While .Controls.Count > 0
-                    .Controls(0).Dispose()
-                Loop
+                DisposeChildControls(g_pnlAlternate)
                 .Controls.Clear()
                 .Width = AbstractPlusMain.SplitContainer1.ClientSize.Width - AbstractPlusMain.SplitContainer1.SplitterRectangle.Right - 15
                 .AutoScrollPosition = New Point(1, 1)
@@ -89,6 +85,16 @@ Partial Module Abstract
             Logger.Log.Write("AbstractPlus\Abstract.CreateAbstractFields", ex.Message, True)
             Throw ex
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Disposes every control on the container, which also removes it, so a rebuilt screen
+    ''' does not keep the old controls' handles and handlers.
+    ''' </summary>
+    Friend Sub DisposeChildControls(ByVal container As Control)
+        Do While container.Controls.Count > 0
+            container.Controls(0).Dispose()
+        Loop
     End Sub
 #End Region
 

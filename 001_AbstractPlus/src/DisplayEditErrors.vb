@@ -41,7 +41,7 @@ Public Class DisplayEditErrors
 
         Try
             AbstractPlusMDI.Cursor = Cursors.WaitCursor
-            ClearErrorPanel()
+            DisposeChildControls(pnlError)
 
             'Starting position
             r = 5
@@ -593,7 +593,7 @@ Public Class DisplayEditErrors
         bAll = True
 
         r = 5
-        ClearErrorPanel()
+        DisposeChildControls(pnlError)
 
         PopulateHeader()
         PopulateCriticalFields()
@@ -613,15 +613,6 @@ Public Class DisplayEditErrors
         Next
         bAll = False
         btnShowAll.Enabled = False
-    End Sub
-
-    ''' <summary>
-    ''' Disposes every label on the panel, which also removes it from the panel.
-    ''' </summary>
-    Private Sub ClearErrorPanel()
-        While pnlError.Controls.Count > 0
-            pnlError.Controls(0).Dispose()
-        End While
     End Sub
 
     ''' <summary>
