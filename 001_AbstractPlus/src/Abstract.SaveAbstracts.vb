@@ -537,12 +537,8 @@ Done:
             ' InitAbstractFields above set it to fill the controls; later edits mark the abstract changed again.
             g_bLoadingAbstract = False
 
-            With status
-                .tsStatus.Text = My.Resources.StatusLabelAbstractSaved
-                .ProgressBar.Style = ProgressBarStyle.Continuous
-                .ProgressBar.Visible = False
-                .Cursor = Cursors.Default
-            End With
+            status.tsStatus.Text = My.Resources.StatusLabelAbstractSaved
+            ResetSaveStatus(status)
 
             ' This puts the caret back in the text box that was being edited. The control
             ' named by g_TBChangedName must be a TextBox, or the cast throws. Equals, as before
