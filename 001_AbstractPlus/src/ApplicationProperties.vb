@@ -434,10 +434,8 @@ Public Class ApplicationProperties
                     objDatamanager.AddChallengeQuestion(li.Text)
                 End If
             Next
-            lstChallengeQuestions.Items.Clear()
-            For Each dr As DataRow In objDatamanager.GetChallengeQuestions().Rows
-                lstChallengeQuestions.Items.Add(New ListItem With {.Text = CStr(dr("Question")), .Value = CStr(dr("ID"))})
-            Next
+            ' Reloaded, so the questions just added carry their IDs and are not added again.
+            FillChallengeQuestions(objDatamanager.GetChallengeQuestions())
             ' UpdateDBOptions stores every objApp field set above. bchanges is cleared only after
             ' it returns, so a failure keeps the close prompt.
             objDBManager.App = objApp
@@ -485,10 +483,23 @@ Public Class ApplicationProperties
         EnableMDIMenu()
     End Sub
 
+    ''' <summary>
+    ''' Lists the stored questions, each with its ID, in place of what the list held.
+    ''' </summary>
+    Private Sub FillChallengeQuestions(ByVal ChallengeQuestions As DataTable)
+        Dim li As ListItem
+        lstChallengeQuestions.Items.Clear()
+        For Each dr As DataRow In ChallengeQuestions.Rows
+            li = New ListItem
+            li.Text = CStr(dr("Question"))
+            li.Value = CStr(dr("ID"))
+            lstChallengeQuestions.Items.Add(li)
+        Next
+    End Sub
+
     Private Sub ApplicationProperties_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
         Dim ChallengeQuestions As DataTable = objDatamanager.GetChallengeQuestions()
         Dim dr As DataRow
-        Dim li As ListItem
         Dim oDBProperties As New DataTable
 
         ' While True, every change handler skips setting bchanges, so filling the controls from
@@ -566,17 +577,10 @@ Public Class ApplicationProperties
             txtHistory.Text = .PasswordHistory
             If .EnforceStgPswd Then chkStrongPasswords.Checked = True
 
-            lstChallengeQuestions.Items.Clear()
-
             ' The count of stored questions at load time is the upper limit for both count boxes.
             ' Questions added in this session do not raise it.
             iQuestions = ChallengeQuestions.Rows.Count
-            For Each dr In ChallengeQuestions.Rows
-                li = New ListItem
-                li.Text = CStr(dr("Question"))
-                li.Value = CStr(dr("ID"))
-                lstChallengeQuestions.Items.Add(li)
-            Next
+            FillChallengeQuestions(ChallengeQuestions)
 
             txtRegularExpression.Text = .RegExpression
             txtDescription.Text = .PolicyDesc
