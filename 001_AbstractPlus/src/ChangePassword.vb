@@ -52,11 +52,9 @@ Public Class ChangePassword
             Dim objUserInfo = objDBManager.LogInUser(txtUsername.Text)
 
             '---Check if old password is the same as stored one.
-            Dim strPassword As String = Nothing
-            If objUserInfo IsNot Nothing Then strPassword = Encryption.GenerateHashDigest(objUserInfo.Salt, txtPassword.Text)
             ' The old password is hashed with the stored salt. The new hash reuses that salt, so
             ' the salt is never renewed here.
-            If objUserInfo IsNot Nothing AndAlso String.Compare(strPassword, objUserInfo.Password) = 0 Then
+            If objUserInfo IsNot Nothing AndAlso String.Compare(Encryption.GenerateHashDigest(objUserInfo.Salt, txtPassword.Text), objUserInfo.Password) = 0 Then
                 ' The new hash and expiry are written into the user record before the history check,
                 ' because that check reads them.
                 With objUserInfo

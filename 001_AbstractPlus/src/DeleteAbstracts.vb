@@ -12,7 +12,6 @@ Public Class DeleteAbstracts
         Dim dbCon As New OleDbConnection
         Dim lRecCount As Long
         Dim sSelect As String
-        Dim iLen As Integer
         Dim sWhere As String = String.Empty
         Dim oConnection As Object
         Dim sqlCmd As OleDbCommand
@@ -85,7 +84,6 @@ Public Class DeleteAbstracts
 
             With txtLastName
                 If .Text.Length > 0 Then
-                    iLen = .Text.Length
                     If .Text.IndexOf("*") >= 0 Then
                         .Text = .Text.Substring(0, .Text.IndexOf("*"))
                     End If
@@ -100,7 +98,6 @@ Public Class DeleteAbstracts
 
             With txtFirstName
                 If .Text.Length > 0 Then
-                    iLen = .Text.Length
                     If .Text.IndexOf("*") >= 0 Then
                         .Text = .Text.Substring(0, .Text.IndexOf("*"))
                     End If

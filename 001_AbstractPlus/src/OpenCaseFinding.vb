@@ -30,7 +30,6 @@ Public Class OpenCaseFinding
     Private Sub btnQuery_Click(sender As System.Object, e As System.EventArgs) Handles btnQuery.Click
         If Not bMissingSource Then
             Dim iFound As Long
-            Dim iStart As Integer
 
             bQueryLoad = True
 
@@ -67,7 +66,6 @@ Public Class OpenCaseFinding
                 'Build where criteria
                 With Me.txtLastName
                     If .Text.Length > 0 Then
-                        iStart = .Text.Length
                         If .Text.IndexOf("*") >= 0 Then
                             .Text = .Text.Substring(0, .Text.IndexOf("*"))
                         End If
@@ -79,7 +77,6 @@ Public Class OpenCaseFinding
 
                 With Me.txtFirstName
                     If .Text.Length > 0 Then
-                        iStart = .Text.Length
                         If .Text.IndexOf("*") >= 0 Then
                             .Text = .Text.Substring(0, .Text.IndexOf("*"))
                         End If

@@ -190,7 +190,7 @@ Public Class OpenFind
 
             If txtLastName.Text.Length > 0 Then
                 iPos = txtLastName.Text.IndexOf("*")
-                If txtLastName.Text.IndexOf("*") >= 0 Then
+                If iPos >= 0 Then
                     ' The text is cut at the first *, so the filter becomes the typed prefix
                     ' followed by '%'.
                     txtLastName.Text = txtLastName.Text.Substring(0, iPos)
@@ -204,7 +204,7 @@ Public Class OpenFind
             End If
             If txtFirstName.Text.Length > 0 Then
                 iPos = txtFirstName.Text.IndexOf("*")
-                If txtFirstName.Text.IndexOf("*") >= 0 Then
+                If iPos >= 0 Then
                     txtFirstName.Text = txtFirstName.Text.Substring(0, iPos)
                 End If
                 If sAnd Then sCriteria = sCriteria + " AND"

@@ -314,7 +314,6 @@ Public Class SelectedCasesReport
 
     Private Sub BuildWhereClause()
         Dim bNeedAnd As Boolean
-        Dim nLen As Integer
 
         ' Each condition below appends " AND " only after an earlier one has been added, tracked
         ' by bNeedAnd.
@@ -323,7 +322,6 @@ Public Class SelectedCasesReport
         'Name
         With txtLastName
             If .Text.Length > 0 Then
-                nLen = .Text.Length 'Get the length of the text before removing the wild card.
                 If .Text.IndexOf("*") > 0 Then
                     .Text = (.Text.Substring(0, .Text.IndexOf("*")))
                 End If
@@ -341,7 +339,6 @@ Public Class SelectedCasesReport
 
         With txtFirstName
             If .Text.Length > 0 Then
-                nLen = .Text.Length 'Get the length of the text before removing the wild card.
                 If .Text.IndexOf("*") > 0 Then
                     .Text = (.Text.Substring(0, .Text.IndexOf("*")))
                 End If

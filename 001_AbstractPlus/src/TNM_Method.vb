@@ -73,8 +73,9 @@ Friend Module TNM_Method
         Dim DataValue As String = ""
         Try
             ' Only the digits are used for the lookup, e.g. "F390" reads item 390.
-            DataValue = General.GetFieldValue(Regex.Replace(fieldNumber, "[^\d]", ""))
-            Select Case Regex.Replace(fieldNumber, "[^\d]", "")
+            Dim sItemNumber As String = Regex.Replace(fieldNumber, "[^\d]", "")
+            DataValue = General.GetFieldValue(sItemNumber)
+            Select Case sItemNumber
                 Case 220 : TNM8_oSex = DataValue  'SEX
                 Case 230 : TNM8_oAge = DataValue 'DATE_OF_BIRTH_YEAR, DATE_OF_BIRTH_MONTH, DATE_OF_BIRTH_DAY
                 Case 3926 : TNM8_oSDisc1 = DataValue 'D_SSDI_1

@@ -235,7 +235,7 @@ Module StringHandlers
                     If ID_Day = 0 Then GoTo err_validate
                     ' ID_Year holds only the last two digits, so the test rebuilds the full year
                     ' with ID_Century. For example, 1996 allows day 29 and 1900 does not.
-                    If (ID_Century * 100 + ID_Year) Mod 4 = 0 And ((ID_Century * 100 + ID_Year) Mod 100 <> 0 Or (ID_Century * 100 + ID_Year) Mod 400 = 0) Then
+                    If Date.IsLeapYear(ID_Century * 100 + ID_Year) Then
                         If ID_Day > 29 Then GoTo err_validate
                     Else
                         If ID_Day > 28 Then GoTo err_validate
