@@ -59,6 +59,16 @@ Public Class AuditTests
         GlobalVariables.dbConnection = Nothing
     End Sub
 
+    ' Opens abstract 1 for a reabstract audit on the entry screen.
+    Private Shared Sub OpenReabstractOfAbstract1()
+        Run("General", "ResetFlags_Counters")
+        GlobalVariables.g_sAuditType = "Reabstract"
+        GlobalVariables.g_bAudit = True
+        GlobalVariables.g_iSelectedAbstract = 1
+        GlobalVariables.g_lDisplayType = 2
+        Run("Abstract", "LoadAbstractPlusMain")
+    End Sub
+
     Private Function Sql(ByVal database As String, ByVal text As String) As Object
         Using cn As New OleDbConnection(TestDatabases.ConnectionString(folder, database))
             cn.Open()
@@ -173,12 +183,7 @@ Public Class AuditTests
 
     <Fact>
     Public Sub ReabstractOpensTheAbstractWithAnAuditFieldBesideEachAuditedItem()
-        Run("General", "ResetFlags_Counters")
-        GlobalVariables.g_sAuditType = "Reabstract"
-        GlobalVariables.g_bAudit = True
-        GlobalVariables.g_iSelectedAbstract = 1
-        GlobalVariables.g_lDisplayType = 2
-        Run("Abstract", "LoadAbstractPlusMain")
+        OpenReabstractOfAbstract1()
 
         Assert.NotNull(GlobalVariables.objAuditbuffer)
         Assert.Equal("C509", CStr(GlobalVariables.objbuffer.Select("FieldName = 'PSite'")(0)("FieldValue")).Trim)
@@ -248,12 +253,7 @@ Public Class AuditTests
 
     <Fact>
     Public Sub AnAuditWithAnErrorLackingItsClassificationIsNotSavedAndStaysChanged()
-        Run("General", "ResetFlags_Counters")
-        GlobalVariables.g_sAuditType = "Reabstract"
-        GlobalVariables.g_bAudit = True
-        GlobalVariables.g_iSelectedAbstract = 1
-        GlobalVariables.g_lDisplayType = 2
-        Run("Abstract", "LoadAbstractPlusMain")
+        OpenReabstractOfAbstract1()
         Dim Audited = Function(name As String) GlobalVariables.g_pnlMain.Controls.Find(name, True)(0)
         Audited("txt2230").Text = "SMYTH"
         Assert.True(CBool(Run("Abstract", "SaveAbstracts", False)))
