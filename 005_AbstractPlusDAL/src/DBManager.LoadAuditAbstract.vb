@@ -80,151 +80,151 @@ Partial Public Class DBManager
                                     ' and then CBool, so a stored True or False converts
                                     ' directly, and a numeric value counts as protected when
                                     ' it is nonzero.
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF1Flag")), String.Empty, drT2.Item("CSSSF1Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF1Flag")), False, drT2.Item("CSSSF1Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF2"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF2Flag")), String.Empty, drT2.Item("CSSSF2Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF2Flag")), False, drT2.Item("CSSSF2Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF3"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF3Flag")), String.Empty, drT2.Item("CSSSF3Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF3Flag")), False, drT2.Item("CSSSF3Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF4"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF4Flag")), String.Empty, drT2.Item("CSSSF4Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF4Flag")), False, drT2.Item("CSSSF4Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF5"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF5Flag")), String.Empty, drT2.Item("CSSSF5Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF5Flag")), False, drT2.Item("CSSSF5Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF6"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF6Flag")), String.Empty, drT2.Item("CSSSF6Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF6Flag")), False, drT2.Item("CSSSF6Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF7"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF7Flag")), String.Empty, drT2.Item("CSSSF7Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF7Flag")), False, drT2.Item("CSSSF7Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF8"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF8Flag")), String.Empty, drT2.Item("CSSSF8Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF8Flag")), False, drT2.Item("CSSSF8Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF9"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF9Flag")), String.Empty, drT2.Item("CSSSF9Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF9Flag")), False, drT2.Item("CSSSF9Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF10"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF10Flag")), String.Empty, drT2.Item("CSSSF10Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF10Flag")), False, drT2.Item("CSSSF10Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF11"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF11Flag")), String.Empty, drT2.Item("CSSSF11Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF11Flag")), False, drT2.Item("CSSSF11Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF12"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF12Flag")), String.Empty, drT2.Item("CSSSF12Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF12Flag")), False, drT2.Item("CSSSF12Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF13"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF13Flag")), String.Empty, drT2.Item("CSSSF13Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF13Flag")), False, drT2.Item("CSSSF13Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF14"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF14Flag")), String.Empty, drT2.Item("CSSSF14Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF14Flag")), False, drT2.Item("CSSSF14Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF15"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF15Flag")), String.Empty, drT2.Item("CSSSF15Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF15Flag")), False, drT2.Item("CSSSF15Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF16"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF16Flag")), String.Empty, drT2.Item("CSSSF16Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF16Flag")), False, drT2.Item("CSSSF16Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF17"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF17Flag")), String.Empty, drT2.Item("CSSSF17Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF17Flag")), False, drT2.Item("CSSSF17Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF18"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF18Flag")), String.Empty, drT2.Item("CSSSF18Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF18Flag")), False, drT2.Item("CSSSF18Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF19"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF19Flag")), String.Empty, drT2.Item("CSSSF19Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF19Flag")), False, drT2.Item("CSSSF19Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF20"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF20Flag")), String.Empty, drT2.Item("CSSSF20Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF20Flag")), False, drT2.Item("CSSSF20Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF21"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF21Flag")), String.Empty, drT2.Item("CSSSF21Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF21Flag")), False, drT2.Item("CSSSF21Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF22"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF22Flag")), String.Empty, drT2.Item("CSSSF22Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF22Flag")), False, drT2.Item("CSSSF22Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF23"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF23Flag")), String.Empty, drT2.Item("CSSSF23Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF23Flag")), False, drT2.Item("CSSSF23Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF24"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF24Flag")), String.Empty, drT2.Item("CSSSF24Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF24Flag")), False, drT2.Item("CSSSF24Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF25"
-                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF25Flag")), String.Empty, drT2.Item("CSSSF25Flag")))) Then
+                                    If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF25Flag")), False, drT2.Item("CSSSF25Flag")))) Then
                                         objBuffer.Rows(i).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows(i).Item("FieldProtected") = False
@@ -293,151 +293,151 @@ Partial Public Class DBManager
                                 ' from its abstract counterpart.
                                 Select Case strFieldName.ToUpper
                                     Case "CSSSF1"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF1Flag")), String.Empty, drT2.Item("CSSSF1Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF1Flag")), False, drT2.Item("CSSSF1Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF2"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF2Flag")), String.Empty, drT2.Item("CSSSF2Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF2Flag")), False, drT2.Item("CSSSF2Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF3"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF3Flag")), String.Empty, drT2.Item("CSSSF3Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF3Flag")), False, drT2.Item("CSSSF3Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF4"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF4Flag")), String.Empty, drT2.Item("CSSSF4Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF4Flag")), False, drT2.Item("CSSSF4Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF5"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF5Flag")), String.Empty, drT2.Item("CSSSF5Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF5Flag")), False, drT2.Item("CSSSF5Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF6"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF6Flag")), String.Empty, drT2.Item("CSSSF6Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF6Flag")), False, drT2.Item("CSSSF6Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF7"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF7Flag")), String.Empty, drT2.Item("CSSSF7Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF7Flag")), False, drT2.Item("CSSSF7Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF8"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF8Flag")), String.Empty, drT2.Item("CSSSF8Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF8Flag")), False, drT2.Item("CSSSF8Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF9"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF9Flag")), String.Empty, drT2.Item("CSSSF9Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF9Flag")), False, drT2.Item("CSSSF9Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF10"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF10Flag")), String.Empty, drT2.Item("CSSSF10Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF10Flag")), False, drT2.Item("CSSSF10Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF11"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF11Flag")), String.Empty, drT2.Item("CSSSF11Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF11Flag")), False, drT2.Item("CSSSF11Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF12"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF12Flag")), String.Empty, drT2.Item("CSSSF12Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF12Flag")), False, drT2.Item("CSSSF12Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF13"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF13Flag")), String.Empty, drT2.Item("CSSSF13Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF13Flag")), False, drT2.Item("CSSSF13Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF14"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF14Flag")), String.Empty, drT2.Item("CSSSF14Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF14Flag")), False, drT2.Item("CSSSF14Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF15"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF15Flag")), String.Empty, drT2.Item("CSSSF15Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF15Flag")), False, drT2.Item("CSSSF15Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF16"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF16Flag")), String.Empty, drT2.Item("CSSSF16Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF16Flag")), False, drT2.Item("CSSSF16Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF17"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF17Flag")), String.Empty, drT2.Item("CSSSF17Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF17Flag")), False, drT2.Item("CSSSF17Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF18"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF18Flag")), String.Empty, drT2.Item("CSSSF18Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF18Flag")), False, drT2.Item("CSSSF18Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF19"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF19Flag")), String.Empty, drT2.Item("CSSSF19Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF19Flag")), False, drT2.Item("CSSSF19Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF20"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF20Flag")), String.Empty, drT2.Item("CSSSF20Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF20Flag")), False, drT2.Item("CSSSF20Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF21"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF21Flag")), String.Empty, drT2.Item("CSSSF21Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF21Flag")), False, drT2.Item("CSSSF21Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF22"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF22Flag")), String.Empty, drT2.Item("CSSSF22Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF22Flag")), False, drT2.Item("CSSSF22Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF23"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF23Flag")), String.Empty, drT2.Item("CSSSF23Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF23Flag")), False, drT2.Item("CSSSF23Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF24"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF24Flag")), String.Empty, drT2.Item("CSSSF24Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF24Flag")), False, drT2.Item("CSSSF24Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF25"
-                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF25Flag")), String.Empty, drT2.Item("CSSSF25Flag")))) Then
+                                        If CBool(CStr(IIf(IsDBNull(drT2.Item("CSSSF25Flag")), False, drT2.Item("CSSSF25Flag")))) Then
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows(i).Item("FieldProtected") = False
