@@ -169,9 +169,9 @@ Partial Public Class DBManager
                     ' padding, and are used only to build NameX.
                     Select Case FieldName.ToUpper
                         Case "FIRSTNAME"
-                            strPatientFirstName = objNAACCRLayout.Rows(colid).Item("FieldValue")
+                            strPatientFirstName = objNAACCRLayout.Rows(colid).Item("FieldValue").ToString
                         Case "LASTNAME"
-                            strPatientLastName = objNAACCRLayout.Rows(colid).Item("FieldValue")
+                            strPatientLastName = objNAACCRLayout.Rows(colid).Item("FieldValue").ToString
                         Case "DTCASECOMP"
                             ' Turns "YYYY/MM/DD" into "YYYYMMDD". Positions 4 and 7 must hold the
                             ' separators, and the text must be at least ten characters or
@@ -254,7 +254,7 @@ Partial Public Class DBManager
                             If String.Compare(oldvalue, fieldvalue, True) <> 0 Then
                                 strUpdateCmd2 = strUpdateCmd2 & " " & FieldName & " = '" & fieldvalue.TrimEnd(" ").Replace("'", "''") & "', "
                             End If
-                            Dim FieldProtected As Boolean = IIf(IsDBNull(objNAACCRLayout.Rows(colid).Item("FieldProtected")), String.Empty, objNAACCRLayout.Rows(colid).Item("FieldProtected"))
+                            Dim FieldProtected As Boolean = IIf(IsDBNull(objNAACCRLayout.Rows(colid).Item("FieldProtected")), False, objNAACCRLayout.Rows(colid).Item("FieldProtected"))
                             ' Each field CSSSF1 to CSSSF25 also carries its FieldProtected state
                             ' from the layout into the matching CSSSFnFlag column of Audit_2. Both
                             ' sides are compared as "True" or "False" text. The flag is checked
