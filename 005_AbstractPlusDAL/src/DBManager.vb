@@ -284,8 +284,8 @@ Partial Public Class DBManager
                 result.Password = CType(IIf(IsDBNull(rdr.Item("Password")), String.Empty, rdr.Item("Password")), String)
                 result.Name = CType(IIf(IsDBNull(rdr.Item("Name")), String.Empty, rdr.Item("Name")), String)
                 result.Salt = CType(IIf(IsDBNull(rdr.Item("Salt")), String.Empty, rdr.Item("Salt")), String)
-                result.PasswordExpires = CDate(IIf(IsDBNull(rdr.Item("PasswordReset")), String.Empty, rdr.Item("PasswordReset")))
-                result.ForceSetChallengeQuestions = CBool(IIf(IsDBNull(rdr.Item("ForceSetChallenge")), String.Empty, rdr.Item("ForceSetChallenge")))
+                result.PasswordExpires = CDate(IIf(IsDBNull(rdr.Item("PasswordReset")), Date.MinValue, rdr.Item("PasswordReset")))
+                result.ForceSetChallengeQuestions = CBool(IIf(IsDBNull(rdr.Item("ForceSetChallenge")), False, rdr.Item("ForceSetChallenge")))
 
                 rdr.Close()
 
@@ -388,11 +388,13 @@ Partial Public Class DBManager
 
     'Ticket #1380
     Public Function GetAuditIncompleteCount() As Integer
-        Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Audit, Abstracts WHERE Audit.Completed IN ('0','2') or Abstracts.Completed IN ('0','2')", _conAbsPlus) '0 - Incomplete; 2 - Recomplete
+        Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Audit WHERE Audit.Completed IN ('0','2')", _conAbsPlus) '0 - Incomplete; 2 - Recomplete
         Dim count As Integer = 0
 
         Try
             count = CInt(cmd.ExecuteScalar)
+            cmd.CommandText = "SELECT COUNT(*) FROM Abstracts WHERE Abstracts.Completed IN ('0','2')"
+            count += CInt(cmd.ExecuteScalar)
 
             Return count
 
@@ -511,6 +513,8 @@ Partial Public Class DBManager
             Else
                 sSQL = String.Format("{0}, Abstracts_2, Abstracts_3, Abstracts_4, Abstracts_5 WHERE Abstracts.AbsRefID = Abstracts_2.AbsRefID AND Abstracts.AbsRefID = Abstracts_3.AbsRefID AND Abstracts.AbsRefID = Abstracts_4.AbsRefID AND Abstracts.AbsRefID = Abstracts_5.AbsRefID AND {1}", sSQL, sWhere)
             End If
+        ElseIf AbsRefIDs.Trim <> String.Empty Then
+            sSQL = String.Format("{0} WHERE Abstracts.AbsRefID in ({1})", sSQL, AbsRefIDs)
         End If
         cmd.CommandText = sSQL
 
