@@ -180,8 +180,8 @@ Partial Public Class DataManager
 
                     Select Case sFieldName.ToUpper
                         ' Names keep the raw incoming value, not the padded one.
-                        Case "FIRSTNAME" : sFirstName = De.Value.DataValue
-                        Case "LASTNAME" : sLastName = De.Value.DataValue
+                        Case "FIRSTNAME" : sFirstName = De.Value.DataValue & String.Empty
+                        Case "LASTNAME" : sLastName = De.Value.DataValue & String.Empty
                         Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                             ' Date items arrive as YYYYMMDD and are rewritten as MM/DD/YYYY. A
                             ' non-blank value shorter than 8 characters makes Substring throw.
@@ -383,7 +383,7 @@ NextLoop:
 
             MessageBox.Show(ex.Message & vbCrLf & "Table Name " & tbName, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 
-            Return lNewSeqNo
+            Return 0
         Finally
             dtAbstracts.Dispose()
             dtAbstracts_2.Dispose()
