@@ -530,7 +530,7 @@ Partial Public Class DataManager
         Finally
             Table.Dispose()
             Abs1Adp.Dispose()
-            Abs1Builder.Dispose()
+            If Abs1Builder IsNot Nothing Then Abs1Builder.Dispose()
 
             GetBaseID.Dispose()
         End Try
