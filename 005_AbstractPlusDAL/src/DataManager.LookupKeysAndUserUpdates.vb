@@ -310,7 +310,7 @@ Partial Public Class DataManager
         If App.DBType = My.Resources.DBTypeAccess Then
             sSQL = String.Format("SELECT DoctorQuery.DOCID, IIF(ISNULL(Trim([Lastname]) + ', ' + Trim([Firstname])), Trim(ADDRESSNAME), Trim([Lastname]) + ', ' + Trim([Firstname])) AS Name, IIF(ISNULL(Trim(ADDRESS1)), '', Trim(ADDRESS1)) + ', ' + IIF(ISNULL(Trim(ADDRESS2)), '', Trim(ADDRESS2)) + ' ' + IIF(ISNULL(Trim(CITY)), '', Trim(CITY)) + ', ' + IIF(ISNULL(Trim(STATE)), '', Trim(STATE)) +' ' + IIF(ISNULL(Trim(ZIPCODE)), '', Trim(ZIPCODE)) as Address, Specialty, NPICode FROM {0}", Table)
         Else
-            sSQL = String.Format("SELECT DoctorQuery.DOCID, (RTrim([lastname]) + ', ' + RTrim([firstname])) AS name, (RTrim(address1) + ', ' + RTrim(address2) + ' ' + RTrim(city) + ', ' + RTrim(state) + ' ' + RTrim(zipcode)) as address, Specialty, NPICode FROM {0}", Table)
+            sSQL = String.Format("SELECT DoctorQuery.DOCID, (RTrim([lastname]) + ', ' + RTrim([firstname])) AS name, (ISNULL(RTrim(address1), '') + ', ' + ISNULL(RTrim(address2), '') + ' ' + ISNULL(RTrim(city), '') + ', ' + ISNULL(RTrim(state), '') + ' ' + ISNULL(RTrim(zipcode), '')) as address, Specialty, NPICode FROM {0}", Table)
         End If
         Select Case Type
             Case "ID", "Name", "Both"
