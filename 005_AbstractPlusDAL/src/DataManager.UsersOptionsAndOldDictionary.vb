@@ -428,6 +428,9 @@ Partial Public Class DataManager
         Catch ex As Exception
             Logger.Log.Write("AbstractPlus.DAL\DataManager.GetDictionary", ex.Message, True)
             Throw ex
+        Finally
+            dictionary.Close()
+            cmdDefault.Dispose()
         End Try
     End Function
 
