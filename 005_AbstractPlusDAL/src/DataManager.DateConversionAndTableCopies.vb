@@ -101,7 +101,7 @@ Partial Public Class DataManager
         If DateIn.Length <> 0 Then
             Dim iDay, iMonth, iYear, iCentury, iFullYear As Integer
             Dim strDay, strMonth As String
-            Dim strYear As String = DateIn.Trim().Substring(5, 4)
+            Dim strYear As String = DateIn.Trim().Substring(6, 4)
 
             Select Case strYear.Length
                 Case 2
@@ -109,7 +109,7 @@ Partial Public Class DataManager
 
                 Case 4
                     Dim strCentury As String = strYear.Substring(0, 2)
-                    strYear = strYear.Substring(3, 2)
+                    strYear = strYear.Substring(2, 2)
                     strDay = DateIn.Trim().Substring(3, 2)
                     strMonth = DateIn.Trim().Substring(0, 2)
 
