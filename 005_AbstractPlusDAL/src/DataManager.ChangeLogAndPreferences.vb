@@ -25,8 +25,13 @@ Partial Public Class DataManager
 
             If ShowAllChanges = False Then
                 objLogCMD.CommandText = "SELECT MAX(GROUPID) AS LastUpdate FROM MType_ChangeLog WHERE AbsRefID = " & AbsRefID
-                Dim intLastGR As Integer = objLogCMD.ExecuteScalar
-                objLogCMD.CommandText = "SELECT * FROM MType_ChangeLog WHERE GroupID = " & intLastGR & " AND AbsRefID = " & AbsRefID
+                Dim objLastGR As Object = objLogCMD.ExecuteScalar
+                If objLastGR Is Nothing OrElse IsDBNull(objLastGR) Then
+                    objLogCMD.CommandText = "SELECT * FROM MType_ChangeLog WHERE 1 = 0"
+                Else
+                    Dim intLastGR As Integer = objLastGR
+                    objLogCMD.CommandText = "SELECT * FROM MType_ChangeLog WHERE GroupID = " & intLastGR & " AND AbsRefID = " & AbsRefID
+                End If
             Else
                 objLogCMD.CommandText = "SELECT * FROM MType_ChangeLog WHERE  AbsRefID = " & AbsRefID & " ORDER BY FieldName"
             End If
@@ -105,7 +110,7 @@ Partial Public Class DataManager
             Return True
 
         Catch ex As Exception
-            objTran.Rollback()
+            If objTran IsNot Nothing Then objTran.Rollback()
             Log.Write("AbstractPlus.DAL\DataManager.IsMRecord", ex.Message, True)
             Throw ex
         Finally
@@ -174,6 +179,7 @@ Partial Public Class DataManager
             Else
                 ' An empty table shows a message box and writes nothing to the export log.
                 MessageBox.Show("Could not log for M-Type Record", "Adding to Export Log", MessageBoxButtons.OK)
+                objTran.Rollback()
                 Exit Function
             End If
 
