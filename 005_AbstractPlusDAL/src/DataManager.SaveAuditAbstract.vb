@@ -130,9 +130,9 @@ Partial Public Class DataManager
                         Case "FIRSTNAME"
                             ' Name parts come from the raw FieldValue, not the justified value,
                             ' and feed NameX below.
-                            sOldFirstName = objNAACCRLayout.Rows(iCounter)("FieldValue") 'used with name field - new for 3.2.0
+                            sOldFirstName = objNAACCRLayout.Rows(iCounter)("FieldValue").ToString() 'used with name field - new for 3.2.0
                         Case "LASTNAME"
-                            sOldLastName = objNAACCRLayout.Rows(iCounter)("FieldValue") 'used with name field - new for 3.2.0
+                            sOldLastName = objNAACCRLayout.Rows(iCounter)("FieldValue").ToString() 'used with name field - new for 3.2.0
                         Case "DTCASECOMP"
                             If sNewValue <> String.Empty And sNewValue.IndexOf("/") > 0 Then
                                 ' The value must be at least ten characters long, in year, month,
