@@ -328,7 +328,7 @@ Namespace AbstractPlus.Edits
                     If k = EdSet.EditsetList.Length Then
                         Dim Msg As String = String.Format(My.Resources.Resources.MissingEditSet, dr("EditSetName"))
                         MessageBox.Show(Msg, "Load EDITS Configuration", MessageBoxButtons.OK, MessageBoxIcon.Error)
-                        EdSet.CurEditSet = 1
+                        EdSet.CurEditSet = 0
                     End If
 
                     ' This uses EdSet.NumEdits as it stands before the reload by LoadEditSet
@@ -507,7 +507,7 @@ Namespace AbstractPlus.Edits
                     ' 12. A record shorter than FieldStart + FieldLength - 1 makes Substring
                     ' throw, which ends in the generic error below.
                     strSubStr = strDataRecord.Substring(iFieldStart - 1, iFieldLen)
-                    If g_rpDataSet.Rows(j).Item("FieldJustify") & " " = "D" Then
+                    If g_rpDataSet.Rows(j).Item("FieldJustify") & "" = "D" Then
                         strFieldName = CStr(g_rpDataSet.Rows(j).Item("FieldDescription"))
                         d = "S" : p = ""
 
@@ -542,7 +542,7 @@ Namespace AbstractPlus.Edits
             Dim strEdName As New Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString(51)
             Dim strErrMsg As New Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString(255)
             Dim strErrType As New Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString(2)
-            Dim strErrFieldInfo As New Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString(51)
+            Dim strErrFieldInfo As New Microsoft.VisualBasic.Compatibility.VB6.FixedLengthString(255)
             Dim strPreviousError As String
 
             Dim NumMsgs, EditHandle, EditIndex, NumFields As Integer, NumErrors, NumEdits As Integer
