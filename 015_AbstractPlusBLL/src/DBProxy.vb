@@ -214,7 +214,7 @@ Public Class DBProxy
                 ' The index is stored whether or not the number was found. Unlike
                 ' GetDisplayEntryTable, no check is made here.
                 Dim id As Integer = objNAACCRDict.GetIndexByNAACCRNumber(CStr(dtdictionary.Rows(Index)("FieldNumber")), dictionary)
-                Log.Write("AbstractPlus.BLL\DBProxy.GetDataEntryTable ", message, False)
+                Log.Write("AbstractPlus.BLL\DBProxy.GetDataEntryTable ", "NAACCR Item: " & dtdictionary.Rows(Index)("FieldNumber").ToString & " Index: " & id, False)
                 dtdictionary.Rows(Index)("FieldIndex") = id
                 If Not dtdictionary.Rows(Index)("XmlId").ToString = "" Then
                     Dim xmlID As String = CStr(dtdictionary.Rows(Index)("XmlId"))
@@ -292,7 +292,7 @@ Public Class DBProxy
             dtdictionary = objDisplayHandler.GetAuditCommentDataEntryTable(DisplayID)
 
             'The method below, handles both situations if user update NAACCR dictionary or not 
-            For Index = 0 To dtdictionary.Rows.Count - 2      'RETURN INDEX TO EACH FIELD NUMBER
+            For Index = 0 To dtdictionary.Rows.Count - 1      'RETURN INDEX TO EACH FIELD NUMBER
                 Dim id As Integer = objNAACCRDict.GetIndexByNAACCRNumber(CStr(dtdictionary.Rows(Index)("FieldNumber")), dictionary)
                 dtdictionary.Rows(Index)("FieldIndex") = id
             Next
