@@ -980,10 +980,10 @@ Public Class CStage
 
             'Get the table title and subtitle 
             iRtnVal = CStage_VB_get_table_title(m_iSchema, m_iTable, strTitle, 100)
-            TrimNullChars(strTitle)
+            strTitle = TrimNullChars(strTitle)
 
             iRtnVal = CStage_VB_get_table_subtitle(m_iSchema, m_iTable, strSubTitle, 100)
-            TrimNullChars(strSubTitle)
+            strSubTitle = TrimNullChars(strSubTitle)
 
             'Get values of Notes, Lookups and Footnotes from CStage Dlls
 
@@ -1047,10 +1047,9 @@ Public Class CStage
         m_iTable = iCSTable
 
         'GetSchemaNumber returns "-1" With Valid Schema , Site and Histotype width no Discriminator field.
-        If m_sDiscriminator.Trim = String.Empty Then
-            ' Only a blank stored discriminator is replaced. It starts as 20 spaces, so the first
-            ' call takes strDiscriminator. After that, later values are ignored until
-            ' GetSchemaNumber stores a blank one.
+        If Trim(strDiscriminator) <> String.Empty Then
+            ' A non-blank strDiscriminator replaces the stored one. A blank one keeps the stored
+            ' value, so a discriminator set by GetSchemaNumber carries into this call.
             m_sDiscriminator = strDiscriminator
         End If
 
@@ -1078,9 +1077,9 @@ Public Class CStage
         'Get values of Notes, Lookups and Footnotes from CStage Dlls
         dvNotes = GetNotes()
 
-        ' GetLookup runs here with its default version "020000", so obsolete and blank rows are
-        ' filtered out.
-        dvLookup = GetLookup()
+        ' GetLookup runs here with the case's original CS version, so obsolete and blank rows are
+        ' filtered out only from version "020000" on. A blank version counts as "020000".
+        dvLookup = GetLookup(If(Trim(sCSVerOrg) = String.Empty, "020000", sCSVerOrg))
 
         dvFootNotes = GetFootnotes()
         Return True
@@ -1249,12 +1248,12 @@ Public Class CStage
                         ' Rows whose description contains ObsoleteDataString or BlankString are
                         ' dropped, unless the version is below "020000".
                         If strDescript.IndexOf(My.Resources.ObsoleteDataString) < 0 And strDescript.IndexOf(My.Resources.BlankString) < 0 Then
-                            strDescript.Replace(Chr(10), vbCrLf)
+                            strDescript = strDescript.Replace(Chr(10), vbCrLf)
                             row("Description") = strDescript.Trim
                             bSaveRow = True
                         Else
                             If bLt_2_0 Then
-                                strDescript.Replace(Chr(10), vbCrLf)
+                                strDescript = strDescript.Replace(Chr(10), vbCrLf)
                                 row("Description") = strDescript.Trim
                                 bSaveRow = True
                             Else
@@ -1325,7 +1324,7 @@ Public Class CStage
             'Replace Chr(10) with vbCrLf.
             'The Windows Controls only understand two Control characters, Carriage Return and LineFeed.
             'Since Chr(10) is only HTML viable we must convert before display.
-            strNote.Replace(Chr(10), vbCrLf)
+            strNote = strNote.Replace(Chr(10), vbCrLf)
 
             'Create Row Object for notes
             Dim rowNote As DataRow = tCSNotes.NewRow()
@@ -1384,7 +1383,7 @@ Public Class CStage
             'Replace Chr(10) with vbCrLf.
             'The Windows Controls only understand two Control characters, Carriage Return and LineFeed.
             'Since Chr(10) is only HML viable we must convert before display.
-            strFootnote.Replace(Chr(10), vbCrLf)
+            strFootnote = strFootnote.Replace(Chr(10), vbCrLf)
 
             'Create Row Object for notes
             Dim rowFootnote As DataRow = tCSFootnotes.NewRow()
@@ -1473,7 +1472,7 @@ Public Class CStage
 
         'Use above description to build columns from code against schema
         iReturnCode = CStage_VB_get_table_pattern(m_iSchema, m_iTable, strTableName, 20)
-        strArray = strTableName.Split("-")    '20 defined at create twice.
+        strArray = TrimNullChars(strTableName).Split("-")    '20 defined at create twice.
         iCodeCol = CInt(strArray(0)) + CInt(strArray(1)) + CInt(strArray(2))
         iDescCol = CInt(strArray(0)) + 1
 
@@ -1577,7 +1576,7 @@ Public Class CStage
             ' GetCSLookupValuesSSF25 load notes and footnotes.
             m_bSSF25DefaultValueSelected = False
             strDefault = String.Empty
-        ElseIf bDefault Then
+        ElseIf bDefault AndAlso tCSLookup.Rows.Count = 1 Then
             ' With a matching code, the first column of the kept row becomes the default.
             m_bSSF25DefaultValueSelected = True
             ' Return rule #1
@@ -1838,8 +1837,8 @@ Public Class CStage
                                     ByVal strDiscriminator As String, _
                                     ByRef iSchema As Integer) As Boolean
 
-        ' The discriminator is stored here before the lookup. GetCSLookupValues replaces
-        ' m_sDiscriminator only while it is blank, so this value carries into later calls.
+        ' The discriminator is stored here before the lookup. GetCSLookupValues keeps
+        ' m_sDiscriminator when it is given a blank one, so this value carries into later calls.
         m_sDiscriminator = strDiscriminator
         ' The schema count is read again on every call, because the packed-result test below and
         ' the branch in GetCSLookupValuesSSF25 both compare against it.
