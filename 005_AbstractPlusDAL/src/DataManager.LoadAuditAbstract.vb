@@ -81,151 +81,151 @@ Partial Public Class DataManager
                                     ' nonzero number means protected. Every listed field
                                     ' always gets True or False written, so no earlier
                                     ' protected state survives.
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF1Flag")), String.Empty, oreaAbs2("CSSSF1Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF1Flag")), False, oreaAbs2("CSSSF1Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF2"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF2Flag")), String.Empty, oreaAbs2("CSSSF2Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF2Flag")), False, oreaAbs2("CSSSF2Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF3"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF3Flag")), String.Empty, oreaAbs2("CSSSF3Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF3Flag")), False, oreaAbs2("CSSSF3Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF4"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF4Flag")), String.Empty, oreaAbs2("CSSSF4Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF4Flag")), False, oreaAbs2("CSSSF4Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF5"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF5Flag")), String.Empty, oreaAbs2("CSSSF5Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF5Flag")), False, oreaAbs2("CSSSF5Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF6"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF6Flag")), String.Empty, oreaAbs2("CSSSF6Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF6Flag")), False, oreaAbs2("CSSSF6Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF7"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF7Flag")), String.Empty, oreaAbs2("CSSSF7Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF7Flag")), False, oreaAbs2("CSSSF7Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF8"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF8Flag")), String.Empty, oreaAbs2("CSSSF8Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF8Flag")), False, oreaAbs2("CSSSF8Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF9"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF9Flag")), String.Empty, oreaAbs2("CSSSF9Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF9Flag")), False, oreaAbs2("CSSSF9Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF10"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF10Flag")), String.Empty, oreaAbs2("CSSSF10Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF10Flag")), False, oreaAbs2("CSSSF10Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF11"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF11Flag")), String.Empty, oreaAbs2("CSSSF11Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF11Flag")), False, oreaAbs2("CSSSF11Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF12"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF12Flag")), String.Empty, oreaAbs2("CSSSF12Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF12Flag")), False, oreaAbs2("CSSSF12Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF13"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF13Flag")), String.Empty, oreaAbs2("CSSSF13Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF13Flag")), False, oreaAbs2("CSSSF13Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF14"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF14Flag")), String.Empty, oreaAbs2("CSSSF14Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF14Flag")), False, oreaAbs2("CSSSF14Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF15"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF15Flag")), String.Empty, oreaAbs2("CSSSF15Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF15Flag")), False, oreaAbs2("CSSSF15Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF16"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF16Flag")), String.Empty, oreaAbs2("CSSSF16Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF16Flag")), False, oreaAbs2("CSSSF16Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF17"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF17Flag")), String.Empty, oreaAbs2("CSSSF17Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF17Flag")), False, oreaAbs2("CSSSF17Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF18"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF18Flag")), String.Empty, oreaAbs2("CSSSF18Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF18Flag")), False, oreaAbs2("CSSSF18Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF19"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF19Flag")), String.Empty, oreaAbs2("CSSSF19Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF19Flag")), False, oreaAbs2("CSSSF19Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF20"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF20Flag")), String.Empty, oreaAbs2("CSSSF20Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF20Flag")), False, oreaAbs2("CSSSF20Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF21"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF21Flag")), String.Empty, oreaAbs2("CSSSF21Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF21Flag")), False, oreaAbs2("CSSSF21Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF22"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF22Flag")), String.Empty, oreaAbs2("CSSSF22Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF22Flag")), False, oreaAbs2("CSSSF22Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF23"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF23Flag")), String.Empty, oreaAbs2("CSSSF23Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF23Flag")), False, oreaAbs2("CSSSF23Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF24"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF24Flag")), String.Empty, oreaAbs2("CSSSF24Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF24Flag")), False, oreaAbs2("CSSSF24Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                     End If
                                 Case "CSSSF25"
-                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF25Flag")), String.Empty, oreaAbs2("CSSSF25Flag"))) Then
+                                    If CStr(IIf(IsDBNull(oreaAbs2("CSSSF25Flag")), False, oreaAbs2("CSSSF25Flag"))) Then
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                     Else
                                         objBuffer.Rows.Item(lCount).Item("FieldProtected") = False
@@ -312,151 +312,151 @@ Partial Public Class DataManager
                                 ' flags read from the second audit table's CSSSFnFlag columns.
                                 Select Case sFieldName.ToUpper()
                                     Case "CSSSF1"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF1Flag")), String.Empty, oreaAbs2("CSSSF1Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF1Flag")), False, oreaAbs2("CSSSF1Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF2"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF2Flag")), String.Empty, oreaAbs2("CSSSF2Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF2Flag")), False, oreaAbs2("CSSSF2Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF3"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF3Flag")), String.Empty, oreaAbs2("CSSSF3Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF3Flag")), False, oreaAbs2("CSSSF3Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF4"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF4Flag")), String.Empty, oreaAbs2("CSSSF4Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF4Flag")), False, oreaAbs2("CSSSF4Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF5"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF5Flag")), String.Empty, oreaAbs2("CSSSF5Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF5Flag")), False, oreaAbs2("CSSSF5Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF6"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF6Flag")), String.Empty, oreaAbs2("CSSSF6Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF6Flag")), False, oreaAbs2("CSSSF6Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF7"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF7Flag")), String.Empty, oreaAbs2("CSSSF7Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF7Flag")), False, oreaAbs2("CSSSF7Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF8"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF8Flag")), String.Empty, oreaAbs2("CSSSF8Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF8Flag")), False, oreaAbs2("CSSSF8Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF9"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF9Flag")), String.Empty, oreaAbs2("CSSSF9Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF9Flag")), False, oreaAbs2("CSSSF9Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF10"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF10Flag")), String.Empty, oreaAbs2("CSSSF10Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF10Flag")), False, oreaAbs2("CSSSF10Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF11"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF11Flag")), String.Empty, oreaAbs2("CSSSF11Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF11Flag")), False, oreaAbs2("CSSSF11Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF12"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF12Flag")), String.Empty, oreaAbs2("CSSSF12Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF12Flag")), False, oreaAbs2("CSSSF12Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF13"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF13Flag")), String.Empty, oreaAbs2("CSSSF13Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF13Flag")), False, oreaAbs2("CSSSF13Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF14"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF14Flag")), String.Empty, oreaAbs2("CSSSF14Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF14Flag")), False, oreaAbs2("CSSSF14Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF15"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF15Flag")), String.Empty, oreaAbs2("CSSSF15Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF15Flag")), False, oreaAbs2("CSSSF15Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF16"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF16Flag")), String.Empty, oreaAbs2("CSSSF16Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF16Flag")), False, oreaAbs2("CSSSF16Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF17"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF17Flag")), String.Empty, oreaAbs2("CSSSF17Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF17Flag")), False, oreaAbs2("CSSSF17Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF18"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF18Flag")), String.Empty, oreaAbs2("CSSSF18Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF18Flag")), False, oreaAbs2("CSSSF18Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF19"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF19Flag")), String.Empty, oreaAbs2("CSSSF19Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF19Flag")), False, oreaAbs2("CSSSF19Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF20"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF20Flag")), String.Empty, oreaAbs2("CSSSF20Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF20Flag")), False, oreaAbs2("CSSSF20Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF21"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF21Flag")), String.Empty, oreaAbs2("CSSSF21Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF21Flag")), False, oreaAbs2("CSSSF21Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF22"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF22Flag")), String.Empty, oreaAbs2("CSSSF22Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF22Flag")), False, oreaAbs2("CSSSF22Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF23"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF23Flag")), String.Empty, oreaAbs2("CSSSF23Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF23Flag")), False, oreaAbs2("CSSSF23Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF24"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF24Flag")), String.Empty, oreaAbs2("CSSSF24Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF24Flag")), False, oreaAbs2("CSSSF24Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
                                         End If
                                     Case "CSSSF25"
-                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF25Flag")), String.Empty, oreaAbs2("CSSSF25Flag"))) Then
+                                        If CStr(IIf(IsDBNull(oreaAbs2("CSSSF25Flag")), False, oreaAbs2("CSSSF25Flag"))) Then
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = True
                                         Else
                                             objAuditbuffer.Rows.Item(lCount).Item("FieldProtected") = False
