@@ -213,9 +213,8 @@ Partial Public Class DataManager
                             End If
                             ' This runs for every table-2 row, not only the CSSSF fields. So
                             ' FieldProtected must convert to Boolean on each of them. A DBNull
-                            ' becomes an empty string, CBool cannot convert that, and the whole
-                            ' save rolls back.
-                            sProtectedFlag = CStr(CBool(IIf(IsDBNull(objNAACCRLayout.Rows(iCounter)("FieldProtected")), String.Empty, objNAACCRLayout.Rows(iCounter)("FieldProtected"))))
+                            ' counts as not protected.
+                            sProtectedFlag = CStr(CBool(IIf(IsDBNull(objNAACCRLayout.Rows(iCounter)("FieldProtected")), False, objNAACCRLayout.Rows(iCounter)("FieldProtected"))))
                             ' Each CSSSFn field has a companion CSSSFnFlag column in Audit_2. The
                             ' flag is compared and written separately from the field value above.
                             Select Case sFieldName.ToUpper
