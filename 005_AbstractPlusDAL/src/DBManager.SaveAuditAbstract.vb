@@ -262,127 +262,127 @@ Partial Public Class DBManager
                             ' of a Boolean, which in Visual Basic is -1 for True and 0 for False.
                             Select Case FieldName.ToUpper
                                 Case "CSSSF1"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF1Flag")), String.Empty, rs2("CSSSF1Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF1Flag")), False, rs2("CSSSF1Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF1Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF2"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF2Flag")), String.Empty, rs2("CSSSF2Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF2Flag")), False, rs2("CSSSF2Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF2Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF3"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF3Flag")), String.Empty, rs2("CSSSF3Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF3Flag")), False, rs2("CSSSF3Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF3Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF4"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF4Flag")), String.Empty, rs2("CSSSF4Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF4Flag")), False, rs2("CSSSF4Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF4Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF5"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF5Flag")), String.Empty, rs2("CSSSF5Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF5Flag")), False, rs2("CSSSF5Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF5Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF6"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF6Flag")), String.Empty, rs2("CSSSF6Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF6Flag")), False, rs2("CSSSF6Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF6Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF7"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF7Flag")), String.Empty, rs2("CSSSF7Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF7Flag")), False, rs2("CSSSF7Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF7Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF8"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF8Flag")), String.Empty, rs2("CSSSF8Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF8Flag")), False, rs2("CSSSF8Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF8Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF9"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF9Flag")), String.Empty, rs2("CSSSF9Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF9Flag")), False, rs2("CSSSF9Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF9Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF10"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF10Flag")), String.Empty, rs2("CSSSF10Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF10Flag")), False, rs2("CSSSF10Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF10Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF11"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF11Flag")), String.Empty, rs2("CSSSF11Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF11Flag")), False, rs2("CSSSF11Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF11Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF12"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF12Flag")), String.Empty, rs2("CSSSF12Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF12Flag")), False, rs2("CSSSF12Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF12Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF13"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF13Flag")), String.Empty, rs2("CSSSF13Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF13Flag")), False, rs2("CSSSF13Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF13Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF14"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF14Flag")), String.Empty, rs2("CSSSF14Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF14Flag")), False, rs2("CSSSF14Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF14Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF15"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF15Flag")), String.Empty, rs2("CSSSF15Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF15Flag")), False, rs2("CSSSF15Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF15Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF16"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF16Flag")), String.Empty, rs2("CSSSF16Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF16Flag")), False, rs2("CSSSF16Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF16Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF17"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF17Flag")), String.Empty, rs2("CSSSF17Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF17Flag")), False, rs2("CSSSF17Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF17Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF18"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF18Flag")), String.Empty, rs2("CSSSF18Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF18Flag")), False, rs2("CSSSF18Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF18Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF19"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF19Flag")), String.Empty, rs2("CSSSF19Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF19Flag")), False, rs2("CSSSF19Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF19Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF20"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF20Flag")), String.Empty, rs2("CSSSF20Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF20Flag")), False, rs2("CSSSF20Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF20Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF21"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF21Flag")), String.Empty, rs2("CSSSF21Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF21Flag")), False, rs2("CSSSF21Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF21Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF22"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF22Flag")), String.Empty, rs2("CSSSF22Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF22Flag")), False, rs2("CSSSF22Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF22Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF23"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF23Flag")), String.Empty, rs2("CSSSF23Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF23Flag")), False, rs2("CSSSF23Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF23Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF24"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF24Flag")), String.Empty, rs2("CSSSF24Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF24Flag")), False, rs2("CSSSF24Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF24Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If
                                 Case "CSSSF25"
-                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF25Flag")), String.Empty, rs2("CSSSF25Flag")))
+                                    oldvalue = CBool(IIf(IsDBNull(rs2("CSSSF25Flag")), False, rs2("CSSSF25Flag")))
                                     If String.Compare(oldvalue, CStr(FieldProtected), True) <> 0 Then
                                         strUpdateCmd2 = strUpdateCmd2 & " " & "CSSSF25Flag" & " = '" & CInt(FieldProtected) & "', "
                                     End If

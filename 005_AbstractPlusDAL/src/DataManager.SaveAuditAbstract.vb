@@ -224,79 +224,79 @@ Partial Public Class DataManager
                                     ' flag reads as True. The write uses CInt(CBool(...)). In
                                     ' Visual Basic CInt(True) is -1, so a protected field stores
                                     ' '-1' and an unprotected one stores '0'.
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF1Flag")), String.Empty, reAudit2("CSSSF1Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF1Flag")), False, reAudit2("CSSSF1Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF1Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF2"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF2Flag")), String.Empty, reAudit2("CSSSF2Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF2Flag")), False, reAudit2("CSSSF2Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF2Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF3"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF3Flag")), String.Empty, reAudit2("CSSSF3Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF3Flag")), False, reAudit2("CSSSF3Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF3Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF4"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF4Flag")), String.Empty, reAudit2("CSSSF4Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF4Flag")), False, reAudit2("CSSSF4Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF4Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF5"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF5Flag")), String.Empty, reAudit2("CSSSF5Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF5Flag")), False, reAudit2("CSSSF5Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF5Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF6"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF6Flag")), String.Empty, reAudit2("CSSSF6Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF6Flag")), False, reAudit2("CSSSF6Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF6Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF7"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF7Flag")), String.Empty, reAudit2("CSSSF7Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF7Flag")), False, reAudit2("CSSSF7Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF7Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF8"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF8Flag")), String.Empty, reAudit2("CSSSF8Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF8Flag")), False, reAudit2("CSSSF8Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF8Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF9"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF9Flag")), String.Empty, reAudit2("CSSSF9Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF9Flag")), False, reAudit2("CSSSF9Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF9Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF10"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF10Flag")), String.Empty, reAudit2("CSSSF10Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF10Flag")), False, reAudit2("CSSSF10Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF10Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF11"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF11Flag")), String.Empty, reAudit2("CSSSF11Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF11Flag")), False, reAudit2("CSSSF11Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF11Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF12"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF12Flag")), String.Empty, reAudit2("CSSSF12Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF12Flag")), False, reAudit2("CSSSF12Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF12Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF13"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF13Flag")), String.Empty, reAudit2("CSSSF13Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF13Flag")), False, reAudit2("CSSSF13Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF13Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF14"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF14Flag")), String.Empty, reAudit2("CSSSF14Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF14Flag")), False, reAudit2("CSSSF14Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF14Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF15"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF15Flag")), String.Empty, reAudit2("CSSSF15Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF15Flag")), False, reAudit2("CSSSF15Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF15Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF16"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF16Flag")), String.Empty, reAudit2("CSSSF16Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF16Flag")), False, reAudit2("CSSSF16Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF16Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF17"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF17Flag")), String.Empty, reAudit2("CSSSF17Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF17Flag")), False, reAudit2("CSSSF17Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF17Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF18"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF18Flag")), String.Empty, reAudit2("CSSSF18Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF18Flag")), False, reAudit2("CSSSF18Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF18Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF19"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF19Flag")), String.Empty, reAudit2("CSSSF19Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF19Flag")), False, reAudit2("CSSSF19Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF19Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF20"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF20Flag")), String.Empty, reAudit2("CSSSF20Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF20Flag")), False, reAudit2("CSSSF20Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF20Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF21"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF21Flag")), String.Empty, reAudit2("CSSSF21Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF21Flag")), False, reAudit2("CSSSF21Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF21Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF22"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF22Flag")), String.Empty, reAudit2("CSSSF22Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF22Flag")), False, reAudit2("CSSSF22Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF22Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF23"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF23Flag")), String.Empty, reAudit2("CSSSF23Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF23Flag")), False, reAudit2("CSSSF23Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF23Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF24"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF24Flag")), String.Empty, reAudit2("CSSSF24Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF24Flag")), False, reAudit2("CSSSF24Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF24Flag", CInt(CBool(sProtectedFlag)))
                                 Case "CSSSF25"
-                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF25Flag")), String.Empty, reAudit2("CSSSF25Flag"))))
+                                    sOldValue = CStr(CBool(IIf(IsDBNull(reAudit2("CSSSF25Flag")), False, reAudit2("CSSSF25Flag"))))
                                     If String.Compare(sOldValue, sProtectedFlag, True) <> 0 Then sUpdateTable2 = String.Format("{0} {1} = '{2}', ", sUpdateTable2, "CSSSF25Flag", CInt(CBool(sProtectedFlag)))
                             End Select
                         Case 4
