@@ -157,7 +157,7 @@ Partial Public Class DataManager
 
         cmd.Connection = _conAbsPlus
         Try
-            Dim _sdtCaseCompDB As String = GetDtCaseCompAudit(lAbsRefID)
+            Dim _sdtCaseCompDB As String = If(GetDtCaseCompAudit(lAbsRefID), String.Empty)
 
             If (App.ChangeDtCaseCompleted) Or _sdtCaseCompDB.Trim = String.Empty Then
                 _sDtCaseComp = ConvertDateFormatToNAACCRFormat(_sDtCaseComp)
