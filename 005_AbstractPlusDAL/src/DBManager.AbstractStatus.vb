@@ -139,7 +139,7 @@ Partial Public Class DBManager
         oleCmd.Connection = _conAbsPlus
         Dim sDtCaseComp As String = CStr(Date.Today)
         Try
-            Dim sDtCaseCompAudit As String = GetDtCaseCompAudit(lAbsRefID)
+            Dim sDtCaseCompAudit As String = If(GetDtCaseCompAudit(lAbsRefID), String.Empty)
             If App.ChangeDtCaseCompleted = True Or sDtCaseCompAudit.Trim = String.Empty Then
                 sDtCaseComp = ConvertDateFormatToNAACCRFormat(sDtCaseComp)
                 If iStatus = 1 Or iStatus = 3 Then
