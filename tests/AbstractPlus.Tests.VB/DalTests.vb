@@ -54,6 +54,11 @@ Public Class DalTests
             Assert.Equal(pair.Value, layout.Select("FieldName = '" & pair.Key & "'")(0)("FieldValue").ToString.Trim)
         Next
         Assert.Equal(0, dm.GetAbstractStatus(id))
+        ' Completed while audited before its audit record is saved: the audit has no row to
+        ' mark, and the abstract is marked all the same.
+        dm.SaveAuditAbstractStatus(id, 1)
+        dm.SaveAbstractStatus(id, 1)
+        Assert.Equal(1, dm.GetAbstractStatus(id))
         Assert.Equal(id + 1, dm.SaveNewAbstract(0, layout, "ABC", 1, "210"))
     End Sub
 
