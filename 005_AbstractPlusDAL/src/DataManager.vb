@@ -144,9 +144,11 @@ Partial Public Class DataManager
     End Function
     Public Function GetAuditIncompleteCount() As Integer
         Dim AbstractCount As Integer
-        Dim cmdAbsPlus As New OleDbCommand("SELECT COUNT(*) FROM Audit, Abstracts WHERE Audit.Completed IN ('0','2') or Abstracts.Completed IN ('0','2')", _conAbsPlus)
+        Dim cmdAbsPlus As New OleDbCommand("SELECT COUNT(*) FROM Audit WHERE Completed IN ('0','2')", _conAbsPlus)
         Try
             AbstractCount = cmdAbsPlus.ExecuteScalar()
+            cmdAbsPlus.CommandText = "SELECT COUNT(*) FROM Abstracts WHERE Completed IN ('0','2')"
+            AbstractCount += cmdAbsPlus.ExecuteScalar()
             Return AbstractCount
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditIncompleteCount", ex.Message, True)
@@ -265,6 +267,8 @@ Partial Public Class DataManager
                 Else
                     sSQL = String.Format("{0}, Abstracts_2, Abstracts_3, Abstracts_4, Abstracts_5 WHERE Abstracts.AbsRefID = Abstracts_2.AbsRefID AND Abstracts.AbsRefID = Abstracts_3.AbsRefID AND Abstracts.AbsRefID = Abstracts_4.AbsRefID AND Abstracts.AbsRefID = Abstracts_5.AbsRefID AND {1}", sSQL, sWhere)
                 End If
+            ElseIf Not String.IsNullOrWhiteSpace(AbsRefIDs) Then
+                sSQL = String.Format("{0} WHERE Abstracts.AbsRefID in ({1})", sSQL, AbsRefIDs)
             End If
 
             If _conAbsPlus.State <> ConnectionState.Open Then _conAbsPlus.Open()
