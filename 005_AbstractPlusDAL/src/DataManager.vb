@@ -82,8 +82,8 @@ Partial Public Class DataManager
                 objUI.Password = (IIf(IsDBNull(drAbsPlus("Password")), String.Empty, drAbsPlus("Password")))
                 objUI.Name = (IIf(IsDBNull(drAbsPlus("Name")), String.Empty, drAbsPlus("Name")))
                 objUI.Salt = (IIf(IsDBNull(drAbsPlus("Salt")), String.Empty, drAbsPlus("Salt")))
-                objUI.PasswordExpires = (IIf(IsDBNull(drAbsPlus("PasswordReset")), String.Empty, drAbsPlus("PasswordReset")))
-                objUI.ForceSetChallengeQuestions = (IIf(IsDBNull(drAbsPlus("ForceSetChallenge")), String.Empty, drAbsPlus("ForceSetChallenge")))
+                objUI.PasswordExpires = (IIf(IsDBNull(drAbsPlus("PasswordReset")), Date.MinValue, drAbsPlus("PasswordReset")))
+                objUI.ForceSetChallengeQuestions = (IIf(IsDBNull(drAbsPlus("ForceSetChallenge")), False, drAbsPlus("ForceSetChallenge")))
                 drAbsPlus.Close()
                 Return objUI
             End If
