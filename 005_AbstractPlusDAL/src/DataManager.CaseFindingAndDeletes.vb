@@ -393,6 +393,7 @@ Partial Public Class DataManager
                 Dim lID As Long
                 If Long.TryParse(sID.Trim, lID) Then lstAbsRefIDs.Add(lID.ToString)
             Next
+            If lstAbsRefIDs.Count = 0 Then Exit Sub
             strAbsRefID = String.Join(",", lstAbsRefIDs)
 
             Dim cmd As New OleDbCommand(String.Format("DELETE FROM Abstracts WHERE AbsRefID IN ({0})", strAbsRefID), _conAbsPlus)
