@@ -375,6 +375,7 @@ Partial Public Class DBManager
     Public Sub DeleteAbstract(ByVal strAbsRefID As String)
         ' The argument is placed inside IN (...), so it may hold a comma-separated list of ids.
         ' The same list is then applied to all five tables.
+        If Trim(strAbsRefID) = String.Empty Then Exit Sub
         Dim objOleCmd As New OleDbCommand(String.Format("DELETE FROM Abstracts WHERE AbsRefID IN ({0})", strAbsRefID), _conAbsPlus)
 
         Try
