@@ -1399,9 +1399,9 @@ Public Class DataAccessLayer
                     End If
                     Select Case sFieldName.ToUpper
                         Case "FIRSTNAME"
-                            PatientFirstname = keyValuePair.Value.DataValue
+                            PatientFirstname = keyValuePair.Value.DataValue & String.Empty
                         Case "LASTNAME"
-                            PatientLastname = keyValuePair.Value.DataValue
+                            PatientLastname = keyValuePair.Value.DataValue & String.Empty
                         Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED" 'Convert date fields
                             If sDataValue <> String.Empty Then sDataValue =
                                 String.Format("{0}/{1}/{2}", sDataValue.Substring(4, 2), sDataValue.Substring(6, 2),
