@@ -373,6 +373,9 @@ Public Class AdminTests
         Assert.Equal(Hash(user.Salt, "Registrar2021"), user.Password)
         Assert.True(user.PasswordExpires > Date.Today)
         Assert.Equal({Resource("LoginMsgTitle"), Resource("LoginMsgTitle")}, captions)
+        ' A user row without a password date reads as an expired password.
+        Scalar("AbsPlus", "UPDATE Users SET PasswordReset = NULL WHERE UserID = ?", "OLDUSER")
+        Assert.True(GlobalVariables.objDBManager.LogInUser("OLDUSER").PasswordExpires < Date.Today)
     End Sub
 
     <Fact>

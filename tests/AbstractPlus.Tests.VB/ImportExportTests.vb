@@ -161,6 +161,8 @@ Public Class ImportExportTests
         Assert.Equal({"1", "2", outFile}, {export("Type").ToString, export("AbsCount").ToString, export("FileName").ToString})
         Dim exported As DataTable = GlobalVariables.objDBManager.GetAbstractsForExportPreview("", export("RegIDs").ToString, "AccNumHosp", False)
         Assert.Equal({"JONES, ROBERT", "SMITH, JANE"}, Names(exported))
+        ' Without a filter or an order, the ID list alone still selects.
+        Assert.Equal({"JONES, ROBERT"}, Names(GlobalVariables.objDBManager.GetAbstractsForExportPreview("", CStr(exported.Rows(0)("AbsRefID")), "", False)))
         Assert.Equal(1, GlobalVariables.objDBManager.GetExportLog(CStr(exported.Rows(0)("AbsRefID"))).Rows.Count)
     End Sub
 
