@@ -349,7 +349,7 @@ Partial Public Class DataManager
         ' Unlike the display-specific GetDictionary, this table has no defaults and no critical
         ' marks. FieldDefault is always empty and FieldCritical stays DBNull.
         Dim dsDictionary As New DataSet("NAACCRDataset")
-        Dim drCol As OleDbDataReader
+        Dim drCol As OleDbDataReader = Nothing
         Dim dtDictionary As New DataTable("Dictionary")
         Dim dtCaseDictionary As DataTable
         Dim drDictionaryRecord As DataRow
@@ -441,6 +441,7 @@ Partial Public Class DataManager
 
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetCaseDictionary", ex.Message, True)
+            If drCol IsNot Nothing Then drCol.Close()
             Throw ex
         End Try
     End Function
