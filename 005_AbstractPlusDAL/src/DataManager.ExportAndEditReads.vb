@@ -23,14 +23,13 @@ Partial Public Class DataManager
         Dim strFieldName As String
         Dim intAbstractTable As Integer
 
-        rdrTSR = cmdTSR.ExecuteReader
-        rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
-        rdrAdminInfo = cmdAdminInfo.ExecuteReader
-        rdrEOR = cmdEOR.ExecuteReader
-        rdrFirstCourse = cmdFirstCourse.ExecuteReader
-        rdrSFE = cmdSFE.ExecuteReader
-
         Try
+            rdrTSR = cmdTSR.ExecuteReader
+            rdrTestsAndTherapy = cmdTestsAndTherapy.ExecuteReader
+            rdrAdminInfo = cmdAdminInfo.ExecuteReader
+            rdrEOR = cmdEOR.ExecuteReader
+            rdrFirstCourse = cmdFirstCourse.ExecuteReader
+            rdrSFE = cmdSFE.ExecuteReader
             If rdrTSR.Read AndAlso rdrTestsAndTherapy.Read AndAlso rdrAdminInfo.Read AndAlso rdrEOR.Read AndAlso rdrFirstCourse.Read AndAlso rdrSFE.Read Then
                 For idx = 0 To objAbstract.Rows.Count - 1
                     strFieldName = CType(objAbstract.Rows(idx)("FieldName"), String)
@@ -70,12 +69,12 @@ Partial Public Class DataManager
             Log.Write("AbstractPlus.DAL\DataManager.GetAbstractForEdits", exAbstract.Message, True)
             Throw exAbstract
         Finally
-            rdrTSR.Close()
-            rdrTestsAndTherapy.Close()
-            rdrAdminInfo.Close()
-            rdrEOR.Close()
-            rdrFirstCourse.Close()
-            rdrSFE.Close()
+            If rdrTSR IsNot Nothing Then rdrTSR.Close()
+            If rdrTestsAndTherapy IsNot Nothing Then rdrTestsAndTherapy.Close()
+            If rdrAdminInfo IsNot Nothing Then rdrAdminInfo.Close()
+            If rdrEOR IsNot Nothing Then rdrEOR.Close()
+            If rdrFirstCourse IsNot Nothing Then rdrFirstCourse.Close()
+            If rdrSFE IsNot Nothing Then rdrSFE.Close()
             'clean up
             cmdTSR.Dispose()
             cmdTestsAndTherapy.Dispose()
