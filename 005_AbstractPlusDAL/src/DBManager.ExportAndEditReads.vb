@@ -104,13 +104,18 @@ Partial Public Class DBManager
         Dim rstValue As String = String.Empty
         Dim rstCol As String
         Dim rstTable As Integer
-        Dim rstrA As OleDbDataReader = cmdAbstractA.ExecuteReader()
-        Dim rstrB As OleDbDataReader = cmdAbstractB.ExecuteReader()
-        Dim rstrC As OleDbDataReader = cmdAbstractC.ExecuteReader()
-        Dim rstrD As OleDbDataReader = cmdAbstractD.ExecuteReader()
-        Dim rstrE As OleDbDataReader = cmdAbstractE.ExecuteReader()
+        Dim rstrA As OleDbDataReader = Nothing
+        Dim rstrB As OleDbDataReader = Nothing
+        Dim rstrC As OleDbDataReader = Nothing
+        Dim rstrD As OleDbDataReader = Nothing
+        Dim rstrE As OleDbDataReader = Nothing
 
         Try
+            rstrA = cmdAbstractA.ExecuteReader()
+            rstrB = cmdAbstractB.ExecuteReader()
+            rstrC = cmdAbstractC.ExecuteReader()
+            rstrD = cmdAbstractD.ExecuteReader()
+            rstrE = cmdAbstractE.ExecuteReader()
 
             If rstrA.Read() AndAlso rstrB.Read() AndAlso rstrC.Read() AndAlso rstrD.Read() AndAlso rstrE.Read() Then
 
@@ -155,11 +160,11 @@ Partial Public Class DBManager
             Log.Write("Problem occurred in GetAbstractForEdits", ex.Message, True)
             Throw ex
         Finally
-            rstrA.Close()
-            rstrB.Close()
-            rstrC.Close()
-            rstrD.Close()
-            rstrE.Close()
+            If rstrA IsNot Nothing Then rstrA.Close()
+            If rstrB IsNot Nothing Then rstrB.Close()
+            If rstrC IsNot Nothing Then rstrC.Close()
+            If rstrD IsNot Nothing Then rstrD.Close()
+            If rstrE IsNot Nothing Then rstrE.Close()
 
             cmdAbstractA.Dispose()
             cmdAbstractB.Dispose()
