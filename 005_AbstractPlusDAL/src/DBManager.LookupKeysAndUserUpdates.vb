@@ -395,7 +395,7 @@ Partial Public Class DBManager
         If App.DBType = My.Resources.DBTypeAccess Then
             SqlStr = String.Format("SELECT DoctorQuery.DOCID, IIF(ISNULL(Trim([Lastname]) + ', ' + Trim([Firstname])), Trim(ADDRESSNAME), Trim([Lastname]) + ', ' + Trim([Firstname])) AS Name, IIF(ISNULL(Trim(ADDRESS1)), '', Trim(ADDRESS1)) + ', ' + IIF(ISNULL(Trim(ADDRESS2)), '', Trim(ADDRESS2)) + ' ' + IIF(ISNULL(Trim(CITY)), '', Trim(CITY)) + ', ' + IIF(ISNULL(Trim(STATE)), '', Trim(STATE)) +' ' + IIF(ISNULL(Trim(ZIPCODE)), '', Trim(ZIPCODE)) as Address, Specialty, NPICode FROM {0}", Table)
         Else
-            SqlStr = String.Format("SELECT DoctorQuery.DOCID, (RTrim([lastname]) + ', ' + RTrim([firstname])) AS name, (RTrim(address1) + ', ' + RTrim(address2) + ' ' + RTrim(city) + ', ' + RTrim(state) + ' ' + RTrim(zipcode)) as address, Specialty, NPICode FROM {0}", Table)
+            SqlStr = String.Format("SELECT DoctorQuery.DOCID, (RTrim([lastname]) + ', ' + RTrim([firstname])) AS name, (ISNULL(RTrim(address1), '') + ', ' + ISNULL(RTrim(address2), '') + ' ' + ISNULL(RTrim(city), '') + ', ' + ISNULL(RTrim(state), '') + ' ' + ISNULL(RTrim(zipcode), '')) as address, Specialty, NPICode FROM {0}", Table)
         End If
 
         'Bug 3298 - Added check to see if doctor like clause is available
