@@ -184,7 +184,7 @@ Partial Public Class DataManager
             End If
 
         Catch ex As Exception
-            objTran.Rollback()
+            If objTran IsNot Nothing Then objTran.Rollback()
             Log.Write("AbstractPlus.DAL\DataManager.Datamanager.AddMTypeExportLog", ex.Message, True)
             Throw ex
         Finally
