@@ -366,10 +366,11 @@ Public Class DataAccessLayer
         Dim drNAACCRLayout As DataRow
         Dim LoopCount As Integer = 0
         Dim fieldName As String = ""
+        Dim rdr As OleDbDataReader = Nothing
         Try
             Dim cmd2 As New OleDbCommand(String.Format("SELECT * FROM {0} WHERE  ctl_array_ap <> 0",
                                                        strDictionaryTable), _conCustom)
-            Dim rdr As OleDbDataReader = cmd2.ExecuteReader
+            rdr = cmd2.ExecuteReader
             'Spend a little time and construct the appropriate data table fields
             dtNAACCRLayout.Columns.Add(dcFieldName)
             dtNAACCRLayout.Columns.Add(dcFieldNumber)
@@ -426,6 +427,7 @@ Public Class DataAccessLayer
 
             log.Write("AbstractPlus.DAL\DataAccessLayer.GetDictionary", ex.Message + ControlChars.NewLine + fieldName,
                       True)
+            If rdr IsNot Nothing Then rdr.Close()
             Throw ex
         End Try
     End Function
