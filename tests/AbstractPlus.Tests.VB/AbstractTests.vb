@@ -348,10 +348,14 @@ Public Class AbstractTests
         Assert.Equal("C504", changes.Rows(0)("PreviousValue").ToString.Trim)
         Assert.Equal("C509", changes.Rows(0)("NewValue").ToString.Trim)
 
+        ' Nothing logged yet: its change detail is an empty table.
+        Assert.Empty(dm.GetChangeLogDetail(id, False).Rows)
+
         ' Logged on save, the change is listed in the change log.
         GlobalVariables.g_iSelectedAbstract = id
         Assert.True(CBool(Run("Abstract", "LogMTypeRecordValue", changes)))
         Assert.Equal(CStr(id), dm.GetChangeLog().Rows(0)("AbsRefID").ToString)
+        Assert.Equal("400", dm.GetChangeLogDetail(id, False).Rows(0)("FieldNumber").ToString)
     End Sub
 
 End Class
