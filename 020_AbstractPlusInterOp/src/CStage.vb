@@ -630,9 +630,9 @@ Public Class CStage
             ' decides whether the table has a single default code.
             If m_iSchema > m_NumberSchemas Then  'SSF25 works when SSF25 lookup is to be used
                 CStage_VB_get_table_title(m_iSchema, m_iTable, strTitle, 100)
-                TrimNullChars(strTitle)
+                strTitle = TrimNullChars(strTitle)
                 CStage_VB_get_table_subtitle(m_iSchema, m_iTable, strSubTitle, 100)
-                TrimNullChars(strSubTitle)
+                strSubTitle = TrimNullChars(strSubTitle)
                 dvNotes = GetNotes()
                 dvLookup = GetLookup()
                 dvFootNotes = GetFootnotes()
