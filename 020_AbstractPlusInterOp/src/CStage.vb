@@ -663,9 +663,9 @@ Public Class CStage
 
         Try
             m_iTable = iCSTable
-            ' A discriminator stored by an earlier call wins over the caller's value. Only a blank
-            ' one, including the initial 20 spaces, takes strDiscriminator.
-            If m_sDiscriminator.Trim = String.Empty Then m_sDiscriminator = strDiscriminator
+            ' A non-blank strDiscriminator replaces the stored one. A blank one keeps the stored
+            ' value, so a discriminator set by GetSchemaNumber carries into this call.
+            If Trim(strDiscriminator) <> String.Empty Then m_sDiscriminator = strDiscriminator
             If GetSchemaNumber(strSite, strHistType, m_sDiscriminator, m_iSchema) = False Then Return False
             If m_iTable = 0 Then m_iTable = iCSTable
 
