@@ -675,7 +675,7 @@ Public Class CStage
             CStage_VB_get_table_title(m_iSchema, m_iTable, strTitle, 100)
             CStage_VB_get_table_subtitle(m_iSchema, m_iTable, strSubTitle, 100)
             dvNotes = GetNotes()
-            dvLookup = GetLookup()
+            dvLookup = GetLookup(If(Trim(sCSVerOrg) = String.Empty, "020000", sCSVerOrg))
             dvFootNotes = GetFootnotes()
             Return True
         Catch ex As Exception
