@@ -778,11 +778,11 @@ Public Class CStage
                             ' Obsolete or blank rows are dropped unless bFirstLine keeps them for
                             ' older data.
                             If strDescrip.IndexOf(My.Resources.ObsoleteDataString) < 0 And strDescrip.IndexOf(My.Resources.BlankString) < 0 Then
-                                strDescrip.Replace(Chr(10), vbCrLf)
+                                strDescrip = strDescrip.Replace(Chr(10), vbCrLf)
                                 r("Description") = strDescrip.Trim
                                 bFirst = True
                             ElseIf (bFirstLine = True) Then
-                                strDescrip.Replace(Chr(10), vbCrLf)
+                                strDescrip = strDescrip.Replace(Chr(10), vbCrLf)
                                 r("Description") = strDescrip.Trim
                                 bFirst = True
                             Else
@@ -831,7 +831,7 @@ Public Class CStage
                 ' The length is taken from the freshly reset buffer, so it stays 5000.
                 CStage_VB_get_table_note(m_iSchema, m_iTable, i, strNote, strNote.Length)
                 strNote = TrimNullChars(strNote).Trim()
-                strNote.Replace(Chr(10), vbCrLf)
+                strNote = strNote.Replace(Chr(10), vbCrLf)
                 rNote = tNotes.NewRow
                 rNote("Note") = strNote
                 tNotes.Rows.Add(rNote)
@@ -866,7 +866,7 @@ Public Class CStage
                 strFootnote = Space(5000)
                 CStage_VB_get_table_footnote(m_iSchema, m_iTable, i, strFootnote, strFootnote.Length)
                 strFootnote = TrimNullChars(strFootnote).Trim()
-                strFootnote.Replace(Chr(10), vbCrLf)
+                strFootnote = strFootnote.Replace(Chr(10), vbCrLf)
                 rFootnote = tFootnotes.NewRow
                 rFootnote("Footnote") = strFootnote
                 tFootnotes.Rows.Add(rFootnote)
@@ -957,7 +957,7 @@ Public Class CStage
                         If ret = 0 Then
                             strDescrip = TrimNullChars(strDescrip).Trim()
                             If strDescrip.IndexOf(My.Resources.ObsoleteDataString) < 0 And strDescrip.IndexOf(My.Resources.BlankString) < 0 Then
-                                strDescrip.Replace(Chr(10), vbCrLf)
+                                strDescrip = strDescrip.Replace(Chr(10), vbCrLf)
                                 r("Description") = strDescrip.Trim
                                 bFirst = True
                             Else
