@@ -982,7 +982,7 @@ Public Class CStage
                 m_bSSF25DefaultValueSelected = False
                 strDefault = String.Empty
 
-            ElseIf bFirstDesc = True Then
+            ElseIf bFirstDesc = True AndAlso tLookup.rows.count = 1 Then
                 m_bSSF25DefaultValueSelected = True
                 strDefault = tLookup.Rows(0).Item(0)
 
