@@ -222,140 +222,136 @@ Partial Public Class DBManager
 
                                             ' Holds "True" or "False" from FieldProtected, and is
                                             ' compared with the CSSSFnFlag column for CSSSF
-                                            ' fields. This conversion runs for every table-2
-                                            ' field, so a null FieldProtected on any of them
-                                            ' throws, because CBool cannot convert an empty
-                                            ' string.
-                                            sCSSSFlag = CStr(CBool(IIf(IsDBNull(objNAACCRLayout.Rows(I).Item("FieldProtected")), String.Empty, objNAACCRLayout.Rows(I).Item("FieldProtected"))))
+                                            ' fields. A null FieldProtected reads as False.
+                                            sCSSSFlag = CStr(CBool(IIf(IsDBNull(objNAACCRLayout.Rows(I).Item("FieldProtected")), False, objNAACCRLayout.Rows(I).Item("FieldProtected"))))
 
                                             Select Case sFieldName.ToUpper
                                                 Case "CSSSF1"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF1Flag")), String.Empty, rst2.Item("CSSSF1Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF1Flag")), False, rst2.Item("CSSSF1Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         ' CInt(True) is -1 in Visual Basic, so a set flag is
                                                         ' written as '-1' and a cleared one as '0'. The
                                                         ' stored flag is turned into "True" or "False"
-                                                        ' before comparing, so a null flag column becomes an
-                                                        ' empty string and CBool throws.
+                                                        ' before comparing; a null flag column reads as False.
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF1Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF2"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF2Flag")), String.Empty, rst2.Item("CSSSF2Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF2Flag")), False, rst2.Item("CSSSF2Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF2Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF3"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF3Flag")), String.Empty, rst2.Item("CSSSF3Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF3Flag")), False, rst2.Item("CSSSF3Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF3Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF4"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF4Flag")), String.Empty, rst2.Item("CSSSF4Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF4Flag")), False, rst2.Item("CSSSF4Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF4Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF5"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF5Flag")), String.Empty, rst2.Item("CSSSF5Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF5Flag")), False, rst2.Item("CSSSF5Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF5Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF6"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF6Flag")), String.Empty, rst2.Item("CSSSF6Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF6Flag")), False, rst2.Item("CSSSF6Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF6Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF7"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF7Flag")), String.Empty, rst2.Item("CSSSF7Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF7Flag")), False, rst2.Item("CSSSF7Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF7Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF8"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF8Flag")), String.Empty, rst2.Item("CSSSF8Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF8Flag")), False, rst2.Item("CSSSF8Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF8Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF9"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF9Flag")), String.Empty, rst2.Item("CSSSF9Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF9Flag")), False, rst2.Item("CSSSF9Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF9Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF10"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF10Flag")), String.Empty, rst2.Item("CSSSF10Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF10Flag")), False, rst2.Item("CSSSF10Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF10Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF11"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF11Flag")), String.Empty, rst2.Item("CSSSF11Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF11Flag")), False, rst2.Item("CSSSF11Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF11Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF12"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF12Flag")), String.Empty, rst2.Item("CSSSF12Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF12Flag")), False, rst2.Item("CSSSF12Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF12Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF13"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF13Flag")), String.Empty, rst2.Item("CSSSF13Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF13Flag")), False, rst2.Item("CSSSF13Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF13Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF14"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF14Flag")), String.Empty, rst2.Item("CSSSF14Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF14Flag")), False, rst2.Item("CSSSF14Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF14Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF15"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF15Flag")), String.Empty, rst2.Item("CSSSF15Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF15Flag")), False, rst2.Item("CSSSF15Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF15Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF16"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF16Flag")), String.Empty, rst2.Item("CSSSF16Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF16Flag")), False, rst2.Item("CSSSF16Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF16Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF17"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF17Flag")), String.Empty, rst2.Item("CSSSF17Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF17Flag")), False, rst2.Item("CSSSF17Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF17Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF18"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF18Flag")), String.Empty, rst2.Item("CSSSF18Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF18Flag")), False, rst2.Item("CSSSF18Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF18Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF19"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF19Flag")), String.Empty, rst2.Item("CSSSF19Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF19Flag")), False, rst2.Item("CSSSF19Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF19Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF20"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF20Flag")), String.Empty, rst2.Item("CSSSF20Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF20Flag")), False, rst2.Item("CSSSF20Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF20Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF21"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF21Flag")), String.Empty, rst2.Item("CSSSF21Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF21Flag")), False, rst2.Item("CSSSF21Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF21Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF22"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF22Flag")), String.Empty, rst2.Item("CSSSF22Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF22Flag")), False, rst2.Item("CSSSF22Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF22Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF23"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF23Flag")), String.Empty, rst2.Item("CSSSF23Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF23Flag")), False, rst2.Item("CSSSF23Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF23Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF24"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF24Flag")), String.Empty, rst2.Item("CSSSF24Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF24Flag")), False, rst2.Item("CSSSF24Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF24Flag", CInt(CBool(sCSSSFlag)))
                                                     End If
                                                 Case "CSSSF25"
-                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF25Flag")), String.Empty, rst2.Item("CSSSF25Flag"))))
+                                                    sDBValue = CStr(CBool(IIf(IsDBNull(rst2.Item("CSSSF25Flag")), False, rst2.Item("CSSSF25Flag"))))
                                                     If String.Compare(sDBValue, sCSSSFlag, True) <> 0 Then
                                                         sSQL2 = String.Format("{0} {1} = '{2}', ", sSQL2, "CSSSF25Flag", CInt(CBool(sCSSSFlag)))
                                                     End If

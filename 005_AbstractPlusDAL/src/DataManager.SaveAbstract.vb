@@ -262,127 +262,127 @@ Partial Public Class DataManager
 
                                                 Select Case vFieldName.ToUpper
                                                     Case "CSSSF1"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF1Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF1Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF1Flag")), False, rdrCurrentAbs_2.Item("CSSSF1Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF1Flag", CInt(bFieldProtected))
                                                     Case "CSSSF2"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF2Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF2Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF2Flag")), False, rdrCurrentAbs_2.Item("CSSSF2Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF2Flag", CInt(bFieldProtected))
                                                     Case "CSSSF3"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF3Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF3Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF3Flag")), False, rdrCurrentAbs_2.Item("CSSSF3Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF3Flag", CInt(bFieldProtected))
                                                     Case "CSSSF4"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF4Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF4Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF4Flag")), False, rdrCurrentAbs_2.Item("CSSSF4Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF4Flag", CInt(bFieldProtected))
                                                     Case "CSSSF5"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF5Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF5Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF5Flag")), False, rdrCurrentAbs_2.Item("CSSSF5Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF5Flag", CInt(bFieldProtected))
                                                     Case "CSSSF6"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF6Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF6Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF6Flag")), False, rdrCurrentAbs_2.Item("CSSSF6Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF6Flag", CInt(bFieldProtected))
                                                     Case "CSSSF7"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF7Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF7Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF7Flag")), False, rdrCurrentAbs_2.Item("CSSSF7Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF7Flag", CInt(bFieldProtected))
                                                     Case "CSSSF8"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF8Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF8Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF8Flag")), False, rdrCurrentAbs_2.Item("CSSSF8Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF8Flag", CInt(bFieldProtected))
                                                     Case "CSSSF9"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF9Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF9Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF9Flag")), False, rdrCurrentAbs_2.Item("CSSSF9Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF9Flag", CInt(bFieldProtected))
                                                     Case "CSSSF10"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF10Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF10Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF10Flag")), False, rdrCurrentAbs_2.Item("CSSSF10Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF10Flag", CInt(bFieldProtected))
                                                     Case "CSSSF11"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF11Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF11Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF11Flag")), False, rdrCurrentAbs_2.Item("CSSSF11Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF11Flag", CInt(bFieldProtected))
                                                     Case "CSSSF12"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF12Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF12Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF12Flag")), False, rdrCurrentAbs_2.Item("CSSSF12Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF12Flag", CInt(bFieldProtected))
                                                     Case "CSSSF13"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF13Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF13Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF13Flag")), False, rdrCurrentAbs_2.Item("CSSSF13Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF13Flag", CInt(bFieldProtected))
                                                     Case "CSSSF14"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF14Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF14Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF14Flag")), False, rdrCurrentAbs_2.Item("CSSSF14Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF14Flag", CInt(bFieldProtected))
                                                     Case "CSSSF15"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF15Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF15Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF15Flag")), False, rdrCurrentAbs_2.Item("CSSSF15Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF15Flag", CInt(bFieldProtected))
                                                     Case "CSSSF16"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF16Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF16Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF16Flag")), False, rdrCurrentAbs_2.Item("CSSSF16Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF16Flag", CInt(bFieldProtected))
                                                     Case "CSSSF17"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF17Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF17Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF17Flag")), False, rdrCurrentAbs_2.Item("CSSSF17Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF17Flag", CInt(bFieldProtected))
                                                     Case "CSSSF18"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF18Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF18Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF18Flag")), False, rdrCurrentAbs_2.Item("CSSSF18Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF18Flag", CInt(bFieldProtected))
                                                     Case "CSSSF19"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF19Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF19Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF19Flag")), False, rdrCurrentAbs_2.Item("CSSSF19Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF19Flag", CInt(bFieldProtected))
                                                     Case "CSSSF20"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF20Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF20Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF20Flag")), False, rdrCurrentAbs_2.Item("CSSSF20Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF20Flag", CInt(bFieldProtected))
                                                     Case "CSSSF21"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF21Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF21Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF21Flag")), False, rdrCurrentAbs_2.Item("CSSSF21Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF21Flag", CInt(bFieldProtected))
                                                     Case "CSSSF22"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF22Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF22Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF22Flag")), False, rdrCurrentAbs_2.Item("CSSSF22Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF22Flag", CInt(bFieldProtected))
                                                     Case "CSSSF23"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF23Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF23Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF23Flag")), False, rdrCurrentAbs_2.Item("CSSSF23Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF23Flag", CInt(bFieldProtected))
                                                     Case "CSSSF24"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF24Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF24Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF24Flag")), False, rdrCurrentAbs_2.Item("CSSSF24Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF24Flag", CInt(bFieldProtected))
                                                     Case "CSSSF25"
-                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF25Flag")), String.Empty, rdrCurrentAbs_2.Item("CSSSF25Flag")), Boolean)
+                                                        vDBValue = CType(IIf(IsDBNull(rdrCurrentAbs_2.Item("CSSSF25Flag")), False, rdrCurrentAbs_2.Item("CSSSF25Flag")), Boolean)
                                                         Dim bFieldProtected As Boolean
                                                         Boolean.TryParse(vFieldProtected, bFieldProtected)
                                                         If vDBValue <> bFieldProtected Then vSQL2 = String.Format("{0} {1} = '{2}', ", vSQL2, "CSSSF25Flag", CInt(bFieldProtected))
