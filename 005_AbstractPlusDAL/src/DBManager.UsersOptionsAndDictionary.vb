@@ -33,8 +33,8 @@ Partial Public Class DBManager
                 u.Initials = IIf(IsDBNull(dr("Initials")), String.Empty, dr("Initials"))
 
                 u.Salt = IIf(IsDBNull(dr("Salt")), String.Empty, dr("Salt"))
-                u.PasswordExpires = IIf(IsDBNull(dr("PasswordReset")), String.Empty, dr("PasswordReset"))
-                u.ForceSetChallengeQuestions = IIf(IsDBNull(dr("ForceSetChallenge")), String.Empty, dr("ForceSetChallenge"))
+                u.PasswordExpires = IIf(IsDBNull(dr("PasswordReset")), Date.MinValue, dr("PasswordReset"))
+                u.ForceSetChallengeQuestions = IIf(IsDBNull(dr("ForceSetChallenge")), False, dr("ForceSetChallenge"))
 
 
                 dr.Close()
@@ -69,8 +69,8 @@ Partial Public Class DBManager
                 u.Name = IIf(IsDBNull(dr("Name")), String.Empty, dr("Name"))
                 u.Password = IIf(IsDBNull(dr("Password")), String.Empty, dr("Password"))
                 u.Salt = IIf(IsDBNull(dr("Salt")), String.Empty, dr("Salt"))
-                u.PasswordExpires = IIf(IsDBNull(dr("PasswordReset")), String.Empty, dr("PasswordReset"))
-                u.ForceSetChallengeQuestions = IIf(IsDBNull(dr("ForceSetChallenge")), String.Empty, dr("ForceSetChallenge"))
+                u.PasswordExpires = IIf(IsDBNull(dr("PasswordReset")), Date.MinValue, dr("PasswordReset"))
+                u.ForceSetChallengeQuestions = IIf(IsDBNull(dr("ForceSetChallenge")), False, dr("ForceSetChallenge"))
             Else
                 Return Nothing
             End If

@@ -24,9 +24,9 @@ Partial Public Class DataManager
                 value = readerUsers.Item("Salt")
                 User.Salt = IIf(IsDBNull(value), String.Empty, value)
                 value = readerUsers.Item("PasswordReset")
-                User.PasswordExpires = IIf(IsDBNull(value), String.Empty, value)
+                User.PasswordExpires = IIf(IsDBNull(value), Date.MinValue, value)
                 value = readerUsers.Item("ForceSetChallenge")
-                User.ForceSetChallengeQuestions = IIf(IsDBNull(value), String.Empty, value)
+                User.ForceSetChallengeQuestions = IIf(IsDBNull(value), False, value)
                 ' The reader is closed here and again in Finally. A second Close on a closed
                 ' reader has no effect.
                 readerUsers.Close()
@@ -69,9 +69,9 @@ Partial Public Class DataManager
                 value = readerUsers.Item("Salt")
                 User.Salt = IIf(IsDBNull(value), String.Empty, value)
                 value = readerUsers.Item("PasswordReset")
-                User.PasswordExpires = IIf(IsDBNull(value), String.Empty, value)
+                User.PasswordExpires = IIf(IsDBNull(value), Date.MinValue, value)
                 value = readerUsers.Item("ForceSetChallenge")
-                User.ForceSetChallengeQuestions = IIf(IsDBNull(value), String.Empty, value)
+                User.ForceSetChallengeQuestions = IIf(IsDBNull(value), False, value)
             Else
                 ' No user has these initials. The Finally block still closes the reader and
                 ' disposes the command.
