@@ -675,7 +675,7 @@ Public Class CStage
             CStage_VB_get_table_title(m_iSchema, m_iTable, strTitle, 100)
             CStage_VB_get_table_subtitle(m_iSchema, m_iTable, strSubTitle, 100)
             dvNotes = GetNotes()
-            dvLookup = GetLookup(If(Trim(sCSVerOrg) = String.Empty, "020000", sCSVerOrg))
+            dvLookup = GetLookup(sCSVerOrg)
             dvFootNotes = GetFootnotes()
             Return True
         Catch ex As Exception
@@ -713,8 +713,8 @@ Public Class CStage
         'bFirstLine keeps the obsolete lines in the lookup for versions prior to 020000
         Try
             ' Versions are compared as six-digit strings. For example, "010401" sorts before
-            ' "020000", so obsolete rows are kept. The default "020000" drops them.
-            If (String.Compare(sCSVerOrg, "020000") < 0) Then
+            ' "020000", so obsolete rows are kept. The default "020000", or a blank version, drops them.
+            If (Trim(sCSVerOrg) <> String.Empty AndAlso String.Compare(sCSVerOrg, "020000") < 0) Then
                 bFirstLine = True
             Else
                 bFirstLine = False

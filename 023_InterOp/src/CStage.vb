@@ -1078,8 +1078,8 @@ Public Class CStage
         dvNotes = GetNotes()
 
         ' GetLookup runs here with the case's original CS version, so obsolete and blank rows are
-        ' filtered out only from version "020000" on. A blank version counts as "020000".
-        dvLookup = GetLookup(If(Trim(sCSVerOrg) = String.Empty, "020000", sCSVerOrg))
+        ' filtered out only from version "020000" on, or when the version is blank.
+        dvLookup = GetLookup(sCSVerOrg)
 
         dvFootNotes = GetFootnotes()
         Return True
@@ -1137,8 +1137,8 @@ Public Class CStage
         Dim tCSLookup As DataTable = New DataTable("CSLookup")
 
         ' A plain string comparison of six-digit version strings. A value sorting before "020000",
-        ' such as one starting "01", counts as older. The default "020000" does not.
-        If String.Compare(sCSVerOrg, "020000") < 0 Then
+        ' such as one starting "01", counts as older. The default "020000", or a blank version, does not.
+        If Trim(sCSVerOrg) <> String.Empty AndAlso String.Compare(sCSVerOrg, "020000") < 0 Then
             bLt_2_0 = True
         Else
             bLt_2_0 = False
