@@ -382,11 +382,11 @@ Partial Module Abstract
                 If Field.IndexOf("46|TNMLookup(") >= 0 Or Field.IndexOf("47|TNMLookup(") >= 0 Then
                     ' "-1" means the SSF pick list gave no value. Any other value is written
                     ' straight into the field and ends the click.
-                    Dim obj = TNMSSFPicklist(g_strFieldName)
-                    If (obj <> "-1") Then
+                    Dim ssfValue = TNMSSFPicklist(g_strFieldName)
+                    If (ssfValue <> "-1") Then
                         ctl = g_pnlMain.Controls.Find(g_strFieldName, True)(0)
                         If ctl IsNot Nothing Then
-                            ctl.Text = CStr(obj)
+                            ctl.Text = CStr(ssfValue)
                         End If
                         Exit Sub
                     Else
