@@ -386,7 +386,7 @@ Partial Module Abstract
                     If (ssfValue <> "-1") Then
                         ctl = g_pnlMain.Controls.Find(g_strFieldName, True)(0)
                         If ctl IsNot Nothing Then
-                            ctl.Text = CStr(ssfValue)
+                            ctl.Text = ssfValue
                         End If
                         Exit Sub
                     Else
