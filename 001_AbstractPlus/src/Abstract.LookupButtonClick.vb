@@ -490,21 +490,21 @@ Partial Module Abstract
 
         Try
             Dim objNeoadjuvantLookup As New Neoadjuvant.NeoadjuvantLookup
-            Dim sObsInst As String
-            Dim sObsDesc As String
-            Dim nSched As Integer
-            sObsInst = TNM9_Method.GetFieldValue(400)
-            sObsDesc = TNM9_Method.GetFieldValue(522)
-            Call Integer.TryParse(CStr(TNM9_Method.GetFieldValue(390)), nSched)
-            If nSched = 0 Then Return ""
+            Dim sPrimarySite As String
+            Dim sHistology As String
+            Dim nDxYear As Integer
+            sPrimarySite = TNM9_Method.GetFieldValue(400)
+            sHistology = TNM9_Method.GetFieldValue(522)
+            Call Integer.TryParse(CStr(TNM9_Method.GetFieldValue(390)), nDxYear)
+            If nDxYear = 0 Then Return ""
 
             ' A full date such as 20190412 is cut to its first four digits, 2019.
-            If nSched.ToString.Length >= 4 Then
-                nSched = CInt(nSched.ToString.Substring(0, 4))
+            If nDxYear.ToString.Length >= 4 Then
+                nDxYear = CInt(nDxYear.ToString.Substring(0, 4))
 
             End If
 
-            Return objNeoadjuvantLookup.getLookupTable(sObsInst, sObsDesc, nSched)
+            Return objNeoadjuvantLookup.getLookupTable(sPrimarySite, sHistology, nDxYear)
 
         Catch ex As Exception
             Call Logger.Log.Write("AbstractPlus\Abstract.IsNewoadjuvantCase", ex.Message, True)
