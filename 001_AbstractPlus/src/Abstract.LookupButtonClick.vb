@@ -522,13 +522,13 @@ Partial Module Abstract
         Dim strMessage As New System.Text.StringBuilder
         Dim ctl As Control
         Dim rslt As Boolean
-        Dim nDOD As Object = 400
+        Dim nSiteCode As Object = 400
         Dim nHisto As Object = 522
-        Dim nSiteCode As Object = 390
+        Dim nDOD As Object = 390
         Try
             ' make sure there is site & history & dx date in question
-            If g_pnlMain.Controls.Find(CStr(nSiteCode), True).Length > 0 Then
-                ctl = g_pnlMain.Controls.Find(CStr(nSiteCode), True)(0)
+            If g_pnlMain.Controls.Find(CStr(nDOD), True).Length > 0 Then
+                ctl = g_pnlMain.Controls.Find(CStr(nDOD), True)(0)
                 If ctl IsNot Nothing Then
                     If ctl.Text.Trim.Length > 0 Then
                         rslt = True
@@ -537,8 +537,8 @@ Partial Module Abstract
                     End If
                 End If
             End If
-            If g_pnlMain.Controls.Find(CStr(nDOD), True).Length > 0 Then
-                ctl = g_pnlMain.Controls.Find(CStr(nDOD), True)(0)
+            If g_pnlMain.Controls.Find(CStr(nSiteCode), True).Length > 0 Then
+                ctl = g_pnlMain.Controls.Find(CStr(nSiteCode), True)(0)
                 If ctl IsNot Nothing Then
                     If ctl.Text.Trim.Length > 0 Then
                         rslt = True
