@@ -17,7 +17,7 @@ Partial Module Abstract
         Dim NeoAdjNamespace As String = String.Empty
         Dim Field As String = String.Empty
         Dim DoDtext As String = String.Empty
-        Dim histtext As String = String.Empty
+        Dim fullDoDtext As String = String.Empty
         Dim ctl As New Control
         Dim hist As String = String.Empty
         Dim sTable As String = String.Empty
@@ -34,7 +34,7 @@ Partial Module Abstract
             ' year, so "20170315" gives "2017". A value shorter than four characters is kept
             ' whole.
             DoDtext = TNM9_Method.GetFieldValue(390).Trim
-            histtext = TNM9_Method.GetFieldValue(390).Trim
+            fullDoDtext = TNM9_Method.GetFieldValue(390).Trim
 
             If DoDtext.Trim.Length >= 4 Then
                 DoDtext = (DoDtext.Substring(0, 4))
@@ -391,7 +391,7 @@ Partial Module Abstract
                         Exit Sub
                     Else
 
-                        If CDbl(histtext) < 2016 Then
+                        If CDbl(fullDoDtext) < 2016 Then
                             Exit Sub
                         End If
                     End If
@@ -407,8 +407,8 @@ Partial Module Abstract
                 Dim intDODYear As Integer
 
 
-                If histtext.Trim <> "" Then
-                    If histtext.Trim.Length < 4 OrElse Not Integer.TryParse(histtext.Trim.Substring(0, 4), intDODYear) Then
+                If fullDoDtext.Trim <> "" Then
+                    If fullDoDtext.Trim.Length < 4 OrElse Not Integer.TryParse(fullDoDtext.Trim.Substring(0, 4), intDODYear) Then
                         intDODYear = -1
                     End If
                 Else
