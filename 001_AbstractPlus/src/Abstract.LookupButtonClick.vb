@@ -453,16 +453,16 @@ Partial Module Abstract
                 ' to the site first, or to histology if only that is empty, and the warning is
                 ' shown either way.
                 If CDbl(g_strFieldName) = 830 Or CDbl(g_strFieldName) = 820 Then
-                    Dim fg As String = "400"
-                    Dim DOY As Boolean = True
-                    Dim hs As String = General.GetAbstractValues(fg, DOY, False)
-                    Dim XX As String = "522"
-                    DOY = True
-                    Dim HH As String = General.GetAbstractValues(XX, DOY, False)
-                    If hs.Trim = String.Empty Or HH.Trim = String.Empty Then
-                        If hs.Trim = String.Empty Then
+                    Dim siteItemNo As String = "400"
+                    Dim bEnabled As Boolean = True
+                    Dim sPrimarySite As String = General.GetAbstractValues(siteItemNo, bEnabled, False)
+                    Dim histologyItemNo As String = "522"
+                    bEnabled = True
+                    Dim sHistology As String = General.GetAbstractValues(histologyItemNo, bEnabled, False)
+                    If sPrimarySite.Trim = String.Empty Or sHistology.Trim = String.Empty Then
+                        If sPrimarySite.Trim = String.Empty Then
                             SetFocusCtl("400")
-                        Else : If HH.Trim = String.Empty Then
+                        Else : If sHistology.Trim = String.Empty Then
                                 SetFocusCtl("522")
                             End If
                         End If
