@@ -265,15 +265,15 @@ Partial Module Abstract
 
                                     End If
                                     If CDbl(DoDtext) >= 2018 Then
-                                        Dim dsa As String = CStr(0)
-                                        ' When the record is not ready for a TNM9 schema, dsa is
-                                        ' used as the field to send focus to.
-                                        If TNM9_Method.TNM9_IsReadyForBasicSchema(objSSDI, dsa) Then
+                                        Dim sFocusField As String = CStr(0)
+                                        ' When the record is not ready for a TNM9 schema,
+                                        ' sFocusField is used as the field to send focus to.
+                                        If TNM9_Method.TNM9_IsReadyForBasicSchema(objSSDI, sFocusField) Then
                                             Call TNM9_Method.GetSchemaIDAJCCID(NeoAdjuvantSchemaError, NeoAdjuvantWarnings, Nothing)
                                             TNM9_Method.FindSchema()
                                             TNM9_Method.LoadSSDI(objSSDI)
                                         Else
-                                            SetFocusCtl(dsa)
+                                            SetFocusCtl(sFocusField)
 
                                         End If
 
