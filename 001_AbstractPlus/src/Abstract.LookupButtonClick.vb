@@ -495,7 +495,7 @@ Partial Module Abstract
             Dim nDxYear As Integer
             sPrimarySite = TNM9_Method.GetFieldValue(400)
             sHistology = TNM9_Method.GetFieldValue(522)
-            Call Integer.TryParse(CStr(TNM9_Method.GetFieldValue(390)), nDxYear)
+            Call Integer.TryParse(TNM9_Method.GetFieldValue(390), nDxYear)
             If nDxYear = 0 Then Return ""
 
             ' A full date such as 20190412 is cut to its first four digits, 2019.
