@@ -220,7 +220,7 @@ Partial Module Abstract
                                         ' A non-empty social field is zero-padded to 9 and shown
                                         ' as 3-2-4. For example, "12345678" becomes "012-34-5678".
                                         ' Characters after the ninth are dropped.
-                                        If CStr(currentRow.Item("FieldName").ToString.ToUpper) = My.Resources.SocialField And Not String.IsNullOrEmpty(value) Then
+                                        If currentRow.Item("FieldName").ToString.ToUpper = My.Resources.SocialField And Not String.IsNullOrEmpty(value) Then
                                             value = value.PadLeft(9, "0"c)
                                             value = $"{ value.Substring(0, 3)}-{ value.Substring(3, 2)}-{ value.Substring(5, 4)}"
                                         End If
