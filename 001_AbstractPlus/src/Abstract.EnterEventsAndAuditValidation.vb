@@ -113,7 +113,7 @@ Partial Module Abstract
                 ' below are only added when it is on.
                 If (objApp.CopyDx = False And (.name = "2350" Or .name = "2392")) Then Return
 
-                If CBool(g_bShowFieldMsg) AndAlso Not c Is Nothing Then
+                If g_bShowFieldMsg AndAlso Not c Is Nothing Then
                     If c.GetType.FullName = GetType(System.Windows.Forms.Button).FullName Then
                         ' Buttons place the popup 80 pixels right of their left edge instead of
                         ' 50.
