@@ -325,7 +325,7 @@ Partial Module Abstract
                 ' RunEdit this happens after SaveAbstractStatus.
                 g_iStatus = objDBManager.GetAuditAbstractStatus(g_iSelectedAbstract)
             ElseIf g_bCaseFind Then
-                g_iStatus = objDBManager.GetAbstractStatus(CInt(g_iSelectedAbstract))
+                g_iStatus = objDBManager.GetAbstractStatus(g_iSelectedAbstract)
             Else
                 g_iStatus = objDBManager.GetAbstractStatus(g_iSelectedAbstract)
             End If
