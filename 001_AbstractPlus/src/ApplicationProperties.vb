@@ -199,7 +199,7 @@ Public Class ApplicationProperties
         For Each li In lstChallengeQuestions.Items
             ' The comparison ignores case. If no item matches, the function falls through and
             ' returns False, the default for Boolean.
-            If UCase(CType(li, ListItem).Text) = UCase(Question) Then
+            If UCase(li.Text) = UCase(Question) Then
                 Return True
             End If
         Next
