@@ -269,18 +269,18 @@ Public Class ApplicationProperties
                 Else
                     objApp.EnforceStgPswd = False
                 End If
-                Dim myAutoCorrect As Boolean
+                Dim bEnableCSFor2016 As Boolean
                 If rbEnableCS2016_Yes.Checked = True Then
                     objAppConfig.EnableCSFor2016 = True
-                    myAutoCorrect = True
+                    bEnableCSFor2016 = True
                 Else
                     objAppConfig.EnableCSFor2016 = False
-                    myAutoCorrect = False
+                    bEnableCSFor2016 = False
                 End If
 
                 ' This and the other SaveAppConfiguration calls write at once, each under its own
                 ' key. If a later step throws, the keys already written stay saved.
-                objDataMgr.SaveAppConfiguration(dbConnection.AbsPlus, "EnableCSFor2016", myAutoCorrect, "boolean")
+                objDataMgr.SaveAppConfiguration(dbConnection.AbsPlus, "EnableCSFor2016", bEnableCSFor2016, "boolean")
 
                 .AutoFillAbstractor = rbYesID.Checked
                 .AutoFillVendor = rbVenderYes.Checked
