@@ -659,8 +659,8 @@ Public Class ApplicationProperties
         nonNumberEntered = False
         ' Keys 48 to 57 are the top-row digits and 96 to 105 the keypad digits. 8 is Backspace and
         ' 46 is Delete, which are allowed as edits.
-        If (e.KeyCode < 48 OrElse e.KeyCode > 57) AndAlso (e.KeyCode < 96 OrElse e.KeyCode > 105) Then
-            If (e.KeyCode <> 8) And (e.KeyCode <> 46) Then
+        If (e.KeyCode < Keys.D0 OrElse e.KeyCode > Keys.D9) AndAlso (e.KeyCode < Keys.NumPad0 OrElse e.KeyCode > Keys.NumPad9) Then
+            If (e.KeyCode <> Keys.Back) And (e.KeyCode <> Keys.Delete) Then
                 nonNumberEntered = True
             Else
                 bchanges = True
@@ -703,8 +703,8 @@ Public Class ApplicationProperties
     Private Sub txtAnswerQuestions_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAnswerQuestions.KeyDown
         If bsetup Then Exit Sub
         nonNumberEntered = False
-        If (e.KeyCode < 48 OrElse e.KeyCode > 57) AndAlso (e.KeyCode < 96 OrElse e.KeyCode > 105) Then
-            If (e.KeyCode <> 8) And (e.KeyCode <> 46) Then
+        If (e.KeyCode < Keys.D0 OrElse e.KeyCode > Keys.D9) AndAlso (e.KeyCode < Keys.NumPad0 OrElse e.KeyCode > Keys.NumPad9) Then
+            If (e.KeyCode <> Keys.Back) And (e.KeyCode <> Keys.Delete) Then
                 nonNumberEntered = True
             Else
                 bchanges = True
@@ -767,8 +767,8 @@ Public Class ApplicationProperties
     Private Sub txtPasswordExpires_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtPasswordExpires.KeyDown
         If bsetup Then Exit Sub
         nonNumberEntered = False
-        If (e.KeyCode < 48 OrElse e.KeyCode > 57) AndAlso (e.KeyCode < 96 OrElse e.KeyCode > 105) Then
-            If (e.KeyCode <> 8) And (e.KeyCode <> 46) Then
+        If (e.KeyCode < Keys.D0 OrElse e.KeyCode > Keys.D9) AndAlso (e.KeyCode < Keys.NumPad0 OrElse e.KeyCode > Keys.NumPad9) Then
+            If (e.KeyCode <> Keys.Back) And (e.KeyCode <> Keys.Delete) Then
                 nonNumberEntered = True
             Else
                 bchanges = True
@@ -779,8 +779,8 @@ Public Class ApplicationProperties
     Private Sub txtHistory_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtHistory.KeyDown
         If bsetup Then Exit Sub
         nonNumberEntered = False
-        If (e.KeyCode < 48 OrElse e.KeyCode > 57) AndAlso (e.KeyCode < 96 OrElse e.KeyCode > 105) Then
-            If (e.KeyCode <> 8) And (e.KeyCode <> 46) Then
+        If (e.KeyCode < Keys.D0 OrElse e.KeyCode > Keys.D9) AndAlso (e.KeyCode < Keys.NumPad0 OrElse e.KeyCode > Keys.NumPad9) Then
+            If (e.KeyCode <> Keys.Back) And (e.KeyCode <> Keys.Delete) Then
                 nonNumberEntered = True
             Else
                 bchanges = True
