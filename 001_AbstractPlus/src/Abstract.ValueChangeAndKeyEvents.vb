@@ -431,9 +431,9 @@ SetItemValue:
                 ' Down, keypad digits (96-105), letters A-Z (65-90), top-row digits (48-57) and
                 ' Space open the comment popup; other navigation and control keys don't.
                 If (e.KeyCode = Keys.Down) Or _
-                        ((CInt(e.KeyCode) >= 96) And (CInt(e.KeyCode) <= 105)) Or _
-                        ((CInt(e.KeyCode) >= 65) And (CInt(e.KeyCode) <= 90)) Or _
-                        ((CInt(e.KeyCode) >= 48) And (CInt(e.KeyCode) <= 57)) Or _
+                        ((CInt(e.KeyCode) >= Keys.NumPad0) And (CInt(e.KeyCode) <= Keys.NumPad9)) Or _
+                        ((CInt(e.KeyCode) >= Keys.A) And (CInt(e.KeyCode) <= Keys.Z)) Or _
+                        ((CInt(e.KeyCode) >= Keys.D0) And (CInt(e.KeyCode) <= Keys.D9)) Or _
                         e.KeyCode = Keys.Space Then
 
                     ShowAuditCommentEnter(sender, e)
