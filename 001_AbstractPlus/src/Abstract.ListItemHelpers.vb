@@ -19,63 +19,63 @@ Partial Module Abstract
         Try
             Select Case fieldName
                 Case "SSF1"
-                    Return 2880
+                    Return naaccrItem_SSFactor1
                 Case "SSF2"
-                    Return 2890
+                    Return naaccrItem_SSFactor2
                 Case "SSF3"
-                    Return 2900
+                    Return naaccrItem_SSFactor3
                 Case "SSF4"
-                    Return 2910
+                    Return naaccrItem_SSFactor4
                 Case "SSF5"
-                    Return 2920
+                    Return naaccrItem_SSFactor5
                 Case "SSF6"
-                    Return 2930
+                    Return naaccrItem_SSFactor6
                 Case "SSF7"
-                    Return 2861
+                    Return naaccrItem_SSFactor7
                 Case "SSF8"
-                    Return 2862
+                    Return naaccrItem_SSFactor8
                 Case "SSF9"
-                    Return 2863
+                    Return naaccrItem_SSFactor9
                 Case "SSF10"
-                    Return 2864
+                    Return naaccrItem_SSFactor10
                 Case "SSF11"
-                    Return 2865
+                    Return naaccrItem_SSFactor11
                 Case "SSF12"
-                    Return 2866
+                    Return naaccrItem_SSFactor12
                 Case "SSF13"
-                    Return 2867
+                    Return naaccrItem_SSFactor13
                 Case "SSF14"
-                    Return 2868
+                    Return naaccrItem_SSFactor14
                 Case "SSF15"
-                    Return 2869
+                    Return naaccrItem_SSFactor15
                 Case "SSF16"
-                    Return 2870
+                    Return naaccrItem_SSFactor16
                 Case "SSF17"
-                    Return 2871
+                    Return naaccrItem_SSFactor17
                 Case "SSF18"
-                    Return 2872
+                    Return naaccrItem_SSFactor18
                 Case "SSF19"
-                    Return 2873
+                    Return naaccrItem_SSFactor19
                 Case "SSF20"
-                    Return 2874
+                    Return naaccrItem_SSFactor20
                 Case "SSF21"
-                    Return 2875
+                    Return naaccrItem_SSFactor21
                 Case "SSF22"
-                    Return 2876
+                    Return naaccrItem_SSFactor22
                 Case "SSF23"
-                    Return 2877
+                    Return naaccrItem_SSFactor23
                 Case "SSF24"
-                    Return 2878
+                    Return naaccrItem_SSFactor24
                 Case "SSF25"
-                    Return 2879
+                    Return naaccrItem_SSFactor25
                 Case "SEX"
-                    Return 220
+                    Return naaccrItem_Sex
                 Case "AGE"
-                    Return 230
+                    Return naaccrItem_Age
                 Case "GRADE"
-                    Return 440
+                    Return naaccrItem_GradeAnaplasia
                 Case "HistTypeICDO3"
-                    Return 522
+                    Return naaccrItem_Histo
                 Case Else
                     Return -1
             End Select
