@@ -33,8 +33,8 @@ Partial Module Abstract
             ' Field 390 holds the diagnosis date. Only its first four characters are kept as the
             ' year, so "20170315" gives "2017". A value shorter than four characters is kept
             ' whole.
-            DoDtext = TNM9_Method.GetFieldValue(390).Trim
-            fullDoDtext = TNM9_Method.GetFieldValue(390).Trim
+            DoDtext = TNM9_Method.GetFieldValue(naaccrItem_DxDate).Trim
+            fullDoDtext = TNM9_Method.GetFieldValue(naaccrItem_DxDate).Trim
 
             If DoDtext.Trim.Length >= 4 Then
                 DoDtext = (DoDtext.Substring(0, 4))
@@ -83,7 +83,7 @@ Partial Module Abstract
                 If DoDtext = "" Then
                     ' message and set to field 390
                     MsgBox("Please fill in Date of Diagnosis first")
-                    SetFocusCtl(390)
+                    SetFocusCtl(naaccrItem_DxDate)
                     Exit Sub
 
                 Else
@@ -236,10 +236,10 @@ Partial Module Abstract
                                 NeoAdjuvantError = TNM7_GetBasicSchema()
                                 If NeoAdjuvantError <> TNM_Staging.ErrorCode.NoError Then
                                     If NeoAdjuvantError = TNM_Staging.ErrorCode.TNM7_Err_NoSiteForBasicSchema Then
-                                        SetFocusCtl(400)
+                                        SetFocusCtl(naaccrItem_PriSite)
                                     End If
                                     If NeoAdjuvantError = TNM_Staging.ErrorCode.TNM7_Err_NoHistForBasicSchema Then
-                                        SetFocusCtl(522)
+                                        SetFocusCtl(naaccrItem_Histo)
                                     End If
                                     Exit Sub
                                 End If
@@ -421,10 +421,10 @@ Partial Module Abstract
                     NeoAdjuvantError = TNM7_GetBasicSchema()
                     If NeoAdjuvantError <> TNM_Staging.ErrorCode.NoError Then
                         If NeoAdjuvantError = TNM_Staging.ErrorCode.TNM7_Err_NoSiteForBasicSchema Then
-                            SetFocusCtl(400)
+                            SetFocusCtl(naaccrItem_PriSite)
                         End If
                         If NeoAdjuvantError = TNM_Staging.ErrorCode.TNM7_Err_NoHistForBasicSchema Then
-                            SetFocusCtl(522)
+                            SetFocusCtl(naaccrItem_Histo)
                         End If
                         Exit Sub
                     End If
@@ -493,9 +493,9 @@ Partial Module Abstract
             Dim sPrimarySite As String
             Dim sHistology As String
             Dim nDxYear As Integer
-            sPrimarySite = TNM9_Method.GetFieldValue(400)
-            sHistology = TNM9_Method.GetFieldValue(522)
-            Call Integer.TryParse(TNM9_Method.GetFieldValue(390), nDxYear)
+            sPrimarySite = TNM9_Method.GetFieldValue(naaccrItem_PriSite)
+            sHistology = TNM9_Method.GetFieldValue(naaccrItem_Histo)
+            Call Integer.TryParse(TNM9_Method.GetFieldValue(naaccrItem_DxDate), nDxYear)
             If nDxYear = 0 Then Return ""
 
             ' A full date such as 20190412 is cut to its first four digits, 2019.
@@ -522,9 +522,9 @@ Partial Module Abstract
         Dim strMessage As New System.Text.StringBuilder
         Dim ctl As Control
         Dim rslt As Boolean
-        Dim nSiteCode As Object = 400
-        Dim nHisto As Object = 522
-        Dim nDOD As Object = 390
+        Dim nSiteCode As Object = naaccrItem_PriSite
+        Dim nHisto As Object = naaccrItem_Histo
+        Dim nDOD As Object = naaccrItem_DxDate
         Try
             ' make sure there is site & history & dx date in question
             If g_pnlMain.Controls.Find(CStr(nDOD), True).Length > 0 Then
