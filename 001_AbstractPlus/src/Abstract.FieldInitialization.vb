@@ -343,15 +343,15 @@ Partial Module Abstract
         Dim tnmSchemaInfo As New Object
         Dim dxYear As String = ""
         Try
-            dxYear = TNM9_Method.GetFieldValue(390)
+            dxYear = TNM9_Method.GetFieldValue(naaccrItem_DxDate)
             If dxYear.Trim.Length >= 4 Then
                 TNMFieldSet(dxYear.Trim.Substring(0, 4))
 
                 ' A non-numeric year makes CDbl throw. The error is logged and rethrown. Years
                 ' before 2016 select no schema.
-                If CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) < 2016 Then
+                If CDbl(TNM9_Method.GetFieldValue(naaccrItem_DxDate).Substring(0, 4)) < 2016 Then
 
-                ElseIf CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) >= 2016 And CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) < 2018 Then
+                ElseIf CDbl(TNM9_Method.GetFieldValue(naaccrItem_DxDate).Substring(0, 4)) >= 2016 And CDbl(TNM9_Method.GetFieldValue(naaccrItem_DxDate).Substring(0, 4)) < 2018 Then
                     ' Diagnosis years 2016 and 2017 use the TNM7 basic schema.
                     errorCode_7 = TNM7_GetBasicSchema()
                     If TNM7_Schema Is Nothing Then
@@ -359,7 +359,7 @@ Partial Module Abstract
                                             $"Please select appropriate value for the following fields{vbCrLf}Primary Site{vbCrLf}Histologic{vbCrLf}ICDO3",
                                             "Schema", MessageBoxButtons.OK)
                     End If
-                ElseIf CDbl(TNM9_Method.GetFieldValue(390).Substring(0, 4)) >= 2018 Then
+                ElseIf CDbl(TNM9_Method.GetFieldValue(naaccrItem_DxDate).Substring(0, 4)) >= 2018 Then
                     ' From 2018 on, TNM9 is selected only when IsReadyForBasicSchema allows it. If
                     ' no schema number results, the user is prompted.
                     If IsReadyForBasicSchema() Then
@@ -387,15 +387,15 @@ Partial Module Abstract
         Try
             'used during audit to display notes information.
             Select Case fieldNumber
-                Case 390
+                Case naaccrItem_DxDate
                     ' Only the year is kept, and only when the trimmed value has at least 4
                     ' characters.
                     If fieldValue.Trim.Length >= 4 Then oDxDate = fieldValue.Substring(0, 4)
-                Case 400
+                Case naaccrItem_PriSite
                     oPSite = fieldValue
-                Case 522
+                Case naaccrItem_Histo
                     oHisto = fieldValue
-                Case 523
+                Case naaccrItem_Behavior
                     oBehavior = fieldValue
             End Select
         Catch ex As Exception
