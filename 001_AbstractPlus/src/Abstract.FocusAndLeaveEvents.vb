@@ -313,7 +313,7 @@ Partial Module Abstract
                 If IsRecalculationNeeded(sender.tag.ToString.Trim) Then
 
 
-                    Dim strDateOfDiagnosis = TNM9_Method.GetFieldValue(390)
+                    Dim strDateOfDiagnosis = TNM9_Method.GetFieldValue(naaccrItem_DxDate)
                     ' A date shorter than four characters or with a non-numeric year leaves
                     ' intYear at 0.
                     If strDateOfDiagnosis.Length >= 4 Then
