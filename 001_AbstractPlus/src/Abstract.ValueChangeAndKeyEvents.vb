@@ -221,23 +221,23 @@ Partial Module Abstract
             ' matches neither "Path" nor "Clin" in the callers.
             Select Case fieldNumber
                 ' Pathological stage groups are impacted.
-                Case 880
+                Case naaccrItem_pstT
                     Return "Path"
-                Case 890
+                Case naaccrItem_pstN
                     Return "Path"
-                Case 900
+                Case naaccrItem_pstM
                     Return "Path"
-                Case 910
+                Case naaccrItem_pstStage
                     Return "Path"
 
                     ' Clinical Groups are impacted.
-                Case 940
+                Case naaccrItem_cliT
                     Return "Clin"
-                Case 950
+                Case naaccrItem_cliN
                     Return "Clin"
-                Case 960
+                Case naaccrItem_cliM
                     Return "Clin"
-                Case 970
+                Case naaccrItem_cliStage
                     Return "Clin"
 
             End Select
