@@ -131,7 +131,6 @@ Public Class ExportAudit
             objType = objTypes.NewRow()
             objAuditError = objAuditErrors.NewRow()
 
-            g_objDBManagerPlaceholderFix: 
             objDBManager.GetAuditForDelimitedExport(CLng(DR("AbsRefID")), sItems, sAuditItems,
                                                     objDT, objDTC, objAbstract, objAudit,
                                                     objAuditComment, objReconcileComment, objClassification,
