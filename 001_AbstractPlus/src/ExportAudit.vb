@@ -281,7 +281,7 @@ Public Class ExportAudit
     End Sub
 
     Private Sub btnHelp_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnHelp.Click
-        Help.ShowHelp(CType(Me, Control), g_ContextSensitive_HelpProvider.HelpNamespace, HelpNavigator.TopicId, "79")
+        Help.ShowHelp(Me, g_ContextSensitive_HelpProvider.HelpNamespace, HelpNavigator.TopicId, "79")
     End Sub
 
     Private Sub ExportAudit_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
