@@ -338,7 +338,7 @@ Public Class DeleteAbstracts
 
                 ' Reruns the search with the same criteria, so deleted abstracts drop out of the
                 ' grid.
-                btnQuery_Click(CType(sender, Object), e)
+                btnQuery_Click(sender, e)
 
                 MessageBox.Show(My.Resources.DeleteAbsComplete, My.Resources.DeleteAbstractsTitle, MessageBoxButtons.OK, MessageBoxIcon.Information)
             Else
@@ -405,7 +405,7 @@ EndLabel:
     ''' reject anything but digits, Backspace and Delete.
     ''' </summary>
     Private Sub txtAbsIDFrom_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAbsIDFrom.KeyDown
-        Dim keyEvent As System.Windows.Forms.KeyEventArgs = CType(e, KeyEventArgs)
+        Dim keyEvent As System.Windows.Forms.KeyEventArgs = e
 
         'Determine whether the keystroke is a number from the top of the keyboard.
         nonNumberEntered = False
@@ -422,7 +422,7 @@ EndLabel:
     End Sub
 
     Private Sub txtAbsIDTo_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txtAbsIDTo.KeyDown
-        Dim keyEvent As System.Windows.Forms.KeyEventArgs = CType(e, KeyEventArgs)
+        Dim keyEvent As System.Windows.Forms.KeyEventArgs = e
 
         'Determine whether the keystroke is a number from the top of the keyboard.
         nonNumberEntered = False
