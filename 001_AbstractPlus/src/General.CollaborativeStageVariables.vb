@@ -392,7 +392,7 @@ Partial Module General
         Try
             ' Walks every number from 2861 to 2930. Numbers with no dictionary row return -1 and
             ' are skipped.
-            For i As Integer = CInt(2861) To CInt(2930)
+            For i As Integer = 2861 To 2930
                 Dim iRow As Integer
                 iRow = objNAACCRDict.GetIndexByNAACCRNumber(CStr(i), objbuffer)
                 If iRow <> -1 Then
@@ -624,28 +624,28 @@ Partial Module General
 
         Try
             'Make sure that there is at least ONE CS SSF value present (site-specific dialog box appears each time)
-            For i As Integer = CInt(2800) To CInt(2860)
+            For i As Integer = 2800 To 2860
                 If Not GetAbstractValues(CStr(i)).Trim = String.Empty Then
                     'If any item has a value, return back true
                     Return True
                 End If
             Next
 
-            For i As Integer = CInt(2861) To CInt(2930)
+            For i As Integer = 2861 To 2930
                 If Not GetAbstractValues(CStr(i)).Trim = String.Empty Then
                     'If any item has a value, return back True
                     Return True
                 End If
             Next
 
-            For i As Integer = CInt(2935) To CInt(2937)
+            For i As Integer = 2935 To 2937
                 If Not GetAbstractValues(CStr(i)).Trim = String.Empty Then
                     'If any item has a value, return back True
                     Return True
                 End If
             Next
 
-            For i As Integer = CInt(2940) To CInt(3050)
+            For i As Integer = 2940 To 3050
                 If Not GetAbstractValues(CStr(i)).Trim = String.Empty Then
                     'If any item has a value, return back True
                     Return True
