@@ -245,7 +245,6 @@ Public Class AbstractLock
         Dim sLockedBy As String = String.Empty
         Dim iAbstractNum As Integer = g_iSelectedAbstract
         Dim sUserInfo As New UserInformation
-        Dim retvalue As String
 
         Try
             dtLockInfo = objDBManager.GetAbstractLockInfo(Integer.Parse(iAbstractNum))
@@ -260,8 +259,7 @@ Public Class AbstractLock
 
                 End If
             End If
-            retvalue = sUserInfo.Name
-            Return retvalue
+            Return sUserInfo.Name
         Catch ex As Exception
             Log.Write("Problem occurred  in AbstractLock.GetAbstractLockedBy", ex.Message, True)
             Throw ex
