@@ -36,9 +36,7 @@ Partial Module General
     ''' </summary>
     Public Function CopyValueFromDataItem(NAACCRItemNumber1 As Integer, NAACCRItemNumber2 As Integer) As Boolean
         Try
-            Dim val As String = CStr(NAACCRItemNumber1)
-
-            Abstract.CopyDataItemValu(GetAbstractValues(val, True, True), CStr(NAACCRItemNumber2), False, True, "")
+            Abstract.CopyDataItemValu(GetAbstractValues(CStr(NAACCRItemNumber1), True, True), CStr(NAACCRItemNumber2), False, True, "")
 
             Return True
         Catch ex As Exception
