@@ -82,7 +82,7 @@ Public Class CSLookup
         Dim sFootNotes As String = String.Empty
         Dim sMsg As String = String.Empty
         Dim iTop As Integer = 25
-        Dim iHeight As IntPtr
+        Dim hWndText As IntPtr
         Dim iFldWidth As Integer
 
         Dim sFiller As String = String.Empty
@@ -236,8 +236,8 @@ Public Class CSLookup
                     With lblText
                         .Width = Me.Width - 70
                         .Text = strMsg
-                        iHeight = .Handle
-                        scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                        hWndText = .Handle
+                        scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                     End With
                     With txtMessage
                         .Top = iTop
@@ -264,8 +264,8 @@ Public Class CSLookup
                     With lblText
                         .Width = Me.Width - 25
                         .Text = sFiller
-                        iHeight = .Handle
-                        scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                        hWndText = .Handle
+                        scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                     End With
                     With txtNotes
                         .Top = iTop
@@ -349,8 +349,8 @@ Public Class CSLookup
                     With lblText
                         .Width = Me.Width - 25
                         .Text = sFiller
-                        iHeight = .Handle
-                        scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                        hWndText = .Handle
+                        scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                     End With
                     With txtFootNotes
                         .Top = iTop
@@ -433,8 +433,8 @@ Public Class CSLookup
                     With lblText
                         .Width = Me.Width - 45
                         .Text = sFiller
-                        iHeight = .Handle
-                        scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                        hWndText = .Handle
+                        scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                     End With
                     With txtMessage
                         .Top = iTop
@@ -461,8 +461,8 @@ Public Class CSLookup
                     With lblText
                         .Width = Me.Width - 25
                         .Text = sFiller
-                        iHeight = .Handle
-                        scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                        hWndText = .Handle
+                        scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                     End With
                     With txtNotes
                         .Top = iTop
@@ -538,8 +538,8 @@ Public Class CSLookup
                         With lblText
                             .Width = Me.Width - 25
                             .Text = sFiller
-                            iHeight = .Handle
-                            scount = GlobalVariables.SendMessageINT(iHeight.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
+                            hWndText = .Handle
+                            scount = GlobalVariables.SendMessageINT(hWndText.ToInt32, EM_GETLINECOUNT, 0, IntPtr.Zero)
                         End With
                         With txtFootNotes
                             .Top = iTop
