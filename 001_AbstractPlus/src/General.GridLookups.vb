@@ -31,7 +31,7 @@ Partial Module General
     Public Sub ConnectCurrentDBforCustomReport(ByRef rptReport As StiReport)
         Dim i As Integer
         Dim strConnectStr As String
-        Dim iDBCount As String
+        Dim strReportConnectStr As String
         Dim strTmp As String
         Dim bFound As Boolean
 
@@ -40,10 +40,10 @@ Partial Module General
             For i = 0 To rptReport.Dictionary.Databases.Count - 1
                 ' Every dictionary database is cast to StiOleDbDatabase, so a report holding any
                 ' other database type fails the cast, and the error reaches the caller.
-                iDBCount = CType(rptReport.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString
+                strReportConnectStr = CType(rptReport.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString
                 ' IndexOf here is case-sensitive, so a connection naming "ABSPLUS.MDB" is left
                 ' unchanged.
-                If (iDBCount.IndexOf("Absplus.mdb", 0) >= 0) Then
+                If (strReportConnectStr.IndexOf("Absplus.mdb", 0) >= 0) Then
                     strConnectStr = dbConnection.AbsPlus.ConnectionString
                     CType(rptReport.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString = _
                         strConnectStr
@@ -52,7 +52,7 @@ Partial Module General
                     ' Only the first entry naming Absplus.mdb or Custom.mdb is repointed. A report
                     ' that uses both keeps the later one's original connection.
                     Exit For
-                ElseIf (iDBCount.IndexOf("Custom.mdb", 0) >= 0) Then
+                ElseIf (strReportConnectStr.IndexOf("Custom.mdb", 0) >= 0) Then
                     strConnectStr = dbConnection.Custom.ConnectionString
                     CType(rptReport.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString = _
                         strConnectStr
