@@ -107,13 +107,13 @@ Public Class CompletionReport
     ''' Builds the monthly completed/incomplete breakdown. Access has no FULL OUTER JOIN, so every
     ''' variant unions a RIGHT JOIN (months that have incomplete abstracts) with a LEFT JOIN (months
     ''' that have completed abstracts). Together the two halves cover every month that appears on
-    ''' either side. bAll is True only when a date range was passed in; with no arguments it is
-    ''' False and the "all dates" queries and header are used.
+    ''' either side. bDateRange is True only when a date range was passed in; with no arguments it
+    ''' is False and the "all dates" queries and header are used.
     ''' </summary>
     Private Sub MonthlyStatusReport(Optional ByVal strFrom As String = "", Optional ByVal strTo As String = "")
         Dim strSql As StringBuilder = New StringBuilder()
         Dim strHowLong As String = String.Empty
-        Dim bAll As Boolean
+        Dim bDateRange As Boolean
         Dim strLowYear As String = String.Empty
         Dim strCurYear As String = String.Empty
         Dim IndateTime As Date
@@ -132,7 +132,7 @@ Public Class CompletionReport
         ' December of the current year. For example, on 10 June 2024 it gives "20220101" to
         ' "20241231".
         If String.IsNullOrEmpty(strFrom) Then
-            bAll = False
+            bDateRange = False
             IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             ' Str puts a leading space before a positive number, hence Trim. The "-" binds tighter
@@ -146,7 +146,7 @@ Public Class CompletionReport
 
             strHowLong = Str(DatePart("YYYY", (DateAdd(DateInterval.Year, -1, dDefaultStart)))).Trim
         Else
-            bAll = True
+            bDateRange = True
         End If
 
         ' When Select All is checked, btnOk_Click calls this method with no arguments. strFrom is
@@ -189,7 +189,7 @@ Public Class CompletionReport
         End With
 
         With strSql
-            If bAll = True Then
+            If bDateRange = True Then
                 ' Any DBType other than the Access resource value gets the SQL Server syntax.
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append("SELECT incomplete.year1 AS year1, incomplete.month1 as monthno,")
@@ -558,10 +558,10 @@ Public Class CompletionReport
             .strReportName = String.Format("{0}\{1}", objAppConfig.ReportTempaltePath, My.Resources.ReportCompletionStatus)
             .strFullReportName = My.Resources.ReportCompletionStatus
 
-            ' bAll False means no range was passed, so the header uses the "all" caption.
+            ' bDateRange False means no range was passed, so the header uses the "all" caption.
             ' Otherwise the header uses PrintStartDate and PrintEndDate as formatted in
             ' btnOk_Click.
-            If bAll = False Then
+            If bDateRange = False Then
                 .strHeader = My.Resources.CompletionReportAll
             Else
                 .strHeader = String.Format("{0}  {1} To {2}", My.Resources.CompleteReportDateRange, PrintStartDate, PrintEndDate)
@@ -574,7 +574,7 @@ Public Class CompletionReport
 
     Private Sub xMonthlyStatusReport(Optional ByVal strFrom As String = "", Optional ByVal strTo As String = "")
         Dim strSql As StringBuilder = New StringBuilder()
-        Dim bAll As Boolean
+        Dim bDateRange As Boolean
         Dim strLowYear As String = String.Empty
         Dim strHighYear As String = String.Empty
         Dim strCurYear As String = String.Empty
@@ -589,7 +589,7 @@ Public Class CompletionReport
 
 
         If String.IsNullOrEmpty(strFrom) Then
-            bAll = False
+            bDateRange = False
             IndateTime = Date.Today
             dDefaultStart = DateAdd(DateInterval.Day, -730, IndateTime)
             strFrom = Str(DatePart("YYYY", IndateTime)).Trim - 2 & String.Format("0101")
@@ -600,7 +600,7 @@ Public Class CompletionReport
 
             strCurYear = Str(DatePart("YYYY", (DateAdd(DateInterval.Year, -1, dDefaultStart)))).Trim
         Else
-            bAll = True
+            bDateRange = True
         End If
 
         If chkSelectAll.Checked = True Then
@@ -633,7 +633,7 @@ Public Class CompletionReport
         End With
 
         With strSql
-            If bAll = True Then
+            If bDateRange = True Then
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append("SELECT incomplete.year1 AS year1, incomplete.month1 as monthno,")
                     .Append(" IIF(incomplete.month1 = '01','January',")
@@ -978,7 +978,7 @@ Public Class CompletionReport
             .strReportName = String.Format("{0}\{1}", objAppConfig.ReportTempaltePath, My.Resources.ReportCompletionStatus)
             .strFullReportName = My.Resources.ReportCompletionStatus
 
-            If bAll = False Then
+            If bDateRange = False Then
                 .strHeader = My.Resources.CompletionReportAll
             Else
                 .strHeader = String.Format("{0}  {1} To {2}", My.Resources.CompleteReportDateRange, PrintStartDate, PrintEndDate)
