@@ -121,15 +121,15 @@ Public Class DisplayEditErrors
         Dim sHeader As String
         Dim sDescription As String
         Dim sEditTag As Object
-        Dim obj As EDITS50Wrapper.Edit
+        Dim objEdit As EDITS50Wrapper.Edit
 
         Try
             ' Tag is built in PopulateMessage as "handle| index| name". The space after each pipe
             ' leaves a leading space on element 2, so it must be trimmed before the Edits lookup.
             sEditTag = sender.tag.ToString.Split("|")
             sHeader = My.Resources.DisplayEditErrorsEditDesc & sEditTag(2)
-            obj = objEditHelper.CurrentEditset.Edits(sEditTag(2).ToString.Trim)
-            sDescription = obj.Description
+            objEdit = objEditHelper.CurrentEditset.Edits(sEditTag(2).ToString.Trim)
+            sDescription = objEdit.Description
             sDescription = SplitOnWordBoundary(sDescription, 80)
 
             'Loading the help message from EDITS
