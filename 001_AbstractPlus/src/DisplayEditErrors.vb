@@ -489,7 +489,7 @@ Public Class DisplayEditErrors
 
     Private Sub PopulateHeader()
         Dim lbl As Label
-        Dim vert As Integer
+        Dim iLabelWidth As Integer
 
         lbl = New System.Windows.Forms.Label
         With lbl
@@ -538,7 +538,7 @@ Public Class DisplayEditErrors
         lbl.Left = 5
 
 
-        vert = lbl.Width
+        iLabelWidth = lbl.Width
         pnlError.Controls.Add(lbl)
 
 
@@ -551,7 +551,7 @@ Public Class DisplayEditErrors
         lbl.ForeColor = Color.Black
 
         lbl.Top = r
-        lbl.Left = vert + 10
+        lbl.Left = iLabelWidth + 10
         r = r + 25
         pnlError.Controls.Add(lbl)
         lbl = New System.Windows.Forms.Label
@@ -565,7 +565,7 @@ Public Class DisplayEditErrors
         lbl.Left = 5
 
 
-        vert = lbl.Width
+        iLabelWidth = lbl.Width
         pnlError.Controls.Add(lbl)
 
         lbl = New System.Windows.Forms.Label
@@ -577,7 +577,7 @@ Public Class DisplayEditErrors
         lbl.ForeColor = Color.Firebrick
 
         lbl.Top = r
-        lbl.Left = vert + 10
+        lbl.Left = iLabelWidth + 10
         r = r + 25
         pnlError.Controls.Add(lbl)
 
