@@ -195,10 +195,10 @@ Public Class ExportLog
 
   Private Sub ExportLog_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
     ' The range defaults to 1 January of the current year through today.
-    Dim strTmp As Date = Date.Today
+    Dim dteCurrDate As Date = Date.Today
 
-    dtFrom.Value = CDate("01/01/" & CStr(Year(strTmp)))
-    dtTo.Value = strTmp
+    dtFrom.Value = CDate("01/01/" & CStr(Year(dteCurrDate)))
+    dtTo.Value = dteCurrDate
 
     ' LoadData relies on exactly these twelve rows, in this order, at indexes 0 to 11.
     With tblExportType.Rows
