@@ -614,10 +614,10 @@ Partial Module General
 
                 LoadDictionary(_baseDictionary)
                 Dim variabel As Long
-                Dim _flattoXML = New XMLExchangePlus.XmlToFlatConverter(_baseDictionary, txtImportFile)
+                Dim _xmlToFlat = New XMLExchangePlus.XmlToFlatConverter(_baseDictionary, txtImportFile)
                 ' For the current version, the header total is replaced by a count taken from the
                 ' file itself.
-                iTotalTumorAbstract = _flattoXML.GetRecordsCount(txtImportFile)
+                iTotalTumorAbstract = _xmlToFlat.GetRecordsCount(txtImportFile)
                 variabel = iTotalTumorAbstract
 
             ElseIf (objApp.PrevNAACCRVersion = sVersion.Trim) Then
