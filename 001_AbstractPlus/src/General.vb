@@ -24,12 +24,12 @@ Partial Module General
         Dim dbFullName As String
         Try
             dbFullName = String.Format("{0}\{1}", objAppConfig.HematopoieticDataBasePath, My.Resources.SEERHemeDBFileName)
-            Dim iArray As Integer
+            Dim iFoundNameLength As Integer
             ' Dir$ returns an empty string when the file is absent, so a length above zero means
             ' it exists.
-            iArray = Dir$(dbFullName).Length
+            iFoundNameLength = Dir$(dbFullName).Length
             'check to see if file failed to copy for some reason
-            If iArray > 0 Then
+            If iFoundNameLength > 0 Then
                 ' Opens the database file with the application associated with its file type.
                 Process.Start(dbFullName)
             Else
@@ -37,8 +37,8 @@ Partial Module General
                 dbFullName = String.Format("{0}\{1}", objAppConfig.HematopoieticDataBasePath, My.Resources.SEERHemeDBFileName)
                 ' The path is rebuilt from the configuration and checked again after the dialog.
                 ' If the file is still absent, only the install message is shown.
-                iArray = Dir$(dbFullName).Length
-                If iArray > 0 Then
+                iFoundNameLength = Dir$(dbFullName).Length
+                If iFoundNameLength > 0 Then
                     Process.Start(dbFullName)
                 Else
                     MessageBox.Show(My.Resources.SEERHemeInstallMsg, My.Resources.SEERHemeInstallTitle,
