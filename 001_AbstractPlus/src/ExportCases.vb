@@ -9,7 +9,7 @@ Public Class ExportCases
     'Variables used for reading from the dictionary to identify Abstract fields
     Dim objDT As DataTable
     Dim objAbstract As DataTable
-    Dim objAbstracts As DataRow
+    Dim objRow As DataRow
     Dim strFields() As String
     Dim strAuditFields() As String
 
@@ -64,9 +64,9 @@ Public Class ExportCases
                     ' Builds a list with a leading separator, e.g. ", 12, 15"; the leading ", " is
                     ' removed once the loop ends.
                     sAbsRefIDs = $"{sAbsRefIDs}, {dr("AbsRefID")}"
-                    objAbstracts = objAbstract.NewRow()
-                    objDBManager.GetAbstractForExport(CLng(dr("AbsRefID")), objAbstracts, objDT)
-                    objAbstract.Rows.Add(objAbstracts)
+                    objRow = objAbstract.NewRow()
+                    objDBManager.GetAbstractForExport(CLng(dr("AbsRefID")), objRow, objDT)
+                    objAbstract.Rows.Add(objRow)
 
                     iRecordCount += 1
                     ' Percent of rows done, e.g. the 3rd of 4 rows gives 75.
