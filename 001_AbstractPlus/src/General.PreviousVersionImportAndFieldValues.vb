@@ -85,8 +85,7 @@ Partial Module General
             ' CInt rounds rather than truncates, so a file whose length is not a whole number of
             ' records still reports a nearby count. Example: 10,200 bytes at a stride of 102 gives
             ' 100 records.
-            Dim plTotal As Integer = CInt(lngFileLength / lRecLen)
-            lblTotal.Text = plTotal
+            lblTotal.Text = CInt(lngFileLength / lRecLen)
 
             If objStream IsNot Nothing Then
                 objStream.Close()
