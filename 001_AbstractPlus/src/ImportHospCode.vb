@@ -89,7 +89,7 @@ Public Class ImportHospCode
                 txtCrLf.Text = "No"
             End If
             ' The record count is file size over record length, e.g. 23,000 bytes / 115 = 200.
-            txtTotalRec.Text = CDbl(lLen / lRecLen)
+            txtTotalRec.Text = lLen / lRecLen
 
         Catch exc As Exception
             MessageBox.Show(My.Resources.ImportFileOpenError & " " & exc.Message, _
