@@ -249,9 +249,9 @@ Partial Public Class ManageAuditDisplayTypes
         End If
 
         objEditPref = GlobalVariables.objEditsetPref
-        objEditPref.RunOnOpen = ((CType(chkRunEditsOpen.CheckState, System.Windows.Forms.CheckState)))
-        objEditPref.RunOnSave = ((CType(chkRunEditsSave.CheckState, System.Windows.Forms.CheckState)))
-        objEditPref.SuppressInit = ((CType(chkSuppressInit.CheckState, System.Windows.Forms.CheckState)))
+        objEditPref.RunOnOpen = chkRunEditsOpen.CheckState
+        objEditPref.RunOnSave = chkRunEditsSave.CheckState
+        objEditPref.SuppressInit = chkSuppressInit.CheckState
 
         If chkEmpty.Checked = True Then
             iOption = 1
