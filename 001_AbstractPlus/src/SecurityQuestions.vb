@@ -557,7 +557,7 @@ Public Class SecurityQuestions
                 ' gets a random number from the collection
                 RanNum = Me.RandomNumber(0, Y.Count + 1)
                 ' Puts the result in an new array spot
-                z(I) = CType(Y.Item(RanNum), Object)
+                z(I) = Y.Item(RanNum)
                 ' If the random number is Unique.
                 If Unique Then
                     ' Remove the number from the available choices
