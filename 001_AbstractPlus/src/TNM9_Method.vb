@@ -1901,7 +1901,7 @@ Public Module TNM9_Method
                 End If
                 If ctl.GetType.FullName = "AbstractPlus.RPCombobox.RPCombobox" Then
                     Dim rpCbo As New Object
-                    rpCbo = CType(ctl, Object)
+                    rpCbo = ctl
                     If rpCbo.SelectedIndex = -1 Then
                         rpCbo.SelectedText = ""
                     Else
