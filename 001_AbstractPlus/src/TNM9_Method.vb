@@ -1447,12 +1447,12 @@ Public Module TNM9_Method
                     ' characters in place. Padding makes a short value blank out the rest of the
                     ' old one: "9" with length 4 writes "9   ". A longer value is cut at
                     ' FieldLength.
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.AJCCID.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.AJCCID.PadRight(drNaaccr("FieldLength"))
                 End If
                 ' str is only filled here and does not affect the buffer.
                 str = "".PadRight(drNaaccr("FieldLength"))
                 If (drNaaccr("NAACCR_Item_No") = 3800) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength"))
 
                 End If
             Next
@@ -1490,34 +1490,34 @@ Public Module TNM9_Method
 
                 ' get SSDI values and populate them to the NAACCR Buffer
                 If (drNaaccr("NAACCR_Item_No") = 220 AndAlso schemaAJCCObj.Sex <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.Sex.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Sex.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 230 AndAlso schemaAJCCObj.DxAge <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.DxAge.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.DxAge.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 400 AndAlso schemaAJCCObj.PrimarySite <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.PrimarySite.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.PrimarySite.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 522 AndAlso schemaAJCCObj.Histology <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.Histology.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Histology.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 523 AndAlso schemaAJCCObj.Behavior <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.Behavior.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Behavior.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 995 AndAlso schemaAJCCObj.AJCCID <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.AJCCID.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.AJCCID.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 3800 AndAlso schemaAJCCObj.SchemaID <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 3926 AndAlso schemaAJCCObj.SchemaDiscriminator1 <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.SchemaDiscriminator1.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator1.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 3927 AndAlso schemaAJCCObj.SchemaDiscriminator2 <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.SchemaDiscriminator2.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator2.PadRight(drNaaccr("FieldLength"))
                 End If
                 If (drNaaccr("NAACCR_Item_No") = 3928 AndAlso schemaAJCCObj.SchemaDiscriminator3 <> Nothing) Then
-                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = CStr(schemaAJCCObj.SchemaDiscriminator3.PadRight(drNaaccr("FieldLength")))
+                    Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator3.PadRight(drNaaccr("FieldLength"))
                 End If
 
             Next
