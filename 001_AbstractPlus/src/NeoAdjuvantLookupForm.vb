@@ -398,12 +398,12 @@ Public Class NeoAdjuvantLookupForm
                 sCellValue = InputBox(sAnswer, My.Resources.CSLookupMsgTitle, sDefValue)
                 ' After the first try, the default text becomes the error message with the
                 ' required length.
-                sDefValue = String.Format("{0} {1}", My.Resources.CSLookupMsgError, CStr(sValues(0)).Length)
+                sDefValue = String.Format("{0} {1}", My.Resources.CSLookupMsgError, sValues(0).Length)
                 ' An empty entry or Cancel leaves without writing anything.
                 If sCellValue.Length = 0 Then
                     Exit Sub
                 End If
-            Loop Until sCellValue >= sValues(0) And sCellValue <= sValues(1) And sCellValue.Trim.Length = CStr(sValues(0)).Length
+            Loop Until sCellValue >= sValues(0) And sCellValue <= sValues(1) And sCellValue.Trim.Length = sValues(0).Length
             Me.Owner = AbstractPlusMDI
         End If
 
