@@ -33,7 +33,7 @@ Public Class RunCustomAuditReport
             ' We need to go in a loop
             For i = 0 To report.Dictionary.Databases.Count - 1
                 ' check whether DataSource is a master file or not
-                If CStr(CType(report.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString).IndexOf("Master.mdb", 0) < 0 Then
+                If CType(report.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString.IndexOf("Master.mdb", 0) < 0 Then
                     ' we replace the connectionstring from ***.rep file with our calculated connectionstring
                     CType(report.Dictionary.Databases(i), Stimulsoft.Report.Dictionary.StiOleDbDatabase).ConnectionString = oConn
                     report.Dictionary.Synchronize()
