@@ -200,7 +200,7 @@ Partial Module TNM7_Method
                     ' Width is the MDI width divided by 2.21, e.g. 1500 gives 679 (CInt rounds
                     ' 678.7). The form is right-aligned to the primary screen's working area.
                     g_HistologyICDO3LookupForm.Width = CInt(AbstractPlusMDI.Width / 2.21)
-                    g_HistologyICDO3LookupForm.Left = CInt(Screen.PrimaryScreen.WorkingArea.Width) - g_HistologyICDO3LookupForm.Width
+                    g_HistologyICDO3LookupForm.Left = Screen.PrimaryScreen.WorkingArea.Width - g_HistologyICDO3LookupForm.Width
                     g_HistologyICDO3LookupForm.Top = 25
                     g_HistologyICDO3LookupForm.Height = AbstractPlusMDI.Height - 35
                     g_HistologyICDO3LookupForm.dgLookup.RowHeadersVisible = False
@@ -218,7 +218,7 @@ Partial Module TNM7_Method
                     g_HistologyICDO2LookupForm.txtSearch.Text = ""
                     g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO2Keys("")
                     g_HistologyICDO2LookupForm.Width = CInt(AbstractPlusMDI.Width / 2.21)
-                    g_HistologyICDO2LookupForm.Left = CInt(Screen.PrimaryScreen.WorkingArea.Width) - g_HistologyICDO2LookupForm.Width
+                    g_HistologyICDO2LookupForm.Left = Screen.PrimaryScreen.WorkingArea.Width - g_HistologyICDO2LookupForm.Width
                     g_HistologyICDO2LookupForm.Top = 25
                     g_HistologyICDO2LookupForm.Height = AbstractPlusMDI.Height - 35
                     g_HistologyICDO2LookupForm.dgLookup.RowHeadersVisible = False
