@@ -508,7 +508,7 @@ Module PrintAuditReports
         For i = 0 To UBound(AuditCaseResults) - 1
             With AuditCaseResults(i)
                 GlobalVariables.objDBManager.SaveAuditCasefindingResultsRecords(
-                    .sCaption, .iTotal, CDbl(.iTotal / iCaseFindingTotal))
+                    .sCaption, .iTotal, .iTotal / iCaseFindingTotal)
             End With
         Next
 
