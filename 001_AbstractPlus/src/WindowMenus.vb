@@ -80,7 +80,7 @@ Module WindowMenus
     ''' <summary>
     ''' The combined value is &amp;H3F, which is 63.
     ''' </summary>
-    Private Const MIIM_EVERYTHING As Integer = &H1 Or &H2 Or &H4 Or &H8 Or &H10 Or &H20
+    Private Const MIIM_EVERYTHING As Integer = MIIM_STATE Or MIIM_ID Or MIIM_SUBMENU Or MIIM_CHECKMARKS Or MIIM_TYPE Or MIIM_DATA
 
     ' SC_Constants
     Private Const SC_SIZE As Long = &HF000&
