@@ -119,7 +119,7 @@ Public Class NeoAdjuvantLookupForm
                     Dim msgHandle As IntPtr = lblText.Handle
                     ' The count is taken before TrimEnd, so the trailing blank lines also add to
                     ' the height.
-                    iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), &HBA, 0, IntPtr.Zero)
+                    iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), EM_GETLINECOUNT, 0, IntPtr.Zero)
 
 
                     With Me.txtMessage
@@ -151,7 +151,7 @@ Public Class NeoAdjuvantLookupForm
 
 
                     Dim msgHandle As IntPtr = lblText.Handle
-                    iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), &HBA, 0, IntPtr.Zero)
+                    iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), EM_GETLINECOUNT, 0, IntPtr.Zero)
 
 
                     With Me.txtNotes
@@ -241,7 +241,7 @@ Public Class NeoAdjuvantLookupForm
 
 
                         Dim msgHandle As IntPtr = lblText.Handle
-                        iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), &HBA, 0, IntPtr.Zero)
+                        iLineNumbers = GlobalVariables.SendMessageINT(CType(msgHandle.ToInt32(), IntPtr), EM_GETLINECOUNT, 0, IntPtr.Zero)
 
 
                         With Me.txtFootNotes
