@@ -1442,7 +1442,7 @@ Public Module TNM9_Method
 
             For Each drNaaccr In results
 
-                If (drNaaccr("NAACCR_Item_No") = 995) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_AJCCID) Then
                     ' The Mid statement counts from one and overwrites at most FieldLength
                     ' characters in place. Padding makes a short value blank out the rest of the
                     ' old one: "9" with length 4 writes "9   ". A longer value is cut at
@@ -1451,7 +1451,7 @@ Public Module TNM9_Method
                 End If
                 ' str is only filled here and does not affect the buffer.
                 str = "".PadRight(drNaaccr("FieldLength"))
-                If (drNaaccr("NAACCR_Item_No") = 3800) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_SchemaID) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength"))
 
                 End If
@@ -1474,49 +1474,49 @@ Public Module TNM9_Method
 
         Try
             'SSDI Items with populated values for reference. 
-            SSDIItems.Add(220) 'Sex
-            SSDIItems.Add(230) 'Age
-            SSDIItems.Add(400) 'Primary Site
-            SSDIItems.Add(522) 'Histology
-            SSDIItems.Add(523) 'Behavior
-            SSDIItems.Add(995) 'AJCC ID
-            SSDIItems.Add(3800) 'Schema ID
-            SSDIItems.Add(3926) 'Schema Discriminator 1
-            SSDIItems.Add(3927) 'Schema Discriminator 2
-            SSDIItems.Add(3928) 'Schema Discriminator 3
+            SSDIItems.Add(GlobalVariables.naaccrItem_Sex) 'Sex
+            SSDIItems.Add(GlobalVariables.naaccrItem_Age) 'Age
+            SSDIItems.Add(GlobalVariables.naaccrItem_PriSite) 'Primary Site
+            SSDIItems.Add(GlobalVariables.naaccrItem_Histo) 'Histology
+            SSDIItems.Add(GlobalVariables.naaccrItem_Behavior) 'Behavior
+            SSDIItems.Add(GlobalVariables.naaccrItem_AJCCID) 'AJCC ID
+            SSDIItems.Add(GlobalVariables.naaccrItem_SchemaID) 'Schema ID
+            SSDIItems.Add(GlobalVariables.naaccrItem_SDisc1) 'Schema Discriminator 1
+            SSDIItems.Add(GlobalVariables.naaccrItem_SDisc2) 'Schema Discriminator 2
+            SSDIItems.Add(GlobalVariables.naaccrItem_SDisc3) 'Schema Discriminator 3
 
             'Retrieve Items from the Dictionary
             For Each drNaaccr In NAACCRDictionary.Rows
 
                 ' get SSDI values and populate them to the NAACCR Buffer
-                If (drNaaccr("NAACCR_Item_No") = 220 AndAlso schemaAJCCObj.Sex <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_Sex AndAlso schemaAJCCObj.Sex <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Sex.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 230 AndAlso schemaAJCCObj.DxAge <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_Age AndAlso schemaAJCCObj.DxAge <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.DxAge.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 400 AndAlso schemaAJCCObj.PrimarySite <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_PriSite AndAlso schemaAJCCObj.PrimarySite <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.PrimarySite.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 522 AndAlso schemaAJCCObj.Histology <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_Histo AndAlso schemaAJCCObj.Histology <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Histology.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 523 AndAlso schemaAJCCObj.Behavior <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_Behavior AndAlso schemaAJCCObj.Behavior <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.Behavior.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 995 AndAlso schemaAJCCObj.AJCCID <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_AJCCID AndAlso schemaAJCCObj.AJCCID <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.AJCCID.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 3800 AndAlso schemaAJCCObj.SchemaID <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_SchemaID AndAlso schemaAJCCObj.SchemaID <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaID.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 3926 AndAlso schemaAJCCObj.SchemaDiscriminator1 <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_SDisc1 AndAlso schemaAJCCObj.SchemaDiscriminator1 <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator1.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 3927 AndAlso schemaAJCCObj.SchemaDiscriminator2 <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_SDisc2 AndAlso schemaAJCCObj.SchemaDiscriminator2 <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator2.PadRight(drNaaccr("FieldLength"))
                 End If
-                If (drNaaccr("NAACCR_Item_No") = 3928 AndAlso schemaAJCCObj.SchemaDiscriminator3 <> Nothing) Then
+                If (drNaaccr("NAACCR_Item_No") = GlobalVariables.naaccrItem_SDisc3 AndAlso schemaAJCCObj.SchemaDiscriminator3 <> Nothing) Then
                     Mid(NAACCRBuffer, drNaaccr("ColumnStart"), drNaaccr("FieldLength")) = schemaAJCCObj.SchemaDiscriminator3.PadRight(drNaaccr("FieldLength"))
                 End If
 
@@ -1732,8 +1732,8 @@ Public Module TNM9_Method
             If Not schemaDiscriminator Is Nothing Then
                 ' Items 3926 and 3927 are the discriminator 1 and 2 slots, as listed in
                 ' PopulateSSDIValues.
-                schemaTable1Disc = schemaDiscriminator.GetTableByDataItem(3926)
-                schemaTable2Disc = schemaDiscriminator.GetTableByDataItem(3927)
+                schemaTable1Disc = schemaDiscriminator.GetTableByDataItem(GlobalVariables.naaccrItem_SDisc1)
+                schemaTable2Disc = schemaDiscriminator.GetTableByDataItem(GlobalVariables.naaccrItem_SDisc2)
 
 
                 Dim discLook As New Discriminator
@@ -2137,11 +2137,11 @@ Public Module TNM9_Method
                                     ' When both discriminators are blank and listed, 3927 wins
                                     ' because it is tested after 3926.
                                     For Each ssdiItem As DataItem In schma.SSDIs
-                                        If ssdiItem = 3926 AndAlso tnm9SchemaObj.SchemaDiscriminator1.Trim.Length = 0 Then
-                                            focusTNM9Field = 3926
+                                        If ssdiItem = GlobalVariables.naaccrItem_SDisc1 AndAlso tnm9SchemaObj.SchemaDiscriminator1.Trim.Length = 0 Then
+                                            focusTNM9Field = GlobalVariables.naaccrItem_SDisc1
                                         End If
-                                        If ssdiItem = 3927 AndAlso tnm9SchemaObj.SchemaDiscriminator2.Trim.Length = 0 Then
-                                            focusTNM9Field = 3927
+                                        If ssdiItem = GlobalVariables.naaccrItem_SDisc2 AndAlso tnm9SchemaObj.SchemaDiscriminator2.Trim.Length = 0 Then
+                                            focusTNM9Field = GlobalVariables.naaccrItem_SDisc2
                                         End If
                                     Next
                                 End If
@@ -2266,10 +2266,10 @@ Public Module TNM9_Method
                                     secondaryMessage = ""
                                     If tnm9SchemaObj.SchemaError = 12 Then
                                         secondaryMessage = "Invalid Schema Discriminator 1"
-                                        tnm = 3926
+                                        tnm = GlobalVariables.naaccrItem_SDisc1
                                     ElseIf tnm9SchemaObj.SchemaError = 13 Then
                                         secondaryMessage = "Invalid Schema Discriminator 2"
-                                        tnm = 3927
+                                        tnm = GlobalVariables.naaccrItem_SDisc2
                                     End If
                                     MessageBox.Show(secondaryMessage, "Schema Discriminator", MessageBoxButtons.OK)
                                     Abstract.SetFocusCtl(tnm)
@@ -2278,11 +2278,11 @@ Public Module TNM9_Method
 
                                 If Not schma Is Nothing Then
                                     For Each ssdiItem In schma.SSDIs
-                                        If ssdiItem = 3926 AndAlso tnm9SchemaObj.SchemaDiscriminator1.Trim.Length = 0 Then
-                                            focusTNM9Field = 3926
+                                        If ssdiItem = GlobalVariables.naaccrItem_SDisc1 AndAlso tnm9SchemaObj.SchemaDiscriminator1.Trim.Length = 0 Then
+                                            focusTNM9Field = GlobalVariables.naaccrItem_SDisc1
                                         End If
-                                        If ssdiItem = 3927 AndAlso tnm9SchemaObj.SchemaDiscriminator2.Trim.Length = 0 Then
-                                            focusTNM9Field = 3927
+                                        If ssdiItem = GlobalVariables.naaccrItem_SDisc2 AndAlso tnm9SchemaObj.SchemaDiscriminator2.Trim.Length = 0 Then
+                                            focusTNM9Field = GlobalVariables.naaccrItem_SDisc2
                                         End If
                                     Next
                                 End If
@@ -2956,7 +2956,7 @@ Public Module TNM9_Method
             stageGroupList = TNM7_StageObject.GetRequiredDataItems(schemaIndex)
             For Each item As TNM_Staging.TableInfo In stageGroupList
                 ' Items 980 and 920 are left out of the required list.
-                If item.naaccrItemNumber <> 980 AndAlso item.naaccrItemNumber <> 920 Then
+                If item.naaccrItemNumber <> GlobalVariables.naaccrItem_cliDesc AndAlso item.naaccrItemNumber <> GlobalVariables.naaccrItem_pstDesc Then
 
                     tblNaaccr.Rows.Add(item.naaccrItemNumber, item.dataElement)
                 End If
@@ -3677,14 +3677,14 @@ Public Module TNM9_Method
                 Dim fldStart As Integer = CInt(dr("fieldStart"))
                 Dim fldLength As Integer = CInt(dr("fieldlength"))
                 fldNum = CInt(dr("fieldNumber"))
-                If (fldNum = 220) Then
+                If (fldNum = GlobalVariables.naaccrItem_Sex) Then
                     If (GetFieldValue(GlobalVariables.naaccrItem_Sex).Trim.Length = 0) Then
                         result = False
                         Exit For
                     End If
                 End If
 
-                If (fldNum = 230) Then
+                If (fldNum = GlobalVariables.naaccrItem_Age) Then
                     If (GetFieldValue(GlobalVariables.naaccrItem_Age).Trim.Length = 0) Then
                         result = False
                         Exit For
@@ -3692,7 +3692,7 @@ Public Module TNM9_Method
                 End If
 
 
-                If (fldNum = 390) Then
+                If (fldNum = GlobalVariables.naaccrItem_DxDate) Then
                     ' The diagnosis date needs at least four characters for a year.
                     If (GetFieldValue(GlobalVariables.naaccrItem_DxDate).Trim.Length < 4) Then
                         result = False
@@ -3701,7 +3701,7 @@ Public Module TNM9_Method
                 End If
 
 
-                If (fldNum = 400) Then
+                If (fldNum = GlobalVariables.naaccrItem_PriSite) Then
                     If (GetFieldValue(GlobalVariables.naaccrItem_PriSite).Trim.Length = 0) Then
                         result = False
                         Exit For
@@ -3709,14 +3709,14 @@ Public Module TNM9_Method
                 End If
 
 
-                If (fldNum = 522) Then
+                If (fldNum = GlobalVariables.naaccrItem_Histo) Then
                     If (GetFieldValue(GlobalVariables.naaccrItem_Histo).Trim.Length = 0) Then
                         result = False
                         Exit For
                     End If
                 End If
 
-                If (fldNum = 523) Then
+                If (fldNum = GlobalVariables.naaccrItem_Behavior) Then
                     If (GetFieldValue(GlobalVariables.naaccrItem_Behavior).Trim.Length = 0) Then
                         result = False
                         Exit For
