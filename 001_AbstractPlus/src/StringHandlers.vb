@@ -124,19 +124,19 @@ Module StringHandlers
     ''' <summary>
     ''' Same as TrimNullChars, except that Nothing gives "" instead of throwing.
     ''' </summary>
-    Public Function TrimNulls(ByRef str_Renamed As String) As String
+    Public Function TrimNulls(ByRef strValue As String) As String
         Try
-            If str_Renamed Is Nothing Then
+            If strValue Is Nothing Then
                 TrimNulls = ""
             Else
                 Dim iPos As Short
-                iPos = CShort(str_Renamed.IndexOf(Chr(0)))
+                iPos = CShort(strValue.IndexOf(Chr(0)))
                 If iPos >= 1 Then
-                    TrimNulls = str_Renamed.Substring(0, iPos)
+                    TrimNulls = strValue.Substring(0, iPos)
                 ElseIf iPos = 0 Then
                     TrimNulls = String.Empty
                 Else
-                    TrimNulls = str_Renamed
+                    TrimNulls = strValue
                 End If
 
             End If
