@@ -300,11 +300,11 @@ Partial Public Class DBManager
                     Case 31
                         ' The same reference number goes into every row, which links the five
                         ' records.
-                        odr1(sFieldName) = CLng(AbsRefID)
-                        odr2(sFieldName) = CLng(AbsRefID)
-                        odr3(sFieldName) = CLng(AbsRefID)
-                        odr4(sFieldName) = CLng(AbsRefID)
-                        odr5(sFieldName) = CLng(AbsRefID)
+                        odr1(sFieldName) = AbsRefID
+                        odr2(sFieldName) = AbsRefID
+                        odr3(sFieldName) = AbsRefID
+                        odr4(sFieldName) = AbsRefID
+                        odr5(sFieldName) = AbsRefID
 
                 End Select
             Next
