@@ -248,7 +248,7 @@ Partial Public Class DataManager
                 ' These fields are set after the loop, so they replace whatever the layout wrote
                 ' into the same columns.
                 dr1.Item("DateCreated") = Date.Now
-                dr1.Item("Completed") = CInt(istatus)
+                dr1.Item("Completed") = istatus
                 ' Only statuses 1 and 3 receive a completion date.
                 Select Case istatus
                     Case 1, 3
