@@ -243,7 +243,6 @@ Partial Public Class DataManager
         ' FieldDefault columns, so callers that read those must use another overload.
         Dim drCol As OleDbDataReader = Nothing
         Dim dssam As New DataSet("NAACCRDataset")
-        Dim dtDictionary As DataTable
         Dim dtConfiguration As New DataTable("Dictionary")
         Dim dcFieldName As New DataColumn("FieldName")
         Dim dcFieldNumber As New DataColumn("FieldNumber")
@@ -330,8 +329,7 @@ Partial Public Class DataManager
             End While
 
             drCol.Close()
-            dtDictionary = dtConfiguration
-            Return dtDictionary
+            Return dtConfiguration
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetDictionary", ex.Message + vbCrLf + strField, True)
             Throw ex
@@ -351,7 +349,6 @@ Partial Public Class DataManager
         Dim dsDictionary As New DataSet("NAACCRDataset")
         Dim drCol As OleDbDataReader = Nothing
         Dim dtDictionary As New DataTable("Dictionary")
-        Dim dtCaseDictionary As DataTable
         Dim drDictionaryRecord As DataRow
         Dim dcFieldName As New DataColumn("FieldName")
         Dim dcFieldNumber As New DataColumn("FieldNumber")
@@ -436,8 +433,7 @@ Partial Public Class DataManager
             drCol.Close()
 
             ' This is the same table as dtDictionary, and it stays owned by dsDictionary.
-            dtCaseDictionary = dsDictionary.Tables(0)
-            Return dtCaseDictionary
+            Return dsDictionary.Tables(0)
 
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetCaseDictionary", ex.Message, True)
@@ -452,7 +448,6 @@ Partial Public Class DataManager
     ''' <param name="strDictionaryTable">DICTIONARY TABLE NAME (e.g., dictionary_new)</param>
     Public Function GetExtractDictionary(strDictionaryTable As String) As DataTable
         ' The result has one column per dictionary field, in reader order, and no rows.
-        Dim dtDictionary As DataTable
         Dim dtExtract As New DataTable("Extract")
         Dim dcFieldName As DataColumn
         Dim drCol As OleDbDataReader = Nothing
@@ -474,8 +469,7 @@ Partial Public Class DataManager
             End While
 
             drCol.Close()
-            dtDictionary = dtExtract
-            Return dtDictionary
+            Return dtExtract
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetExtractDictionary", ex.Message, True)
             Throw
@@ -522,8 +516,7 @@ Partial Public Class DataManager
             End While
             drCol.Close()
 
-            Dim dtReturn As DataTable = dtExtract
-            Return dtReturn
+            Return dtExtract
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetPrintDataCountDictionary", ex.Message, True)
             Throw
