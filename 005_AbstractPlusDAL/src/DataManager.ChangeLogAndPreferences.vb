@@ -60,8 +60,7 @@ Partial Public Class DataManager
             objCMD.Connection = _conAbsPlus
             objCMD.CommandText = "SELECT  IIF(ISNULL(MAX(GROUPID)),1, MAX(GROUPID)+1 ) AS GID FROM MType_ChangeLog"
 
-            Dim GID As Object = objCMD.ExecuteScalar
-            Return GID
+            Return objCMD.ExecuteScalar
 
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetNextGroupID", ex.Message, True)
