@@ -347,12 +347,9 @@ Partial Public Class DBManager
     ''' <remarks></remarks>
     Public Function GetAbstractCount() As Integer
         Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Abstracts", _conAbsPlus)
-        Dim count As Integer = 0
 
         Try
-            count = CInt(cmd.ExecuteScalar)
-
-            Return count
+            Return CInt(cmd.ExecuteScalar)
 
         Catch ex As Exception
             Log.Write("Problem occurred in GetAbstractCount", ex.Message, True)
@@ -370,12 +367,9 @@ Partial Public Class DBManager
     ''' <remarks></remarks>
     Public Function GetAuditCount() As Integer
         Dim cmd As New OleDbCommand("SELECT COUNT(*) FROM Audit WHERE Completed IN ('1','3')", _conAbsPlus) '1 - Completed; 3 - Recompleted
-        Dim count As Integer = 0
 
         Try
-            count = CInt(cmd.ExecuteScalar)
-
-            Return count
+            Return CInt(cmd.ExecuteScalar)
 
         Catch ex As Exception
             Log.Write("Problem occurred in GetAuditCount", ex.Message, True)

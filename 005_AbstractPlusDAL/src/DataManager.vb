@@ -117,11 +117,9 @@ Partial Public Class DataManager
 #Region "Abstracting Home"
 
     Public Function GetAbstractCount() As Integer
-        Dim AbstractCount As Integer
         Dim cmdAbsPlus As New OleDbCommand("SELECT COUNT(*) FROM Abstracts", _conAbsPlus)
         Try
-            AbstractCount = cmdAbsPlus.ExecuteScalar()
-            Return AbstractCount
+            Return cmdAbsPlus.ExecuteScalar()
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetAbstractCount", ex.Message, True)
             Throw ex
@@ -130,11 +128,9 @@ Partial Public Class DataManager
         End Try
     End Function
     Public Function GetAuditCount() As Integer
-        Dim AbstractCount As Integer
         Dim cmdAbsPlus As New OleDbCommand("SELECT COUNT(*) FROM Audit WHERE Completed IN ('1','3')", _conAbsPlus)
         Try
-            AbstractCount = cmdAbsPlus.ExecuteScalar()
-            Return AbstractCount
+            Return cmdAbsPlus.ExecuteScalar()
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditCount", ex.Message, True)
             Throw ex
