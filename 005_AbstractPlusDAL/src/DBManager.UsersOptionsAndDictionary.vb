@@ -138,9 +138,7 @@ Partial Public Class DBManager
             If _conAbsPlus.State = ConnectionState.Closed Then _conAbsPlus.Open()
             cmd.Connection = _conAbsPlus
             cmd.CommandText = "SELECT COUNT(*) FROM Users"
-            Dim cnt As Integer
-            cnt = cmd.ExecuteScalar()
-            Return cnt
+            Return cmd.ExecuteScalar()
         Catch ex As Exception
             Log.Write("Problem occurred in GetUserCount", ex.Message, True)
             Throw
