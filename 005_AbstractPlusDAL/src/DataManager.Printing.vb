@@ -220,7 +220,6 @@ Partial Public Class DataManager
     ''' Get the counts for a specific audit field for every tumor record passed into the method
     ''' </summary>
     Public Function GetAuditForPrintingDataCounts(sFieldName As String, sAbsRefIDs As String, sTableName As String, sTableName2 As String, sSearchFor As String) As Integer
-        Dim iValue As Integer
         ' This counts cases in sAbsRefIDs where the sTableName2 field is nonzero and the same
         ' field in sTableName equals sSearchFor. sAbsRefIDs is a comma list spliced into IN. For
         ' example, "12,15,20" limits the count to those three cases, and an empty list makes the
@@ -232,8 +231,7 @@ Partial Public Class DataManager
         Try
             ' Count returns 0 when nothing matches, never null, so CInt does not fail on an empty
             ' result.
-            iValue = CInt(cmd.ExecuteScalar())
-            Return iValue
+            Return CInt(cmd.ExecuteScalar())
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetAuditForPrintingDataCounts", ex.Message, True)
             Throw ex
