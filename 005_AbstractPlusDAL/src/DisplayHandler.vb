@@ -377,13 +377,11 @@ Partial Public Class DisplayHandler
 
        Public Function GetDisplayName(ByVal DisplayID As Integer) As String
            Dim comGet As New OleDbCommand("SELECT displayname FROM PREFERENCES WHERE displayid = " & DisplayID, _conCustom)
-           Dim strName As String = String.Empty
            Try
                ' This method opens _conCustom itself when it is closed and leaves it open
                ' afterward.
                If _conCustom.State = ConnectionState.Closed Then _conCustom.Open()
-               strName = comGet.ExecuteScalar
-               Return strName
+               Return comGet.ExecuteScalar
            Catch ex As Exception
                GlobalVariables.log.Write("Problem found in DisplayHandler.GetDisplayName" & vbNewLine & ex.Message, True, False)
                Throw
@@ -395,11 +393,9 @@ Partial Public Class DisplayHandler
        Public Function GetDisplayIndex(ByVal DisplayName As String, ByVal lDisplayType As Int64) As Integer
            Dim comDisplayID As New OleDbCommand(String.Format("SELECT DisplayID FROM PREFERENCES WHERE displayname = ? AND DisplayType = {0}", lDisplayType), _conCustom)
            comDisplayID.Parameters.AddWithValue("@DisplayName", If(DisplayName, String.Empty))
-           Dim iIndex As Integer = 0
            Try
                ' A name and type with no match return 0 rather than throwing.
-               iIndex = comDisplayID.ExecuteScalar
-               Return iIndex
+               Return comDisplayID.ExecuteScalar
            Catch ex As Exception
                Throw
            Finally
