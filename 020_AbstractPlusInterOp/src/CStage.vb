@@ -584,7 +584,7 @@ Public Class CStage
             Next
 
 
-            Dim temp2 As DataView = New DataView(tLookup)
+            Dim view As DataView = New DataView(tLookup)
 
             ' A single usable row marks the table as having a default. The code becomes that
             ' default only when one of the codes read equals the DefaultSSF25 resource. More than
@@ -973,7 +973,7 @@ Public Class CStage
                 End If
             Next
 
-            Dim temp2 As Object = New DataView(tLookup)
+            Dim view As Object = New DataView(tLookup)
 
             ' The same rule as the other overload. With more than one usable row, the caller must
             ' show the lookup. Otherwise the flag marks a default, and its code is the first
@@ -991,7 +991,7 @@ Public Class CStage
                 strDefault = String.Empty
             End If
 
-            Return temp2
+            Return view
         Catch ex As Exception
             Log.Write("Problem found in CStage.GetDefaultSSF25 " & Chr(13) & Chr(10) & ex.Message, True, False)
             Throw (ex)
