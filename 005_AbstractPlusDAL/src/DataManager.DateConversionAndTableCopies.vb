@@ -134,14 +134,14 @@ Partial Public Class DataManager
                         Case 1, 3, 5, 7, 8, 10, 12
                             ' Day 99 is allowed with a known month only if the year is not 9999.
                             If iDay = 99 Then
-                                If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                             ElseIf iDay < 1 Or iDay > 31 Then
                                 Return String.Empty
                             End If
 
                         Case 2
                             If iDay = 99 Then
-                                If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                             ElseIf iDay = 0 Then
                                 Return String.Empty
                             ElseIf iYear Mod 4 = 0 Then
@@ -152,7 +152,7 @@ Partial Public Class DataManager
 
                         Case 4, 6, 9, 11
                             If iDay = 99 Then
-                                If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                             ElseIf iDay < 1 Or iDay > 30 Then
                                 Return String.Empty
                             End If
@@ -162,12 +162,12 @@ Partial Public Class DataManager
                         Case 99
                             If iDay <> 99 Then
                                 If iDay < 1 Or iDay > 31 Then Return String.Empty
-                                If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                             End If
 
                         ' Month 88 is accepted only as the full 88/88/8888 combination.
                         Case 88
-                            If iDay <> 88 OrElse CDbl(strCentury & strYear) <> 8888 Then Return String.Empty
+                            If iDay <> 88 OrElse CDbl(strCentury & strYear) <> VAL_CS_NOT_APPLICABLE Then Return String.Empty
 
                         Case Else
                             Return String.Empty
@@ -300,14 +300,14 @@ L1:
 
                                 Case 1, 3, 5, 7, 8, 10, 12
                                     If iDay = 99 Then
-                                        If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                        If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                                     ElseIf iDay < 1 Or iDay > 31 Then
                                         Return String.Empty
                                     End If
 
                                 Case 2
                                     If iDay = 99 Then
-                                        If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                        If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                                     ElseIf iDay = 0 Then
                                         Return String.Empty
                                     ElseIf iYear Mod 4 = 0 Then
@@ -318,7 +318,7 @@ L1:
 
                                 Case 4, 6, 9, 11
                                     If iDay = 99 Then
-                                        If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                        If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                                     ElseIf iDay < 1 Or iDay > 30 Then
                                         Return String.Empty
                                     End If
@@ -326,11 +326,11 @@ L1:
                                 Case 99
                                     If iDay <> 99 Then
                                         If iDay < 1 Or iDay > 31 Then Return String.Empty
-                                        If CDbl(strCentury & strYear) = 9999 Then Return String.Empty
+                                        If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then Return String.Empty
                                     End If
 
                                 Case 88
-                                    If iDay <> 88 OrElse CDbl(strCentury & strYear) <> 8888 Then Return String.Empty
+                                    If iDay <> 88 OrElse CDbl(strCentury & strYear) <> VAL_CS_NOT_APPLICABLE Then Return String.Empty
 
                                 Case Else
                                     Return String.Empty
