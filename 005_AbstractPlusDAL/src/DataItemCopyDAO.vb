@@ -4,7 +4,7 @@ Imports AbstractPlus.Logger
 Public Class DataItemCopyDAO
 
     Public Function GetDataItemCopyMap(objConn As OleDbConnection) As DataTable
-        Dim scriptDoc As DataTable
+        Dim copyMap As DataTable
         Dim otbl As New DataTable
         Dim objCmd As New OleDbCommand
         Dim objAdapt As New OleDbDataAdapter
@@ -17,7 +17,7 @@ Public Class DataItemCopyDAO
             objCmd.CommandText = "SELECT * FROM DataItemCopyMap"
             objAdapt.SelectCommand = objCmd
             objAdapt.Fill(otbl)
-            scriptDoc = otbl
+            copyMap = otbl
         Catch ex As Exception
             Log.Write("Problem occurred in DataItemCopyDAO.GetDataItemCopyMap" & vbCrLf & ex.Message, CStr(True), False)
             Throw ex
@@ -26,7 +26,7 @@ Public Class DataItemCopyDAO
             objAdapt.Dispose()
             objCmd.Dispose()
         End Try
-        Return scriptDoc
+        Return copyMap
     End Function
 
 End Class
