@@ -38,7 +38,7 @@ Partial Public Class DBManager
                 sDtCaseComp = ConvertDateFormatToNAACCRFormat(sDtCaseComp)
                 ' Statuses 1 and 3 stamp today's date; any other status clears DtCaseComp to an
                 ' empty string.
-                If iStatus = 1 Or iStatus = 3 Then
+                If iStatus = AbstractStatus.Completed Or iStatus = AbstractStatus.CompletedButReadyToPrint Then
                     oleCmd.CommandText = String.Format("UPDATE Abstracts Set Completed = {0}, DtCaseComp = ? WHERE AbsRefID = {1}", iStatus, lAbsRefID)
                     ' OLE DB binds ? placeholders by position, so the parameter name is ignored
                     ' and the order of Add calls must match.
@@ -142,7 +142,7 @@ Partial Public Class DBManager
             Dim sDtCaseCompAudit As String = If(GetDtCaseCompAudit(lAbsRefID), String.Empty)
             If App.ChangeDtCaseCompleted = True Or sDtCaseCompAudit.Trim = String.Empty Then
                 sDtCaseComp = ConvertDateFormatToNAACCRFormat(sDtCaseComp)
-                If iStatus = 1 Or iStatus = 3 Then
+                If iStatus = AbstractStatus.Completed Or iStatus = AbstractStatus.CompletedButReadyToPrint Then
                     oleCmd.CommandText = String.Format("UPDATE Audit Set Completed = {0}, DtCaseComp = ? WHERE AbsRefID = {1}", iStatus, lAbsRefID)
                     oleCmd.Parameters.AddWithValue("@DtCaseComp", sDtCaseComp)
                 Else

@@ -232,7 +232,7 @@ Partial Public Class DBManager
             ' Only statuses 1 and 3 stamp a completion date. Any other status leaves DtCaseComp
             ' unset.
             Select Case istatus
-                Case 1, 3
+                Case AbstractStatus.Completed, AbstractStatus.CompletedButReadyToPrint
                     drAbstracts1.Item("DtCaseComp") = Format(Today(), "yyyyMMdd")
             End Select
 

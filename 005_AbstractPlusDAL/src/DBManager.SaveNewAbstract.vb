@@ -346,7 +346,7 @@ Partial Public Class DBManager
             ' DtCaseComp the layout supplied.
             Select Case iStatus
 
-                Case 1, 3
+                Case AbstractStatus.Completed, AbstractStatus.CompletedButReadyToPrint
 
                     'Complete
                     rowAbsText.Item("DtCaseComp") = Format(Today, "yyyyMMdd")

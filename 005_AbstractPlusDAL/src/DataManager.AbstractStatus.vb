@@ -43,7 +43,7 @@ Partial Public Class DataManager
                 _sDtCaseComp = ConvertDateFormatToNAACCRFormat(_sDtCaseComp)
                 ' Only statuses 1 and 3 stamp today's date; any other status clears
                 ' DtCaseComp.
-                If (iStatus = 1) Or (iStatus = 3) Then
+                If (iStatus = AbstractCompleted.Yes) Or (iStatus = AbstractCompleted.YesEditOverride) Then
                     cmd.CommandText = String.Format("UPDATE Abstracts Set Completed = {0}, DtCaseComp = '{1}' WHERE AbsRefID = {2}", iStatus, _sDtCaseComp, lAbsRefID)
                 Else
                     cmd.CommandText = String.Format("UPDATE Abstracts Set Completed = {0}, DtCaseComp = '' WHERE AbsRefID = {1}", iStatus, lAbsRefID)
@@ -161,7 +161,7 @@ Partial Public Class DataManager
 
             If (App.ChangeDtCaseCompleted) Or _sdtCaseCompDB.Trim = String.Empty Then
                 _sDtCaseComp = ConvertDateFormatToNAACCRFormat(_sDtCaseComp)
-                If (iStatus = 1) Or (iStatus = 3) Then
+                If (iStatus = AbstractCompleted.Yes) Or (iStatus = AbstractCompleted.YesEditOverride) Then
                     cmd.CommandText = String.Format("UPDATE Audit Set Completed = {0}, DtCaseComp = '{1}' WHERE AbsRefID = {2}", iStatus, _sDtCaseComp, lAbsRefID)
                 Else
                     cmd.CommandText = String.Format("UPDATE Audit Set Completed = {0}, DtCaseComp = '' WHERE AbsRefID = {1}", iStatus, lAbsRefID)

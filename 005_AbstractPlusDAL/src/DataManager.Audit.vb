@@ -214,7 +214,7 @@ Partial Public Class DataManager
          drAudit("Completed") = iStatus
          ' Only statuses 1 and 3 stamp the completion date.
          Select Case iStatus
-            Case 1, 3
+            Case AbstractCompleted.Yes, AbstractCompleted.YesEditOverride
                drAudit("DtCaseComp") = Format(Today, "yyyyMMdd")
          End Select
          drAudit2("RecType") = "A"

@@ -251,7 +251,7 @@ Partial Public Class DataManager
                 dr1.Item("Completed") = istatus
                 ' Only statuses 1 and 3 receive a completion date.
                 Select Case istatus
-                    Case 1, 3
+                    Case AbstractCompleted.Yes, AbstractCompleted.YesEditOverride
                         dr1.Item("DtCaseComp") = Format(Today(), "yyyyMMdd")
                 End Select
 

@@ -306,7 +306,7 @@ NextLoop:
             newItemRowOrig("Completed") = iStatus
             ' Only statuses 1 and 3 receive a case completion date.
             Select Case iStatus
-                Case 1, 3 : newItemRowOrig("DtCaseComp") = Format(Today, "yyyyMMdd")
+                Case AbstractCompleted.Yes, AbstractCompleted.YesEditOverride : newItemRowOrig("DtCaseComp") = Format(Today, "yyyyMMdd")
             End Select
             newItemRowFollowup("NAACCRRecVer") = sNAACCRVer
 
