@@ -392,53 +392,53 @@ Public Class CStage
             Select Case iFieldNo
 
                 Case Derived_AJCC6_T_Field
-                    iListNumber = 1
+                    iListNumber = eeDerivedTable.AJCC6_T
                     Exit Select
                 Case Derived_AJCC6_N_Field
-                    iListNumber = 2
+                    iListNumber = eeDerivedTable.AJCC6_N
                     Exit Select
                 Case Derived_AJCC6_M_Field
-                    iListNumber = 3
+                    iListNumber = eeDerivedTable.AJCC6_M
                     Exit Select
                 Case Derived_AJCC6_StGrp_Field
-                    iListNumber = 4
+                    iListNumber = eeDerivedTable.AJCC6_STAGE
                     Exit Select
                 Case Derived_SS1977_Field
-                    iListNumber = 5
+                    iListNumber = eeDerivedTable.SEERSS1977
                     Exit Select
                 Case Derived_SS2000_Field
-                    iListNumber = 6
+                    iListNumber = eeDerivedTable.SEERSS2000
                     Exit Select
                 Case Derived_AJCC6_T_Descr_Field
-                    iListNumber = 7
+                    iListNumber = eeDerivedTable.T_Eval
                     Exit Select
                 Case Derived_AJCC6_N_Descr_Field
-                    iListNumber = 8
+                    iListNumber = eeDerivedTable.N_Eval
                     Exit Select
                 Case Derived_AJCC6_M_Descr_Field
-                    iListNumber = 9
+                    iListNumber = eeDerivedTable.M_Eval
                     Exit Select
                 Case Derived_AJCC7_T_Field
-                    iListNumber = 10
+                    iListNumber = eeDerivedTable.AJCC7_T
                     Exit Select
                 Case Derived_AJCC7_N_Field
-                    iListNumber = 11
+                    iListNumber = eeDerivedTable.AJCC7_N
                     Exit Select
                 Case Derived_AJCC7_M_Field
-                    iListNumber = 12
+                    iListNumber = eeDerivedTable.AJCC7_M
                     Exit Select
                 Case Derived_AJCC7_StGrp_Field
-                    iListNumber = 13
+                    iListNumber = eeDerivedTable.AJCC7_STAGE
                     Exit Select
                 Case Derived_AJCC7_T_Descr_Field
                     ' The AJCC 7 descriptor fields share lists 7 to 9 with AJCC 6.
-                    iListNumber = 7
+                    iListNumber = eeDerivedTable.T_Eval
                     Exit Select
                 Case Derived_AJCC7_N_Descr_Field
-                    iListNumber = 8
+                    iListNumber = eeDerivedTable.N_Eval
                     Exit Select
                 Case Derived_AJCC7_M_Descr_Field
-                    iListNumber = 9
+                    iListNumber = eeDerivedTable.M_Eval
                     Exit Select
             End Select
 
