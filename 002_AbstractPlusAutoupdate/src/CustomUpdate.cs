@@ -24,21 +24,21 @@ namespace AbstractPlus.Autoupdate
         #region Get Custom Info
         public DataTable GetCustomInfo(OleDbConnection cn)
         {
-            string uniquePatientKey = "NonCER";
-            DataTable patientCustomData = new DataTable();
-            OleDbDataAdapter cmd = new OleDbDataAdapter();
+            string packageCategory = "NonCER";
+            DataTable customizationInfo = new DataTable();
+            OleDbDataAdapter adapter = new OleDbDataAdapter();
             OleDbCommand cmdSelect = new OleDbCommand();
             try
             {
                 if (cn.State != ConnectionState.Open) cn.Open();
                 cmdSelect.Connection = cn;
                 cmdSelect.CommandText = "SELECT * FROM CUSTOMIZATIONINFO";
-                cmd.SelectCommand = cmdSelect;
-                cmd.Fill(patientCustomData);
+                adapter.SelectCommand = cmdSelect;
+                adapter.Fill(customizationInfo);
                 cmdSelect.CommandText = "SELECT PackageCategory FROM PACKAGEINFO";
-                uniquePatientKey = cmdSelect.ExecuteScalar().ToString();
-                patientCustomData.Rows[0]["PackageCategory"] = uniquePatientKey;
-                return patientCustomData;
+                packageCategory = cmdSelect.ExecuteScalar().ToString();
+                customizationInfo.Rows[0]["PackageCategory"] = packageCategory;
+                return customizationInfo;
             }
             catch (Exception errRtn)
             {
@@ -48,7 +48,7 @@ namespace AbstractPlus.Autoupdate
             finally
             {
                 cn.Close();
-                cmd.Dispose();
+                adapter.Dispose();
             }
         }
         #endregion
