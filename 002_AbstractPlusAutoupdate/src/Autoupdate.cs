@@ -273,16 +273,16 @@ namespace AbstractPlus.Autoupdate
         private bool HasWritableAccess()
         {
             string msg = string.Empty;
-            string userTempFolder = string.Empty;
+            string writeErrorMessage = string.Empty;
 
             try
             {
 
                 // Order: the log folder under My Documents, then the install folder, then the
-                // database folder. userTempFolder is shared by all three calls.
-                bool isLogWritable = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(defaultLogFullName), ref userTempFolder);
-                bool isAppWritable = Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref userTempFolder);       //App install folder
-                return Common.objFileFolder.IsWritableFolder(Common.objMyConfig.DatabasePath, ref userTempFolder) && isLogWritable && isAppWritable;      //Network Shared Directory windows user  
+                // database folder. writeErrorMessage is shared by all three calls.
+                bool isLogWritable = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(defaultLogFullName), ref writeErrorMessage);
+                bool isAppWritable = Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref writeErrorMessage);       //App install folder
+                return Common.objFileFolder.IsWritableFolder(Common.objMyConfig.DatabasePath, ref writeErrorMessage) && isLogWritable && isAppWritable;      //Network Shared Directory windows user  
             }
             catch (Exception ex)
             {

@@ -193,12 +193,12 @@ namespace AbstractPlus.Autoupdate
         {
             string msg = string.Empty;
             bool result = true;
-            string newFileName = string.Empty;
+            string writeErrorMessage = string.Empty;
             try
             {
-                result = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(Common.objLogger.FileNameWithPath.Trim()), ref newFileName);
-                result &= Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref newFileName);
-                result &= Common.objFileFolder.IsWritableFolder(Common.gAccessDatabasePath, ref newFileName);
+                result = Common.objFileFolder.IsWritableFolder(Path.GetDirectoryName(Common.objLogger.FileNameWithPath.Trim()), ref writeErrorMessage);
+                result &= Common.objFileFolder.IsWritableFolder(Common.gApplicationPath, ref writeErrorMessage);
+                result &= Common.objFileFolder.IsWritableFolder(Common.gAccessDatabasePath, ref writeErrorMessage);
                 return result;
             }
             catch (Exception exp)
