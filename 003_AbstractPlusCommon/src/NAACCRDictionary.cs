@@ -278,7 +278,7 @@ namespace AbstractPlus.Common
                     row["FieldDefault"] = rw["defaultval"] == null
                                               ? string.Empty
                                               : rw["defaultval"];
-                    if (string.IsNullOrEmpty(rw["defaultval"]?.ToString() + (String)string.Empty))
+                    if (string.IsNullOrEmpty(rw["defaultval"]?.ToString() + string.Empty))
                     {
                         // Hard-coded defaults apply only when the database gives no default. For
                         // example, item 2100 gets today's date as yyyyMMdd, such as 20240315, and
@@ -314,7 +314,7 @@ namespace AbstractPlus.Common
                         }
                     }
                     // The entry value starts out equal to the default.
-                    row["FieldValue"] = row["FieldDefault"]?.ToString() + (String)string.Empty;
+                    row["FieldValue"] = row["FieldDefault"]?.ToString() + string.Empty;
 
                     row["FieldInvisible"] = rw["Invisible"];
                     row["FieldSection"] = rw["sectionname"] == null
@@ -482,7 +482,7 @@ namespace AbstractPlus.Common
                     row["FieldName"] = rw["FieldName"];
                     row["FieldDescription"] = rw["Description"];
                     row["FieldDefault"] = "";
-                    row["FieldValue"] = row["FieldDefault"]?.ToString() + (String)string.Empty;
+                    row["FieldValue"] = row["FieldDefault"]?.ToString() + string.Empty;
 
 
                     row["FieldInvisible"] = "";
