@@ -513,11 +513,9 @@ namespace LorraNo.Updater
         {
             try
             {
-                string[] files;
                 // sourceDir itself is listed. A filter starting with "*" is used as it is; any
                 // other is an extension, so "mdb" becomes "*.mdb".
-                files = Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
-                return files;
+                return Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
             }
             catch (Exception ex)
             {

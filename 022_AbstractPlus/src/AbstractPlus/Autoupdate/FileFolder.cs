@@ -480,8 +480,7 @@ namespace AbstractPlus.Autoupdate
             try
             {
                 DataTable dt = new DataTable();
-                string[] files = Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
-                return files;
+                return Directory.GetFiles(sourceDir, fileExtension.StartsWith("*") ? fileExtension : "*." + fileExtension);
             }
             catch (Exception ex)
             {
