@@ -62,8 +62,7 @@ namespace LorraNo.PriviNor
                 IntPtr ptr = nconv180_Convert_buffer_to_180(v160Input, rec_type);
                 // Reads ANSI characters up to the first null. A zero pointer yields null, not an
                 // empty string.
-                string v180Answer = Marshal.PtrToStringAnsi(ptr);
-                return v180Answer;
+                return Marshal.PtrToStringAnsi(ptr);
             }
             catch (Exception ex)
             {
