@@ -69,7 +69,6 @@ namespace LorraNo.Autoupdate
             string[] restrictions = null;
             int x;
             string s;
-            DataTable result;
 
             try
             {
@@ -93,9 +92,7 @@ namespace LorraNo.Autoupdate
                     // A name without an underscore yields ".mdb" as its database name.
                     dtTablesToUpdate.Rows.Add(GetDatabaseName(s) + ".mdb", GetTableName(s));
                 }
-                result = dtTablesToUpdate;
-
-                return result;
+                return dtTablesToUpdate;
             }
             catch (Exception ex)
             {
