@@ -251,7 +251,7 @@ namespace LorraNo.Autoupdate
             Catalog sourceCat = new Catalog();
             Catalog targetCat = new Catalog();
             Table sourceTable;
-            Column sourceColumn;
+            Column newColumn;
             Table destTable;
             string strTableName;
 
@@ -292,7 +292,7 @@ namespace LorraNo.Autoupdate
                 strTableName = strTableName.Replace(Path.GetFileName(fullTargetDatabaseFilename).Replace(".mdb", "_"), string.Empty);
 
                 destTable.Name = strTableName;
-                sourceColumn = null;
+                newColumn = null;
 
                 DataTable dtTempIndex = new DataTable();
                 dtTempIndex.Columns.Add("FieldNames");
@@ -312,18 +312,18 @@ namespace LorraNo.Autoupdate
                 Index ind = null;
                 foreach (Column column in sourceTable.Columns)
                 {
-                    sourceColumn = new Column();
+                    newColumn = new Column();
 
-                    sourceColumn.Type = column.Type;
-                    sourceColumn.DefinedSize = column.DefinedSize;
-                    sourceColumn.ParentCatalog = targetCat;
-                    sourceColumn.Precision = column.Precision;
-                    sourceColumn.DefinedSize = column.DefinedSize;
-                    sourceColumn.Attributes = column.Attributes;
-                    sourceColumn.Name = column.Name;
-                    sourceColumn.NumericScale = column.NumericScale;
+                    newColumn.Type = column.Type;
+                    newColumn.DefinedSize = column.DefinedSize;
+                    newColumn.ParentCatalog = targetCat;
+                    newColumn.Precision = column.Precision;
+                    newColumn.DefinedSize = column.DefinedSize;
+                    newColumn.Attributes = column.Attributes;
+                    newColumn.Name = column.Name;
+                    newColumn.NumericScale = column.NumericScale;
 
-                    destTable.Columns.Append(sourceColumn, ADOX.DataTypeEnum.adVarWChar, 0);
+                    destTable.Columns.Append(newColumn, ADOX.DataTypeEnum.adVarWChar, 0);
                     DataRow[] tempRow = dtTempIndex.Select("FieldNames ='" + column.Name + "'");
                     if (tempRow.Length > 0)
                     {
