@@ -289,7 +289,7 @@ namespace AbstractPlus.Autoupdate
         /// <returns></returns>
         public void XMove(DirectoryInfo sourceDir, DirectoryInfo targetDir, DataTable fileToExclude)
         {
-            string sourcePath = string.Empty;
+            string targetFileName = string.Empty;
             string extension = string.Empty;
             string targetPath = string.Empty;
             DataRow[] dr = null;
@@ -331,16 +331,16 @@ namespace AbstractPlus.Autoupdate
                     if (fiToBeMoved.Extension.ToUpper() != ".ZIP" && fiToBeMoved.Name.ToUpper() != "UPDATE.MDB" && dr.Length == 0)
                     {
                         Common.objLogger.Write("Copying " + toBeDeletedfile, false);
-                        sourcePath = Path.Combine(targetDir.ToString(), fiToBeMoved.Name);
-                        if (File.Exists(sourcePath))
+                        targetFileName = Path.Combine(targetDir.ToString(), fiToBeMoved.Name);
+                        if (File.Exists(targetFileName))
                         {
-                            if (Path.GetFileName(sourcePath) != "vssver2.scc")
+                            if (Path.GetFileName(targetFileName) != "vssver2.scc")
                             {
                                 File.Delete(Path.Combine(targetDir.ToString(), fiToBeMoved.Name));
                             }
                         }
 
-                        if (Path.GetFileName(sourcePath) != "vssver2.scc")
+                        if (Path.GetFileName(targetFileName) != "vssver2.scc")
                         {
                             if (fiToBeMoved.Extension.ToUpper() != ".ZIP" && fiToBeMoved.Name.ToUpper() != "UPDATE.MDB")
                             {
