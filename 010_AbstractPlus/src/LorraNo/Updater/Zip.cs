@@ -90,13 +90,13 @@ namespace LorraNo.Updater
                 using (stream)
                 {
                     //文件
-                    var folders = Directory.GetFiles(sourcePath);
+                    var files = Directory.GetFiles(sourcePath);
 
                     stream.SetLevel(9); //. Set the Zip Level between 0 and 9 (None – Max).
 
-                    foreach (var folder in folders)
+                    foreach (var file in files)
                     {
-                        entry = new ZipEntry(Path.GetFileName(folder));
+                        entry = new ZipEntry(Path.GetFileName(file));
 
                         // Each entry is stamped with the zip time, not the file's own modified
                         // time.
@@ -106,7 +106,7 @@ namespace LorraNo.Updater
 
                         var buffer = new byte[4096]; //Create the buffer.
 
-                        using (var fs = File.OpenRead(folder))
+                        using (var fs = File.OpenRead(file))
                         {
                             int sourceBytes;
 
