@@ -64,7 +64,7 @@ namespace LorraNo.Autoupdate
             }
             catch (Exception ex)
             {
-                if (conn.State != 0)
+                if (conn.State != (int)ADODB.ObjectStateEnum.adStateClosed)
                 {
                     conn.Close();
                 }
