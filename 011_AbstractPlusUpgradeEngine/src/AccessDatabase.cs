@@ -25,10 +25,10 @@ namespace AbstractPlus.UpgradeEngine
             {
                 // Only an underscore after the first character counts; a leading underscore or
                 // none at all yields an empty name, so GetTables then reports just ".mdb".
-                int result = s.IndexOf("_");
-                if (result > 0)
+                int delimiterPos = s.IndexOf("_");
+                if (delimiterPos > 0)
                 {
-                    return s.Substring(0, result);
+                    return s.Substring(0, delimiterPos);
                 }
                 else
                 {
@@ -51,10 +51,10 @@ namespace AbstractPlus.UpgradeEngine
         {
             try
             {
-                int result = s.IndexOf("_");
+                int delimiterPos = s.IndexOf("_");
                 // With no underscore IndexOf gives -1, so this returns the whole string;
                 // "Cases_Patient" gives "Patient".
-                return s.Substring(result + 1, s.Length - result - 1);
+                return s.Substring(delimiterPos + 1, s.Length - delimiterPos - 1);
             }
             catch (Exception ex)
             {
