@@ -490,14 +490,14 @@ namespace AbstractPlus.Autoupdate
         /// </summary>
         public DataTable GetAvailableUpdateInfo(string xmlGenericString, string xmlCustomString)
         {
-            int genericPreqPackVer = 0;
             int genPackVersion = 0;
+            int genericPreqPackVer = 0;
             string genPackDownloadPath = string.Empty;
             string prerequisitePackageId = string.Empty;
             string packageId = string.Empty;
             XmlNodeList xmlNodeList = null;
-            int customPreqPackVer = 0;
             int customPackVersion = 0;
+            int customPreqPackVer = 0;
             string customPackDownloadPath = string.Empty;
             string customPrerequisitePackageId = string.Empty;
             string customPackageId = string.Empty;
@@ -534,10 +534,10 @@ namespace AbstractPlus.Autoupdate
                 // The root is ChildNodes[0] only when the string has no XML declaration or leading
                 // comment; otherwise index 0 is that node.
                 xmlNodeList = xmlNodeList[0].ChildNodes;
-                genericPreqPackVer = int.Parse(xmlNodeList[0].Attributes["Version"].Value);
+                genPackVersion = int.Parse(xmlNodeList[0].Attributes["Version"].Value);
                 genPackDownloadPath = xmlNodeList[0].Attributes["DownloadPath"].Value;
             
-                genPackVersion = int.Parse(xmlNodeList[0].ChildNodes[0].Attributes["Version"].Value);
+                genericPreqPackVer = int.Parse(xmlNodeList[0].ChildNodes[0].Attributes["Version"].Value);
                 // Attribute-value normalization turns literal line breaks and tabs into spaces, so
                 // this only matches when they are written as character references. For example,
                 // "A&#13;&#10;&#9;B" becomes "A", a newline, then "B".
@@ -551,8 +551,8 @@ namespace AbstractPlus.Autoupdate
                 xmlCustDoc.XmlResolver = null;
                 xmlCustDoc.LoadXml(xmlCustomString);
                 XmlNodeList xmlCustNodeList = xmlCustDoc.ChildNodes;
-                customPreqPackVer = int.Parse(xmlCustDoc.ChildNodes[0].ChildNodes[0].Attributes["Version"].Value);
-                customPackVersion = int.Parse(xmlCustDoc.ChildNodes[0].ChildNodes[0].ChildNodes[0].Attributes["Version"].Value);
+                customPackVersion = int.Parse(xmlCustDoc.ChildNodes[0].ChildNodes[0].Attributes["Version"].Value);
+                customPreqPackVer = int.Parse(xmlCustDoc.ChildNodes[0].ChildNodes[0].ChildNodes[0].Attributes["Version"].Value);
 
                 customPackDownloadPath = xmlCustDoc.ChildNodes[0].ChildNodes[0].Attributes["DownloadPath"].Value;
                 customPackageDescription = xmlCustDoc.ChildNodes[0].ChildNodes[0].ChildNodes[1].Attributes["PackageDescription"].Value.Replace("\r\n\t", Environment.NewLine);
@@ -563,7 +563,7 @@ namespace AbstractPlus.Autoupdate
                 // first package's third child, GPackageVersion gets the package's own Version, and
                 // GPrerequisitePackageVersion gets its first child's Version. The C columns follow
                 // the same pattern from the custom string.
-                originalretdt.Rows.Add(prerequisitePackageId, genericPreqPackVer, genPackVersion, genPackDownloadPath, packageDescription, releaseMode, customPreqPackVer, customPackVersion, customPackDownloadPath, customPackageDescription, customReleaseMode);
+                originalretdt.Rows.Add(prerequisitePackageId, genPackVersion, genericPreqPackVer, genPackDownloadPath, packageDescription, releaseMode, customPackVersion, customPreqPackVer, customPackDownloadPath, customPackageDescription, customReleaseMode);
 
                 return originalretdt;
             }
