@@ -266,15 +266,15 @@ namespace AbstractPlus.EditHelper
         {
             string editName = "";
             string editTag = "";
-            string text = "";
-            string text2 = "";
+            string editsetTag = "";
+            string layoutTag = "";
             try
             {
-                text = eng.GetEditsetTagByName(CurrentEditset.Name);
-                text2 = eng.GetLayoutTagByName(EditRecordlayout);
+                editsetTag = eng.GetEditsetTagByName(CurrentEditset.Name);
+                layoutTag = eng.GetLayoutTagByName(EditRecordlayout);
                 // A blank layout tag means EditRecordlayout is not in the metafile. The user is
                 // told with a message box and no edits run.
-                if (text2.Trim() == "")
+                if (layoutTag.Trim() == "")
                 {
                     Log.Write("AbstractPlus.EditHelper\\EditHelper.RunEditsBatch", "Edit Record layout " + EditRecordlayout + " not found in Edits meta file.", isErr: true);
                     MessageBox.Show("Edit Record layout " + EditRecordlayout + " not found in Edits meta file.");
@@ -316,8 +316,8 @@ namespace AbstractPlus.EditHelper
                     editTag = eng.GetEditTagByName(editName);
                     // The editset is loaded again before each exception's options are set, so the
                     // options are written against the set and layout that RunEditset uses below.
-                    eng.LoadEditset(text, text2);
-                    eng.SetEditOptions(text, editTag, suppress, skipEmpty, skipFail, 0);
+                    eng.LoadEditset(editsetTag, layoutTag);
+                    eng.SetEditOptions(editsetTag, editTag, suppress, skipEmpty, skipFail, 0);
                     // The names are cleared after each exception so the catch block's log only
                     // shows the edit that was being processed when a call threw.
                     editName = "";
@@ -326,12 +326,12 @@ namespace AbstractPlus.EditHelper
                 // The errors list is replaced by the engine's result, not appended to. The empty
                 // string return means the run completed; null is returned only when the layout tag
                 // is blank.
-                errors = eng.RunEditset(text, text2, record, CurrentEditset.ExecuteOption);
+                errors = eng.RunEditset(editsetTag, layoutTag, record, CurrentEditset.ExecuteOption);
                 return "";
             }
             catch (Exception ex)
             {
-                Log.Write("AbstractPlus.EditHelper\\EditHelper.RunEditsBatch", ex.Message + Environment.NewLine + "Edit Set Tag " + text + "Edit Tag " + editTag, isErr: true);
+                Log.Write("AbstractPlus.EditHelper\\EditHelper.RunEditsBatch", ex.Message + Environment.NewLine + "Edit Set Tag " + editsetTag + "Edit Tag " + editTag, isErr: true);
                 throw ex;
             }
         }
