@@ -90,7 +90,7 @@ namespace AbstractPlus.EditHelper
                 eng.Initialize(Filename);
                 Version = eng.Version;
                 List<string> editSetNames = eng.GetEditsets();
-                List<Editset> list = new List<Editset>();
+                List<Editset> editsets = new List<Editset>();
                 foreach (string item in editSetNames)
                 {
                     Editset editset = new Editset();
@@ -98,18 +98,18 @@ namespace AbstractPlus.EditHelper
                     editset.Tag = eng.GetEditsetTagByName(item);
                     editset.Description = eng.GetEditsetDescriptionByName(item);
                     List<string> edits = eng.GetEdits(eng.GetEditsetTagByName(item));
-                    Dictionary<string, Edit> dictionary = new Dictionary<string, Edit>();
-                    int num = 0;
-                    foreach (string namesOfEdit in edits)
+                    Dictionary<string, Edit> editsByName = new Dictionary<string, Edit>();
+                    int editCount = 0;
+                    foreach (string editName in edits)
                     {
                         Edit edit = new Edit();
-                        edit.EditName = namesOfEdit;
-                        edit.Tag = eng.GetEditTagByName(namesOfEdit);
-                        edit.Description = eng.GetEditDescriptionByName(namesOfEdit);
+                        edit.EditName = editName;
+                        edit.Tag = eng.GetEditTagByName(editName);
+                        edit.Description = eng.GetEditDescriptionByName(editName);
                         // Index is the edit's zero-based position in the engine's list for this
                         // set. For three edits the indexes are 0, 1 and 2.
-                        edit.Index = num;
-                        num++;
+                        edit.Index = editCount;
+                        editCount++;
                         edit.NoSkip = 0;
                         edit.SkipEmpty = 0;
                         edit.SkipFail = 0;
@@ -122,13 +122,13 @@ namespace AbstractPlus.EditHelper
                         edit.Fields = eng.GetEditFields(edit.Tag);
                         // Dictionary.Add throws on a duplicate edit name within one set. The catch
                         // then logs the error and rethrows, so construction fails.
-                        dictionary.Add(namesOfEdit, edit);
+                        editsByName.Add(editName, edit);
                     }
-                    editset.Edits = dictionary;
-                    editset.NumEdits = num;
-                    list.Add(editset);
+                    editset.Edits = editsByName;
+                    editset.NumEdits = editCount;
+                    editsets.Add(editset);
                 }
-                eng.Editsets = list;
+                eng.Editsets = editsets;
             }
             catch (Exception ex)
             {
