@@ -151,8 +151,8 @@ namespace AbstractPlus.EditHelper
                 string editsetTagByName = eng.GetEditsetTagByName(item);
                 // A negative result from LoadEditset stops the loop. Editsets after the failing
                 // one are not loaded.
-                int num = eng.LoadEditset(editsetTagByName, layoutTagByName);
-                if (num < 0)
+                int loadResult = eng.LoadEditset(editsetTagByName, layoutTagByName);
+                if (loadResult < 0)
                 {
                     throw new Exception("Error loading editset - " + item);
                 }
@@ -168,13 +168,13 @@ namespace AbstractPlus.EditHelper
         {
             try
             {
-                bool flag = false;
+                bool editsetFound = false;
                 CurrentPreference = currentPreference;
                 foreach (Editset editset in eng.Editsets)
                 {
                     if (editset.Name == currentPreference.EditsetName)
                     {
-                        flag = true;
+                        editsetFound = true;
                         CurrentEditset = editset;
                         eng.CurrentEditset = editset;
                         // The chosen Editset object is shared with the engine and returned through
@@ -184,7 +184,7 @@ namespace AbstractPlus.EditHelper
                         break;
                     }
                 }
-                if (!flag)
+                if (!editsetFound)
                 {
                     // The editset name must match a metafile editset exactly. The comparison is
                     // ordinal and case-sensitive.
@@ -338,7 +338,7 @@ namespace AbstractPlus.EditHelper
 
         public int GetEditIndex(string Editname)
         {
-            int num = 0;
+            int index = 0;
             try
             {
                 foreach (KeyValuePair<string, Edit> edit in CurrentEditset.Edits)
@@ -348,9 +348,9 @@ namespace AbstractPlus.EditHelper
                     // enumeration order.
                     if (Editname.Equals(edit.Value.EditName, StringComparison.OrdinalIgnoreCase))
                     {
-                        return num;
+                        return index;
                     }
-                    num++;
+                    index++;
                 }
                 return -1;
             }
@@ -366,25 +366,25 @@ namespace AbstractPlus.EditHelper
             new DataTable();
             try
             {
-                DataTable editsetPreference = DBManager.GetEditsetPreference(displayid);
-                List<Edit> list = new List<Edit>();
+                DataTable preferenceTable = DBManager.GetEditsetPreference(displayid);
+                List<Edit> exceptions = new List<Edit>();
                 // Rows[0] throws when the configuration has no stored preference row, and only the
                 // first row is read.
-                DataRow dataRow = editsetPreference.Rows[0];
-                EditsetPreference editsetPreference2 = new EditsetPreference();
-                editsetPreference2.ConfigID = displayid;
-                editsetPreference2.EditsetName = dataRow["EditsetName"].ToString();
+                DataRow dataRow = preferenceTable.Rows[0];
+                EditsetPreference preference = new EditsetPreference();
+                preference.ConfigID = displayid;
+                preference.EditsetName = dataRow["EditsetName"].ToString();
                 // bool.Parse accepts only "True" or "False" text in any case. A NULL column
                 // becomes an empty string and throws, which is logged and rethrown.
-                editsetPreference2.SkipEmpty = bool.Parse(dataRow["skipempty"].ToString());
-                editsetPreference2.SkipFail = bool.Parse(dataRow["skipfail"].ToString());
-                editsetPreference2.SuppressWarning = bool.Parse(dataRow["suppresswarn"].ToString());
-                editsetPreference2.RunMulti = bool.Parse(dataRow["RunMulti"].ToString());
-                editsetPreference2.RunSingle = bool.Parse(dataRow["RunSingle"].ToString());
-                editsetPreference2.RunOnMove = bool.Parse(dataRow["RunOnMove"].ToString());
-                editsetPreference2.RunOnOpen = bool.Parse(dataRow["RunOnOpen"].ToString());
-                editsetPreference2.RunOnSave = bool.Parse(dataRow["RunOnSave"].ToString());
-                editsetPreference2.SuppressInit = bool.Parse(dataRow["SuppressInit"].ToString());
+                preference.SkipEmpty = bool.Parse(dataRow["skipempty"].ToString());
+                preference.SkipFail = bool.Parse(dataRow["skipfail"].ToString());
+                preference.SuppressWarning = bool.Parse(dataRow["suppresswarn"].ToString());
+                preference.RunMulti = bool.Parse(dataRow["RunMulti"].ToString());
+                preference.RunSingle = bool.Parse(dataRow["RunSingle"].ToString());
+                preference.RunOnMove = bool.Parse(dataRow["RunOnMove"].ToString());
+                preference.RunOnOpen = bool.Parse(dataRow["RunOnOpen"].ToString());
+                preference.RunOnSave = bool.Parse(dataRow["RunOnSave"].ToString());
+                preference.SuppressInit = bool.Parse(dataRow["SuppressInit"].ToString());
                 DataTable editExceptions = DisplayManager.GetEditExceptions(displayid);
                 foreach (DataRow item in editExceptions.Rows)
                 {
@@ -397,10 +397,10 @@ namespace AbstractPlus.EditHelper
                     edit.SkipFail = Convert.ToInt32(bool.Parse(item["skipfail"].ToString()));
                     edit.Suppress = Convert.ToInt32(bool.Parse(item["suppress"].ToString()));
                     edit.SuppressWarn = Convert.ToInt32(bool.Parse(item["suppresswarn"].ToString()));
-                    list.Add(edit);
+                    exceptions.Add(edit);
                 }
-                editsetPreference2.Exceptions = list;
-                return editsetPreference2;
+                preference.Exceptions = exceptions;
+                return preference;
             }
             catch (Exception ex)
             {
