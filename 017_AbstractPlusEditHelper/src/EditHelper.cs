@@ -193,7 +193,7 @@ namespace AbstractPlus.EditHelper
                 new EditsetException();
                 string editsConditionType = "";
                 string editsetTagByName = eng.GetEditsetTagByName(currentPreference.EditsetName);
-                if ((object)currentPreference != null)
+                if (currentPreference != null)
                 {
                     CurrentEditset.Name = currentPreference.EditsetName;
                     CurrentEditset.SkipCondition = currentPreference.SkipCondition;
