@@ -190,7 +190,6 @@ namespace AbstractPlus.EditHelper
                     // ordinal and case-sensitive.
                     throw new Exception("Error in LoadConfiguration. Editset name: " + currentPreference.EditsetName + " not found in metafile.");
                 }
-                new EditsetException();
                 string editsConditionType = "";
                 string editsetTagByName = eng.GetEditsetTagByName(currentPreference.EditsetName);
                 if (currentPreference != null)
@@ -363,7 +362,6 @@ namespace AbstractPlus.EditHelper
 
         public EditsetPreference GetEditsetPreference(int displayid)
         {
-            new DataTable();
             try
             {
                 DataTable preferenceTable = DBManager.GetEditsetPreference(displayid);
