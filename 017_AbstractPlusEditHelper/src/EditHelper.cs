@@ -116,7 +116,7 @@ namespace AbstractPlus.EditHelper
                         edit.Suppress = 0;
                         // Each edit starts with every skip and suppress flag at 0. Stored
                         // exceptions change these later in LoadConfiguration and RunEditsBatch.
-                        edit.EditOption = 512;
+                        edit.EditOption = (int)EncodedEditOption.NoEdit;
                         edit.SuppressCondition = "";
                         edit.SuppressWarn = 0;
                         edit.Fields = eng.GetEditFields(edit.Tag);
