@@ -260,8 +260,8 @@ namespace AbstractPlus.Neoadjuvant
 
 		public static Boolean IsWord(String str)
 		{
-			String str1 = "\\b" + str.Substring(1, str.Length - 2) + "\\b";
-			return Regex.IsMatch(str, str1);
+			String wordPattern = "\\b" + str.Substring(1, str.Length - 2) + "\\b";
+			return Regex.IsMatch(str, wordPattern);
 		}
 
 		private static string NumericValue(string value)
