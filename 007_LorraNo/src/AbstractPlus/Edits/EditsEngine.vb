@@ -336,7 +336,7 @@ Namespace AbstractPlus.Edits
                     ' EE_EditOptions stops loading with an exception.
                     For k = 1 To EdSet.NumEdits
                         With g_objEdSet.Edits(k)
-                            .EditOption = 512S
+                            .EditOption = EE_EDSETOPTION
 
                             i = CShort(EE_EditOptions(EdSet.Handle, .EditIndex, .EditOption))
                             If i <> 0 Then
@@ -360,9 +360,9 @@ Namespace AbstractPlus.Edits
                     ' ExeOption is a bit set passed to EE_RunBatch. SkipEmpty is 1, SkipFail 2,
                     ' SuppressInit 8 and SuppressWarn 128. For example, SkipEmpty with
                     ' SuppressWarn gives 1 Or 128 = 129.
-                    If CBool(dr("SkipEmpty")) Then EdSet.ExeOption = EdSet.ExeOption Or 1
-                    If CBool(dr("SkipFail")) Then EdSet.ExeOption = EdSet.ExeOption Or 2
-                    If CBool(dr("SuppressWarn")) Then EdSet.ExeOption = EdSet.ExeOption Or 128
+                    If CBool(dr("SkipEmpty")) Then EdSet.ExeOption = EdSet.ExeOption Or EE_SKIPEMPTY
+                    If CBool(dr("SkipFail")) Then EdSet.ExeOption = EdSet.ExeOption Or EE_SKIPFAIL
+                    If CBool(dr("SuppressWarn")) Then EdSet.ExeOption = EdSet.ExeOption Or EE_SUPPRESSWARN
                     If CBool(dr("SuppressInit")) Then EdSet.ExeOption = EdSet.ExeOption Or 8
 
                     ' LoadEditSet returns Nothing when the edit set has no edits. In that case
@@ -393,12 +393,12 @@ Namespace AbstractPlus.Edits
                                             ' = 130.
                                             .EditOption = 0S
                                             If CType(dr("Suppress"), Boolean) Then
-                                                .EditOption = 8S
+                                                .EditOption = EE_SUPPRESS
                                             Else
                                                 If dr("SkipFail") Or dr("SkipEmpty") Or dr("SuppressWarn") Then
-                                                    If CBool(dr("SkipFail")) Then .EditOption = (.EditOption Or 2S)
-                                                    If CBool(dr("SkipEmpty")) Then .EditOption = (.EditOption Or 1S)
-                                                    If CBool(dr("SuppressWarn")) Then .EditOption = (.EditOption Or 128S)
+                                                    If CBool(dr("SkipFail")) Then .EditOption = (.EditOption Or EE_SKIPFAIL)
+                                                    If CBool(dr("SkipEmpty")) Then .EditOption = (.EditOption Or EE_SKIPEMPTY)
+                                                    If CBool(dr("SuppressWarn")) Then .EditOption = (.EditOption Or EE_SUPPRESSWARN)
                                                 End If
                                             End If
 
