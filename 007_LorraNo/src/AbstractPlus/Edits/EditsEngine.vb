@@ -83,8 +83,8 @@ Namespace AbstractPlus.Edits
                 End If
                 InitCode = EE_Init(strFileName, strModRec.Value)
                 If InitCode <> 0 Then
-                    objLogger.Write(String.Format("Error Returned {0}  Error initializing edits meta-file. Please check the path:" & strFileName, CShort(InitCode)), True)
-                    Throw New Exception(String.Format("Error Returned {0}  Error initializing edits meta-file. Please check the path:" & strFileName, CShort(InitCode)))
+                    objLogger.Write(String.Format("Error Returned {0}  Error initializing edits meta-file. Please check the path:" & strFileName, InitCode), True)
+                    Throw New Exception(String.Format("Error Returned {0}  Error initializing edits meta-file. Please check the path:" & strFileName, InitCode))
                 End If
 
                 InitCode = CShort(EE_AllocRecord(23000, iReclayoutRecord))
@@ -367,7 +367,7 @@ Namespace AbstractPlus.Edits
 
                     ' LoadEditSet returns Nothing when the edit set has no edits. In that case
                     ' .Count throws and the load ends in the generic error below.
-                    EdSet.NumEdits = CInt(LoadEditSet(g_objEdSet).Count)
+                    EdSet.NumEdits = LoadEditSet(g_objEdSet).Count
 
                     StatusStr1 = CStr(7)
                     objLogger.Write("Trace " & StatusStr1, False)
@@ -728,7 +728,7 @@ Namespace AbstractPlus.Edits
                             ErrorField.FieldNumber = CInt(Val(strPreviousError.Substring(0, l)))
                             ErrorField.Description = strPreviousError.Substring(l + 1, k - l - 1)
 
-                            strPreviousError = strPreviousError.Substring(CInt(k + (CStr(vbCrLf).Length)))
+                            strPreviousError = strPreviousError.Substring(k + vbCrLf.Length)
                             ErrorFields.Add(ErrorField)
                         Next
 
