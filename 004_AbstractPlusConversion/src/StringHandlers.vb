@@ -81,15 +81,15 @@ Module StringHandlers
     ''' <summary>
     ''' Same rules as TrimNullChars.
     ''' </summary>
-    Function TrimNulls(ByRef str_Renamed As String) As String
+    Function TrimNulls(ByRef strValue As String) As String
         Dim iPos As Short
-        iPos = CShort(str_Renamed.IndexOf(Chr(0)))
+        iPos = CShort(strValue.IndexOf(Chr(0)))
         If iPos >= 1 Then
-            Return str_Renamed.Substring(0, iPos)
+            Return strValue.Substring(0, iPos)
         ElseIf iPos = 0 Then
             Return String.Empty
         End If
-        Return str_Renamed
+        Return strValue
     End Function
 
     ''' <summary>
