@@ -42,7 +42,7 @@ Module StringHandlers
         Dim strNew As String = String.Empty
         Dim chrX As Char
         While Not idx > strLen - 1
-            chrX = CStr(str.Substring(idx, 1))
+            chrX = str.Substring(idx, 1)
             ' And binds tighter than Or, so CR and LF are kept and only other codes below 32
             ' become spaces. Codes above 122 also become spaces, so "a{b" becomes "a b".
             If Not Asc(chrX) = 13 And Not Asc(chrX) = 10 And Asc(chrX) < 32 _
@@ -63,7 +63,7 @@ Module StringHandlers
         Dim chrX As Char
 
         While Not idx > strLen - 1
-            chrX = CStr(str.Substring(idx, 1))
+            chrX = str.Substring(idx, 1)
             ' Codes below 32 and above 122 become spaces. CR and LF then add a second space each,
             ' so "a" CR LF "b" becomes "a", four spaces, "b".
             If Asc(chrX) < 32 Or Asc(chrX) > 122 And Asc(chrX) > 0 Then
