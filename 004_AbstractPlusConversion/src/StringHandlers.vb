@@ -190,8 +190,8 @@ Module StringHandlers
         End Select
 
         ' 8888 and 9999 are rejected outright.
-        If CDbl(strCentury & strYear) = 9999 Then GoTo err_validate
-        If CDbl(strCentury & strYear) = 8888 Then GoTo err_validate
+        If CDbl(strCentury & strYear) = VAL_CS_UNKNOW_YEAR Then GoTo err_validate
+        If CDbl(strCentury & strYear) = VAL_CS_NOT_APPLICABLE Then GoTo err_validate
         If CDbl(strCentury & strYear) > Year(Today) Then GoTo err_validate
         If Regex.IsMatch(strCentury & strYear, "^(18|19|20)[0-9][0-9]") Then
             ' Both strings are four digits long, so this text comparison orders them like numbers.
