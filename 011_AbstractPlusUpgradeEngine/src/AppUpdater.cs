@@ -447,9 +447,9 @@ namespace AbstractPlus.UpgradeEngine
                     //Otherwise only a message is set
                     if (IsTableExists(conn, tblToVerify.Trim()))
                     {
-                        // For DROP TABLE no column is parsed, so fldToVerify is empty,
-                        // IsFieldExist returns false, and the command text stays empty.
-                        if (IsFieldExist(conn, tblToVerify, fldToVerify))
+                        // For DROP TABLE no column is parsed, so fldToVerify is empty and the
+                        // table is dropped.
+                        if (fldToVerify.Length == 0 || IsFieldExist(conn, tblToVerify, fldToVerify))
                         {
                             dbCmd.CommandText = sqlString;
                             msg = "Table " + tblToVerify + " dropped successfully";
