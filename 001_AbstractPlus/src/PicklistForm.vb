@@ -57,9 +57,10 @@ Public Class PicklistForm
         End Try
     End Sub
 
-    ''' <summary>The code of a row: its first column that is not a description.</summary>
+    ''' <summary>The code of a row: its last column that is not a description (a stage group
+    ''' table's stage, after its T, N and M).</summary>
     Private Function RowCode(ByVal rowIndex As Integer) As String
-        For i As Integer = 0 To table.Columns.Count - 1
+        For i As Integer = table.Columns.Count - 1 To 0 Step -1
             If Not table.Columns(i).IsDescription Then Return CStr(dgTable(i, rowIndex).Value)
         Next
         Return CStr(dgTable(0, rowIndex).Value)

@@ -319,7 +319,7 @@ Public Class StagingEditsAppTests
 
     <Fact>
     Public Sub Tnm7PicklistOfAFieldListsItsSchemaTableAndReturnsTheChosenCode()
-        FieldsOnTheDisplay(940, 950, 960, 980, 3650)
+        FieldsOnTheDisplay(910, 940, 950, 960, 980, 3650)
         NewAbstract("390", "20170310", "400", "C504", "522", "8500")
         Pick(220, "2")
         Pick(523, "3")
@@ -327,6 +327,9 @@ Public Class StagingEditsAppTests
         Dim listed As String() = FromButton(940, "2")
         Assert.Equal({"X", "0", "IS", "1MI", "1A", "1B", "1C", "2", "3", "4A", "4B", "4D", "88"}, listed)
         Assert.Equal("2", GlobalVariables.g_pnlMain.Controls.Find("940", True)(0).Text.Trim())
+        ' The Pathologic Stage picklist lists the stage group rows by T; the row of T2 N0 gives 2A.
+        FromButton(910, "2")
+        Assert.Equal("2A", GlobalVariables.g_pnlMain.Controls.Find("910", True)(0).Text.Trim())
         Assert.Empty(captions)
     End Sub
 
