@@ -240,6 +240,17 @@ Public Class AbstractTests
     End Sub
 
     <Fact>
+    Public Sub EditErrorsAndMissingCriticalFieldsMarkTheLabelsOfTheirFields()
+        NewAbstract()
+        GlobalVariables.colErrors.Add(New EDITS50Wrapper.EditError With {.EditName = "Name--Last (NAACCR)", .Message = "Name--Last is blank",
+                                      .ErrorFields = New List(Of EDITS50Wrapper.ErrorField) From {New EDITS50Wrapper.ErrorField With {.FieldNumber = 2230}}})
+        Run("Abstract", "SetErrorMessages")
+        Dim mark = Function(item As Integer) GlobalVariables.g_ErrorProvider.GetError(GlobalVariables.g_pnlMain.Controls.Find("lbl" & item, True)(0))
+        Assert.Contains("Error: Name--Last is blank", mark(2230))
+        Assert.Empty(mark(522))
+    End Sub
+
+    <Fact>
     Public Sub LookupFieldsNameTheLookupTheProgramHasForThem()
         NewAbstract()
         For Each pair In {Tuple.Create(90, "County", "CountyTab"), Tuple.Create(400, "PrimarySite", "RPSites"),
