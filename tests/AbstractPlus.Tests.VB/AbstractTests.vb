@@ -367,6 +367,18 @@ Public Class AbstractTests
         Assert.True(CBool(Run("Abstract", "LogMTypeRecordValue", changes)))
         Assert.Equal(CStr(id), dm.GetChangeLog().Rows(0)("AbsRefID").ToString)
         Assert.Equal("400", dm.GetChangeLogDetail(id, False).Rows(0)("FieldNumber").ToString)
+
+        ' A tracked field with no previous row is compared with no value, not with the value of
+        ' the tracked field before it.
+        dm.AddMTypeRecordField("x%f=PSite%n=400|x%f=HistTypeICDO3%n=522|", False)
+        ModuleField("Abstract", "MTypeRecordFields").SetValue(Nothing, dm.GetMTypeRecordField())
+        before.Select("FieldNumber = 522")(0).Delete()
+        after.Select("FieldNumber = 400")(0)("FieldValue") = before.Select("FieldNumber = 400")(0)("FieldValue")
+        args = {id, before, after, Nothing}
+        Assert.True(CBool(Run("Abstract", "IsMTypeRecord", args)))
+        changes = CType(args(3), DataTable)
+        Assert.Equal(1, changes.Rows.Count)
+        Assert.Equal({"522", "", "8520"}, {changes.Rows(0)("FieldNumber").ToString, changes.Rows(0)("PreviousValue").ToString, changes.Rows(0)("NewValue").ToString.Trim})
     End Sub
 
 End Class
