@@ -69,14 +69,14 @@ Partial Module Abstract
             Next
 
             ' After ReDim g_sMissingCritical(0), UBound is 0 and this loop does not run.
-            ' Otherwise it reads slots 0 through UBound-1.
+            ' Otherwise it reads slots 1 through UBound, where CheckCriticalFields puts them.
             For FieldLoop = 1 To UBound(g_sMissingCritical)
 
                 'Set error label
-                If g_pnlMain.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop - 1)), True).Length > 0 Then
-                    err = g_pnlMain.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop - 1)), True)(0)
-                ElseIf g_pnlAlternate.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop - 1)), True).Length > 0 Then
-                    err = g_pnlAlternate.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop - 1)), True)(0)
+                If g_pnlMain.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop)), True).Length > 0 Then
+                    err = g_pnlMain.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop)), True)(0)
+                ElseIf g_pnlAlternate.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop)), True).Length > 0 Then
+                    err = g_pnlAlternate.Controls.Find("lbl" & objNAACCRDict.GetNAACCRNumberByFieldName(g_sMissingCritical(FieldLoop)), True)(0)
                 End If
 
                 If Not err Is Nothing Then

@@ -244,9 +244,12 @@ Public Class AbstractTests
         NewAbstract()
         GlobalVariables.colErrors.Add(New EDITS50Wrapper.EditError With {.EditName = "Name--Last (NAACCR)", .Message = "Name--Last is blank",
                                       .ErrorFields = New List(Of EDITS50Wrapper.ErrorField) From {New EDITS50Wrapper.ErrorField With {.FieldNumber = 2230}}})
+        ' As CheckCriticalFields lists a missing critical field: its description, from slot 1.
+        GlobalVariables.g_sMissingCritical = {Nothing, GlobalVariables.objbuffer.Select("FieldNumber = 400")(0)("FieldDescription").ToString}
         Run("Abstract", "SetErrorMessages")
         Dim mark = Function(item As Integer) GlobalVariables.g_ErrorProvider.GetError(GlobalVariables.g_pnlMain.Controls.Find("lbl" & item, True)(0))
         Assert.Contains("Error: Name--Last is blank", mark(2230))
+        Assert.NotEmpty(mark(400))
         Assert.Empty(mark(522))
     End Sub
 
