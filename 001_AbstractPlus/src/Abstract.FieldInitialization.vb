@@ -261,6 +261,7 @@ Partial Module Abstract
             End If
 
         Catch ex As Exception
+            g_bLoadingAbstract = False
             Logger.Log.Write("AbstractPlus\Abstract.InitAbstractFields", ex.Message, True)
             Throw ex
         End Try

@@ -133,8 +133,8 @@ Partial Module Abstract
 
         Try
 
-            ' This flag and bSetup are cleared only at the end of a successful load. If any
-            ' step throws, both stay True.
+            ' This flag and bSetup are cleared at the end of the load, and also before an
+            ' exception is rethrown.
             g_bLoadingAbstract = True
 
             'setup main form
@@ -304,6 +304,8 @@ Partial Module Abstract
             g_bLoadingAbstract = False
 
         Catch ex As Exception
+            AbstractPlusMain.bSetup = False
+            g_bLoadingAbstract = False
             Log.Write("AbstractPlus\Abstract.LoadAbstractPlusMain", ex.Message, True)
             Throw ex
         End Try
