@@ -97,6 +97,7 @@ Public Class EditHospCodes
         Dim objHospital As New Hospitals 'Facility being saved
         Dim row As DataGridViewRow 'Facility data
         Dim sDuplicates As String = String.Empty 'List of duplicate facilties found
+        Dim dtStored As DataTable = Nothing 'Facilities stored before the purge
 
         Try
             'Set cursor to wait
@@ -108,6 +109,7 @@ Public Class EditHospCodes
             End With
 
             'Purge the existing records
+            dtStored = objDBManager.ReadHospitalRecords()
             objDBManager.DeleteHospitalRecords()
 
             'Save the reamining records
@@ -153,6 +155,13 @@ Public Class EditHospCodes
 
 
         Catch ex As Exception
+            ' A failed save puts back the facilities stored before the purge; the grid keeps the edits.
+            If dtStored IsNot Nothing Then
+                objDBManager.DeleteHospitalRecords()
+                For Each dr As DataRow In dtStored.Rows
+                    objDBManager.SaveFacilityRecord(New Hospitals With {.Code = dr(0).ToString, .HospitalName = dr(1).ToString.Replace("'", "''"), .ContactName = dr("ContactName").ToString.Replace("'", "''"), .Phone = dr("Phone").ToString, .NPICode = dr("NPICode").ToString})
+                Next
+            End If
             Throw ex
         End Try
 

@@ -253,6 +253,21 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub HospitalCodesSaveThatFailsKeepsTheStoredCodes()
+        ImportCodes(New ImportHospCode(), DataFile("hospcodes.txt"))
+        Dim stored As String() = Rows(GlobalVariables.objDBManager.ReadHospitalRecords())
+        ' Jet refuses a value longer than its column (Phone is TEXT(10)); the grid takes 13 characters.
+        IO.File.WriteAllText(Path.Combine(folder, "size.sql"), "CREATE TRIGGER PhoneSize BEFORE INSERT ON HospCodes WHEN length(rtrim(NEW.Phone)) > 10 BEGIN SELECT RAISE(ABORT, 'The field is too small'); END;")
+        TestDatabases.Make(Path.Combine(folder, "size.sql"), Path.Combine(folder, "Local.mdb"))
+        Click(New AbstractPlusMDI(), "MnuEditHospitalCodes_Click")
+        Dim screen As Form = Application.OpenForms.Cast(Of Form)().First(Function(f) TypeOf f Is EditHospCodes)
+        CType(Ctl(screen, "tblHospitals"), DataGridView).Rows(1).Cells("colPhone").Value = "(309)5550199"
+        Assert.Throws(Of TargetInvocationException)(Sub() Click(screen, "btnSave_Click"))
+        screen.Close()
+        Assert.Equal(stored, Rows(GlobalVariables.objDBManager.ReadHospitalRecords()))
+    End Sub
+
+    <Fact>
     Public Sub PreviousVersionFileTakesThePreviousVersionPathAndOthersAreRefused()
         Dim lblCrLf As New Label, lblImported As New Label, lblTotal As New Label, lblVersion As New Label, lblType As New Label, lblRead As New Label
         Dim file As String = DataFile("naaccr18.txt")
