@@ -8,8 +8,8 @@ Public Class Autoupdate
     ''' </summary>
     Public Function IsTimeToAutoUpdate(ByVal interval As Integer, ByVal lastUpdatedCheckedOn As DateTime) As Boolean
         Try
-            ' IsNewInstall also stamps LastUpdateChecked with the current time whenever users
-            ' exist, so every call here rewrites the stored check time.
+            ' IsNewInstall stamps LastUpdateChecked with the current time only while no user
+            ' exists, so the interval counts from the install.
             If IsNewInstall() Then
                 Return False
             End If
@@ -42,10 +42,10 @@ Public Class Autoupdate
 
         Try
             If GlobalVariables.objDatamanager.IsAnyUserExists() Then
-                ' The date is saved as text in the current culture's format.
-                objDataMnger.SaveAppConfiguration(GlobalVariables.dbConnection.AbsPlus, "LastUpdateChecked", DateTime.Now.ToString(), "date")
                 Return False
             Else
+                ' The date is saved as text in the current culture's format.
+                objDataMnger.SaveAppConfiguration(GlobalVariables.dbConnection.AbsPlus, "LastUpdateChecked", DateTime.Now.ToString(), "date")
                 Return True
             End If
         Catch ex As Exception

@@ -214,6 +214,15 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub UpdateCheckNotYetDueKeepsTheLastCheckTime()
+        ' Checked three days ago, due every seven days: not due now, and the stored time stays.
+        Dim checked As Date = Date.Today.AddDays(-3)
+        Scalar("AbsPlus", "UPDATE AppConfiguration SET LastUpdateChecked = ?", checked)
+        Assert.False(New Autoupdate().IsTimeToAutoUpdate(7, checked))
+        Assert.Equal(checked, CDate(Scalar("AbsPlus", "SELECT LastUpdateChecked FROM AppConfiguration")))
+    End Sub
+
+    <Fact>
     Public Sub ShowEditsErrorsFollowsItsMenuItem()
         Dim mdi As New AbstractPlusMDI()
         Dim item As ToolStripMenuItem = CType(mdi.GetType().GetProperty("MnuShowEDITErrors", Flags).GetValue(mdi), ToolStripMenuItem)
