@@ -323,7 +323,7 @@ Partial Module General
                 ' ICD 2nd edition histology lookup.
                 g_HistologyICDO2LookupForm.HistologyType = "ICDO2"
                 g_HistologyICDO2LookupForm.txtSearch.Text = ""
-                g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO3Keys("", False)
+                g_HistologyICDO2LookupForm.dgLookup.DataSource = objDBManager.GetHistTypeICDO2Keys("")
                 g_HistologyICDO2LookupForm.Width = AbstractPlusMDI.Width / 2.21
                 g_HistologyICDO2LookupForm.Left = (Screen.PrimaryScreen.WorkingArea.Width) - g_HistologyICDO2LookupForm.Width
                 g_HistologyICDO2LookupForm.Top = 25
