@@ -242,10 +242,10 @@ Public Class GridLookup
                     TNM9_Method.TNM9_GetSchemaIndex(58)
 
                 Case Else
+                    dt = objLookupHandler.GetGridLookup(sTableName, txtSearch.Text, bCPHMance).Tables(0)
                     If IsNothing(dt) Then
                         Return True
                     End If
-                    dt = objLookupHandler.GetGridLookup(sTableName, txtSearch.Text, bCPHMance).Tables(0)
                     tblItems.DataSource = dt
                     tblItems.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
                     If dt.Rows.Count > 0 Then
