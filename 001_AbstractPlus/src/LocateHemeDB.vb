@@ -38,9 +38,8 @@ Public Class LocateHemeDB
             Select Case .ShowDialog
                Case DialogResult.OK
                   txtAppPath.Text = .SelectedPath
-               ' Cancelling clears the path, so a later OK stores an empty setting.
                Case DialogResult.Cancel
-                  txtAppPath.Text = String.Empty
+                  ' Cancelling keeps the path shown, so a later OK stores it unchanged.
                Case Else
                   txtAppPath.Text = String.Empty
             End Select

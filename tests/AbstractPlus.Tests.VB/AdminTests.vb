@@ -223,6 +223,25 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub HemeDatabaseFolderBrowseCancelledKeepsThePathPicked()
+        Dim f As New LocateHemeDB()
+        f.Show()
+        Ctl(Of TextBox)(f, "txtAppPath").Text = folder
+        ' Browse again, and Cancel in the folder browser (Mono's dialog form).
+        Dim cancel As New Timer With {.Interval = 100}
+        AddHandler cancel.Tick, Sub()
+                                    Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.GetType().Name = "DialogForm")
+                                    If dlg Is Nothing Then Return
+                                    cancel.Stop()
+                                    dlg.Close()
+                                End Sub
+        cancel.Start()
+        Click(f, "btnFileSearch_Click")
+        Click(f, "btnOK_Click")
+        Assert.Equal(folder, CStr(Scalar("AbsPlus", "SELECT HematopoieticDataBasePath FROM AppConfiguration")))
+    End Sub
+
+    <Fact>
     Public Sub ShowEditsErrorsFollowsItsMenuItem()
         Dim mdi As New AbstractPlusMDI()
         Dim item As ToolStripMenuItem = CType(mdi.GetType().GetProperty("MnuShowEDITErrors", Flags).GetValue(mdi), ToolStripMenuItem)
