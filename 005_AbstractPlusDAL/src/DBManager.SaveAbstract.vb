@@ -54,17 +54,17 @@ Partial Public Class DBManager
 
         Dim sTrace As String
 
-        ' The five readers stay open through the updates and the commit, and are closed only in
-        ' Finally.
-        rst1 = oCmd1.ExecuteReader
-        rst2 = oCmd2.ExecuteReader
-        rst3 = oCmd3.ExecuteReader
-        rst4 = oCmd4.ExecuteReader
-        rst5 = oCmd5.ExecuteReader
         ' sTrace records the last step reached and is logged on failure to locate the failing
         ' step.
         sTrace = 1
         Try
+            ' The five readers stay open through the updates and the commit, and are closed only in
+            ' Finally.
+            rst1 = oCmd1.ExecuteReader
+            rst2 = oCmd2.ExecuteReader
+            rst3 = oCmd3.ExecuteReader
+            rst4 = oCmd4.ExecuteReader
+            rst5 = oCmd5.ExecuteReader
             ' Only a missing Abstracts row reaches the Else branch and its warning. If Abstracts_2
             ' to Abstracts_5 lacks the row, the nested Ifs skip every update and the empty
             ' transaction is still committed, with no message.
@@ -509,11 +509,11 @@ Partial Public Class DBManager
             ' The exception is rethrown after the warning, so the caller sees the failure too.
             Throw ex
         Finally
-            rst1.Close()
-            rst2.Close()
-            rst3.Close()
-            rst4.Close()
-            rst5.Close()
+            If rst1 IsNot Nothing Then rst1.Close()
+            If rst2 IsNot Nothing Then rst2.Close()
+            If rst3 IsNot Nothing Then rst3.Close()
+            If rst4 IsNot Nothing Then rst4.Close()
+            If rst5 IsNot Nothing Then rst5.Close()
             oCmd1.Dispose()
             oCmd2.Dispose()
             oCmd3.Dispose()

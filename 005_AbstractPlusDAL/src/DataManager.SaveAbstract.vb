@@ -54,14 +54,13 @@ Partial Public Class DataManager
         Dim vSQL5 As String = String.Empty
         Dim vSQL6 As String = String.Empty
 
-        rdrCurrentAbs = cmdCurrentAbs.ExecuteReader
-        rdrCurrentAbs_2 = cmdCurrentAbs_2.ExecuteReader
-        rdrCurrentAbs_3 = cmdCurrentAbs_3.ExecuteReader
-        rdrCurrentAbs_4 = cmdCurrentAbs_4.ExecuteReader
-        rdrCurrentAbs_5 = cmdCurrentAbs_5.ExecuteReader
-        rdrCurrentAbs_6 = cmdCurrentAbs_6.ExecuteReader
-
         Try
+            rdrCurrentAbs = cmdCurrentAbs.ExecuteReader
+            rdrCurrentAbs_2 = cmdCurrentAbs_2.ExecuteReader
+            rdrCurrentAbs_3 = cmdCurrentAbs_3.ExecuteReader
+            rdrCurrentAbs_4 = cmdCurrentAbs_4.ExecuteReader
+            rdrCurrentAbs_5 = cmdCurrentAbs_5.ExecuteReader
+            rdrCurrentAbs_6 = cmdCurrentAbs_6.ExecuteReader
 
             Log.Write(String.Format("Saving Abstracts AbsRefID = {0}", AbsRefID), True)
 
@@ -593,12 +592,12 @@ Partial Public Class DataManager
 
         Finally
 
-            rdrCurrentAbs.Close()
-            rdrCurrentAbs_2.Close()
-            rdrCurrentAbs_3.Close()
-            rdrCurrentAbs_4.Close()
-            rdrCurrentAbs_5.Close()
-            rdrCurrentAbs_6.Close()
+            If rdrCurrentAbs IsNot Nothing Then rdrCurrentAbs.Close()
+            If rdrCurrentAbs_2 IsNot Nothing Then rdrCurrentAbs_2.Close()
+            If rdrCurrentAbs_3 IsNot Nothing Then rdrCurrentAbs_3.Close()
+            If rdrCurrentAbs_4 IsNot Nothing Then rdrCurrentAbs_4.Close()
+            If rdrCurrentAbs_5 IsNot Nothing Then rdrCurrentAbs_5.Close()
+            If rdrCurrentAbs_6 IsNot Nothing Then rdrCurrentAbs_6.Close()
 
             cmdCurrentAbs.Dispose()
             cmdCurrentAbs_2.Dispose()

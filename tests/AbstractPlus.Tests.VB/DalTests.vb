@@ -87,6 +87,27 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub SaveOverAMissingTableLeavesNoTransactionOpen()
+        Dim captions As New List(Of String)
+        Dim dismiss As Timer = DismissMessageBoxes(captions)
+        Try
+            Dim dm As DataManager = NewDataManager()
+            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            Dim id As Long = dm.SaveNewAbstract(0, layout, "ABC", 0, "210")
+            Using cmd As New OleDbCommand("DROP TABLE Abstracts_5", dm.conAbsPlus)
+                cmd.ExecuteNonQuery()
+            End Using
+
+            Assert.ThrowsAny(Of Exception)(Function() dm.SaveAbstract(id, layout, 0))
+            Assert.Equal(0, dm.GetAbstractStatus(id))
+            Assert.ThrowsAny(Of Exception)(Function() New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAbstract(id, layout, 0))
+            Assert.Equal(0, dm.GetAbstractStatus(id))
+        Finally
+            dismiss.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GridLookupOfALongTableSortsByLabel()
         Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
                                                 .conMaster = Connect("Master"), .conLocal = Connect("Local")}
