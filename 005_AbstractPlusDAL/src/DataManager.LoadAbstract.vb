@@ -111,8 +111,8 @@ Partial Public Class DataManager
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_6 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                   ' Table code 31 reads the field from all six tables in turn. The last table
-                  ' holding the column supplies the value. Each table without the column shows its
-                  ' own message and resets the value to an empty string.
+                  ' holding the column supplies the value, and the value is empty only when no
+                  ' table holds it. Each table without the column shows its own message.
                   Case 31
                      If ColumnExists(drAbs, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs(strFieldName)), String.Empty, drAbs(strFieldName))
@@ -123,31 +123,26 @@ Partial Public Class DataManager
                      If ColumnExists(drAbs_2, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs_2(strFieldName)), String.Empty, drAbs_2(strFieldName))
                      Else
-                        strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_2 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                      If ColumnExists(drAbs_3, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs_3(strFieldName)), String.Empty, drAbs_3(strFieldName))
                      Else
-                        strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_3 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                      If ColumnExists(drAbs_4, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs_4(strFieldName)), String.Empty, drAbs_4(strFieldName))
                      Else
-                        strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_4 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                      If ColumnExists(drAbs_5, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs_5(strFieldName)), String.Empty, drAbs_5(strFieldName))
                      Else
-                        strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_5 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                      If ColumnExists(drAbs_6, strFieldName) Then
                         strFieldValue = IIf(IsDBNull(drAbs_6(strFieldName)), String.Empty, drAbs_6(strFieldName))
                      Else
-                        strFieldValue = ""
                         MessageBox.Show(strFieldName & " field is missing from Abstracts_6 table in AbsPlus.mdb database", "Loading value for " & strFieldName, MessageBoxButtons.OK)
                      End If
                   Case Else
