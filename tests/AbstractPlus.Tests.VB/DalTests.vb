@@ -108,6 +108,24 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub FailedSaveOfANewAbstractGivesNoNumber()
+        Dim captions As New List(Of String)
+        Dim dismiss As Timer = DismissMessageBoxes(captions)
+        Try
+            Dim dm As DataManager = NewDataManager()
+            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            Using cmd As New OleDbCommand("DROP TABLE Abstracts_5", dm.conAbsPlus)
+                cmd.ExecuteNonQuery()
+            End Using
+
+            Assert.Equal(0L, dm.SaveNewAbstract(0, layout, "ABC", 0, "210"))
+            Assert.Equal(0L, New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveNewAbstract(0, layout, "ABC", 0, "210"))
+        Finally
+            dismiss.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub GridLookupOfALongTableSortsByLabel()
         Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
                                                 .conMaster = Connect("Master"), .conLocal = Connect("Local")}
