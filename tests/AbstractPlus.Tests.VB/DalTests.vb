@@ -126,6 +126,24 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub AuditCopyOfAPlainTableCopiesItsRows()
+        Dim dm As DataManager = NewDataManager()
+        Dim audit As OleDbConnection = Connect("Audit")
+        audit.Open()
+        Using cmd As New OleDbCommand("DELETE FROM CaseSource", audit)
+            cmd.ExecuteNonQuery()
+            dm.CopySQLTablestoAccess(dm.conMaster, audit, "SELECT * FROM [CaseSource]")
+            cmd.CommandText = "SELECT COUNT(*) FROM CaseSource"
+            Assert.Equal(3, CInt(cmd.ExecuteScalar()))
+            cmd.CommandText = "DELETE FROM CaseSource"
+            cmd.ExecuteNonQuery()
+            Call New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).CopySQLTablestoAccess(dm.conMaster, audit, "SELECT * FROM [CaseSource]")
+            cmd.CommandText = "SELECT COUNT(*) FROM CaseSource"
+            Assert.Equal(3, CInt(cmd.ExecuteScalar()))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub GridLookupOfALongTableSortsByLabel()
         Dim lookups As New LookupsHandler With {.conAbsPlus = Connect("AbsPlus"), .conCustom = Connect("Custom"),
                                                 .conMaster = Connect("Master"), .conLocal = Connect("Local")}
