@@ -104,10 +104,10 @@ Partial Public Class DBManager
 
         ' Five readers stay open at once on one connection, and updates run while they are still
         ' open. The provider must allow several active commands on one connection.
-        Dim rs2 As OleDbDataReader = commandTable02.ExecuteReader
-        Dim rs3 As OleDbDataReader = commandTable03.ExecuteReader
-        Dim rs4 As OleDbDataReader = commandTable04.ExecuteReader
-        Dim rs5 As OleDbDataReader = commandTable05.ExecuteReader
+        Dim rs2 As OleDbDataReader = Nothing
+        Dim rs3 As OleDbDataReader = Nothing
+        Dim rs4 As OleDbDataReader = Nothing
+        Dim rs5 As OleDbDataReader = Nothing
 
         Dim strUpdateCmd = String.Empty
         Dim strUpdateCmd2 = String.Empty
@@ -120,11 +120,15 @@ Partial Public Class DBManager
         Dim lstParams2 As New List(Of Object)
         Dim lstParams3 As New List(Of Object)
 
-        'Audit Table
-        command.CommandText = "SELECT * FROM Audit WHERE AbsRefID = " & AbsRefID
-        ' Reuses rs; the existence-check reader on it was closed before the transaction began.
-        rs = command.ExecuteReader
         Try
+            rs2 = commandTable02.ExecuteReader
+            rs3 = commandTable03.ExecuteReader
+            rs4 = commandTable04.ExecuteReader
+            rs5 = commandTable05.ExecuteReader
+            'Audit Table
+            command.CommandText = "SELECT * FROM Audit WHERE AbsRefID = " & AbsRefID
+            ' Reuses rs; the existence-check reader on it was closed before the transaction began.
+            rs = command.ExecuteReader
             ' A group is processed only when each of its five tables has a row for AbsRefID. If
             ' any row is missing, the whole group is skipped without error and the other groups
             ' still commit. AndAlso stops at the first missing row, so the later readers are left
@@ -1310,10 +1314,10 @@ Partial Public Class DBManager
             rs.Close()
             ' Closing again covers an exception thrown while a group's readers were open. On the
             ' normal path these readers are already closed.
-            rs2.Close()
-            rs3.Close()
-            rs4.Close()
-            rs5.Close()
+            If rs2 IsNot Nothing Then rs2.Close()
+            If rs3 IsNot Nothing Then rs3.Close()
+            If rs4 IsNot Nothing Then rs4.Close()
+            If rs5 IsNot Nothing Then rs5.Close()
             command.Dispose()
             commandTable02.Dispose()
             commandTable03.Dispose()

@@ -79,21 +79,25 @@ Partial Public Class DataManager
         cmd.Transaction = tran
         cmdUpdate.Transaction = tran
 
-        Dim reAudit2 As OleDbDataReader = cmd2.ExecuteReader
-        Dim reAudit3 As OleDbDataReader = cmd3.ExecuteReader
-        Dim reAudit4 As OleDbDataReader = cmd4.ExecuteReader
-        Dim reAudit5 As OleDbDataReader = cmd5.ExecuteReader
+        Dim reAudit2 As OleDbDataReader = Nothing
+        Dim reAudit3 As OleDbDataReader = Nothing
+        Dim reAudit4 As OleDbDataReader = Nothing
+        Dim reAudit5 As OleDbDataReader = Nothing
 
         Dim sUpdateTable1 As String = String.Empty
         Dim sUpdateTable2 As String = String.Empty
         Dim sUpdateTable3 As String = String.Empty
         Dim sUpdateTable4 As String = String.Empty
         Dim sUpdateTable5 As String = String.Empty
-        ' Re-reads the whole main row inside the transaction for the field comparisons.
-        cmd.CommandText = "SELECT * FROM Audit WHERE AbsRefID = " & AbsRefID
-        rePrimaryExists = cmd.ExecuteReader
-
         Try
+            reAudit2 = cmd2.ExecuteReader
+            reAudit3 = cmd3.ExecuteReader
+            reAudit4 = cmd4.ExecuteReader
+            reAudit5 = cmd5.ExecuteReader
+            ' Re-reads the whole main row inside the transaction for the field comparisons.
+            cmd.CommandText = "SELECT * FROM Audit WHERE AbsRefID = " & AbsRefID
+            rePrimaryExists = cmd.ExecuteReader
+
             ' All five rows for AbsRefID must exist. If any one is missing, nothing in this group
             ' is written and no row is created. The later groups still run.
             If rePrimaryExists.Read AndAlso reAudit2.Read AndAlso reAudit3.Read AndAlso reAudit4.Read AndAlso reAudit5.Read Then
@@ -1130,10 +1134,10 @@ Partial Public Class DataManager
             ' path and an exception that left readers open. It runs after the Return statements
             ' above as well.
             rePrimaryExists.Close()
-            reAudit2.Close()
-            reAudit3.Close()
-            reAudit4.Close()
-            reAudit5.Close()
+            If reAudit2 IsNot Nothing Then reAudit2.Close()
+            If reAudit3 IsNot Nothing Then reAudit3.Close()
+            If reAudit4 IsNot Nothing Then reAudit4.Close()
+            If reAudit5 IsNot Nothing Then reAudit5.Close()
             cmd.Dispose()
             cmd2.Dispose()
             cmd3.Dispose()

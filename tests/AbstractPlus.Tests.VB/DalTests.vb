@@ -108,6 +108,28 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub AuditSaveOverAMissingTableLeavesNoTransactionOpen()
+        Dim captions As New List(Of String)
+        Dim dismiss As Timer = DismissMessageBoxes(captions)
+        Try
+            Dim dm As DataManager = NewDataManager()
+            Using cmd As New OleDbCommand("INSERT INTO Audit (AbsRefID) VALUES (1)", dm.conAbsPlus)
+                cmd.ExecuteNonQuery()
+                cmd.CommandText = "DROP TABLE Audit_5"
+                cmd.ExecuteNonQuery()
+
+                dm.SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0)
+                cmd.CommandText = "SELECT COUNT(*) FROM Audit"
+                Assert.Equal(1, CInt(cmd.ExecuteScalar()))
+                Call New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0)
+                Assert.Equal(1, CInt(cmd.ExecuteScalar()))
+            End Using
+        Finally
+            dismiss.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub FailedSaveOfANewAbstractGivesNoNumber()
         Dim captions As New List(Of String)
         Dim dismiss As Timer = DismissMessageBoxes(captions)
