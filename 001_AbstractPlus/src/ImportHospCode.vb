@@ -106,6 +106,7 @@ exitSub:
         Dim iRecord As Integer
         ' The buffer size comes from the length detected when the file was selected.
         Dim cArray() As Char = Space(lRecLen)
+        Dim dtStored As DataTable = Nothing 'Facilities stored before a replace
 
         If bImporting Then
             Exit Sub
@@ -135,8 +136,9 @@ exitSub:
 
             ' delete old reords if first time import in done with replace 
             If rbReplace.Checked Then
-                ' The delete runs after the file is opened, so a failure partway through the
-                ' import leaves the replaced table partly filled.
+                ' The delete runs after the file is opened; a failure partway through the import
+                ' puts the facilities stored before it back.
+                dtStored = objDBManager.ReadHospitalRecords()
                 objDBManager.DeleteHospitalRecords()
             End If
 
@@ -172,6 +174,12 @@ exitSub:
                 Loop
             End With
         Catch exc As Exception
+            If dtStored IsNot Nothing Then
+                objDBManager.DeleteHospitalRecords()
+                For Each dr As DataRow In dtStored.Rows
+                    objDBManager.SaveFacilityRecord(New Entities.Hospitals With {.Code = dr(0).ToString, .HospitalName = dr(1).ToString.Replace("'", "''"), .ContactName = dr("ContactName").ToString.Replace("'", "''"), .Phone = dr("Phone").ToString, .NPICode = dr("NPICode").ToString})
+                Next
+            End If
             MessageBox.Show(My.Resources.Exception & " " & exc.Message, _
             My.Resources.ImportFacMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 

@@ -265,6 +265,11 @@ Public Class ImportExportTests
         Assert.Throws(Of TargetInvocationException)(Sub() Click(screen, "btnSave_Click"))
         screen.Close()
         Assert.Equal(stored, Rows(GlobalVariables.objDBManager.ReadHospitalRecords()))
+        ' So does a replacing import that fails on the same phone.
+        IO.File.WriteAllText(Path.Combine(folder, "phone.txt"), IO.File.ReadAllText(DataFile("hospcodes.txt")).Replace("3095550199   ", "(309)5550199 "))
+        ImportCodes(New ImportHospCode(), Path.Combine(folder, "phone.txt"))
+        Assert.Single(captions)
+        Assert.Equal(stored, Rows(GlobalVariables.objDBManager.ReadHospitalRecords()))
     End Sub
 
     <Fact>
