@@ -87,7 +87,7 @@ Public Class DalTests
     End Sub
 
     <Fact>
-    Public Sub SaveOverAMissingTableLeavesNoTransactionOpen()
+    Public Sub SavesOverAMissingTableFailAndLeaveNoTransactionOpen()
         Dim captions As New List(Of String)
         Dim dismiss As Timer = DismissMessageBoxes(captions)
         Try
@@ -102,6 +102,9 @@ Public Class DalTests
             Assert.Equal(0, dm.GetAbstractStatus(id))
             Assert.ThrowsAny(Of Exception)(Function() New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAbstract(id, layout, 0))
             Assert.Equal(0, dm.GetAbstractStatus(id))
+            ' A new abstract that fails to save gets no number.
+            Assert.Equal(0L, dm.SaveNewAbstract(0, layout, "ABC", 0, "210"))
+            Assert.Equal(0L, New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveNewAbstract(0, layout, "ABC", 0, "210"))
         Finally
             dismiss.Dispose()
         End Try
@@ -124,24 +127,6 @@ Public Class DalTests
                 Call New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0)
                 Assert.Equal(1, CInt(cmd.ExecuteScalar()))
             End Using
-        Finally
-            dismiss.Dispose()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub FailedSaveOfANewAbstractGivesNoNumber()
-        Dim captions As New List(Of String)
-        Dim dismiss As Timer = DismissMessageBoxes(captions)
-        Try
-            Dim dm As DataManager = NewDataManager()
-            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
-            Using cmd As New OleDbCommand("DROP TABLE Abstracts_5", dm.conAbsPlus)
-                cmd.ExecuteNonQuery()
-            End Using
-
-            Assert.Equal(0L, dm.SaveNewAbstract(0, layout, "ABC", 0, "210"))
-            Assert.Equal(0L, New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveNewAbstract(0, layout, "ABC", 0, "210"))
         Finally
             dismiss.Dispose()
         End Try
