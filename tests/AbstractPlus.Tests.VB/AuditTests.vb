@@ -159,8 +159,11 @@ Public Class AuditTests
 
         Dim row As DataGridViewRow = edits.Rows.Cast(Of DataGridViewRow).First(Function(r) CStr(r.Cells(0).Value) = "Primary Site (NAACCR)")
         row.Cells(2).Value = True
+        ' The editset's own skip-on-fail option is stored as the display's SkipFail.
+        CType(Member(display, "chkFailed"), CheckBox).Checked = True
         Click(display, "btnSave_Click")
         Assert.NotEqual(0, CInt(Sql("Custom", "SELECT Suppress FROM EditConfigExceptions WHERE DisplayID = 2 AND EditName = 'Primary Site (NAACCR)'")))
+        Assert.NotEqual(0, CInt(Sql("Custom", "SELECT SkipFail FROM Preferences WHERE DisplayID = 2")))
     End Sub
 
     <Fact>
