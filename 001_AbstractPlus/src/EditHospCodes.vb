@@ -156,12 +156,7 @@ Public Class EditHospCodes
 
         Catch ex As Exception
             ' A failed save puts back the facilities stored before the purge; the grid keeps the edits.
-            If dtStored IsNot Nothing Then
-                objDBManager.DeleteHospitalRecords()
-                For Each dr As DataRow In dtStored.Rows
-                    objDBManager.SaveFacilityRecord(New Hospitals With {.Code = dr(0).ToString, .HospitalName = dr(1).ToString.Replace("'", "''"), .ContactName = dr("ContactName").ToString.Replace("'", "''"), .Phone = dr("Phone").ToString, .NPICode = dr("NPICode").ToString})
-                Next
-            End If
+            If dtStored IsNot Nothing Then RestoreHospitalRecords(dtStored)
             Throw ex
         End Try
 

@@ -692,5 +692,16 @@ Partial Module General
 
     End Function
 
+    ''' <summary>
+    ''' Puts back the facilities read by ReadHospitalRecords before a purge, when the save or
+    ''' replacing import that followed it failed partway.
+    ''' </summary>
+    Public Sub RestoreHospitalRecords(ByVal dtStored As DataTable)
+        objDBManager.DeleteHospitalRecords()
+        For Each dr As DataRow In dtStored.Rows
+            ' SaveFacilityRecord takes the names with their quotes doubled, as the screens pass them.
+            objDBManager.SaveFacilityRecord(New Entities.Hospitals With {.Code = dr(0).ToString, .HospitalName = dr(1).ToString.Replace("'", "''"), .ContactName = dr("ContactName").ToString.Replace("'", "''"), .Phone = dr("Phone").ToString, .NPICode = dr("NPICode").ToString})
+        Next
+    End Sub
 
 End Module

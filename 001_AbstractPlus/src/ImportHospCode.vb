@@ -174,12 +174,7 @@ exitSub:
                 Loop
             End With
         Catch exc As Exception
-            If dtStored IsNot Nothing Then
-                objDBManager.DeleteHospitalRecords()
-                For Each dr As DataRow In dtStored.Rows
-                    objDBManager.SaveFacilityRecord(New Entities.Hospitals With {.Code = dr(0).ToString, .HospitalName = dr(1).ToString.Replace("'", "''"), .ContactName = dr("ContactName").ToString.Replace("'", "''"), .Phone = dr("Phone").ToString, .NPICode = dr("NPICode").ToString})
-                Next
-            End If
+            If dtStored IsNot Nothing Then RestoreHospitalRecords(dtStored)
             MessageBox.Show(My.Resources.Exception & " " & exc.Message, _
             My.Resources.ImportFacMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
