@@ -93,6 +93,7 @@ Public Class DalTests
         Try
             Dim dm As DataManager = NewDataManager()
             Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            Dim db As New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster)
             Dim id As Long = dm.SaveNewAbstract(0, layout, "ABC", 0, "210")
             Using cmd As New OleDbCommand("DROP TABLE Abstracts_5", dm.conAbsPlus)
                 cmd.ExecuteNonQuery()
@@ -100,11 +101,11 @@ Public Class DalTests
 
             Assert.ThrowsAny(Of Exception)(Function() dm.SaveAbstract(id, layout, 0))
             Assert.Equal(0, dm.GetAbstractStatus(id))
-            Assert.ThrowsAny(Of Exception)(Function() New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAbstract(id, layout, 0))
+            Assert.ThrowsAny(Of Exception)(Function() db.SaveAbstract(id, layout, 0))
             Assert.Equal(0, dm.GetAbstractStatus(id))
             ' A new abstract that fails to save gets no number.
             Assert.Equal(0L, dm.SaveNewAbstract(0, layout, "ABC", 0, "210"))
-            Assert.Equal(0L, New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveNewAbstract(0, layout, "ABC", 0, "210"))
+            Assert.Equal(0L, db.SaveNewAbstract(0, layout, "ABC", 0, "210"))
         Finally
             dismiss.Dispose()
         End Try
