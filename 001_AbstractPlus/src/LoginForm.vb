@@ -140,7 +140,7 @@ Public Class LoginForm
 
                     If objApp.EnforceStgPswd Then
                         Dim RegularExpr As New Regex(objApp.RegExpression)
-                        If RegularExpr.IsMatch(txtConfirmPassword.Text) = False Then
+                        If RegularExpr.IsMatch(txtPassword.Text) = False Then
                             MessageBox.Show(My.Resources.PswdFormatError, My.Resources.InvalidPassword, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                             btnChange_Click(sender, e)
                             Exit Sub

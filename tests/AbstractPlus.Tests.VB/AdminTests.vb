@@ -407,6 +407,23 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub LoginByInitialsChecksTheTypedPasswordAgainstThePolicy()
+        ' The initials ADM are asked for a user ID (Update User ID); the password typed meets the policy.
+        Dim ask As New Timer With {.Interval = 100}
+        AddHandler ask.Tick, Sub()
+                                 Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Text = Resource("LoginUpdateUserIDMsgTitle") AndAlso o.Visible)
+                                 If box Is Nothing Then Return
+                                 ask.Stop()
+                                 box.Controls.OfType(Of TextBox)().First().Text = "ADMIN1"
+                                 box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
+                             End Sub
+        ask.Start()
+        Login("ADM", "Registrar2026").Close()
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
+        Assert.Empty(captions)
+    End Sub
+
+    <Fact>
     Public Sub ChangePasswordRefusesARecentPasswordAndKeepsTheHistory()
         Dim f As New ChangePassword()
         f.Show()
