@@ -116,7 +116,7 @@ Partial Public Class AbstractPlusMDI
             If objFileFolder.IsWritableFolder(g_AccessDatabasePath, strErrMsg) Then
                 RestoreDatabase()
             Else
-                If LoginAS.ShowDialog <> False = DialogResult.OK Then
+                If LoginAS.ShowDialog = DialogResult.OK Then
                     'Do impersonate - if user is accessing through application
                     Dim objImpersonate As New AbstractPlus.Utility.Impersonation(LoginAS.txtDomain.Text.Trim(), LoginAS.txtUserID.Text.Trim(), LoginAS.txtPassword.Text.Trim())
                     If objImpersonate.Enter Then
