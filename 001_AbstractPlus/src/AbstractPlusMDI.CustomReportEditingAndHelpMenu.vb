@@ -95,6 +95,7 @@ Partial Public Class AbstractPlusMDI
                                 If Not g_bAuditorPass Then Exit Sub
                             End If
                             If Not g_bAuditorPass And Not g_bAdminPass Then Exit Sub
+                            ConnString = PickedAuditConnString()
                         Else
                             Call General.ConnectCurrentDBforCustomReport(report)
                         End If
@@ -212,6 +213,7 @@ Partial Public Class AbstractPlusMDI
                                     Call AdvanceProgressBar()
                                     Exit Sub
                                 End If
+                                ConnString = PickedAuditConnString()
                             Else
                                 Call General.ConnectCurrentDBforCustomReport(report)
                             End If
