@@ -287,7 +287,7 @@ Public NotInheritable Class Splash
             NAACCRDictionary.LayoutName = dtNAACCRParameters.Rows(0)("NAACCRDATAEXCHG")
 
             NAACCRDictionary.MetaFileName = Path.Combine(Environment.CurrentDirectory, "EDITS", dtNAACCRParameters.Rows(0)("NAACCRMETAFILE"))
-            NAACCRDictionary.NAACCRVersionPrevious = dtNAACCRParameters.Rows(0)("iNAACCRVersion")
+            NAACCRDictionary.NAACCRVersionCurrent = dtNAACCRParameters.Rows(0)("iNAACCRVersion")
 
             NAACCRDictionary.BaseDictCurrentFilename = Path.Combine(BaseDictPath, dtNAACCRParameters.Rows(0)("BaseDictionary").ToString)
             NAACCRDictionary.UserDictCurrentFilename = Path.Combine(BaseDictPath, dtNAACCRParameters.Rows(0)("UserDictionary").ToString)
