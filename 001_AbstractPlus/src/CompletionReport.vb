@@ -144,7 +144,7 @@ Public Class CompletionReport
             PrintStartDate = strFrom
             PrintEndDate = strTo
 
-            strHowLong = Str(DatePart("YYYY", (DateAdd(DateInterval.Year, -1, dDefaultStart)))).Trim
+            strCurYear = Str(DatePart("YYYY", (DateAdd(DateInterval.Year, -1, dDefaultStart)))).Trim
         Else
             bDateRange = True
         End If
@@ -498,7 +498,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE (convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
                     .Append(String.Format("' AND convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR incomplete.year1=''")
@@ -519,7 +519,7 @@ Public Class CompletionReport
                     .Append(" WHEN '' THEN  'Unknown Month' END AS month1,")
                     .Append(" COALESCE(complete.reccount,0) as completed,")
                     .Append(" COALESCE(incomplete.reccount, 0) as incomplete,")
-                    .Append(" (COALESCE(complete.reccount, 0) + COALESCE(incomplete.reccount, 0) as total")
+                    .Append(" COALESCE(complete.reccount, 0) + COALESCE(incomplete.reccount, 0) as total")
                     .Append(" FROM (SELECT COUNT(*) AS reccount,")
                     .Append(" SUBSTRING(date1stcont, 1, 4) AS year1,")
                     .Append(" SUBSTRING(date1stcont, 5, 2) AS month1")
@@ -536,11 +536,20 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE (convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
                     .Append(String.Format("' AND convert(varchar(4), complete.year1) + convert(varchar(2),complete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR complete.year1=''")
 
+                    .Append(" UNION SELECT")
+                    .Append(String.Format(" '{0} AND earlier' as year1, '0' as monthno, '  ' as month1,", strCurYear.Trim))
+                    .Append(" complete.reccount as complete, ")
+                    .Append(" incomplete.reccount as incomplete, ")
+                    .Append(" complete.reccount+incomplete.reccount as total")
+                    .Append(" FROM (SELECT COUNT(*) AS reccount FROM Abstracts")
+                    .Append(" WHERE completed = '1'")
+                    .Append(String.Format(" AND SUBSTRING(date1stcont,1,4) IN ({0})", strHighYear))
+                    .Append(" ) AS complete, ")
                     .Append(" (SELECT COUNT(*) AS reccount FROM Abstracts")
                     .Append(" WHERE completed <> '1'")
                     .Append(String.Format(" AND SUBSTRING(date1stcont,1,4) IN ({0})", strHighYear))
