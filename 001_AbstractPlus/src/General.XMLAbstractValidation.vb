@@ -66,8 +66,8 @@ Partial Module General
         Dim m_Stream As FileStream = Nothing
         Try
             logFolder = AbstractPlus.Common.FileFolderPath.LogFolderPath
-            ' OpenOrCreate keeps an existing file, and writing starts at its beginning.
-            m_Stream = New FileStream(Path.Combine(logFolder, "System", "XMLValidationErrors.txt"), FileMode.OpenOrCreate)
+            ' Create empties an existing file, so no text of an earlier run is left after this one's.
+            m_Stream = New FileStream(Path.Combine(logFolder, "System", "XMLValidationErrors.txt"), FileMode.Create)
 
             'Load base and Update user and Registryplus dictionary
             dicAbstractItems.LoadDictionary(AbstractPlus.Common.NAACCRDictionary.BaseDictCurrentFilename, True, AbstractPlus.Common.NAACCRDictionary.UserDictCurrentFilename, AbstractPlus.Common.NAACCRDictionary.RegistryPlusDictionaryFilename)
