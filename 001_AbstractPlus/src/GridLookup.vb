@@ -312,13 +312,13 @@ Public Class GridLookup
                 Me.Close()
             End If
 
-            ' For tags 522 and 420 only the first four characters are kept, so these codes must be
-            ' at least four characters long.
+            ' For tags 522 and 420 only the first four characters are kept; a shorter code (or the
+            ' empty one a cancelled range leaves) is kept whole.
             Select Case g_Control.Tag
                 Case "522"
-                    sTableRowCode = sTableRowCode.Substring(0, 4)
+                    sTableRowCode = Mid(sTableRowCode, 1, 4)
                 Case "420"
-                    sTableRowCode = sTableRowCode.Substring(0, 4)
+                    sTableRowCode = Mid(sTableRowCode, 1, 4)
             End Select
         End If
         ' With no rows or an empty code, an empty value is written to the field.
