@@ -6,8 +6,8 @@ Partial Public Class DBManager
 
     ''' <summary>
     ''' Inserts one audit abstract across five audit tables, then stores its child rows, all in one
-    ''' transaction. It returns AbsRefID whether the save succeeds or fails. The connection must
-    ''' already be open.
+    ''' transaction. It returns AbsRefID when the save succeeds and rethrows when it fails. The
+    ''' connection must already be open.
     ''' </summary>
     Public Function SaveNewAuditAbstract(ByVal AbsRefID As Long,
                                          ByVal objAComBuffer As DataTable,
@@ -333,10 +333,7 @@ Partial Public Class DBManager
 
             ' The message box is modal, so the rollback runs only after the user closes it.
             transCurrent.Rollback()
-
-            ' This is the same value as on success, so callers cannot tell failure from the return
-            ' value.
-            Return AbsRefID
+            Throw
         Finally
             dtRec.Dispose()
             dtRecC.Dispose()

@@ -9,8 +9,7 @@ Partial Public Class DataManager
    ''' <summary>
    ''' Saves one audit abstract as a row in each of Audit and Audit_2 to Audit_5, plus its child
    ''' lists, all in one transaction on _conAbsPlus, which must already be open. AbsRefID is
-   ''' returned whether the save commits or rolls back. Failure shows only a message box and is
-   ''' never rethrown.
+   ''' returned when the save commits. A failure shows a message box, rolls back and is rethrown.
    ''' </summary>
    Public Function SaveNewAuditAbstract(ByVal AbsRefID As Long, ByVal objAComBuffer As DataTable, ByVal objClsBuffer As DataTable, ByVal objDisBuffer As DataTable, ByVal objRComBuffer As DataTable, ByVal objTypBuffer As DataTable, ByVal objErrBuffer As DataTable, ByVal objNAACCRLayout As DataTable, ByVal UserID As String, ByVal iStatus As Integer, ByVal sNAACCRVer As String, ByVal iErrorCount As Integer) As Long
       Dim intRow, intTable As Integer
@@ -287,10 +286,10 @@ Partial Public Class DataManager
          objTrans.Commit()
          Return AbsRefID
       Catch ex As Exception
-         ' The message box is shown before the rollback, and the exception detail is discarded.
+         ' The message box is shown before the rollback.
          MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
          objTrans.Rollback()
-         Return AbsRefID
+         Throw
       Finally
          dtAudit.Dispose()
          dtAudit2.Dispose()

@@ -134,6 +134,28 @@ Public Class DalTests
     End Sub
 
     <Fact>
+    Public Sub FirstAuditSaveThatFailsIsNotTakenAsSaved()
+        Dim captions As New List(Of String)
+        Dim dismiss As Timer = DismissMessageBoxes(captions)
+        Try
+            Dim dm As DataManager = NewDataManager()
+            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            For Each row As DataRow In layout.Rows
+                row("FieldValue") = If(row("FieldName").ToString.ToUpper = "ABSREFID", "2", String.Empty)
+            Next
+            Using cmd As New OleDbCommand("DROP TABLE AuditErrors_5", dm.conAbsPlus)
+                cmd.ExecuteNonQuery()
+            End Using
+            Dim Save = Function(saver As Object) saver.SaveNewAuditAbstract(2, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, layout, "ABC", 0, "210", 0)
+
+            Assert.ThrowsAny(Of Exception)(Function() Save(dm))
+            Assert.ThrowsAny(Of Exception)(Function() Save(New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster) With {.App = dm.App}))
+        Finally
+            dismiss.Dispose()
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub AuditCopyOfAPlainTableCopiesItsRows()
         Dim dm As DataManager = NewDataManager()
         Dim audit As OleDbConnection = Connect("Audit")
