@@ -252,14 +252,14 @@ Partial Public Class DataManager
         Try
             ' When no row matches, the ByRef arguments keep the values the caller passed in.
             If rdr.Read Then
-                ' CStr of a DBNull column throws, so every selected column must be non-null for
-                ' this row.
+                ' CStr of a DBNull column throws, so the name, SSN and MRN must be non-null for
+                ' this row. The comments and case source are optional and read as empty.
                 sName = CStr(rdr("Namex"))
                 sSSN = CStr(rdr("SocSec"))
                 sMRN = CStr(rdr("MedRecNum"))
-                sAuditComment = CStr(rdr("AuditorComment"))
-                sReconcileComment = CStr(rdr("ReconcileComment"))
-                sCaseSource = CStr(rdr("CaseSource"))
+                sAuditComment = rdr("AuditorComment").ToString
+                sReconcileComment = rdr("ReconcileComment").ToString
+                sCaseSource = rdr("CaseSource").ToString
             End If
         Catch ex As Exception
             Log.Write("AbstractPlus.DAL\DataManager.GetPatientTumorInfo", ex.Message, True)
