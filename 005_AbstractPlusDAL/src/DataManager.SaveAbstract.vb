@@ -166,7 +166,7 @@ Partial Public Class DataManager
 
                                             Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
 
-                                                If vFieldValue <> String.Empty Then
+                                                If vFieldValue.Trim <> String.Empty Then
 
                                                     vFieldValue = String.Format("{1}/{2}/{0}", vFieldValue.Substring(0, 4), vFieldValue.Substring(4, 2), vFieldValue.Substring(6, 2))
 
