@@ -122,9 +122,9 @@ Partial Public Class DBManager
                     Case "FIRSTNAME"
                         ' The raw FieldValue is used, not the padded one, because these names
                         ' only feed NameX.
-                        sFirstName = CType(objBuffer.Rows(iRow)("FieldValue"), String)
+                        sFirstName = objBuffer.Rows(iRow)("FieldValue").ToString
                     Case "LASTNAME"
-                        sLastName = CType(objBuffer.Rows(iRow)("FieldValue"), String)
+                        sLastName = objBuffer.Rows(iRow)("FieldValue").ToString
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                         ' This turns yyyyMMdd into MM/dd/yyyy, so "20150304" becomes
                         ' "03/04/2015". It runs after justification, and a non-blank value

@@ -142,9 +142,9 @@ Partial Public Class DataManager
 
                 Select Case strFieldName.ToUpper
                     Case "FIRSTNAME"
-                        strFN = objBuffer.Rows(i)("FieldValue")
+                        strFN = objBuffer.Rows(i)("FieldValue").ToString
                     Case "LASTNAME"
-                        strLN = objBuffer.Rows(i)("FieldValue")
+                        strLN = objBuffer.Rows(i)("FieldValue").ToString
 
                     Case "DATECREATED", "DATEOFFLOADED", "DATEFACUPDATED"
                         If strOldValue <> String.Empty Then

@@ -79,6 +79,9 @@ Public Class DalTests
             Dim id As Long = dm.SaveNewAbstract(0, layout, "ABC", 0, "210")
             Assert.Empty(captions)
             Assert.True(id > 0)
+            ' An audit import of the same record saves too.
+            Assert.True(dm.SaveImportedAuditAbstract(layout, 0))
+            Assert.Empty(captions)
             Assert.True(dm.LoadAbstract(id, layout))
             Assert.Equal("C509", layout.Select("FieldName = 'PSITE'")(0)("FieldValue").ToString.Trim)
         Finally
