@@ -421,7 +421,8 @@ Partial Public Class DBManager
         cmd.Parameters.AddWithValue("@AbsRefID", CLng(sAbsRefID))
 
         Try
-            Dim sHospCode As String = cmd.ExecuteScalar()
+            Dim oHospCode As Object = cmd.ExecuteScalar()
+            Dim sHospCode As String = If(IsDBNull(oHospCode), String.Empty, CStr(oHospCode))
 
             If sHospCode <> String.Empty Then
 
@@ -452,7 +453,8 @@ Partial Public Class DBManager
         Dim cmd As OleDbCommand = New OleDbCommand("SELECT DISTINCT RepHosp FROM Abstracts WHERE casefound <> 2", _conAbsPlus)
 
         Try
-            Dim sHospCode As String = cmd.ExecuteScalar()
+            Dim oHospCode As Object = cmd.ExecuteScalar()
+            Dim sHospCode As String = If(IsDBNull(oHospCode), String.Empty, CStr(oHospCode))
 
             If sHospCode <> String.Empty Then
 
