@@ -326,6 +326,8 @@ Partial Public Class LookupsHandler
         Dim ds As New DataSet
         Dim command As OleDbCommand = New OleDbCommand
         Dim da As OleDbDataAdapter = Nothing
+        ' A call with one connection reads everything, tblcontrol included, from it.
+        If cn2 Is Nothing Then cn2 = cn1
         Try
 
             ' Hospital and doctor tables, and items 9000 to 9979, are read from cn2. For example,
