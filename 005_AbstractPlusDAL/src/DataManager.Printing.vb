@@ -335,7 +335,7 @@ Partial Public Class DataManager
         Dim cmd As New OleDbCommand("SELECT RepHosp FROM Audit WHERE AbsRefID = ?", _conAbsPlus)
         cmd.Parameters.AddWithValue("@AbsRefID", CLng(sAbsRefID))
         Try
-            sFac = CStr(cmd.ExecuteScalar())
+            sFac = cmd.ExecuteScalar() & String.Empty
             If sFac <> String.Empty Then
                 ' Same lookup as in GetFacilityForTumorReport, but the code is read from Audit.
                 Using cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
@@ -362,7 +362,7 @@ Partial Public Class DataManager
         ' first distinct RepHosp, so any further hospitals are ignored.
         Dim cmd As New OleDbCommand("SELECT DISTINCT RepHosp FROM Abstracts WHERE casefound <> 2", _conAbsPlus)
         Try
-            sFac = CStr(cmd.ExecuteScalar())
+            sFac = cmd.ExecuteScalar() & String.Empty
             If sFac <> String.Empty Then
                 Using cmd2 As New OleDbCommand(String.Format("SELECT (value + ' - ' + {0}  ) as Facility FROM HospCodes WHERE Value = ?", My.Resources.Resources.LabelField), cn2)
                     cmd2.Parameters.AddWithValue("@Value", sFac)
