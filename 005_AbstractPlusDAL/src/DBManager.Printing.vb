@@ -315,8 +315,8 @@ Partial Public Class DBManager
 
     ''' <summary>
     ''' This reads name, SSN, MRN, comments and case source from Abstracts. If no row exists, the
-    ''' ByRef arguments keep their incoming values. Columns are assigned without DBNull handling, so
-    ''' these columns are expected to hold values.
+    ''' ByRef arguments keep their incoming values. The name, SSN and MRN are assigned without
+    ''' DBNull handling; the optional comments and case source read as empty.
     ''' </summary>
     Public Sub GetPatientTumorInfo(ByVal sAbsRefID As String, ByRef sName As String, _
                                     ByRef sSSN As String, ByRef sMRN As String, ByRef sAuditComment As String, _
@@ -332,9 +332,9 @@ Partial Public Class DBManager
                 sName = dr("Namex")
                 sSSN = dr("SocSec")
                 sMRN = dr("MedRecNum")
-                sAuditComment = dr("AuditorComment")
-                sReconcileComment = dr("ReconcileComment")
-                sCaseSource = dr("CaseSource")
+                sAuditComment = dr("AuditorComment").ToString
+                sReconcileComment = dr("ReconcileComment").ToString
+                sCaseSource = dr("CaseSource").ToString
 
             End If
         Catch ex As Exception
