@@ -62,6 +62,7 @@ Partial Public Class DBManager
             'There is no record here.  We need to save everything in the AuditBuffers
             'into the database as a new record.  It should be ok to use the passed
             'AbsRefID as it would have come from the web side.
+            rs.Close()
             SaveAuditAbstract = SaveNewAuditAbstract(AbsRefID, _
                                                      objAComBuffer, _
                                                      objClsBuffer, _
@@ -74,7 +75,6 @@ Partial Public Class DBManager
                                                      iStatus, _
                                                      App.RecordVersion, _
                                                      iErrorCount)
-            rs.Close()
             command.Dispose()
             Exit Function
         Else
@@ -1305,10 +1305,9 @@ Partial Public Class DBManager
             ' notify of failure
             trans.Rollback()
             ' Any exception in any group rolls back every update made in this call. The user sees
-            ' a message box and AbsRefID is still returned, so the return value does not tell a
-            ' caller whether the save committed.
+            ' a message box and the error is rethrown to the caller.
             MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-            Return AbsRefID
+            Throw
         Finally
             ' close open objects
             rs.Close()

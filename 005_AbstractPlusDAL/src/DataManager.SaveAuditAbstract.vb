@@ -55,8 +55,8 @@ Partial Public Class DataManager
         ' transaction is opened on this path here.
         If Not rePrimaryExists.Read Then
             'call save new.....if the primary table does not exists it will not exists in the other tables as well.
-            AbsRefID = SaveNewAuditAbstract(AbsRefID, objAComBuffer, objClsBuffer, objDisBuffer, objRComBuffer, objTypBuffer, objErrBuffer, objNAACCRLayout, UserID, iStatus, App.RecordVersion, iErrorCount)
             rePrimaryExists.Close()
+            AbsRefID = SaveNewAuditAbstract(AbsRefID, objAComBuffer, objClsBuffer, objDisBuffer, objRComBuffer, objTypBuffer, objErrBuffer, objNAACCRLayout, UserID, iStatus, App.RecordVersion, iErrorCount)
             ' This path returns before the Try block, whose Finally disposes the commands, so cmd
             ' is disposed here.
             cmd.Dispose()
@@ -1122,13 +1122,12 @@ Partial Public Class DataManager
 
             Return AbsRefID
         Catch ex As Exception
-            ' On failure the error is logged, the transaction rolled back and the user shown a
-            ' warning. The return is the same AbsRefID as on success, so callers cannot tell the
-            ' two outcomes apart by the return value.
+            ' On failure the error is logged, the transaction rolled back, the user shown a
+            ' warning and the error rethrown to the caller.
             Log.Write("AbstractPlus.DAL\DataManager.SaveAuditAbstract" & Environment.NewLine & "Transaction Rolledback", ex.Message, True)
             tran.Rollback()
             MessageBox.Show(My.Resources.SaveRecordFailureMsg, My.Resources.SaveRecordFailureTitle, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Return AbsRefID
+            Throw
         Finally
             ' Closing a reader that is already closed has no effect. This covers both the normal
             ' path and an exception that left readers open. It runs after the Return statements

@@ -125,10 +125,10 @@ Public Class DalTests
                 cmd.CommandText = "DROP TABLE Audit_5"
                 cmd.ExecuteNonQuery()
 
-                dm.SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0)
+                Assert.ThrowsAny(Of Exception)(Function() dm.SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0))
                 cmd.CommandText = "SELECT COUNT(*) FROM Audit"
                 Assert.Equal(1, CInt(cmd.ExecuteScalar()))
-                Call New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0)
+                Assert.ThrowsAny(Of Exception)(Function() New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0))
                 Assert.Equal(1, CInt(cmd.ExecuteScalar()))
             End Using
         Finally
