@@ -35,9 +35,8 @@ namespace AbstractPlus.Common
 
                 var dictionary = new XMLExchangePlus.NAACCRDictionary();
 
-                // OpenOrCreate does not truncate the file, so shorter output leaves the tail of an
-                // earlier, longer log in place.
-                stream = new FileStream(logFolderPath, FileMode.OpenOrCreate);
+                // Create empties an existing file, so no text of an earlier run is left after this one's.
+                stream = new FileStream(logFolderPath, FileMode.Create);
 
                 string[] dictionaries = new string[2];
                 dictionaries[0] = NAACCRDictionary.UserDictCurrentFilename;

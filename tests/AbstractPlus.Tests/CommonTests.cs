@@ -104,6 +104,8 @@ namespace AbstractPlus.Tests
 
             message = "";
             Assert.True(XMLFile.IsValidXMLAbstract(NaaccrXml("20210315"), "", ref message));
+            // The log holds this run's entries alone, not the tail of the earlier run's error.
+            Assert.DoesNotContain("Error found", File.ReadAllText(Path.Combine(FileFolderPath.LogFolderPath, "System", "XMLValidationErrors.txt")));
             AbstractFile info = AbstractFile.GetXMLAbstractInfo(NaaccrXml("20210315"));
             Assert.Equal("210", info.NAACCRVersion);
             Assert.Equal("A", info.RecordType);
