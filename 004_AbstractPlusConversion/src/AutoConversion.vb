@@ -697,7 +697,7 @@ Public Class AutoConversion
             Common.NAACCRDictionary.ControlTableName = dtNAACCRParameters.Rows(0)("controltablename")
             Common.NAACCRDictionary.LayoutName = dtNAACCRParameters.Rows(0)("NAACCRDATAEXCHG")
             Common.NAACCRDictionary.MetaFileName = Path.Combine(Environment.CurrentDirectory, "EDITS", dtNAACCRParameters.Rows(0)("NAACCRMETAFILE"))
-            Common.NAACCRDictionary.NAACCRVersionPrevious = dtNAACCRParameters.Rows(0)("iNAACCRVersion")
+            Common.NAACCRDictionary.NAACCRVersionCurrent = dtNAACCRParameters.Rows(0)("iNAACCRVersion")
             Common.NAACCRDictionary.BaseDictCurrentFilename =
                 Path.Combine(DataDictionaryFolder, dtNAACCRParameters.Rows(0)("BaseDictionary"))
 
@@ -716,8 +716,7 @@ Public Class AutoConversion
                     Path.Combine(DataDictionaryFolder, dtNAACCRParameters.Rows(0)("RegistryPlusDictionary"))
             End If
 
-            ' This replaces the value set at 750, so NAACCRVersionPrevious comes from parameter
-            ' set 2.
+            ' NAACCRVersionPrevious comes from parameter set 2.
             Common.NAACCRDictionary.NAACCRVersionPrevious = dtNAACCRPrevParameters.Rows(0)("iNAACCRVersion")
             Common.NAACCRDictionary.BaseDictPreviousFilename =
                 Path.Combine(DataDictionaryFolder, dtNAACCRPrevParameters.Rows(0)("BaseDictionary"))
