@@ -505,8 +505,8 @@ namespace AbstractPlus.UpgradeEngine
                 {
                     try
                     {
-                        // ExecuteNonQuery returns -1 for DDL in OleDb, so a successful schema
-                        // change still makes the method return false.
+                        // Jet returns 0 for a successful schema change; nrRowsAffected stays -1 only
+                        // when the statement failed or was skipped.
                         nrRowsAffected = dbCmd.ExecuteNonQuery();
                         msg = "SQL ran successfully";
                     }
