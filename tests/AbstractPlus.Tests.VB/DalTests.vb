@@ -115,12 +115,24 @@ Public Class DalTests
     End Sub
 
     <Fact>
-    Public Sub AuditSaveOverAMissingTableLeavesNoTransactionOpen()
+    Public Sub AuditSavesOverAMissingTableFailAndLeaveNoTransactionOpen()
         Dim captions As New List(Of String)
         Dim dismiss As Timer = DismissMessageBoxes(captions)
         Try
             Dim dm As DataManager = NewDataManager()
-            Using cmd As New OleDbCommand("INSERT INTO Audit (AbsRefID) VALUES (1)", dm.conAbsPlus)
+            Dim db As New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster) With {.App = dm.App}
+            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
+            For Each row As DataRow In layout.Rows
+                row("FieldValue") = If(row("FieldName").ToString.ToUpper = "ABSREFID", "2", String.Empty)
+            Next
+            Using cmd As New OleDbCommand("DROP TABLE AuditErrors_5", dm.conAbsPlus)
+                cmd.ExecuteNonQuery()
+                ' A first save that fails is not taken as saved.
+                Dim Save = Function(saver As Object) saver.SaveNewAuditAbstract(2, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, layout, "ABC", 0, "210", 0)
+                Assert.ThrowsAny(Of Exception)(Function() Save(dm))
+                Assert.ThrowsAny(Of Exception)(Function() Save(db))
+
+                cmd.CommandText = "INSERT INTO Audit (AbsRefID) VALUES (1)"
                 cmd.ExecuteNonQuery()
                 cmd.CommandText = "DROP TABLE Audit_5"
                 cmd.ExecuteNonQuery()
@@ -128,31 +140,9 @@ Public Class DalTests
                 Assert.ThrowsAny(Of Exception)(Function() dm.SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0))
                 cmd.CommandText = "SELECT COUNT(*) FROM Audit"
                 Assert.Equal(1, CInt(cmd.ExecuteScalar()))
-                Assert.ThrowsAny(Of Exception)(Function() New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0))
+                Assert.ThrowsAny(Of Exception)(Function() db.SaveAuditAbstract(1, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, Nothing, "ABC", 0, 0))
                 Assert.Equal(1, CInt(cmd.ExecuteScalar()))
             End Using
-        Finally
-            dismiss.Dispose()
-        End Try
-    End Sub
-
-    <Fact>
-    Public Sub FirstAuditSaveThatFailsIsNotTakenAsSaved()
-        Dim captions As New List(Of String)
-        Dim dismiss As Timer = DismissMessageBoxes(captions)
-        Try
-            Dim dm As DataManager = NewDataManager()
-            Dim layout As DataTable = dm.GetDictionary("NCCRV210", "")
-            For Each row As DataRow In layout.Rows
-                row("FieldValue") = If(row("FieldName").ToString.ToUpper = "ABSREFID", "2", String.Empty)
-            Next
-            Using cmd As New OleDbCommand("DROP TABLE AuditErrors_5", dm.conAbsPlus)
-                cmd.ExecuteNonQuery()
-            End Using
-            Dim Save = Function(saver As Object) saver.SaveNewAuditAbstract(2, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, New DataTable, layout, "ABC", 0, "210", 0)
-
-            Assert.ThrowsAny(Of Exception)(Function() Save(dm))
-            Assert.ThrowsAny(Of Exception)(Function() Save(New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster) With {.App = dm.App}))
         Finally
             dismiss.Dispose()
         End Try
