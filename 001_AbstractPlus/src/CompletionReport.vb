@@ -1037,7 +1037,7 @@ Public Class CompletionReport
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append(" FROM Abstracts WHERE completed = '1' AND isnull(dateoffloaded) = true)")
                 Else
-                    .Append(" FROM Abstracts WHERE completed = '1' AND dateoffloaded = NULL)")
+                    .Append(" FROM Abstracts WHERE completed = '1' AND dateoffloaded IS NULL)")
                 End If
 
                 .Append(" AS unexported")
@@ -1059,7 +1059,7 @@ Public Class CompletionReport
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append(" FROM Abstracts WHERE completed = '0' AND isnull(dateoffloaded) = true)")
                 Else
-                    .Append(" FROM Abstracts WHERE completed = '0' AND dateoffloaded = NULL)")
+                    .Append(" FROM Abstracts WHERE completed = '0' AND dateoffloaded IS NULL)")
                 End If
                 .Append(" AS unexported")
             Else
@@ -1112,7 +1112,7 @@ Public Class CompletionReport
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append(" FROM Abstracts WHERE completed = '1' AND isnull(dateoffloaded) = true")
                 Else
-                    .Append(" FROM Abstracts WHERE completed = '1' AND dateoffloaded = NULL")
+                    .Append(" FROM Abstracts WHERE completed = '1' AND dateoffloaded IS NULL")
                 End If
                 If Mid(strFrom, 1, 4) < Mid(strTo, 1, 4) Then
                     ' A bare year can serve as the lower bound against a full yyyyMMdd value. As
@@ -1171,7 +1171,7 @@ Public Class CompletionReport
                 If objApp.DBType = My.Resources.DBTypeAccess Then
                     .Append(" FROM Abstracts WHERE completed = '0' AND isnull(dateoffloaded) = true")
                 Else
-                    .Append(" FROM Abstracts WHERE completed = '0' AND dateoffloaded = NULL")
+                    .Append(" FROM Abstracts WHERE completed = '0' AND dateoffloaded IS NULL")
                 End If
 
                 If Mid(strFrom, 1, 4) < Mid(strTo, 1, 4) Then
