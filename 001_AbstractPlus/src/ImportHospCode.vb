@@ -56,17 +56,19 @@ Public Class ImportHospCode
         Try
             inFile = IO.File.OpenText(txtFileName.Text)
             lLen = FileLen(txtFileName.Text)
+            sBuf = IO.File.ReadAllText(txtFileName.Text)
             ' The layout is chosen by which record length divides the file size exactly, tried
-            ' longest first; the 115 and 113 layouts carry the NPI field. An 11,845-byte file
-            ' divides by both 115 and 103 and is read as 115.
+            ' longest first; the 115 and 113 layouts carry the NPI field, and the 115 and 105
+            ' layouts end each record with a line break. An 11,845-byte file divides by both 115
+            ' and 103: it is read as 115 only when its 115th character ends a line.
             Select Case True
-                Case lLen Mod 115 = 0
+                Case lLen Mod 115 = 0 AndAlso Mid(sBuf, 115, 1) = vbLf
                     lRecLen = 115
                     bIncludeNPI = True
-                Case lLen Mod 113 = 0
+                Case lLen Mod 113 = 0 AndAlso Not sBuf.Contains(vbLf)
                     lRecLen = 113
                     bIncludeNPI = True
-                Case lLen Mod 105 = 0
+                Case lLen Mod 105 = 0 AndAlso Mid(sBuf, 105, 1) = vbLf
                     lRecLen = 105
                     bIncludeNPI = False
                 Case lLen Mod 103 = 0

@@ -235,6 +235,12 @@ Public Class ImportExportTests
         Assert.Equal(hospitals, Rows(dm.ReadHospitalRecords()))
         Assert.Equal(doctors, Rows(dm.ReadDoctorsRecords()))
         Assert.Empty(captions)
+
+        ' 115 records of 103 characters without line breaks also divide by 115: they stay 115 records.
+        Dim record As String = IO.File.ReadAllText(DataFile("hospcodes.txt")).Substring(10, 93)
+        IO.File.WriteAllText(Path.Combine(folder, "hosp103.txt"), String.Concat(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & record)))
+        ImportCodes(New ImportHospCode(), Path.Combine(folder, "hosp103.txt"))
+        Assert.Equal(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & "|SPRINGFIELD GENERAL HOSPITAL").ToArray(), dm.ReadHospitalRecords().Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString.Trim).ToArray())
     End Sub
 
     <Fact>
