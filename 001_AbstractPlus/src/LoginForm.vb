@@ -200,7 +200,7 @@ Public Class LoginForm
                             End If
                         End If
                             'Check for password expiation
-                            If .PasswordExpires < DateString Then
+                            If .PasswordExpires < Today Then
                                 MessageBox.Show(My.Resources.PswdExpired + vbNewLine + objApp.PolicyDesc, My.Resources.LoginMsgTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                 btnChange_Click(sender, e)
                                 Exit Sub

@@ -378,6 +378,15 @@ Public Class AdminTests
     Public Sub UserLoginChecksThePasswordAndItsExpiry()
         Login("ADMIN1", "Registrar2026").Close()
         Assert.True(GlobalVariables.g_bLogOnSuccessful)
+        ' Under a culture that puts the day first the expiry is still compared as a date.
+        Dim culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-GB")
+        Try
+            Login("ADMIN1", "Registrar2026").Close()
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
         Login("ADMIN1", "Registrar2025").Close()
         Assert.False(GlobalVariables.g_bLogOnSuccessful)
         Assert.Equal({Resource("InvalidPassword")}, captions)
