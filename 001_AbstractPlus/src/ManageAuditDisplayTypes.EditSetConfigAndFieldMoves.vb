@@ -319,6 +319,8 @@ Partial Public Class ManageAuditDisplayTypes
     Private Sub btnLeftDF_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnLeftDF.Click
         Dim item As ListItem
 
+        If lstSelectedDF.SelectedItems.Count = 0 Then Exit Sub
+
         ' Only the first selected item is tested. A leading tab sends the selection back to the
         ' section list instead of the available fields.
         If lstSelectedDF.SelectedItem.ToString.Substring(0, 1) = vbTab Then

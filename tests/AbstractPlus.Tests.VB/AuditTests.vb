@@ -153,6 +153,8 @@ Public Class AuditTests
         GlobalVariables.g_bAdminPass = True
         Dim display As New ManageAuditDisplayTypes()
         display.Show()
+        ' The left button with no display field selected does nothing.
+        Click(display, "btnLeftDF_Click")
         Dim edits As DataGridView = CType(Member(display, "tblIndividualEDITS"), DataGridView)
         Assert.Equal(5, edits.RowCount)
         Assert.Equal("Hospital Reporting (5 Edits)", CType(Member(display, "lblEditSetIE"), Label).Text)
