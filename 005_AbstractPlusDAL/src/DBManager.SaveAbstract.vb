@@ -110,12 +110,12 @@ Partial Public Class DBManager
                                                 ' becomes "0007". A blank value stays blank instead
                                                 ' of becoming all zeros. A value longer than
                                                 ' FieldLength makes StrDup throw.
-                                                sFieldValue = StrDup(objNAACCRLayout.Rows(I).Item("FieldLength") - sFieldValue.Trim.Length, "0") & sFieldValue.Trim
+                                                sFieldValue = StrDup(CInt(objNAACCRLayout.Rows(I).Item("FieldLength") - sFieldValue.Trim.Length), "0") & sFieldValue.Trim
                                             End If
                                         ElseIf objNAACCRLayout.Rows(I).Item("FieldJustify") = "Y" Then
                                             sTrace = "10-B"
                                             If sFieldValue.Trim.Length > 0 Then
-                                                sFieldValue = StrDup(objNAACCRLayout.Rows(I).Item("FieldLength") - sFieldValue.Trim.Length, "0") & sFieldValue.Trim
+                                                sFieldValue = StrDup(CInt(objNAACCRLayout.Rows(I).Item("FieldLength") - sFieldValue.Trim.Length), "0") & sFieldValue.Trim
                                             End If
                                         End If
                                     End If
