@@ -124,8 +124,8 @@ Partial Public Class DBManager
                                         ' Names come from the raw FieldValue, before
                                         ' justification, and are used only to build NameX after
                                         ' the loop.
-                                        Case "FIRSTNAME" : sFirstName = objNAACCRLayout.Rows(I).Item("FieldValue")
-                                        Case "LASTNAME" : sLastName = objNAACCRLayout.Rows(I).Item("FieldValue")
+                                        Case "FIRSTNAME" : sFirstName = objNAACCRLayout.Rows(I).Item("FieldValue").ToString
+                                        Case "LASTNAME" : sLastName = objNAACCRLayout.Rows(I).Item("FieldValue").ToString
                                         Case "DTCASECOMP"
                                             ' Turns yyyy/MM/dd into yyyyMMdd by character
                                             ' position. A value that has a slash but is shorter

@@ -145,10 +145,10 @@ Partial Public Class DataManager
                                         Select Case vFieldName.ToUpper
 
                                             Case "FIRSTNAME"
-                                                vFirstName = objNAACCRLayout.Rows(i).Item("FieldValue")
+                                                vFirstName = objNAACCRLayout.Rows(i).Item("FieldValue").ToString
 
                                             Case "LASTNAME"
-                                                vLastName = objNAACCRLayout.Rows(i).Item("FieldValue")
+                                                vLastName = objNAACCRLayout.Rows(i).Item("FieldValue").ToString
 
                                             Case "DTCASECOMP"
                                                 If vFieldValue.Trim <> String.Empty And vFieldValue.IndexOf("/") > 0 Then

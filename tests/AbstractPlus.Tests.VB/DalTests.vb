@@ -81,6 +81,10 @@ Public Class DalTests
             Assert.True(id > 0)
             ' An audit import of the same record saves too.
             Assert.True(dm.SaveImportedAuditAbstract(layout, 0))
+            ' So does a save over it, in either DAL.
+            layout.Select("FieldName = 'AbsRefID'")(0)("FieldValue") = id
+            Assert.Equal(id, dm.SaveAbstract(id, layout, 0))
+            Assert.Equal(id, New DBManager(dm.conAbsPlus, dm.conCustom, dm.conMaster).SaveAbstract(id, layout, 0))
             Assert.Empty(captions)
             Assert.True(dm.LoadAbstract(id, layout))
             Assert.Equal("C509", layout.Select("FieldName = 'PSITE'")(0)("FieldValue").ToString.Trim)
