@@ -63,17 +63,18 @@ Public Class ImportDQSCodes
             'Check the record length to determine NPI availability
             objStreamReader = IO.File.OpenText(txtFileName.Text)
             lLen = FileLen(txtFileName.Text)
+            sBuff = IO.File.ReadAllText(txtFileName.Text)
 
-            ' Layouts are tried in this order and the first one that divides the file length wins.
-            ' For example, 2960 bytes is 10 records of 296. An empty file also matches 296,
-            ' because 0 Mod 296 = 0.
-            If (lLen Mod 296 = 0) Then 'Newer dqs file with NPI
+            ' Layouts are tried in this order and the first one that divides the file length wins;
+            ' the 296 and 286 layouts end each record with a line break there, and 294 has none.
+            ' For example, 2960 bytes is 10 records of 296; an empty file takes 294.
+            If (lLen Mod 296 = 0) AndAlso Mid(sBuff, 296, 1) = vbLf Then 'Newer dqs file with NPI
                 lRecLen = 296
                 bIncludeNPI = True
-            ElseIf (lLen Mod 294 = 0) Then 'Newer dqs file with NPI
+            ElseIf (lLen Mod 294 = 0) AndAlso Not sBuff.Contains(vbLf) Then 'Newer dqs file with NPI
                 lRecLen = 294
                 bIncludeNPI = True
-            ElseIf (lLen Mod 286 = 0) Then 'older dqs file
+            ElseIf (lLen Mod 286 = 0) AndAlso Mid(sBuff, 286, 1) = vbLf Then 'older dqs file
                 lRecLen = 286
                 bIncludeNPI = False
             ElseIf (lLen Mod 284 = 0) Then 'older dqs file

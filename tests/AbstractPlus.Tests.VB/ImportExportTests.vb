@@ -236,11 +236,15 @@ Public Class ImportExportTests
         Assert.Equal(doctors, Rows(dm.ReadDoctorsRecords()))
         Assert.Empty(captions)
 
-        ' 115 records of 103 characters without line breaks also divide by 115: they stay 115 records.
-        Dim record As String = IO.File.ReadAllText(DataFile("hospcodes.txt")).Substring(10, 93)
-        IO.File.WriteAllText(Path.Combine(folder, "hosp103.txt"), String.Concat(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & record)))
+        ' Records without line breaks whose count divides by a longer layout too (115 of 103, 296 of 284) keep their length.
+        Dim hospital As String = IO.File.ReadAllText(DataFile("hospcodes.txt")).Substring(10, 93), doctor As String = IO.File.ReadAllText(DataFile("doccodes.txt")).Substring(8, 276)
+        IO.File.WriteAllText(Path.Combine(folder, "hosp103.txt"), String.Concat(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & hospital)))
+        IO.File.WriteAllText(Path.Combine(folder, "doc284.txt"), String.Concat(Enumerable.Range(1, 296).Select(Function(i) i.ToString("D8") & doctor)))
         ImportCodes(New ImportHospCode(), Path.Combine(folder, "hosp103.txt"))
-        Assert.Equal(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & "|SPRINGFIELD GENERAL HOSPITAL").ToArray(), dm.ReadHospitalRecords().Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString.Trim).ToArray())
+        ImportCodes(New ImportDQSCodes(), Path.Combine(folder, "doc284.txt"))
+        Dim Read = Function(dt As DataTable) dt.Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString & "|" & r(1).ToString.Trim).OrderBy(Function(r) r)
+        Assert.Equal(Enumerable.Range(1, 115).Select(Function(i) i.ToString("D10") & "|SPRINGFIELD GENERAL HOSPITAL"), Read(dm.ReadHospitalRecords()))
+        Assert.Equal(Enumerable.Range(1, 296).Select(Function(i) i.ToString("D8") & "|WELBY"), Read(dm.ReadDoctorsRecords()))
     End Sub
 
     <Fact>
