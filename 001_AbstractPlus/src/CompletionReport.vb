@@ -22,19 +22,18 @@ Public Class CompletionReport
 
         ' Both dates are checked even when Select All is checked, because the substring parsing
         ' below runs in every case.
-        If Not IsDate(dtpStart.Text) Then
+        If Not IsDate(dtpStart.Text) Or Not dtpStart.MaskCompleted Then
             MsgBox("Please enter the start date in the YYYY/MM/DD format")
             Exit Sub
         End If
 
-        If Not IsDate(dtpEnd.Text) Then
+        If Not IsDate(dtpEnd.Text) Or Not dtpEnd.MaskCompleted Then
             MsgBox("Please enter the end date in the YYYY/MM/DD format")
             Exit Sub
         End If
 
-        ' Substring reads the year at 0-3, the month at 5-6 and the day at 8-9. The text must
-        ' therefore be at least ten characters with one separator after the year and one after the
-        ' month. Shorter text throws ArgumentOutOfRangeException.
+        ' Substring reads the year at 0-3, the month at 5-6 and the day at 8-9, so the mask must be
+        ' complete: a seven-digit entry such as 2023/04/5 passes IsDate but is refused above.
         With dtpStart
             strYear = .Text.Substring(0, 4)
             strMonth = .Text.Substring(5, 2)

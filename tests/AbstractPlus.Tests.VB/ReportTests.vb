@@ -170,6 +170,11 @@ Public Class ReportTests
         Run(TestDatabases.ConnectionString(folder, "AbsPlus"), "INSERT INTO Abstracts (AbsRefID, Date1stCont, Completed) VALUES (5, '20231120', '0')")
         Dim screen As New CompletionReport With {.Tag = Resource("MonthlyStatusReportLabel")}
         Ctl(screen, "dtpStart").Text = "2023/06/01"
+        ' A date of seven digits is refused with a message.
+        Ctl(screen, "dtpEnd").Text = "2024/03/3"
+        Invoke(screen, "btnOk_Click")
+        Assert.Single(captions)
+        captions.Clear()
         Ctl(screen, "dtpEnd").Text = "2024/03/31"
         CType(Ctl(screen, "chkSelectAll"), CheckBox).Checked = False
         Invoke(screen, "btnOk_Click")
