@@ -334,12 +334,12 @@ Public Class CompletionReport
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
                     ' Year and month are joined with a '00' day so a month compares as text
                     ' against the eight-digit yyyyMMdd bound. For example, '2023' and '04' give
-                    ' '20230400'. Val(strFrom) yields a number whose digits form the same
-                    ' eight-character text.
-                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
+                    ' '20230400'. The lower bound takes strFrom's year and month with the same
+                    ' '00' day, so its first month is counted; Val(strTo) keeps all eight digits.
+                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
 
                     ' The leading quote here closes the string literal opened at the end of the
-                    ' line above, around the Val(strFrom) value. The two Append calls must stay
+                    ' line above, around the lower bound. The two Append calls must stay
                     ' paired. The same split happens before each UNION and ORDER BY below.
                     .Append("' AND convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' <= '" & Val(strTo))
 
@@ -379,7 +379,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append("' AND convert(varchar(4), complete.year1) + convert(varchar(2),complete.month1) +'00' <= '" & Val(strTo))
                     .Append("' ORDER BY year1 DESC, monthno ")
                 End If
@@ -497,7 +497,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE (convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE (convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append(String.Format("' AND convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR incomplete.year1=''")
@@ -535,7 +535,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE (convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE (convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append(String.Format("' AND convert(varchar(4), complete.year1) + convert(varchar(2),complete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR complete.year1=''")
@@ -752,7 +752,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append("' AND convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' <= '" & Val(strTo))
                     .Append("' UNION SELECT complete.year1 as year1, complete.month1 as monthno,")
                     .Append(" CASE complete.month1 ")
@@ -788,7 +788,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append("' AND convert(varchar(4), complete.year1) + convert(varchar(2),complete.month1) +'00' <= '" & Val(strTo))
                     .Append("' ORDER BY year1 DESC, monthno ")
                 End If
@@ -919,7 +919,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append(String.Format("' AND convert(varchar(4),incomplete.year1) + convert(varchar(2),incomplete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR incomplete.year1=''")
@@ -957,7 +957,7 @@ Public Class CompletionReport
                     .Append(" GROUP BY SUBSTRING(date1stcont, 1, 4), SUBSTRING(date1stcont, 5, 2))")
                     .Append(" AS incomplete")
                     .Append(" ON (complete.month1 = incomplete.month1) AND (complete.year1 = incomplete.year1)")
-                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Val(strFrom))
+                    .Append(" WHERE convert(varchar(4),complete.year1) + convert(varchar(2),complete.month1) +'00' >= '" & Mid(strFrom, 1, 6) & "00")
                     .Append(String.Format("' AND convert(varchar(4), complete.year1) + convert(varchar(2),complete.month1) +'00' <= '{0}')", Val(strTo)))
 
                     .Append(" OR complete.year1=''")
