@@ -157,9 +157,9 @@ Partial Public Class ManageAuditDisplayTypes
                 rowIND = .Rows.Add()
                 tblIndividualEDITS.Rows(rowIND).Cells(0).Value = objEdit.EditName
                 ' EditOption is a bit set, so each And tests one flag. The grid columns are 1
-                ' NoSkip, 2 Suppress, 3 SkipEmpty, 4 SkipFail, 5 SuppressWarn and 6 NOLOGIC. A
-                ' cell is only ever set to True here, never cleared.
-                If objEdit.EditOption And EditOptions.NoSkip Then
+                ' EditMode (edit set options), 2 Suppress, 3 SkipEmpty, 4 SkipFail, 5 SuppressWarn
+                ' and 6 NOLOGIC. A cell is only ever set to True here, never cleared.
+                If objEdit.EditOption And EditOptions.EditMode Then
                     tblIndividualEDITS.Rows(rowIND).Cells(1).Value = True
                 End If
                 If objEdit.EditOption And EditOptions.Suppress Then

@@ -166,6 +166,8 @@ Public Class AuditTests
         Click(display, "btnSave_Click")
         Assert.NotEqual(0, CInt(Sql("Custom", "SELECT Suppress FROM EditConfigExceptions WHERE DisplayID = 2 AND EditName = 'Primary Site (NAACCR)'")))
         Assert.NotEqual(0, CInt(Sql("Custom", "SELECT SkipFail FROM Preferences WHERE DisplayID = 2")))
+        ' The edits left alone keep the edit set's options: no exception marks them skip-if-empty.
+        Assert.Equal(0, CInt(Sql("Custom", "SELECT COUNT(*) FROM EditConfigExceptions WHERE DisplayID = 2 AND SkipEmpty <> 0")))
     End Sub
 
     <Fact>
