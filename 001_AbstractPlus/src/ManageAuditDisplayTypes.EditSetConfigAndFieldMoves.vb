@@ -360,6 +360,9 @@ Partial Public Class ManageAuditDisplayTypes
         If txtDisplayTypeName.Text.Length <= 0 Then
             MessageBox.Show(My.Resources.MissingDisplayNameCopy, My.Resources.MissingDisplayNameNewTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Exit Sub
+        ElseIf lstAvailable.SelectedIndex < 0 Then
+            MessageBox.Show(My.Resources.MissingDisplayTypeCopy, My.Resources.MissingDisplayNameNewTitle, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            Exit Sub
         ElseIf MessageBox.Show(String.Format("{0} {1}", My.Resources.CopyDisplayType, lstAvailable.Items(lstAvailable.SelectedIndex).text), My.Resources.CopyDisplayTypeTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
             AbstractPlusMDI.Cursor = Cursors.WaitCursor
             Dim iNewID As Integer

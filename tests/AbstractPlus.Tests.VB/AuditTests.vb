@@ -153,8 +153,12 @@ Public Class AuditTests
         GlobalVariables.g_bAdminPass = True
         Dim display As New ManageAuditDisplayTypes()
         display.Show()
-        ' The left button with no display field selected does nothing.
+        ' The left button with no display field selected does nothing; a copy with no abstract display picked asks for one.
         Click(display, "btnLeftDF_Click")
+        CType(Member(display, "txtDisplayTypeName"), TextBox).Text = "Audit copy"
+        Click(display, "btnRightDT_Click")
+        Assert.Contains("Display Type Name", captions)
+        CType(Member(display, "txtDisplayTypeName"), TextBox).Text = String.Empty
         Dim edits As DataGridView = CType(Member(display, "tblIndividualEDITS"), DataGridView)
         Assert.Equal(5, edits.RowCount)
         Assert.Equal("Hospital Reporting (5 Edits)", CType(Member(display, "lblEditSetIE"), Label).Text)
