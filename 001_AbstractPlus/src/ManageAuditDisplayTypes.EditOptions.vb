@@ -269,7 +269,7 @@ Partial Public Class ManageAuditDisplayTypes
         objEditPref.SkipFail = chkFailed.Checked
         objEditPref.SuppressWarning = chkWarnings.Checked
 
-        objEditPref.ConfigurationName = cboEDITSet.Items(cboEDITSet.SelectedIndex).Text
+        objEditPref.EditsetName = cboEDITSet.Items(cboEDITSet.SelectedIndex).Text
 
 
         With tblIndividualEDITS

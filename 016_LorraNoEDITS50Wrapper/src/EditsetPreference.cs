@@ -6,7 +6,6 @@ namespace AbstractPlus.EDITS50Wrapper
     public class EditsetPreference
     {
         public int ConfigID { get; set; }
-        public string ConfigurationName { get; set; }
         public string EditsetName { get; set; }
         public string SkipCondition { get; set; }
         public bool SkipEmpty { get; set; }
