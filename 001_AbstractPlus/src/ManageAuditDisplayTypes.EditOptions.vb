@@ -44,7 +44,7 @@ Partial Public Class ManageAuditDisplayTypes
                 If MessageBox.Show(String.Format("{0} {1}", My.Resources.Resources.DeleteDisplayTypeQues, lstCurrentTypes.Text), My.Resources.Resources.DeleteDisplayTypeQuesTitle, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = DialogResult.Yes Then
 
                     'IF CURRENT IS THE SAME AS WE ARE DELETING ...SWITCH TO A DIFF ONE...
-                    If iCurrentDisplay = cboDisplay.Items(cboDisplay.SelectedIndex).value Then
+                    If iCurrentDisplay = lstCurrentTypes.Items(lstCurrentTypes.SelectedIndex).value Then
                         ' Clearing the flag stops the tab GotFocus handlers from calling
                         ' btnSave_Click for a display type that is about to be deleted.
                         bchanges = False
