@@ -142,6 +142,7 @@ Public Class LoginForm
                         Dim RegularExpr As New Regex(objApp.RegExpression)
                         If RegularExpr.IsMatch(txtPassword.Text) = False Then
                             MessageBox.Show(My.Resources.PswdFormatError, My.Resources.InvalidPassword, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                            txtUsername.Text = .UserID
                             btnChange_Click(sender, e)
                             Exit Sub
                         End If

@@ -418,18 +418,29 @@ Public Class AdminTests
     <Fact>
     Public Sub LoginByInitialsChecksTheTypedPasswordAgainstThePolicy()
         ' The initials ADM are asked for a user ID (Update User ID); the password typed meets the policy.
+        Dim answer As String = "ADMIN1"
         Dim ask As New Timer With {.Interval = 100}
         AddHandler ask.Tick, Sub()
                                  Dim box As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Text = Resource("LoginUpdateUserIDMsgTitle") AndAlso o.Visible)
                                  If box Is Nothing Then Return
                                  ask.Stop()
-                                 box.Controls.OfType(Of TextBox)().First().Text = "ADMIN1"
+                                 box.Controls.OfType(Of TextBox)().First().Text = answer
                                  box.Controls.OfType(Of Button)().First(Function(b) b.Text = "OK").PerformClick()
                              End Sub
         ask.Start()
         Login("ADM", "Registrar2026").Close()
         Assert.True(GlobalVariables.g_bLogOnSuccessful)
         Assert.Empty(captions)
+
+        ' A password that fails the policy turns the form to changing it, under the new user ID.
+        AddUser("OLDREG", "weakpass", Date.Today.AddDays(30))
+        answer = "OLDREG"
+        ask.Start()
+        Dim f As LoginForm = Login("OLD", "weakpass")
+        Ctl(Of TextBox)(f, "txtNewPassword").Text = "Registrar2027"
+        Ctl(Of TextBox)(f, "txtConfirmPassword").Text = "Registrar2027"
+        Click(f, "btnOK_Click")
+        Assert.True(GlobalVariables.g_bLogOnSuccessful)
     End Sub
 
     <Fact>
